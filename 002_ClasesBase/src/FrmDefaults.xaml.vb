@@ -1,0 +1,9 @@
+Imports VerialCtls
+Imports VerialDatos
+
+''' <summary>
+''' Declares no members; the dialog's content comes entirely from its XAML.
+''' </summary>
+Public Class FrmDefaults
+    Inherits VerialCtls.VWindowDialog
+End Class

@@ -1,0 +1,20 @@
+Imports System.Windows
+Imports VerialCtls
+
+
+Partial Public Class PresetsForm
+    Inherits VWindowFicha
+
+#Region "Constantes y variables"
+
+
+#End Region
+
+#Region "propiedades"
+
+
+#End Region
+
+
+
+End Class

@@ -1,0 +1,11 @@
+Imports VerialCtls
+Imports DevExpress.Xpf.Printing
+Imports DevExpress.Xpf.Bars
+
+''' <summary>
+''' Base type for the partial class whose logic is in the vb file.
+''' </summary>
+Public Class ReportViewerWindow
+    Inherits VerialCtls.VWindow
+    
+End Class
