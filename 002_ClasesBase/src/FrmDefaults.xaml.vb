@@ -1,5 +1,5 @@
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Declares no members; the dialog's content comes entirely from its XAML.

@@ -1,7 +1,7 @@
 Imports System.Windows
 Imports VerialAppBase
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Writes each standard report design to its own .repx file, one file per row returned by the
@@ -11,7 +11,7 @@ Public Class ExportModelsForm
     Inherits VerialCtls.VWindowDialog
 
     Private Sub OkCancel_Aceptar(sender As Object, e As RoutedEventArgs) Handles OkCancel.Aceptar
-        If Not VerialDatos.RutTexto.YN_Message("¿Exportar los modelos actuales?", "Confirmación") Then Exit Sub
+        If Not EvnevioDatos.RutTexto.YN_Message("¿Exportar los modelos actuales?", "Confirmación") Then Exit Sub
         ' Buttons stay disabled while files are written, so the export cannot be started twice.
         OkCancel.IsEnabled = False
 
@@ -39,7 +39,7 @@ Public Class ExportModelsForm
             FS.Dispose()
         Next
 
-        VerialDatos.RutTexto.OK_Message("El proceso ha terminado correctamente")
+        EvnevioDatos.RutTexto.OK_Message("El proceso ha terminado correctamente")
         OkCancel.IsEnabled = True
         Close()
     End Sub
@@ -49,11 +49,11 @@ Public Class ExportModelsForm
     End Sub
 
     Public Class ModelosList
-        Inherits VerialDatos.DatosList(Of ModelosRow)
+        Inherits EvnevioDatos.DatosList(Of ModelosRow)
     End Class
 
     Public Class ModelosRow
-        Inherits VerialDatos.cRowBase
+        Inherits EvnevioDatos.cRowBase
 
         Protected _verialID As Integer
         Protected _TipoInforme As Integer

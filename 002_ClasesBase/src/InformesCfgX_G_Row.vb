@@ -1,5 +1,5 @@
 Option Strict On
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' A report settings row. Every value property pairs a backing field with an l_ flag. The getter

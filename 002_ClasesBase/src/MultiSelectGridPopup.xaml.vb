@@ -5,7 +5,7 @@ Imports VerialCtls
 Imports VerialCtls.VCdataGridHeader
 Imports VerialCtls.VCdataGridBase
 Imports VerialCtls.Internal
-Imports VerialDatos
+Imports EvnevioDatos
 Imports VerialDialogs
 
 Partial Public Class MultiSelectGridPopup
@@ -63,11 +63,11 @@ Partial Public Class MultiSelectGridPopup
     End Sub
 
     Public Class ColumnasGridList
-        Inherits VerialDatos.DatosList(Of ColumnasGridRow)
+        Inherits EvnevioDatos.DatosList(Of ColumnasGridRow)
     End Class
 
     Public Class ColumnasGridRow
-        Inherits VerialDatos.cRowBase
+        Inherits EvnevioDatos.cRowBase
 
         Protected _Ancho As Int32
         Protected _FillColumn As Boolean

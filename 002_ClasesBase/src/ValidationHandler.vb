@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 Imports VerialCtls.VC_Mensaje
 
 Public MustInherit Class ValidationHandler
@@ -501,7 +501,7 @@ Public MustInherit Class ValidationHandler
                     End With
                 End If
             Else
-                VerialDatos.RutTexto.OK_Message("Ver que pasa en PostValidacion del DAV Generico", "Información")
+                EvnevioDatos.RutTexto.OK_Message("Ver que pasa en PostValidacion del DAV Generico", "Información")
             End If
         End With
 

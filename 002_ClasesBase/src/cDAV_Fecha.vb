@@ -1,5 +1,5 @@
 Imports System.Windows
-Imports VerialDatos
+Imports EvnevioDatos
 Imports VerialCtls
 Imports VerialCtls.VCget
 

@@ -1,4 +1,4 @@
-Imports VerialCtls, VerialDatos
+Imports VerialCtls, EvnevioDatos
 
 ''' <summary>
 ''' Dialog for editing the header, description and priority of a report's calculated fields. The

@@ -1,4 +1,4 @@
-Imports System.Data.SqlClient, VerialDatos, VerialCtls, System.Globalization, System.IO, ControlesDEV, System.Collections.ObjectModel
+Imports System.Data.SqlClient, EvnevioDatos, VerialCtls, System.Globalization, System.IO, ControlesDEV, System.Collections.ObjectModel
 Imports System.Windows
 
 Partial Public Class cFichaCamposBusquedaOrden

@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 Imports VerialCtls
 Imports ControlesDEV
 Imports DevExpress.Xpf.Grid

@@ -1,6 +1,6 @@
 Imports System.Windows
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 Partial Public Class cFichaDBBase
     Implements IDisposable, INotifyVWindowClosed
@@ -466,7 +466,7 @@ Partial Public Class cFichaDBBase
     ''' <param name="lPermitirVacios">(Opcional) Permitir 0 y ""</param>
     ''' <param name="oControl">Control que este CampoCtls</param>
     ''' <param name="oWhere">(Opcional) Expresion Where para filtar mas el WHERE </param>
-    Public Sub AddComprobarCampoRepetido(ByVal oCampo As ICampo, ByVal oControl As IVCtxt, Optional ByVal oWhere As VerialDatos.cSentencia = Nothing, Optional ByVal cMsgDatoRepetido As String = "", Optional ByVal lPermitirVacios As Boolean = False)
+    Public Sub AddComprobarCampoRepetido(ByVal oCampo As ICampo, ByVal oControl As IVCtxt, Optional ByVal oWhere As EvnevioDatos.cSentencia = Nothing, Optional ByVal cMsgDatoRepetido As String = "", Optional ByVal lPermitirVacios As Boolean = False)
         Dim cWhereSQL As String = If(oWhere Is Nothing, "", CType(oWhere, cSQLBase).GetSQL)
         Me.AddComprobarCampoRepetido(CType(oCampo, ITyped).GetCampo, oControl, cWhereSQL, cMsgDatoRepetido, lPermitirVacios, Nothing, Nothing, Nothing)
     End Sub

@@ -3,7 +3,7 @@ Imports DevExpress.XtraPrinting
 Imports System.IO
 Imports DevExpress.XtraReports.UI
 Imports System.Windows
-Imports VerialDatos
+Imports EvnevioDatos
 Imports System.Drawing
 Imports DevExpress.XtraReports
 Imports VerialCtls
@@ -334,12 +334,12 @@ Partial Public Class cReportFormBase
 							cImpresora &= vbCrLf
 						End If
 						dIniLinea = .Y
-						cImpresora &= VerialDatos.RutTexto.Chr(27) & "r" & If(.Rojo, VerialDatos.RutTexto.Chr(1), VerialDatos.RutTexto.Chr(0))
+						cImpresora &= EvnevioDatos.RutTexto.Chr(27) & "r" & If(.Rojo, EvnevioDatos.RutTexto.Chr(1), EvnevioDatos.RutTexto.Chr(0))
 					End If
 					' Gaps are filled with spaces. Ancho grows by the gap so dPosLinea stays at
 					' the real print column.
 					If dPosLinea < .X Then
-						cImpresora &= VerialDatos.RutTexto.Chr(27) & VerialDatos.RutTexto.Chr(33) & RutTexto.Chr(1) & New String(" "c, .X - dPosLinea)
+						cImpresora &= EvnevioDatos.RutTexto.Chr(27) & EvnevioDatos.RutTexto.Chr(33) & RutTexto.Chr(1) & New String(" "c, .X - dPosLinea)
 						.Ancho += .X - dPosLinea
 					ElseIf dPosLinea > .X Then
 						' An element fully covered by text already printed is skipped. Otherwise
@@ -365,7 +365,7 @@ Partial Public Class cReportFormBase
 					If .Cursiva Then
 						nExpanded += 64
 					End If
-					cImpresora &= VerialDatos.RutTexto.Chr(27) & VerialDatos.RutTexto.Chr(33) & RutTexto.Chr(nExpanded)
+					cImpresora &= EvnevioDatos.RutTexto.Chr(27) & EvnevioDatos.RutTexto.Chr(33) & RutTexto.Chr(nExpanded)
 					cImpresora &= .Texto
 					dPosLinea += .Ancho
 				End With
@@ -379,7 +379,7 @@ Partial Public Class cReportFormBase
 
 			If nRepetirPorLineasCabeceras > 0 Then
 				For nLinea As Integer = 1 To nRepetirPorLineasCabeceras
-					cImpresora &= VerialDatos.RutTexto.Chr(27) & "r" & VerialDatos.RutTexto.Chr(0) & VerialDatos.RutTexto.Chr(27) & VerialDatos.RutTexto.Chr(33) & RutTexto.Chr(1) & vbCrLf
+					cImpresora &= EvnevioDatos.RutTexto.Chr(27) & "r" & EvnevioDatos.RutTexto.Chr(0) & EvnevioDatos.RutTexto.Chr(27) & EvnevioDatos.RutTexto.Chr(33) & RutTexto.Chr(1) & vbCrLf
 				Next
 			End If
 			If nNumLineasCabeceras > 0 Then
@@ -394,10 +394,10 @@ Partial Public Class cReportFormBase
 					End If
 					Dim cTexto As String = CStr(oDisp.GetItem("Dispositivos.TextoLinea" & nLinea)).TrimEnd
 
-					cImpresora &= VerialDatos.RutTexto.Chr(27) & "r" & If(bColorLinea, RutTexto.Chr(1), RutTexto.Chr(0)) & VerialDatos.RutTexto.Chr(27) & VerialDatos.RutTexto.Chr(33) & RutTexto.Chr(nExpanded) & cTexto & vbCrLf
+					cImpresora &= EvnevioDatos.RutTexto.Chr(27) & "r" & If(bColorLinea, RutTexto.Chr(1), RutTexto.Chr(0)) & EvnevioDatos.RutTexto.Chr(27) & EvnevioDatos.RutTexto.Chr(33) & RutTexto.Chr(nExpanded) & cTexto & vbCrLf
 					' The ESC 109 sequence follows the header line whose number equals LineaCorte.
 					If nLinea = nLineaCorte Then
-						cImpresora &= VerialDatos.RutTexto.Chr(27) & VerialDatos.RutTexto.Chr(109)
+						cImpresora &= EvnevioDatos.RutTexto.Chr(27) & EvnevioDatos.RutTexto.Chr(109)
 					End If
 				Next
 			End If

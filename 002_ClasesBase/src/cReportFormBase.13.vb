@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 Imports VerialCtls
 Imports System.Data.SqlClient
 Imports VerialGlobalResources

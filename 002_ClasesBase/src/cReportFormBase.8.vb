@@ -6,7 +6,7 @@ Imports System.Reflection.Emit
 Imports System.Windows
 Imports System.Windows.Input
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 Partial Public Class cReportFormBase
 

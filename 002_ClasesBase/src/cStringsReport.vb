@@ -1,5 +1,5 @@
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Shared lookups for report field texts and priorities. Every Get function reads tvDescripciones,

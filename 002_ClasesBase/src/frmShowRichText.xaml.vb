@@ -19,7 +19,7 @@ Public Class RichTextDialog: Inherits VWindowDialog
 
         If nWindowZoom <> 0 Then WindowZoom=nWindowZoom
         MyBase.run
-        VerialDatos.RutTexto.SetRtf(rtbTexto,cTexto)
+        EvnevioDatos.RutTexto.SetRtf(rtbTexto,cTexto)
 		
 
         If oFrmPadre IsNot Nothing Then Wait()

@@ -12,7 +12,7 @@ Imports System.Windows
 Imports System.Windows.Input
 Imports System.Windows.Threading
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 Partial Public Class ReportViewerWindow
 

@@ -1,5 +1,5 @@
-Imports VerialDatos.ObjectHelpers
-Imports VerialDatos
+Imports EvnevioDatos.ObjectHelpers
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Tree record whose fields each carry an l_ flag set on first assignment. Reading a field that

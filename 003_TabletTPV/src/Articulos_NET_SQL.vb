@@ -1,11 +1,11 @@
-Imports VerialDatos
+Imports EvnevioDatos
 ''' <summary>
 ''' Query definition for the Articulos table. Branch-specific cost, price and supplier are read
 ''' through the *Delegacion aliases, which fall back to the base columns. Joins to Perfiles,
 ''' ArticulosLocal and ArtDelegaciones are added only when their properties are first read.
 ''' </summary>
 Public Class Articulos_NET_SQL
-    Inherits VerialDatos.cDatosSQL
+    Inherits EvnevioDatos.cDatosSQL
 
     Public verialID As cFieldSQL(Of Integer)
 

@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Typed list of article rows whose base query is the Articulos_O_SQL mapping.

@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Column map for the Articulos table. Each public field is one column for building queries, and

@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Query definition for the Autores table. Each cFieldSQL field is a column that can be selected,
@@ -79,7 +79,7 @@ Public Class Autores_O_List
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SQLBase As VerialDatos.cDatosSQL
+	Public Overrides ReadOnly Property SQLBase As EvnevioDatos.cDatosSQL
 		Get
 			Return SQL
 		End Get

@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Query description of the Clientes table. Computed aliases and joins are built on first
@@ -232,7 +232,7 @@ Public Class Clientes_NET_List
         End Get
     End Property
 
-    Public Overrides ReadOnly Property SQLBase As VerialDatos.cDatosSQL
+    Public Overrides ReadOnly Property SQLBase As EvnevioDatos.cDatosSQL
         Get
             ' SQLBase returns the same instance as SQL, so conditions added through either one
             ' apply to the same query.

@@ -1,6 +1,6 @@
-Imports VerialDatos
+Imports EvnevioDatos
 Public Class ClientesSQL
-	Inherits VerialDatos.cDatosSQL
+	Inherits EvnevioDatos.cDatosSQL
 
 	Public verialID As cFieldSQL(Of Int32)
 	Public Activo As cFieldSQL(Of Int32)
@@ -55,7 +55,7 @@ Public Class ClientesSQL
 	''' <summary>
 	''' verialID is the column that identifies a customer row for the base class.
 	''' </summary>
-	Protected Overrides ReadOnly Property IdentificadorTabla As VerialDatos.cAliasSQL
+	Protected Overrides ReadOnly Property IdentificadorTabla As EvnevioDatos.cAliasSQL
 		Get
 			Return verialID
 		End Get
@@ -186,7 +186,7 @@ Public Class ClientesSQL
 End Class
 
 Public Class ClientesList
-	Inherits VerialDatos.DatosList(Of ClientesRow)
+	Inherits EvnevioDatos.DatosList(Of ClientesRow)
 
 	Private _SQL As ClientesSQL
 	Public ReadOnly Property SQL As ClientesSQL

@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 ''' <summary>
 ''' Base for a person's contact row. Every scalar field has a paired l_ flag, and reading a field
 ''' whose flag is still False throws instead of returning the default.

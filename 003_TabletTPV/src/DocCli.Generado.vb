@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 ''' <summary>
 ''' Query definition for customer sales documents. Each public field is a column usable in filters.
 ''' The properties at the end add lazily built joins to related tables.

@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 Public Class DocCli_NET_List
     Inherits DatosList(Of DocCli_NET_Row)
     

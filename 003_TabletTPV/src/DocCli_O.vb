@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 Imports StructsVerial
 
 #Region " Datos SQL "

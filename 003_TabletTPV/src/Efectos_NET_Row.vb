@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 
 '''<summary>
 ''' Provides a strong-typed row of Efectos

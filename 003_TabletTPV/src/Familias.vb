@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Query definition for the Familias table. Each cFieldSQL field is a column that can be selected,
@@ -177,7 +177,7 @@ Public Class Familias_O_List
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SQLBase As VerialDatos.cDatosSQL
+	Public Overrides ReadOnly Property SQLBase As EvnevioDatos.cDatosSQL
 		Get
 			Return SQL
 		End Get

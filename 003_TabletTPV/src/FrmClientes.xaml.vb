@@ -5,7 +5,7 @@ Imports DevExpress.Xpf.Bars
 Imports DevExpress.Xpf.Editors
 Imports DevExpress.Xpf.Grid
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 Imports VerialGlobalResources
 
 ''' <summary>

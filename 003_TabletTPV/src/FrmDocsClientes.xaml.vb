@@ -7,7 +7,7 @@ Imports ClasesBase
 Imports DevExpress.Xpf.Editors
 Imports DevExpress.Xpf.Grid
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 Partial Public Class FrmDocsClientes
     Inherits ThemedWindow

@@ -1,5 +1,5 @@
-Imports VerialDatos
-Imports VerialDatos.cFieldSQL
+Imports EvnevioDatos
+Imports EvnevioDatos.cFieldSQL
 Imports ClasesBase
 
 ''' <summary>

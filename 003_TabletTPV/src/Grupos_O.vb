@@ -3,15 +3,15 @@
 ''' exposes.
 ''' </summary>
 Public Class Grupos_O_SQL
-    Inherits VerialDatos.cDatosSQL
-    Public verialID, Activo, Orden, Flags As VerialDatos.cFieldSQL(Of Integer)
-    Public FechaAlta, FechaModificacion As VerialDatos.cFieldSQL(Of Date)
-    Public Clave, Valor As VerialDatos.cFieldSQL(Of String)
+    Inherits EvnevioDatos.cDatosSQL
+    Public verialID, Activo, Orden, Flags As EvnevioDatos.cFieldSQL(Of Integer)
+    Public FechaAlta, FechaModificacion As EvnevioDatos.cFieldSQL(Of Date)
+    Public Clave, Valor As EvnevioDatos.cFieldSQL(Of String)
 
     ''' <summary>
     ''' The verialID field is what the base class receives as the table identifier.
     ''' </summary>
-    Protected Overrides ReadOnly Property IdentificadorTabla As VerialDatos.cAliasSQL
+    Protected Overrides ReadOnly Property IdentificadorTabla As EvnevioDatos.cAliasSQL
         Get
             Return verialID
         End Get
@@ -25,7 +25,7 @@ Public Class Grupos_O_SQL
     End Sub
 End Class
 Public Class Grupos_O_List
-    Inherits VerialDatos.DatosList(Of Grupos_O_Row)
+    Inherits EvnevioDatos.DatosList(Of Grupos_O_Row)
     Private _SQL As Grupos_O_SQL
     Public ReadOnly Property SQL As Grupos_O_SQL
         Get
@@ -38,7 +38,7 @@ Public Class Grupos_O_List
     ''' <summary>
     ''' Hands the base list the same instance as SQL, so both work on one mapping.
     ''' </summary>
-    Public Overrides ReadOnly Property SQLBase As VerialDatos.cDatosSQL
+    Public Overrides ReadOnly Property SQLBase As EvnevioDatos.cDatosSQL
         Get
             Return SQL
         End Get
@@ -49,7 +49,7 @@ End Class
 ''' can be read, and setting the value it already holds marks it as set without raising a change.
 ''' </summary>
 Public Class Grupos_O_Row
-    Inherits VerialDatos.cRowBase
+    Inherits EvnevioDatos.cRowBase
     Protected l_verialID, l_Activo, l_Orden, l_Flags As Boolean
     Protected _verialID, _Activo, _Orden, _Flags As Integer
     Protected l_FechaAlta, l_FechaModificacion As Boolean

@@ -2,7 +2,7 @@ Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Media
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 Imports ClasesBase
 
 Public Class cMenuBotones

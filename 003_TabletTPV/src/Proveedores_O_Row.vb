@@ -4,7 +4,7 @@
 ''' default, so code that fills only some columns must read only those.
 ''' </summary>
 Public Class Proveedores_O_Row
-    Inherits VerialDatos.cRowBase
+    Inherits EvnevioDatos.cRowBase
     ''' <summary>
     ''' The l_ flags start False with the object, so every field is unreadable until its setter runs
     ''' once. All names on this line are Boolean, including the two after the comma.

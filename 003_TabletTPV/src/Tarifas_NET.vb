@@ -1,4 +1,4 @@
-Imports VerialDatos
+Imports EvnevioDatos
 
 ''' <summary>
 ''' Column set for queries on the Tarifas table. IdentificadorTabla and Init follow the same pattern

@@ -1,12 +1,12 @@
 Imports System.ComponentModel
-Imports VerialDatos
+Imports EvnevioDatos
 ''' <summary>
 ''' Query definition for the XSettings table. Each value is stored as a string under Familia,
 ''' Opcion, ID_Destino and ID_Puesto.
 ''' </summary>
 Public Class XSettings_NET_SQL
     'ojo que facilitamos el AliasOriginal
-    Inherits VerialDatos.cDatosSQL
+    Inherits EvnevioDatos.cDatosSQL
     Public verialID As cFieldSQL(Of Integer)
     Public Familia As cFieldSQL(Of Integer)
     Public Opcion As cFieldSQL(Of Integer)
@@ -45,7 +45,7 @@ Public Class XSettings_NET_List
             Return _SQL
         End Get
     End Property
-    Public Overrides ReadOnly Property SQLBase() As VerialDatos.cDatosSQL
+    Public Overrides ReadOnly Property SQLBase() As EvnevioDatos.cDatosSQL
         Get
             Return Me.SQL
         End Get

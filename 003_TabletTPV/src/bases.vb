@@ -1,5 +1,5 @@
 Imports System.Windows.Controls
-Imports VerialDatos
+Imports EvnevioDatos
 Public Class BasesList
     Inherits DatosList(Of BasesRow)
 End Class
@@ -9,7 +9,7 @@ End Class
 ''' built by NoInicializado, so a row must be fully filled before use.
 ''' </summary>
 Public Class BasesRow
-    Inherits VerialDatos.cRowBase
+    Inherits EvnevioDatos.cRowBase
     Private _BaseImponible As Decimal
     Private _PorcentajeIVA As Decimal
     Private _PorcentajeRE As Decimal

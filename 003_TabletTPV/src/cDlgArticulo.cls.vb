@@ -6,7 +6,7 @@ Imports System.Windows.Input
 Imports System.Windows.Media.Effects
 Imports System.ComponentModel
 Imports DevExpress.Xpf.Core
-Imports VerialDatos
+Imports EvnevioDatos
 Imports VerialCtls
 Imports System.Windows.Threading
 

@@ -3,7 +3,7 @@ Imports ClasesBase
 Imports DevExpress.Xpf.Editors
 Imports DevExpress.Xpf.Editors.Settings
 Imports VerialCtls
-Imports VerialDatos
+Imports EvnevioDatos
 
 Public Class cDlgSeleccionarStock
     Inherits cDialogoBasePadre
