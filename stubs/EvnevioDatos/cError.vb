@@ -1,0 +1,6 @@
+' Stand-in for the maker's data layer EvnevioDatos: the error codes compared with cADO.nLastError.
+Namespace EvnevioDatos
+    Public NotInheritable Class cError
+        Public Const SCP_NoError As Integer = 0
+    End Class
+End Namespace
