@@ -1,0 +1,45 @@
+' Stand-in for the maker's data layer EvnevioDatos: the general helpers (rutGeneral): values kept per session.
+Namespace EvnevioDatos
+    Public Module rutGeneral
+
+        ''' <summary>
+        ''' The session whose values the session properties read and write: -1 (the default) is the single
+        ''' session of a desktop program, kept in the plain field; 0 and up index each property's list.
+        ''' </summary>
+        Public Property IndiceSesion As Integer = -1
+
+        ''' <summary>Stores value as the current session's value of a property backed by oValor and lstValores.</summary>
+        Public Sub SetPropertySesion(Of T)(value As T, ByRef oValor As T, ByRef lstValores As List(Of T))
+            If IndiceSesion = -1 Then
+                oValor = value
+            Else
+                PrepararLista(lstValores)
+                lstValores(IndiceSesion) = value
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' The current session's value of a property backed by oValor and lstValores. With a session index,
+        ''' the list is created or lengthened first, so the caller can index it afterwards.
+        ''' </summary>
+        Public Function GetPropertySesion(Of T)(ByRef oValor As T, ByRef lstValores As List(Of T)) As T
+            If IndiceSesion = -1 Then Return oValor
+            PrepararLista(lstValores)
+            Return lstValores(IndiceSesion)
+        End Function
+
+        Private Sub PrepararLista(Of T)(ByRef lstValores As List(Of T))
+            If lstValores Is Nothing Then lstValores = New List(Of T)
+            While lstValores.Count <= IndiceSesion
+                lstValores.Add(Nothing)
+            End While
+        End Sub
+
+        ''' <summary>The nIndice-th option, counting from 1, as VB's Choose; Nothing when out of range.</summary>
+        Public Function Elegir(nIndice As Integer, ParamArray aOpciones() As Object) As Object
+            If nIndice < 1 OrElse nIndice > aOpciones.Length Then Return Nothing
+            Return aOpciones(nIndice - 1)
+        End Function
+
+    End Module
+End Namespace
