@@ -127,9 +127,9 @@ Public Class Articulos_NET_SQL
     Public RegimenDefecto As cFieldSQL(Of cEnums.eArticulos_RegimenDefecto)
     Public GestionStock As cFieldSQL(Of cEnums.ePerfiles_GestionStock)
     Public AutoStk As cFieldSQL(Of cEnums.ePerfiles_AutoStk)
-    Public DuracionPreparacion As cFieldSQL(Of VerialCtls.Hora)
-    Public DuracionTotal As cFieldSQL(Of VerialCtls.Hora)
-    Public TiempoTrabajador As cFieldSQL(Of VerialCtls.Hora)
+    Public DuracionPreparacion As cFieldSQL(Of EvnevioCtls.Hora)
+    Public DuracionTotal As cFieldSQL(Of EvnevioCtls.Hora)
+    Public TiempoTrabajador As cFieldSQL(Of EvnevioCtls.Hora)
     Public OpcionesEcoTasas As cFieldSQL(Of cEnums.eArticulos_OpcionesEcoTasas)
 #Region " Delegaciones "
 
@@ -180,7 +180,7 @@ Public Class Articulos_NET_SQL
     ''' </summary>
     Protected Overrides Sub Init()
         MyBase.Init()
-        Me.cTabla = StructsVerial.xAppTablas.Articulos
+        Me.cTabla = StructsEvnevio.xAppTablas.Articulos
         Me.AliasOriginal = "Articulos"
     End Sub
 

@@ -163,7 +163,7 @@ Public Class Articulos_O_SQL
     Protected Overrides Sub Init()
         ' The base setup runs first, so the table and alias set below are not overwritten by it.
         MyBase.Init()
-        Me.cTabla = StructsVerial.xAppTablas.Articulos
+        Me.cTabla = StructsEvnevio.xAppTablas.Articulos
         ' This alias is distinct from the ones given to the joined tables, including the
         ' ArticulosLocal copy of the article table.
         AliasOriginal = "Articulos"

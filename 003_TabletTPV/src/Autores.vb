@@ -30,7 +30,7 @@ Public Class Autores_O_SQL
 	Protected Overrides Sub Init()
 		MyBase.Init()
 
-		cTabla = StructsVerial.xAppTablas.Autores
+		cTabla = StructsEvnevio.xAppTablas.Autores
 		AliasOriginal = "Autores"
 
 	End Sub

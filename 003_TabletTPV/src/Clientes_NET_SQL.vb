@@ -92,7 +92,7 @@ Public Class Clientes_NET_SQL
     Public OpcionesDoc As cFieldSQL(Of cEnums.eClientes_OpcionesDoc)
     Public Opciones As cFieldSQL(Of cEnums.eClientes_Opciones)
     Public Messenger_Opciones As cFieldSQL(Of cEnums.eMessenger_Opciones)
-    Public DiasSemana As cFieldSQL(Of VerialCtls.eDiasSemanaBitMask)
+    Public DiasSemana As cFieldSQL(Of EvnevioCtls.eDiasSemanaBitMask)
     Private _ClientesLocal As ClientesSQL
 
     ''' <summary>
@@ -108,7 +108,7 @@ Public Class Clientes_NET_SQL
         ' Base initialization runs first, so this table and alias are assigned after anything
         ' it sets.
         MyBase.Init()
-        Me.cTabla = StructsVerial.xAppTablas.Clientes
+        Me.cTabla = StructsEvnevio.xAppTablas.Clientes
         Me.AliasOriginal = "Clientes"
     End Sub
 

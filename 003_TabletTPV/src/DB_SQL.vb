@@ -48,7 +48,7 @@ Public Class ClientesSQL
 	''' <summary>
 	''' The type is a bit mask, so one value can hold several days of the week.
 	''' </summary>
-	Public DiasSemana As cFieldSQL(Of VerialCtls.eDiasSemanaBitMask)
+	Public DiasSemana As cFieldSQL(Of EvnevioCtls.eDiasSemanaBitMask)
 
 	Public Opciones As cFieldSQL(Of cEnums.eClientes_Opciones)
 

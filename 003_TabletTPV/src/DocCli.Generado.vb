@@ -106,7 +106,7 @@ Public Class DocCli_NET_SQL
     ''' </summary>
     Protected Overrides Sub Init()
         MyBase.Init()
-         cTabla = StructsVerial.xAppTablas.DocCli
+         cTabla = StructsEvnevio.xAppTablas.DocCli
          AliasOriginal = "DocCli"
          ' Tipo is the only field this class marks as not nullable.
          Tipo.CanBeNull = False

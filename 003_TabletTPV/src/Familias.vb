@@ -121,7 +121,7 @@ Public Class Familias_O_SQL
 	Protected Overrides Sub Init()
 		MyBase.Init()
 
-		cTabla = StructsVerial.xAppTablas.Familias
+		cTabla = StructsEvnevio.xAppTablas.Familias
 		AliasOriginal = "Familias"
 
 	End Sub

@@ -20,7 +20,7 @@ Public Class Grupos_O_SQL
         ' Base initialisation runs first, so the cTabla and AliasOriginal values set below replace
         ' anything the base assigns to them.
         MyBase.Init()
-        cTabla = StructsVerial.xAppTablas.Grupos
+        cTabla = StructsEvnevio.xAppTablas.Grupos
         AliasOriginal = "Grupos"
     End Sub
 End Class

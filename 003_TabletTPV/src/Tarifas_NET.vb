@@ -42,7 +42,7 @@ Public Class Tarifas_NET_SQL
         ' Base initialisation runs first, so the table and alias assigned afterwards replace
         ' anything the base set for them.
         MyBase.Init()
-        cTabla = StructsVerial.xAppTablas.Tarifas
+        cTabla = StructsEvnevio.xAppTablas.Tarifas
         AliasOriginal = "Tarifas"
     End Sub
 

@@ -1,5 +1,5 @@
 Imports EvnevioDatos
-Imports StructsVerial
+Imports StructsEvnevio
 
 #Region " Datos FILA " 
 

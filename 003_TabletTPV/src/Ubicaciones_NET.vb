@@ -31,7 +31,7 @@ Public Class Ubicaciones_NET_SQL
         ' Base initialisation runs first, and cTabla and AliasOriginal are assigned after it, so
         ' these values replace anything the base set for them.
         MyBase.Init()
-        cTabla = StructsVerial.xAppTablas.Ubicaciones
+        cTabla = StructsEvnevio.xAppTablas.Ubicaciones
         AliasOriginal = "Ubicaciones"
     End Sub
 

@@ -24,7 +24,7 @@ Public Class XSettings_NET_SQL
     Protected Overrides Sub Init()
         MyBase.Init()
         ' Binds this definition to the XSettings table under the alias "XSettings".
-        Me.cTabla = StructsVerial.xAppTablas.XSettings
+        Me.cTabla = StructsEvnevio.xAppTablas.XSettings
         Me.AliasOriginal = "XSettings"
     End Sub
 

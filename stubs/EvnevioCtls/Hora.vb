@@ -1,0 +1,41 @@
+' Stand-in for EvnevioCtls' Hora: a time of day (or a duration) in hours, minutes and seconds.
+Namespace EvnevioCtls
+    Public Class Hora
+        Private ReadOnly _Tiempo As TimeSpan
+
+        Public Sub New(nHoras As Integer, nMinutos As Integer, nSegundos As Integer)
+            _Tiempo = New TimeSpan(nHoras, nMinutos, nSegundos)
+        End Sub
+
+        ''' <summary>From another Hora, a TimeSpan (a TIME column), a Date (its time part) or a text "h:mm[:ss]"; Nothing, DBNull and "" give 00:00:00.</summary>
+        Public Sub New(xValor As Object)
+            If TypeOf xValor Is Hora Then
+                _Tiempo = DirectCast(xValor, Hora)._Tiempo
+            ElseIf TypeOf xValor Is TimeSpan Then
+                _Tiempo = DirectCast(xValor, TimeSpan)
+            ElseIf TypeOf xValor Is Date Then
+                _Tiempo = DirectCast(xValor, Date).TimeOfDay
+            ElseIf xValor IsNot Nothing AndAlso Not IsDBNull(xValor) AndAlso CStr(xValor).Trim <> "" Then
+                Dim aPartes = CStr(xValor).Trim.Split(":"c)
+                _Tiempo = New TimeSpan(CInt(aPartes(0)), If(aPartes.Length > 1, CInt(aPartes(1)), 0), If(aPartes.Length > 2, CInt(aPartes(2)), 0))
+            End If
+        End Sub
+
+        Public Function ToTimeSpan() As TimeSpan
+            Return _Tiempo
+        End Function
+
+        Public Overrides Function Equals(obj As Object) As Boolean
+            Return TypeOf obj Is Hora AndAlso DirectCast(obj, Hora)._Tiempo = _Tiempo
+        End Function
+
+        Public Overrides Function GetHashCode() As Integer
+            Return _Tiempo.GetHashCode
+        End Function
+
+        ''' <summary>"hh:mm:ss".</summary>
+        Public Overrides Function ToString() As String
+            Return String.Format("{0:00}:{1:00}:{2:00}", Math.Floor(_Tiempo.TotalHours), _Tiempo.Minutes, _Tiempo.Seconds)
+        End Function
+    End Class
+End Namespace
