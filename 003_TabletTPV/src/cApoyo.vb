@@ -55,7 +55,7 @@ Public Class cApoyo
                 EvnevioCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
 
                 ' This column is not added here, but it is still eligible for an index below.
-                If .Column.ToUpper <> "VERIALID" Then
+                If .Column.ToUpper <> "EVNEVIOID" Then
                     'Resolución de cuestiones por SQL
                     nAnchoDatos = .Length
                     nDecimalesDatos = 0
