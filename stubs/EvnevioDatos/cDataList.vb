@@ -157,8 +157,7 @@ Namespace EvnevioDatos
             Dim oADO = ADOactual
             Dim oDS = oADO.EjecutarLote(sb.ToString, oParams, lOcultarError)
             If oDS Is Nothing Then
-                Dim oConexion As Object = oADO
-                macroTexto = CStr(oConexion.cLastMsgError)
+                macroTexto = oADO.cLastMsgError
                 Return False
             End If
             Dim nTabla = 0

@@ -361,10 +361,12 @@ Namespace EvnevioDatos
         End Function
 
         Public Function CONCAT(ParamArray oPartes() As Object) As cSentencia
+            ' T-SQL's CONCAT takes NULL as '': every part that is not a literal goes through ISNULL(x, '').
             Dim oX As New cSentencia("CONCAT(")
             For i = 0 To oPartes.Length - 1
                 If i > 0 Then oX.Partes.Add(", ")
-                oX.Partes.Add(cSentencia.Operando(oPartes(i)))
+                Dim oParte = cSentencia.Operando(oPartes(i))
+                If TypeOf oParte Is cSentencia Then oX.Partes.Add(New cSentencia("ISNULL(", oParte, ", '')")) Else oX.Partes.Add(oParte)
             Next
             oX.Partes.Add(")")
             Return oX
