@@ -198,6 +198,8 @@ Namespace EvnevioDatos
                     actual.Add(g) : pila.Push(actual) : actual = g.Hijos
                 ElseIf t.Tipo = eTok.Simbolo AndAlso t.Texto = ")" AndAlso pila.Count > 0 Then
                     actual = pila.Pop()
+                ElseIf t.Tipo = eTok.Simbolo AndAlso t.Texto = ";" AndAlso pila.Count > 0 Then
+                    ' a subquery text that ended its statement: "IN (SELECT ...;)"
                 Else
                     actual.Add(t)
                 End If
@@ -534,9 +536,10 @@ Namespace EvnevioDatos
                     Dim tN = nodos(k + 1)
                     Dim cN = If(tN.EsGrupo, Emitir(tN.Hijos).Trim, tN.Texto)
                     nodos.RemoveRange(k, 2)
-                    If k < nodos.Count AndAlso nodos(k).Es("PERCENT") Then nodos.RemoveAt(k)
+                    Dim lPorcentaje = k < nodos.Count AndAlso nodos(k).Es("PERCENT")   ' TOP 100 PERCENT: all rows
+                    If lPorcentaje Then nodos.RemoveAt(k)
                     If k < nodos.Count Then nodos(k).Espacio = True
-                    nodos.Add(New cToken With {.Tipo = eTok.Crudo, .Texto = "LIMIT " & cN, .Espacio = True})
+                    If Not lPorcentaje Then nodos.Add(New cToken With {.Tipo = eTok.Crudo, .Texto = "LIMIT " & cN, .Espacio = True})
                     Continue While
                 End If
                 k += 1
