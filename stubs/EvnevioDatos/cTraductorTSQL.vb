@@ -496,6 +496,10 @@ Namespace EvnevioDatos
                         Case "IIF" : t.Texto = "IF"
                         Case "GETDATE" : t.Texto = "NOW"
                         Case "SCOPE_IDENTITY" : t.Texto = "LAST_INSERT_ID"
+                        Case "CONCAT"
+                            ' T-SQL's CONCAT takes NULL as ''; MariaDB's CONCAT_WS skips NULLs
+                            t.Texto = "CONCAT_WS"
+                            gSig.Hijos.InsertRange(0, {New cToken With {.Tipo = eTok.Cadena, .Texto = "''"}, New cToken With {.Tipo = eTok.Simbolo, .Texto = ","}})
                         Case "LEN"
                             ' LEN ignores trailing blanks
                             t.Texto = "CHAR_LENGTH"
@@ -547,7 +551,7 @@ Namespace EvnevioDatos
         End Sub
 
         ''' <summary>
-        ''' "a + 'x' + b" is a string concatenation in T-SQL: CONCAT(a, 'x', b) (NULL if any part is NULL, as there).
+        ''' "a + 'x' + b" is a string concatenation in T-SQL: MariaDB's CONCAT(a, 'x', b) (NULL if any part is NULL, as there).
         ''' "CAST(d AS DATETIME) + CAST(h AS DATETIME)" adds a time of day to a date: ADDTIME(d, TIME(h)).
         ''' </summary>
         Private Shared Sub ReescribirSumas(nodos As List(Of cToken))
@@ -582,7 +586,7 @@ Namespace EvnevioDatos
                 If cFuncion Is Nothing OrElse operandos.Exists(Function(o) o.Count = 0) Then k = nFin : Continue While
                 Dim lEspacio = nodos(nIni).Espacio
                 nodos.RemoveRange(nIni, nFin - nIni)
-                nodos.Insert(nIni, New cToken With {.Tipo = eTok.Palabra, .Texto = cFuncion, .Espacio = lEspacio})
+                nodos.Insert(nIni, New cToken With {.Tipo = eTok.Crudo, .Texto = cFuncion, .Espacio = lEspacio})
                 nodos.Insert(nIni + 1, New cToken With {.Tipo = eTok.Simbolo, .Texto = "(", .Hijos = lstNuevo})
                 k = nIni + 2
             End While
