@@ -117,6 +117,11 @@ Namespace EvnevioDatos
             JoinTabla(oPadre, False, oCondiciones)
         End Sub
 
+        ''' <summary>Joins Me to oPadre (LEFT JOIN); T names the type of the key joined.</summary>
+        Public Sub JoinTabla(Of T)(oPadre As cDatosSQL, ParamArray oCondiciones() As cSentencia)
+            JoinTabla(oPadre, False, oCondiciones)
+        End Sub
+
         ''' <summary>Joins Me to oPadre on the AND of the conditions; lInner gives an INNER JOIN.</summary>
         Public Sub JoinTabla(oPadre As cDatosSQL, lInner As Boolean, ParamArray oCondiciones() As cSentencia)
             Enlazar()

@@ -60,7 +60,7 @@ Namespace EvnevioDatos
             Return New InvalidOperationException("La propiedad " & Me.GetType.Name & "." & cPropiedad & " no se ha inicializado (no se leyó de la base de datos ni se asignó).")
         End Function
 
-        Protected Sub OnPropertyChanged(cPropiedad As String)
+        Protected Sub OnPropertyChanged(<Runtime.CompilerServices.CallerMemberName> Optional cPropiedad As String = "")
             If _ControlarCambios Then _Modificado = True
             RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(cPropiedad))
         End Sub

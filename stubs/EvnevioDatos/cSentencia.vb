@@ -22,6 +22,8 @@ Namespace EvnevioDatos
         Function GetBinding() As String
         Function GetTipo() As Type
         Function GetSQLNotIsNull(Optional lSinAlias As Boolean = False) As String
+        ''' <summary>True for a column of a table, False for a computed expression.</summary>
+        ReadOnly Property IsCampo As Boolean
     End Interface
 
     ''' <summary>
@@ -516,6 +518,12 @@ Namespace EvnevioDatos
             If oT Is Nothing OrElse oT.oTablaPadre Is Nothing Then Return cNombre
             Return String.Join(".", oT.RutaDesde(Nothing)) & "." & cNombre
         End Function
+
+        Public ReadOnly Property IsCampo As Boolean Implements ITyped.IsCampo
+            Get
+                Return IsField
+            End Get
+        End Property
 
         Public Overridable Function GetTipo() As Type Implements ITyped.GetTipo
             Return GetType(Object)
