@@ -320,7 +320,7 @@ Namespace EvnevioDatos
             Return dic
         End Function
 
-        ''' <summary>Reads the first row into the variables, each converted to the type it holds; they stay as they were when there is no row.</summary>
+        ''' <summary>Reads the first row into the variables, each converted to its type (NULL gives the type's empty value); they stay as they were when there is no row.</summary>
         Public Function SqlSelect2Vars(cSQL As String, ByRef v1 As Object, ByRef v2 As Object, Optional ByRef v3 As Object = Nothing, Optional ByRef v4 As Object = Nothing) As Boolean
             Dim dt = PrimeraTabla(EjecutarLote(cSQL, Nothing))
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return False
@@ -336,14 +336,18 @@ Namespace EvnevioDatos
             Dim dt = PrimeraTabla(EjecutarLote(cSQL, Nothing, Not lMostrarError))
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return False
             Dim aValores = dt.Rows(0).ItemArray
-            If aValores.Length > 0 Then v1 = Convertir(aValores(0), v1)
-            If aValores.Length > 1 Then v2 = Convertir(aValores(1), v2)
-            If aValores.Length > 2 Then v3 = Convertir(aValores(2), v3)
+            If aValores.Length > 0 Then v1 = Convertir(Of T1)(aValores(0), Nothing)
+            If aValores.Length > 1 Then v2 = Convertir(Of T2)(aValores(1), Nothing)
+            If aValores.Length > 2 Then v3 = Convertir(Of T3)(aValores(2), Nothing)
             Return True
         End Function
 
         Private Shared Function ComoVariable(oValor As Object, oActual As Object) As Object
-            If TypeOf oValor Is DBNull Then Return If(oActual Is Nothing, Nothing, Activator.CreateInstance(oActual.GetType))
+            If TypeOf oValor Is DBNull Then
+                ' NULL: the empty value of the variable's type
+                If oActual Is Nothing OrElse Not oActual.GetType.IsValueType Then Return If(TypeOf oActual Is String, "", Nothing)
+                Return Activator.CreateInstance(oActual.GetType)
+            End If
             If oActual Is Nothing OrElse oActual.GetType Is oValor.GetType OrElse TypeOf oActual Is String Then
                 Return If(TypeOf oActual Is String, Convert.ToString(oValor, CultureInfo.InvariantCulture), oValor)
             End If
