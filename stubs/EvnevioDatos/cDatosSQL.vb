@@ -701,12 +701,13 @@ Namespace EvnevioDatos
             Dim lstVariables = lstItems.OfType(Of cAsignacionVariable).ToList
             If lstVariables.Count > 0 Then
                 For Each v In lstVariables
+                    If v IsNot lstVariables(0) Then sb.Append("; ")
                     sb.Append("SET ").Append(v.cVariable).Append(" = ISNULL((SELECT TOP 1 ")
                     v.oExpresion.Escribir(sb, ctx)
                     EscribirFrom(sb, ctx, lstJoins)
                     EscribirCondiciones(sb, ctx, " WHERE ", st.lstWhere)
                     EscribirOrden(sb, ctx)
-                    sb.Append("), ").Append(v.cVariable).Append("); ")
+                    sb.Append("), ").Append(v.cVariable).Append(")")
                 Next
                 Return
             End If
