@@ -1,6 +1,4 @@
 ' Stand-in for the maker's data layer EvnevioDatos: helpers on values of any type (RutObject).
-Imports System.Globalization
-
 Namespace EvnevioDatos
     Public Module RutObject
 
@@ -53,25 +51,9 @@ Namespace EvnevioDatos
             Return False
         End Function
 
-        ''' <summary>
-        ''' The value as a T-SQL literal: NULL, 'text' (quotes doubled), 'yyyy-MM-ddTHH:mm:ss' (read the same
-        ''' by SQL Server and MariaDB), 'hh:mm:ss' for a TimeSpan, numbers in invariant form, 1/0 for Booleans,
-        ''' enums as their number and byte arrays as 0x hexadecimal.
-        ''' </summary>
+        ''' <summary>The value as a T-SQL literal, written as the query builder writes the values of its statements.</summary>
         Public Function ToSQL(xValor As Object) As String
-            If xValor Is Nothing OrElse TypeOf xValor Is DBNull Then Return "NULL"
-            If TypeOf xValor Is Boolean Then Return If(DirectCast(xValor, Boolean), "1", "0")
-            If TypeOf xValor Is [Enum] Then Return Convert.ToInt64(xValor).ToString(CultureInfo.InvariantCulture)
-            If TypeOf xValor Is Date Then
-                Dim dFecha As Date = DirectCast(xValor, Date)
-                Return "'" & dFecha.ToString(If(dFecha.Millisecond = 0, "yyyy-MM-dd\THH:mm:ss", "yyyy-MM-dd\THH:mm:ss.fff"), CultureInfo.InvariantCulture) & "'"
-            End If
-            If TypeOf xValor Is TimeSpan Then Return "'" & DirectCast(xValor, TimeSpan).ToString("hh\:mm\:ss", CultureInfo.InvariantCulture) & "'"
-            If TypeOf xValor Is Byte() Then Return "0x" & BitConverter.ToString(DirectCast(xValor, Byte())).Replace("-", "")
-            If TypeOf xValor Is Double Then Return DirectCast(xValor, Double).ToString("R", CultureInfo.InvariantCulture)
-            If TypeOf xValor Is Single Then Return DirectCast(xValor, Single).ToString("R", CultureInfo.InvariantCulture)
-            If EsNumerico(xValor) Then Return Convert.ToString(xValor, CultureInfo.InvariantCulture)
-            Return "'" & xValor.ToString.Replace("'", "''") & "'"
+            Return cTextoSQL.Literal(xValor)
         End Function
 
         ''' <summary>Numbers of any .NET type, enums and Booleans.</summary>

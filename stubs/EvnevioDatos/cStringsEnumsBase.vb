@@ -53,5 +53,17 @@ Namespace EvnevioDatos
             Return ""
         End Function
 
+        ''' <summary>The options of type nTipo as a code/value list, in the order they were registered (empty when none).</summary>
+        Public Function GetCodigoValorListByTipo(nTipo As Integer) As CodigoValorList
+            Dim tvLista As New CodigoValorList
+            Dim lstOpciones As List(Of KeyValuePair(Of Integer, String)) = Nothing
+            If dicTipos.TryGetValue(nTipo, lstOpciones) Then
+                For Each p In lstOpciones
+                    tvLista.AddCodigoValorLista(p.Key, p.Value)
+                Next
+            End If
+            Return tvLista
+        End Function
+
     End Class
 End Namespace
