@@ -61,7 +61,7 @@ Public Class Impuestos_O_SQL
 				' The alias is assigned before JoinTabla, so the joined builder already carries it
 				' when the join is made.
 				_Grupos_GrupoImpuesto.AliasOriginal = "Grupos_GrupoImpuesto"
-				_Grupos_GrupoImpuesto.JoinTabla(Me, ID_GrupoImpuesto.IGUAL(_Grupos_GrupoImpuesto.evnevioID))
+				_Grupos_GrupoImpuesto.JoinTabla(Me, ID_GrupoImpuesto.IGUAL(_Grupos_GrupoImpuesto.verialID))
 			End If
 			Return _Grupos_GrupoImpuesto
 		End Get
