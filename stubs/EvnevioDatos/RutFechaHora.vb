@@ -4,7 +4,8 @@ Namespace EvnevioDatos
 
         ''' <summary>
         ''' Dates relative to today. The codes are stored (report presets keep them in TipoFecha), 0 meaning a
-        ''' fixed date, so the numbers must keep their meaning. Weeks run from Monday to Sunday.
+        ''' fixed date, so the numbers must keep their meaning; the presets label the same codes with the
+        ''' filter ranges (FiltroEvnevio.eRange), in this order. Weeks run from Monday to Sunday.
         ''' </summary>
         Public Enum eFechaAjustada
             Hoy = 1
@@ -18,14 +19,14 @@ Namespace EvnevioDatos
             UltimoDiaTrimestre = 9
             PrimerDiaAño = 10
             UltimoDiaAño = 11
-            PrimerDiaSemanaAnterior = 12
-            UltimoDiaSemanaAnterior = 13
-            PrimerDiaMesAnterior = 14
-            UltimoDiaMesAnterior = 15
-            PrimerDiaTrimestreAnterior = 16
-            UltimoDiaTrimestreAnterior = 17
-            PrimerDiaAñoAnterior = 18
-            UltimoDiaAñoAnterior = 19
+            PrimerDiaMesAnterior = 12
+            UltimoDiaMesAnterior = 13
+            PrimerDiaTrimestreAnterior = 14
+            UltimoDiaTrimestreAnterior = 15
+            PrimerDiaAñoAnterior = 16
+            UltimoDiaAñoAnterior = 17
+            PrimerDiaSemanaAnterior = 18
+            UltimoDiaSemanaAnterior = 19
             BlancoDesde = 20
             BlancoHasta = 21
         End Enum
