@@ -21,8 +21,23 @@ Namespace EvnevioCtls
             End If
         End Sub
 
+        ''' <summary>A TIME column read from the database becomes a Hora (the row loader converts through this).</summary>
+        Public Shared Widening Operator CType(tValor As TimeSpan) As Hora
+            Return New Hora(tValor)
+        End Operator
+
+        ''' <summary>A DATETIME column holding a time becomes a Hora of its time part.</summary>
+        Public Shared Widening Operator CType(dValor As Date) As Hora
+            Return New Hora(dValor)
+        End Operator
+
         Public Function ToTimeSpan() As TimeSpan
             Return _Tiempo
+        End Function
+
+        ''' <summary>The T-SQL literal, 'hh:mm:ss' (the data layer writes it into statements).</summary>
+        Public Function ToSQLString() As String
+            Return "'" & ToString() & "'"
         End Function
 
         Public Overrides Function Equals(obj As Object) As Boolean
