@@ -23,13 +23,27 @@ Namespace EvnevioDatos
         Sub ClearStructure()
         Overloads Sub Clear(lLimpiarEstructura As Boolean)
         Function SelectRow(oCondicion As Func(Of Object, Boolean), Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As cRowBase
+        Function SelectRows(oCondicion As Func(Of cRowBase, Boolean), Optional lX1 As Boolean = False, Optional lX2 As Boolean = False, Optional lX3 As Boolean = False, Optional oOrden As Func(Of cRowBase, Object) = Nothing) As DatosList(Of cRowBase)
+        Function Clone(Optional lCopiarFilas As Boolean = False) As IDatosList
+        ReadOnly Property VistaDEV As IList
+        ReadOnly Property VistaGrid As IList
+        Property FilterGrid As Predicate(Of cRowBase)
+        Sub ReponerFilterGrid(Optional lX1 As Boolean = True, Optional lX2 As Boolean = False)
+        Sub SetSort(oClaves As IEnumerable(Of Func(Of cRowBase, Object)), eOrdenes As IEnumerable(Of eOrden))
+        Sub SetSortGrid(oClaves As IEnumerable(Of Func(Of cRowBase, Object)), eOrdenes As IEnumerable(Of eOrden))
+        Function GetPropertiesUsed(Optional cX1 As String = "", Optional oX2 As Object = Nothing, Optional lX3 As Boolean = True, Optional lX4 As Boolean = True) As Dictionary(Of String, Type)
+        Sub BeginAddColumnsExcel()
+        Sub AddCampoListExcel(cPropiedadLista As String)
+        Sub AddColumnExcel(cCampo As String, Optional cCabecera As String = "")
+        Function GenerarExcel(cFichero As String, Optional cHoja As String = "Hoja1", Optional lAbrir As Boolean = False, Optional lX4 As Boolean = False, Optional lX5 As Boolean = True, Optional lCabeceras As Boolean = True, Optional lX7 As Boolean = False, Optional lXlsx As Boolean = True, Optional lX9 As Boolean = False, Optional cX10 As String = "") As Boolean
+        Function ToXml(Optional lX1 As Boolean = True, Optional lX2 As Boolean = False, Optional oX3 As Object = Nothing) As String
     End Interface
 
     ''' <summary>
     ''' A list of rows of type T, loaded from its builder (SQLBase) or from SQL text. Column aliases fill the
     ''' properties of the rows (key&lt;Join&gt;__Col fills nested rows and child lists).
     ''' </summary>
-    Public Class DatosList(Of T As cRowBase)
+    Partial Public Class DatosList(Of T As cRowBase)
         Inherits ObservableCollection(Of T)
         Implements IDatosList, IListaCargable
 
@@ -78,7 +92,9 @@ Namespace EvnevioDatos
             End Set
         End Property
 
+        ''' <summary>The current rows and values become the ones HaCambiado compares with.</summary>
         Public Sub AceptarCambios()
+            lFilasCambiadas = False
             For Each r In Me
                 r.AceptarCambios()
             Next
@@ -109,15 +125,27 @@ Namespace EvnevioDatos
 
         ''' <summary>Replaces the rows with those of the result; its columns become the list's columns.</summary>
         Friend Sub Cargar(dt As DataTable) Implements IListaCargable.Cargar
-            Clear()
-            If dt Is Nothing Then Return
-            lstColumnas = dt.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToList
-            cCargador.Mapa(GetType(T), dt).Cargar(dt, Me)
+            ' A load is not a change (ControlarCambios), and the views are refreshed once at the end.
+            lCargando = True
+            BeginUpdate()
+            Try
+                Clear()
+                If dt Is Nothing Then Return
+                lstColumnas = dt.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToList
+                cCargador.Mapa(GetType(T), dt).Cargar(dt, Me)
+            Finally
+                lCargando = False
+                EndUpdate()
+            End Try
         End Sub
 
         Private Sub AgregarCargada(oFila As cRowBase) Implements IListaCargable.AgregarCargada
             oFila.ControlarCambios = _ControlarCambios
+            ' A row of a load is not a change (ControlarCambios).
+            Dim lAntes = lCargando
+            lCargando = True
             Add(DirectCast(oFila, T))
+            lCargando = lAntes
         End Sub
 
         Private Sub TerminarCarga() Implements IListaCargable.TerminarCarga
@@ -163,8 +191,7 @@ Namespace EvnevioDatos
         End Function
 
         Private Shared Function RutaColumna(c As String) As List(Of String)
-            If c.StartsWith("key", StringComparison.OrdinalIgnoreCase) AndAlso c.Contains("__") Then Return c.Substring(3).Split(New String() {"__"}, StringSplitOptions.None).ToList
-            Return c.Split("."c).ToList
+            Return If(cCargador.RutaAlias(c), c.Split("."c).ToList)
         End Function
 
         Private Function AddNewI() As cRowBase Implements IDatosList.AddNew
@@ -222,6 +249,10 @@ Namespace EvnevioDatos
             Return o
         End Function
 
+        Private Function CloneI(Optional lCopiarFilas As Boolean = False) As IDatosList Implements IDatosList.Clone
+            Return Clone(lCopiarFilas)
+        End Function
+
         ''' <summary>Adds a copy of a row.</summary>
         Public Function ImportRow(oFila As T) As T
             Dim o = DirectCast(oFila.Clone, T)
@@ -264,6 +295,19 @@ Namespace EvnevioDatos
             Return o
         End Function
 
+        ''' <summary>The rows that meet the condition, in a list of plain rows (optionally sorted by a key).</summary>
+        Private Function SelectRowsI(oCondicion As Func(Of cRowBase, Boolean), Optional lX1 As Boolean = False, Optional lX2 As Boolean = False, Optional lX3 As Boolean = False, Optional oOrden As Func(Of cRowBase, Object) = Nothing) As DatosList(Of cRowBase) Implements IDatosList.SelectRows
+            Dim o As New DatosList(Of cRowBase)
+            o.lstColumnas = New List(Of String)(lstColumnas)
+            o.lTodasColumnas = lTodasColumnas
+            Dim lst As IEnumerable(Of T) = Me.Where(Function(r) oCondicion(r))
+            If oOrden IsNot Nothing Then lst = lst.OrderBy(Function(r) oOrden(r))
+            For Each r In lst
+                o.Add(r)
+            Next
+            Return o
+        End Function
+
         Public Sub DeleteRows(oCondicion As Func(Of T, Boolean), Optional lX As Boolean = False)
             For Each r In Me.Where(oCondicion).ToList
                 Remove(r)
@@ -292,21 +336,10 @@ Namespace EvnevioDatos
         End Sub
 #End Region
 
-#Region "Sorting and helpers"
-        ''' <summary>Keeps the list sorted ascending by the key (after each load).</summary>
-        Public Sub SetSortAsc(oClave As Func(Of T, Object))
-            fOrden = Function(a, b) Comparer.Default.Compare(oClave(a), oClave(b))
-            Ordenar()
-        End Sub
-
+#Region "Helpers"
+        ''' <summary>Applies the lasting sort (SetSortAsc, SetSort, SetFullSortDesc).</summary>
         Private Sub Ordenar()
-            If fOrden Is Nothing OrElse Count < 2 Then Return
-            Dim lst = Me.ToList
-            lst.Sort(fOrden)
-            For i = 0 To lst.Count - 1
-                Dim nActual = IndexOf(lst(i))
-                If nActual <> i Then Move(nActual, i)
-            Next
+            Reordenar(fOrden)
         End Sub
 
         ''' <summary>Aggregates over the rows.</summary>
@@ -324,9 +357,10 @@ Namespace EvnevioDatos
             Public Function Sum(oValor As Func(Of T, Decimal), Optional oCondicion As Func(Of T, Boolean) = Nothing) As Decimal
                 Return oLista.Where(If(oCondicion, Function(r) True)).Sum(oValor)
             End Function
-            Public Function Max(Of K)(oValor As Func(Of T, K), Optional oCondicion As Func(Of T, Boolean) = Nothing) As K
+            ''' <summary>The greatest value, or xVacio when no row meets the condition.</summary>
+            Public Function Max(Of K)(oValor As Func(Of T, K), Optional xVacio As K = Nothing, Optional oCondicion As Func(Of T, Boolean) = Nothing) As K
                 Dim lst = oLista.Where(If(oCondicion, Function(r) True)).ToList
-                If lst.Count = 0 Then Return Nothing
+                If lst.Count = 0 Then Return xVacio
                 Return lst.Max(oValor)
             End Function
             Public Function DistinctValues(Of K)(oValor As Func(Of T, K)) As IEnumerable(Of K)
@@ -341,7 +375,8 @@ Namespace EvnevioDatos
     Public Class CodigoValorList
         Inherits DatosList(Of CodigoValorRow)
 
-        Public Function AddCodigoValorLista(nCodigo As Integer, cValor As String) As CodigoValorRow
+        ''' <summary>Adds a pair. The callers' last three arguments can't be named from their use; the row keeps code and value.</summary>
+        Public Function AddCodigoValorLista(nCodigo As Integer, cValor As String, Optional cX3 As String = "", Optional lX4 As Boolean = True, Optional lX5 As Boolean = False) As CodigoValorRow
             Dim o = AddNew()
             o.CodigoLista = nCodigo
             o.ValorLista = cValor

@@ -10,6 +10,8 @@ Namespace EvnevioDatos
         Sub AgregarCargada(oFila As cRowBase)
         Sub TerminarCarga()
         Sub Cargar(dt As DataTable)
+        ''' <summary>The columns its rows were loaded with (named as in the list's own query).</summary>
+        Sub AnotarColumnas(lst As List(Of String))
     End Interface
 
     ''' <summary>
@@ -62,15 +64,17 @@ Namespace EvnevioDatos
                 o = New cCargador(t)
                 For i = 0 To lstNombres.Count - 1
                     Dim cNombre = lstNombres(i)
-                    If cNombre.StartsWith("key", StringComparison.OrdinalIgnoreCase) AndAlso cNombre.Contains("__") Then
-                        o.Agregar(i, cNombre.Substring(3).Split(New String() {"__"}, StringSplitOptions.None).ToList, "")
-                    Else
-                        o.Agregar(i, New List(Of String) From {cNombre}, "")
-                    End If
+                    o.Agregar(i, If(RutaAlias(cNombre), New List(Of String) From {cNombre}), "")
                 Next
                 dicMapas(cClave) = o
                 Return o
             End SyncLock
+        End Function
+
+        ''' <summary>The parts of an alias key&lt;J1&gt;__&lt;J2&gt;__&lt;Col&gt; (J1, J2, Col), or Nothing for another name.</summary>
+        Friend Shared Function RutaAlias(cNombre As String) As List(Of String)
+            If Not cNombre.StartsWith(SQLConstants.KeyIndicator, StringComparison.OrdinalIgnoreCase) OrElse Not cNombre.Contains(SQLConstants.TableSeparator) Then Return Nothing
+            Return cNombre.Substring(SQLConstants.KeyIndicator.Length).Split(New String() {SQLConstants.TableSeparator}, StringSplitOptions.None).ToList
         End Function
 
         Private Sub New(t As Type)
@@ -99,13 +103,31 @@ Namespace EvnevioDatos
             oHijo.Item2.Agregar(nIndice, lstRuta.Skip(1).ToList, "")
         End Sub
 
-        Private Shared Function FilaDeLista(t As Type) As Type
+        Friend Shared Function FilaDeLista(t As Type) As Type
             Dim tt = t
             Do While tt IsNot Nothing
                 If tt.IsGenericType AndAlso tt.GetGenericTypeDefinition Is GetType(DatosList(Of )) Then Return tt.GetGenericArguments(0)
                 tt = tt.BaseType
             Loop
             Return GetType(cRowBase)
+        End Function
+
+        Private lstNombres As List(Of String)
+
+        ''' <summary>The columns this level fills, named as a query of its row type would name them (key&lt;Join&gt;__Col for nested rows).</summary>
+        Friend Function NombresColumnas() As List(Of String)
+            If lstNombres IsNot Nothing Then Return lstNombres
+            Dim lst = lstColumnas.Select(Function(c) c.Item3).ToList
+            For Each h In lstHijos
+                If h.Item3 Then Continue For
+                For Each n In h.Item2.NombresColumnas
+                    Dim lstRuta = If(RutaAlias(n), New List(Of String) From {n})
+                    lstRuta.Insert(0, h.Item1.Name)
+                    lst.Add(SQLConstants.KeyIndicator & String.Join(SQLConstants.TableSeparator, lstRuta))
+                Next
+            Next
+            lstNombres = lst
+            Return lst
         End Function
 
         Friend ReadOnly Property TieneListas As Boolean
@@ -162,6 +184,7 @@ Namespace EvnevioDatos
                 Dim oLista = TryCast(h.Item1.GetValue(oFila), IListaCargable)
                 If oLista Is Nothing Then Continue For
                 If h.Item2.TodoNulo(dr) Then Continue For
+                oLista.AnotarColumnas(h.Item2.NombresColumnas)
                 Dim cClave = h.Item2.Clave(dr)
                 Dim oFilaHija As cRowBase = Nothing
                 Dim dic As Dictionary(Of String, cRowBase) = Nothing

@@ -495,10 +495,13 @@ Namespace EvnevioDatos
             Next
         End Sub
 
+        ''' <summary>The connection on which the builder runs its own statements (ExecuteUpdate, INSERT_EXECUTE, blobs); Nothing: the principal one.</summary>
+        Public Property ADOActual As cADO
+
         ''' <summary>Runs the pending UPDATE/DELETE (or other statement) on the connection.</summary>
         Public Function ExecuteUpdate(Optional oADO As cADO = Nothing) As Boolean
             Dim oTexto = Consumir(True)
-            Return Ejecutar(oTexto, oADO) IsNot Nothing
+            Return Ejecutar(oTexto, If(oADO, ADOActual)) IsNot Nothing
         End Function
 
         ''' <summary>Runs the INSERT with every pending assignment and returns the new identity (0 on error).</summary>
@@ -506,7 +509,7 @@ Namespace EvnevioDatos
             INSERT(oAsignaciones)
             Dim oTexto = Consumir(True)
             oTexto.Texto &= vbCrLf & "SELECT SCOPE_IDENTITY();"
-            Dim oDS = Ejecutar(oTexto, Nothing)
+            Dim oDS = Ejecutar(oTexto, ADOActual)
             If oDS Is Nothing OrElse oDS.Tables.Count = 0 Then Return 0
             Dim dt = oDS.Tables(oDS.Tables.Count - 1)
             If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)(0)) Then Return 0
@@ -533,7 +536,7 @@ Namespace EvnevioDatos
             GetIdentificador.Escribir(sb, ctx)
             sb.Append(" = ")
             ctx.EscribirValor(nID, sb)
-            Return Ejecutar(New cTextoSQL(sb.ToString, ctx.Valores), oADO) IsNot Nothing
+            Return Ejecutar(New cTextoSQL(sb.ToString, ctx.Valores), If(oADO, ADOActual)) IsNot Nothing
         End Function
 #End Region
 

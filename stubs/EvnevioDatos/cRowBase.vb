@@ -44,6 +44,20 @@ Namespace EvnevioDatos
             End Set
         End Property
 
+        Private _Seleccionada As Boolean
+
+        ''' <summary>Whether the row is ticked in a selection (filled by a column "Seleccionada" too).</summary>
+        Public Property Seleccionada As Boolean
+            Get
+                Return _Seleccionada
+            End Get
+            Set(value As Boolean)
+                If _Seleccionada = value Then Return
+                _Seleccionada = value
+                OnPropertyChanged(NameOf(Seleccionada))
+            End Set
+        End Property
+
         ''' <summary>A tracked change happened since the last AceptarCambios.</summary>
         Public ReadOnly Property Modificado As Boolean
             Get
@@ -94,7 +108,7 @@ Namespace EvnevioDatos
             NoThrow = True
             Try
                 For Each p In Me.GetType.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
-                    If Not p.CanRead OrElse Not p.CanWrite OrElse p.GetIndexParameters.Length > 0 Then Continue For
+                    If p.DeclaringType Is GetType(cRowBase) OrElse Not p.CanRead OrElse Not p.CanWrite OrElse p.GetIndexParameters.Length > 0 Then Continue For
                     If GetType(cRowBase).IsAssignableFrom(p.PropertyType) OrElse GetType(IDatosList).IsAssignableFrom(p.PropertyType) Then Continue For
                     Try
                         p.SetValue(Me, If(p.PropertyType.IsValueType, Activator.CreateInstance(p.PropertyType), p.GetValue(Me)))
@@ -105,6 +119,33 @@ Namespace EvnevioDatos
                 NoThrow = lThrow
             End Try
         End Sub
+
+        ''' <summary>Empties the row's own columns: numbers 0, texts "", dates and other values empty; nested rows and lists stay.</summary>
+        Friend Sub Vaciar()
+            For Each p In Me.GetType.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
+                If p.DeclaringType Is GetType(cRowBase) OrElse Not p.CanWrite OrElse p.GetIndexParameters.Length > 0 Then Continue For
+                If GetType(cRowBase).IsAssignableFrom(p.PropertyType) OrElse GetType(IDatosList).IsAssignableFrom(p.PropertyType) Then Continue For
+                p.SetValue(Me, If(p.PropertyType Is GetType(String), "", If(p.PropertyType.IsValueType, Activator.CreateInstance(p.PropertyType), Nothing)))
+            Next
+            For Each k In dicValores.Keys.ToList
+                dicValores(k) = Nothing
+            Next
+        End Sub
+
+        ''' <summary>The child list held in the property cPropiedad (a dotted path goes through nested rows).</summary>
+        Public Function GetList(cPropiedad As String) As IDatosList
+            Return TryCast(GetItem(cPropiedad), IDatosList)
+        End Function
+
+        ''' <summary>A column by name, as GetItem and SetItem.</summary>
+        Default Public Property Item(cPropiedad As String) As Object
+            Get
+                Return GetItem(cPropiedad)
+            End Get
+            Set(value As Object)
+                SetItem(cPropiedad, value)
+            End Set
+        End Property
 
         ''' <summary>Fills the row from a DataRow (columns by alias, key&lt;Join&gt;__Col into nested rows).</summary>
         Public Sub Init(oDataRow As DataRow)
@@ -239,13 +280,12 @@ Namespace EvnevioDatos
         End Property
     End Class
 
-    ''' <summary>A code/value pair of a CodigoValorList.</summary>
+    ''' <summary>A code/value pair of a CodigoValorList (ticked through the rows' Seleccionada).</summary>
     Public Class CodigoValorRow
         Inherits cRowBase
 
         Private _CodigoLista As Integer
         Private _ValorLista As String = ""
-        Private _Seleccionada As Integer
 
         Public Property CodigoLista As Integer
             Get
@@ -264,16 +304,6 @@ Namespace EvnevioDatos
             Set(value As String)
                 _ValorLista = If(value, "")
                 OnPropertyChanged(NameOf(ValorLista))
-            End Set
-        End Property
-
-        Public Property Seleccionada As Integer
-            Get
-                Return _Seleccionada
-            End Get
-            Set(value As Integer)
-                _Seleccionada = value
-                OnPropertyChanged(NameOf(Seleccionada))
             End Set
         End Property
     End Class

@@ -32,6 +32,7 @@ Namespace EvnevioDatos
     ''' parameters (cTextoSQL).
     ''' </summary>
     Public Class cSentencia
+        Inherits cSQLBase
         Friend Partes As New List(Of Object)
         Friend lOrdenDesc As Boolean
 
@@ -85,8 +86,17 @@ Namespace EvnevioDatos
         End Function
 
         ''' <summary>The SQL text of the expression, with its values quoted.</summary>
-        Public Overridable Function GetSQL() As String
+        Public Overrides Function GetSQL() As String
             Return ToTexto().Materializar(Nothing, Nothing)
+        End Function
+
+        ''' <summary>The tables whose columns the expression uses, in the order they appear.</summary>
+        Public Overrides Function GetTablasSQL() As ListaTablasSQL
+            Dim oTablas As New HashSet(Of cDatosSQL)
+            RecogerTablas(oTablas)
+            Dim lst As New ListaTablasSQL
+            lst.AddRange(oTablas)
+            Return lst
         End Function
 
         Public Overrides Function ToString() As String
@@ -186,11 +196,16 @@ Namespace EvnevioDatos
         Public Function NO_EN_SQL(cSubSelect As String) As cSentencia
             Return New cSentencia(Me, " NOT IN (", cSubSelect, ")")
         End Function
-        Public Function COMO(cPatron As Object) As cSentencia
-            Return Comparar(" LIKE ", cPatron)
+        ''' <summary>LIKE; cEscape ("" for none) is the escape character of the pattern.</summary>
+        Public Function COMO(cPatron As Object, Optional cEscape As String = "") As cSentencia
+            Return Patron(" LIKE ", cPatron, cEscape)
         End Function
-        Public Function NO_COMO(cPatron As Object) As cSentencia
-            Return Comparar(" NOT LIKE ", cPatron)
+        Public Function NO_COMO(cPatron As Object, Optional cEscape As String = "") As cSentencia
+            Return Patron(" NOT LIKE ", cPatron, cEscape)
+        End Function
+        Private Function Patron(cOp As String, cPatron As Object, cEscape As String) As cSentencia
+            If String.IsNullOrEmpty(cEscape) Then Return Comparar(cOp, cPatron)
+            Return New cSentencia(Me, cOp, Operando(cPatron), " ESCAPE ", New cValorSQL(cEscape))
         End Function
         Public Function BETWEEN(a As Object, b As Object) As cSentencia
             Return New cSentencia(Me, " BETWEEN ", Operando(a), " AND ", Operando(b))
@@ -352,8 +367,23 @@ Namespace EvnevioDatos
         Public Shared Widening Operator CType(v As Date) As cSentencia
             Return New cSentencia(New cValorSQL(v))
         End Operator
+        ''' <summary>A constant condition: True always holds, False never.</summary>
+        Public Shared Widening Operator CType(v As Boolean) As cSentencia
+            Return New cSentencia(If(v, "1 = 1", "1 = 0"))
+        End Operator
 #End Region
 
+    End Class
+
+    ''' <summary>Base of the SQL expressions: their text and the tables they use.</summary>
+    Public MustInherit Class cSQLBase
+        Public MustOverride Function GetSQL() As String
+        Public MustOverride Function GetTablasSQL() As ListaTablasSQL
+    End Class
+
+    ''' <summary>Tables of the query builder (those an expression uses).</summary>
+    Public Class ListaTablasSQL
+        Inherits List(Of cDatosSQL)
     End Class
 
     ''' <summary>SELECT @v = expr: assigns a T-SQL variable instead of returning a column.</summary>
@@ -493,7 +523,7 @@ Namespace EvnevioDatos
             If oT Is Nothing OrElse oT Is oRaiz OrElse oRaiz Is Nothing Then Return cNombre
             Dim lstRuta = oT.RutaDesde(oRaiz)
             If lstRuta Is Nothing Then Return cNombre
-            Return "key" & String.Join("__", lstRuta) & "__" & cNombre
+            Return SQLConstants.KeyIndicator & String.Join(SQLConstants.TableSeparator, lstRuta) & SQLConstants.TableSeparator & cNombre
         End Function
 
         Public Function GetTablaSQL() As cDatosSQL Implements ICampo.GetTablaSQL, ITyped.GetTablaSQL
