@@ -314,18 +314,29 @@ Namespace EvnevioDatos
             Next
         End Sub
 
-        ''' <summary>Puts into the list property at cRutaPropiedad ("Row.List") of each row the matching rows of oHijos.</summary>
-        Public Sub SetRelation(Of TChild As cRowBase)(oHijos As DatosList(Of TChild), oRelacion As Func(Of T, TChild, Boolean), cRutaPropiedad As String)
+        ''' <summary>
+        ''' Links rows of another list to each row in memory. cRutaPropiedad ("Row.List") names the property: a list
+        ''' gets the matching rows, a row property the first match. The last flag of the callers can't be named from its use.
+        ''' </summary>
+        Public Sub SetRelation(Of TChild As cRowBase)(oHijos As DatosList(Of TChild), oRelacion As Func(Of T, TChild, Boolean), cRutaPropiedad As String, Optional lX As Boolean = False)
             Dim lstRuta = cRutaPropiedad.Split("."c)
             For Each r In Me
                 Dim o As Object = r
+                Dim oPadre As Object = Nothing
+                Dim p As Reflection.PropertyInfo = Nothing
                 For Each cNombre In lstRuta
                     If o Is Nothing Then Exit For
-                    Dim p = cCargador.Propiedad(o.GetType, cNombre)
+                    oPadre = o
+                    p = cCargador.Propiedad(o.GetType, cNombre)
                     o = If(p Is Nothing, Nothing, p.GetValue(o))
                 Next
+                If p Is Nothing OrElse oPadre Is Nothing Then Continue For
                 Dim oLista = TryCast(o, IList)
-                If oLista Is Nothing Then Continue For
+                If oLista Is Nothing Then
+                    ' A row property: the first matching row.
+                    If p.CanWrite AndAlso GetType(cRowBase).IsAssignableFrom(p.PropertyType) Then p.SetValue(oPadre, oHijos.FirstOrDefault(Function(h) oRelacion(r, h)))
+                    Continue For
+                End If
                 oLista.Clear()
                 For Each h In oHijos
                     If oRelacion(r, h) Then oLista.Add(h)
@@ -333,6 +344,11 @@ Namespace EvnevioDatos
                 Dim oCargable = TryCast(o, IListaCargable)
                 If oCargable IsNot Nothing Then oCargable.TerminarCarga()
             Next
+        End Sub
+
+        ''' <summary>SetRelation into the property that receives the rows of a joined table (its join key from the top table).</summary>
+        Public Sub SetRelation(Of TChild As cRowBase)(oHijos As DatosList(Of TChild), oRelacion As Func(Of T, TChild, Boolean), oTabla As cDatosSQL, Optional lX As Boolean = False)
+            SetRelation(oHijos, oRelacion, String.Join(".", oTabla.RutaDesde(Nothing)), lX)
         End Sub
 #End Region
 

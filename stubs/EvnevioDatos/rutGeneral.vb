@@ -1,4 +1,6 @@
-' Stand-in for the maker's data layer EvnevioDatos: the general helpers (rutGeneral): values kept per session.
+' Stand-in for the maker's data layer EvnevioDatos: the general helpers (rutGeneral): values kept per session, state of controls.
+Imports System.Windows
+Imports System.Windows.Controls.Primitives
 Namespace EvnevioDatos
     Public Module rutGeneral
 
@@ -33,6 +35,48 @@ Namespace EvnevioDatos
             While lstValores.Count <= IndiceSesion
                 lstValores.Add(Nothing)
             End While
+        End Sub
+
+        ''' <summary>Shows the controls, or hides them keeping their place (Hidden).</summary>
+        Public Sub EstadoVisible(lVisible As Boolean, ParamArray oControles() As Object)
+            Visibilidad(If(lVisible, Visibility.Visible, Visibility.Hidden), oControles)
+        End Sub
+
+        ''' <summary>Shows the controls, or hides them without keeping their place (Collapsed).</summary>
+        Public Sub EstadoVisibleCollapsed(lVisible As Boolean, ParamArray oControles() As Object)
+            Visibilidad(If(lVisible, Visibility.Visible, Visibility.Collapsed), oControles)
+        End Sub
+
+        Private Sub Visibilidad(eVisibilidad As Visibility, oControles() As Object)
+            For Each o In oControles
+                Dim oE = TryCast(o, UIElement)
+                If oE IsNot Nothing Then oE.Visibility = eVisibilidad
+            Next
+        End Sub
+
+        ''' <summary>Enables or disables the controls.</summary>
+        Public Sub EstadoEnabled(lEnabled As Boolean, ParamArray oControles() As Object)
+            For Each o In oControles
+                Dim oE = TryCast(o, UIElement)
+                If oE IsNot Nothing Then oE.IsEnabled = lEnabled
+            Next
+        End Sub
+
+        ''' <summary>Lets the controls be edited or not: read-only where the control has IsReadOnly, disabled otherwise.</summary>
+        Public Sub EstadoEdit(lEdit As Boolean, ParamArray oControles() As Object)
+            For Each o In oControles
+                If o Is Nothing Then Continue For
+                If TypeOf o Is TextBoxBase Then
+                    DirectCast(o, TextBoxBase).IsReadOnly = Not lEdit
+                    Continue For
+                End If
+                Dim p = o.GetType.GetProperty("IsReadOnly", GetType(Boolean))
+                If p IsNot Nothing AndAlso p.CanWrite Then
+                    p.SetValue(o, Not lEdit)
+                ElseIf TypeOf o Is UIElement Then
+                    DirectCast(o, UIElement).IsEnabled = lEdit
+                End If
+            Next
         End Sub
 
         ''' <summary>The nIndice-th option, counting from 1, as VB's Choose; Nothing when out of range.</summary>
