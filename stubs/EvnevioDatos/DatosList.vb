@@ -342,7 +342,10 @@ Namespace EvnevioDatos
                     If oRelacion(r, h) Then oLista.Add(h)
                 Next
                 Dim oCargable = TryCast(o, IListaCargable)
-                If oCargable IsNot Nothing Then oCargable.TerminarCarga()
+                If oCargable IsNot Nothing Then
+                    oCargable.AnotarColumnas(oHijos.lstColumnas)
+                    oCargable.TerminarCarga()
+                End If
             Next
         End Sub
 
