@@ -71,5 +71,18 @@ Namespace EvnevioDatos
             Return nID
         End Function
 
+        ''' <summary>Puts the RTF text into the WPF rich text box, replacing its content ("" empties it).</summary>
+        Public Sub SetRtf(oRichTextBox As System.Windows.Controls.RichTextBox, cRtf As String)
+            Dim oRango As New System.Windows.Documents.TextRange(oRichTextBox.Document.ContentStart, oRichTextBox.Document.ContentEnd)
+            If String.IsNullOrEmpty(cRtf) Then
+                oRango.Text = ""
+                Return
+            End If
+            ' RTF is read as bytes: each character of the text is its byte (Latin-1); others are escapes inside RTF.
+            Using ms As New IO.MemoryStream(Text.Encoding.GetEncoding(28591).GetBytes(cRtf))
+                oRango.Load(ms, System.Windows.DataFormats.Rtf)
+            End Using
+        End Sub
+
     End Module
 End Namespace
