@@ -10,7 +10,7 @@ Namespace EvnevioCtls
 
         ''' <summary>The amount with VAT and surcharge (percentages) added, rounded to the currency's decimals.</summary>
         Public Function AplicarIVA(nImporte As Decimal, nPorcentajeIVA As Decimal, nPorcentajeRE As Decimal) As Decimal
-            Return Math.Round(nImporte * (1 + (nPorcentajeIVA + nPorcentajeRE) / 100), nDecimalesDivisa, MidpointRounding.AwayFromZero)
+            Return (nImporte * (1 + (nPorcentajeIVA + nPorcentajeRE) / 100)).Redondear(nDecimalesDivisa)
         End Function
     End Module
 End Namespace

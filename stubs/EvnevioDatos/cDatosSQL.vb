@@ -162,6 +162,7 @@ Namespace EvnevioDatos
 #Region "Binding of the fields"
         Private Shared ReadOnly dicCampos As New Dictionary(Of Type, List(Of FieldInfo))
         Private Shared ReadOnly lstPendientes As New List(Of WeakReference)
+        Private Shared nLimitePendientes As Integer = 1024
         Private Shared nSinEnlazar As Integer
         Private lEnlazado As Boolean
 
@@ -198,6 +199,15 @@ Namespace EvnevioDatos
 
         Private Shared Sub AnotarPendiente(oX As cDatosSQL)
             SyncLock lstPendientes
+                ' Every table is noted as it is made: the tables already bound or collected are dropped now and
+                ' then, so that the list keeps the size of the tables alive and unbound.
+                If lstPendientes.Count >= nLimitePendientes Then
+                    lstPendientes.RemoveAll(Function(w)
+                                                Dim o = TryCast(w.Target, cDatosSQL)
+                                                Return o Is Nothing OrElse o.lEnlazado
+                                            End Function)
+                    nLimitePendientes = Math.Max(1024, lstPendientes.Count * 2)
+                End If
                 lstPendientes.Add(New WeakReference(oX))
             End SyncLock
         End Sub
@@ -224,7 +234,8 @@ Namespace EvnevioDatos
                     Dim oX = TryCast(w.Target, cDatosSQL)
                     If oX IsNot Nothing AndAlso Not oX.lEnlazado Then lst.Add(oX)
                 Next
-                lstPendientes.RemoveAll(Function(w) Not w.IsAlive OrElse DirectCast(w.Target, cDatosSQL).lEnlazado OrElse lst.Contains(DirectCast(w.Target, cDatosSQL)))
+                ' Each one is now collected, bound, or in lst to be bound below.
+                lstPendientes.Clear()
             End SyncLock
             For Each oX In lst
                 oX.Enlazar()
