@@ -1,0 +1,2 @@
+' Stand-in for DevExpress 19.1: the XAML namespaces that the repository's XAML names map onto the stand-in's namespaces.
+Imports System.Windows.Markup
