@@ -1,0 +1,434 @@
+' Stand-in for DevExpress 19.1's grid control: GridControl over its ItemsSource (row handles, cells, focus, selection, filtering, sorting, grouping), no rendering.
+Imports System.Collections.ObjectModel
+Imports System.Collections.Specialized
+Imports System.ComponentModel
+Imports System.Windows
+Imports System.Windows.Controls
+Imports System.Windows.Markup
+
+<Assembly: XmlnsDefinition("http://schemas.devexpress.com/winfx/2008/xaml/grid", "DevExpress.Xpf.Grid")>
+<Assembly: XmlnsDefinition("http://schemas.devexpress.com/winfx/2008/xaml/grid", "DevExpress.Xpf.Grid.TreeList")>
+
+Namespace DevExpress.Xpf.Grid
+    Public Enum MultiSelectMode
+        None
+        Row
+        Cell
+        MultipleRow
+    End Enum
+
+    Public Enum AutoGenerateColumnsMode
+        None
+        AddNew
+        KeepOld
+        RemoveOld
+    End Enum
+
+    ''' <summary>The part shared by the data controls: data source, view, focused item and selection.</summary>
+    Public MustInherit Class DataControlBase
+        Inherits Control
+
+        Public Const InvalidRowHandle As Integer = Integer.MinValue
+
+        Public Shared ReadOnly ItemsSourceProperty As DependencyProperty = DependencyProperty.Register("ItemsSource", GetType(Object), GetType(DataControlBase),
+            New PropertyMetadata(Nothing, Sub(d, e) CType(d, DataControlBase).CambioItemsSource(e.OldValue, e.NewValue)))
+        Public Shared ReadOnly CurrentItemProperty As DependencyProperty = DependencyProperty.Register("CurrentItem", GetType(Object), GetType(DataControlBase),
+            New FrameworkPropertyMetadata(Nothing, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, Sub(d, e) CType(d, DataControlBase).CambioCurrentItem(e.OldValue, e.NewValue)))
+        Public Shared ReadOnly ViewProperty As DependencyProperty = DependencyProperty.Register("View", GetType(DataViewBase), GetType(DataControlBase),
+            New PropertyMetadata(Nothing, Sub(d, e) CType(d, DataControlBase).CambioView(e.OldValue, e.NewValue)))
+
+        Public Event CurrentItemChanged As CurrentItemChangedEventHandler
+
+        Public Sub New()
+            AddHandler Loaded, AddressOf OnLoaded
+        End Sub
+
+        Protected Overridable Sub OnLoaded(sender As Object, e As RoutedEventArgs)
+        End Sub
+
+        Public Property ItemsSource As Object
+            Get
+                Return GetValue(ItemsSourceProperty)
+            End Get
+            Set(value As Object)
+                SetValue(ItemsSourceProperty, value)
+            End Set
+        End Property
+        Public Property CurrentItem As Object
+            Get
+                Return GetValue(CurrentItemProperty)
+            End Get
+            Set(value As Object)
+                SetValue(CurrentItemProperty, value)
+            End Set
+        End Property
+        Public Property View As DataViewBase
+            Get
+                Return GetValue(ViewProperty)
+            End Get
+            Set(value As DataViewBase)
+                SetValue(ViewProperty, value)
+            End Set
+        End Property
+
+        Public ReadOnly Property SelectedItems As New ObservableCollection(Of Object)
+        Public Property SelectionMode As MultiSelectMode = MultiSelectMode.None
+        Public Property ShowBorder As Boolean = True
+
+        Private Sub CambioItemsSource(oAnterior As Object, oNuevo As Object)
+            Dim oCC = TryCast(oAnterior, INotifyCollectionChanged)
+            If oCC IsNot Nothing Then RemoveHandler oCC.CollectionChanged, AddressOf OnListaCambiada
+            Dim oBL = TryCast(ListaDe(oAnterior), IBindingList)
+            If oBL IsNot Nothing Then RemoveHandler oBL.ListChanged, AddressOf OnListaCambiada
+            oCC = TryCast(oNuevo, INotifyCollectionChanged)
+            If oCC IsNot Nothing Then AddHandler oCC.CollectionChanged, AddressOf OnListaCambiada
+            oBL = TryCast(ListaDe(oNuevo), IBindingList)
+            If oBL IsNot Nothing Then AddHandler oBL.ListChanged, AddressOf OnListaCambiada
+            SelectedItems.Clear()
+            RefreshData()
+            OnItemsSourceChanged(oAnterior, oNuevo)
+            ' A new source focuses its first row unless the current item is still in it.
+            If Lista.IndexOf(CurrentItem) < 0 Then CurrentItem = If(VisibleRowCountCore > 0, GetRow(GetRowHandleByVisibleIndex(0)), Nothing)
+        End Sub
+
+        Protected Overridable Sub OnItemsSourceChanged(oldValue As Object, newValue As Object)
+        End Sub
+
+        Private Sub OnListaCambiada(sender As Object, e As EventArgs)
+            RefreshData()
+        End Sub
+
+        ''' <summary>The source as a list: an IList as it is, a DataTable through its default view, any other sequence copied.</summary>
+        Private Shared Function ListaDe(oFuente As Object) As IList
+            If oFuente Is Nothing Then Return New List(Of Object)
+            If TypeOf oFuente Is IListSource Then Return DirectCast(oFuente, IListSource).GetList
+            If TypeOf oFuente Is IList Then Return DirectCast(oFuente, IList)
+            If TypeOf oFuente Is IEnumerable Then Return DirectCast(oFuente, IEnumerable).Cast(Of Object).ToList
+            Return New List(Of Object) From {oFuente}
+        End Function
+
+        ''' <summary>The rows of ItemsSource, in source order (list indexes).</summary>
+        Friend ReadOnly Property Lista As IList
+            Get
+                Return ListaDe(ItemsSource)
+            End Get
+        End Property
+
+        Private lSincronizando As Boolean
+        Private Sub CambioCurrentItem(oAnterior As Object, oNuevo As Object)
+            If View IsNot Nothing AndAlso Not lSincronizando Then
+                lSincronizando = True
+                View.FocusedRowHandle = GetRowHandleByItem(oNuevo)
+                lSincronizando = False
+            End If
+            RaiseEvent CurrentItemChanged(Me, New CurrentItemChangedEventArgs(oAnterior, oNuevo))
+        End Sub
+
+        ''' <summary>Called by the view when its focused row moves: the current item follows.</summary>
+        Friend Sub FocoMovido(nHandle As Integer)
+            If lSincronizando Then Return
+            lSincronizando = True
+            CurrentItem = If(nHandle >= 0, GetRow(nHandle), Nothing)
+            lSincronizando = False
+        End Sub
+
+        Private Sub CambioView(oAnterior As DataViewBase, oNueva As DataViewBase)
+            If oAnterior IsNot Nothing Then
+                oAnterior.DataControl = Nothing
+                RemoveLogicalChild(oAnterior)
+            End If
+            If oNueva IsNot Nothing Then
+                If oNueva.Parent Is Nothing Then AddLogicalChild(oNueva)
+                oNueva.DataControl = Me
+                TryCast(oNueva, TreeListView)?.DatosCambiados()
+                lSincronizando = True
+                oNueva.FocusedRowHandle = GetRowHandleByItem(CurrentItem)
+                lSincronizando = False
+            End If
+        End Sub
+
+        Private nBloqueos As Integer
+        Public Sub BeginDataUpdate()
+            nBloqueos += 1
+        End Sub
+        ''' <summary>Ends a BeginDataUpdate; the last one rebuilds the rows.</summary>
+        Public Sub EndDataUpdate()
+            If nBloqueos > 0 Then nBloqueos -= 1
+            If nBloqueos = 0 Then RefreshData()
+        End Sub
+
+        ''' <summary>Marks the rows for rebuilding from the source on their next use.</summary>
+        Public Overridable Sub RefreshData()
+        End Sub
+
+        Public MustOverride Function GetRow(rowHandle As Integer) As Object
+        Public MustOverride Function GetRowHandleByListIndex(listIndex As Integer) As Integer
+        Public MustOverride Function GetRowHandleByVisibleIndex(visibleIndex As Integer) As Integer
+        Friend MustOverride ReadOnly Property VisibleRowCountCore As Integer
+
+        ''' <summary>The handle of a row object, or InvalidRowHandle when it is not in the source.</summary>
+        Public Function GetRowHandleByItem(oItem As Object) As Integer
+            If oItem Is Nothing Then Return InvalidRowHandle
+            Dim n = Lista.IndexOf(oItem)
+            Return If(n < 0, InvalidRowHandle, GetRowHandleByListIndex(n))
+        End Function
+
+#Region "Selección"
+        Public Event SelectionChanged As GridSelectionChangedEventHandler
+        Private lAvisando As Boolean
+
+        ''' <summary>Adds the row to SelectedItems; a change made while SelectionChanged is being handled raises no nested event.</summary>
+        Public Sub SelectItem(rowHandle As Integer)
+            Dim oRow = If(rowHandle >= 0, GetRow(rowHandle), Nothing)
+            If oRow Is Nothing OrElse SelectedItems.Contains(oRow) Then Return
+            SelectedItems.Add(oRow)
+            AvisarSeleccion(CollectionChangeAction.Add, rowHandle)
+        End Sub
+        Public Sub UnselectItem(rowHandle As Integer)
+            Dim oRow = If(rowHandle >= 0, GetRow(rowHandle), Nothing)
+            If oRow Is Nothing OrElse Not SelectedItems.Remove(oRow) Then Return
+            AvisarSeleccion(CollectionChangeAction.Remove, rowHandle)
+        End Sub
+        Public Sub UnselectAll()
+            SelectedItems.Clear()
+            AvisarSeleccion(CollectionChangeAction.Refresh, InvalidRowHandle)
+        End Sub
+        Public Function GetSelectedRowHandles() As Integer()
+            Return SelectedItems.Select(Function(o) GetRowHandleByItem(o)).Where(Function(h) h <> InvalidRowHandle).ToArray
+        End Function
+        Private Sub AvisarSeleccion(nAccion As CollectionChangeAction, nHandle As Integer)
+            If lAvisando Then Return
+            lAvisando = True
+            Try
+                RaiseEvent SelectionChanged(Me, New GridSelectionChangedEventArgs(nAccion, nHandle))
+            Finally
+                lAvisando = False
+            End Try
+        End Sub
+#End Region
+    End Class
+
+    ''' <summary>
+    ''' The grid. Data rows get handles 0, 1, 2... in display order (filtered, grouped, sorted); group rows get -1, -2...
+    ''' With no filter, sorting or grouping a row's handle equals its list index.
+    ''' </summary>
+    Partial Public Class GridControl
+        Inherits DataControlBase
+
+        Public Shared ReadOnly FilterCriteriaProperty As DependencyProperty = DependencyProperty.Register("FilterCriteria", GetType(DevExpress.Data.Filtering.CriteriaOperator), GetType(GridControl),
+            New PropertyMetadata(Nothing, Sub(d, e) CType(d, GridControl).RefreshData()))
+
+        Public Event AutoGeneratingColumn As AutoGeneratingColumnEventHandler
+        Public Event CustomRowFilter As RowFilterEventHandler
+
+        Public Sub New()
+            _Columns = New GridColumnCollection(Me)
+        End Sub
+
+        Public ReadOnly Property Columns As GridColumnCollection
+        Public Property CurrentColumn As GridColumn
+        Public Property AutoGenerateColumns As AutoGenerateColumnsMode = AutoGenerateColumnsMode.None
+        Public Property AutoExpandAllGroups As Boolean
+
+        Public Property FilterCriteria As DevExpress.Data.Filtering.CriteriaOperator
+            Get
+                Return GetValue(FilterCriteriaProperty)
+            End Get
+            Set(value As DevExpress.Data.Filtering.CriteriaOperator)
+                SetValue(FilterCriteriaProperty, value)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnItemsSourceChanged(oldValue As Object, newValue As Object)
+            MyBase.OnItemsSourceChanged(oldValue, newValue)
+            GenerarColumnas()
+        End Sub
+
+        ''' <summary>Per AutoGenerateColumns, a column for each property of the rows, each offered first to AutoGeneratingColumn.</summary>
+        Private Sub GenerarColumnas()
+            If AutoGenerateColumns = AutoGenerateColumnsMode.None OrElse ItemsSource Is Nothing Then Return
+            If AutoGenerateColumns = AutoGenerateColumnsMode.KeepOld AndAlso Columns.Count > 0 Then Return
+            If AutoGenerateColumns = AutoGenerateColumnsMode.RemoveOld Then Columns.Clear()
+            Dim oLista = Lista
+            Dim oProps As PropertyDescriptorCollection
+            If TypeOf oLista Is ITypedList Then
+                oProps = DirectCast(oLista, ITypedList).GetItemProperties(Nothing)
+            ElseIf oLista.Count > 0 Then
+                oProps = TypeDescriptor.GetProperties(oLista(0))
+            Else
+                Return
+            End If
+            For Each p As PropertyDescriptor In oProps
+                If Columns.Any(Function(c) c.FieldName = p.Name) Then Continue For
+                Dim e As New AutoGeneratingColumnEventArgs(New GridColumn(p.Name))
+                RaiseEvent AutoGeneratingColumn(Me, e)
+                If Not e.Cancel Then Columns.Add(e.Column)
+            Next
+        End Sub
+
+        Public Function GetRowListIndex(rowHandle As Integer) As Integer
+            Return GetListIndexByRowHandle(rowHandle)
+        End Function
+
+        Public Function GetFocusedRow() As Object
+            Return CurrentItem
+        End Function
+
+#Region "Columnas"
+        Private lMoviendo As Boolean
+
+        Friend Sub ColumnaAñadida(oCol As GridColumn)
+            If oCol.Parent Is Nothing Then AddLogicalChild(oCol)
+            ColumnaMovida(oCol)
+            RefreshData()
+        End Sub
+        Friend Sub ColumnaQuitada(oCol As GridColumn)
+            If oCol.Parent Is Me Then RemoveLogicalChild(oCol)
+            If CurrentColumn Is oCol Then CurrentColumn = Nothing
+            ColumnaMovida(Nothing)
+            RefreshData()
+        End Sub
+
+        ''' <summary>
+        ''' Renumbers VisibleIndex over the visible columns: the column given goes to its VisibleIndex (last when it has
+        ''' none), the others keep their order, a hidden one gets -1.
+        ''' </summary>
+        Friend Sub ColumnaMovida(oCol As ColumnBase)
+            If lMoviendo Then Return
+            lMoviendo = True
+            Try
+                Dim aVisibles = Columns.Where(Function(c) c.Visible AndAlso c IsNot oCol).
+                    OrderBy(Function(c) If(c.VisibleIndex < 0, Integer.MaxValue, c.VisibleIndex)).ToList
+                If oCol IsNot Nothing AndAlso oCol.Visible AndAlso Columns.Contains(oCol) Then
+                    aVisibles.Insert(If(oCol.VisibleIndex < 0, aVisibles.Count, Math.Min(oCol.VisibleIndex, aVisibles.Count)), CType(oCol, GridColumn))
+                End If
+                For Each c In Columns
+                    c.VisibleIndex = aVisibles.IndexOf(c)
+                Next
+            Finally
+                lMoviendo = False
+            End Try
+        End Sub
+
+        ''' <summary>The visible columns in VisibleIndex order.</summary>
+        Public ReadOnly Property VisibleColumns As IList(Of GridColumn)
+            Get
+                Return Columns.Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList
+            End Get
+        End Property
+
+        Private Function BuscarColumna(cCampo As String) As GridColumn
+            Return If(Columns.FirstOrDefault(Function(c) c.FieldName = cCampo), Columns.FirstOrDefault(Function(c) c.Name = cCampo))
+        End Function
+
+        Public Sub ClearSorting()
+            BeginDataUpdate()
+            For Each c In Columns.Where(Function(x) x.GroupIndex < 0)
+                c.SortIndex = -1
+                c.SortOrder = DevExpress.Data.ColumnSortOrder.None
+            Next
+            EndDataUpdate()
+        End Sub
+        Public Sub ClearGrouping()
+            BeginDataUpdate()
+            For Each c In Columns
+                c.GroupIndex = -1
+            Next
+            EndDataUpdate()
+        End Sub
+        Public ReadOnly Property GroupCount As Integer
+            Get
+                Return Columns.Where(Function(c) c.GroupIndex >= 0).Count
+            End Get
+        End Property
+        Public ReadOnly Property IsGrouped As Boolean
+            Get
+                Return GroupCount > 0
+            End Get
+        End Property
+#End Region
+
+#Region "Celdas"
+        ''' <summary>The value of a field (or of the column with that field or name) in a row; for a group row, its group value in its own column.</summary>
+        Public Function GetCellValue(rowHandle As Integer, fieldName As String) As Object
+            Dim oCol = BuscarColumna(fieldName)
+            If oCol IsNot Nothing Then Return GetCellValue(rowHandle, oCol)
+            If rowHandle < 0 Then Return Nothing
+            Return GridValores.Leer(GetRow(rowHandle), fieldName)
+        End Function
+        Public Function GetCellValue(rowHandle As Integer, column As GridColumn) As Object
+            If rowHandle < 0 Then
+                Dim oGrupo = Filas.Grupo(rowHandle)
+                Return If(oGrupo IsNot Nothing AndAlso oGrupo.Columna Is column, oGrupo.Valor, Nothing)
+            End If
+            Return GridValores.Leer(GetRow(rowHandle), column.RutaValor)
+        End Function
+        Public Sub SetCellValue(rowHandle As Integer, fieldName As String, value As Object)
+            Dim oCol = BuscarColumna(fieldName)
+            GridValores.Escribir(GetRow(rowHandle), If(oCol Is Nothing, fieldName, oCol.RutaValor), value)
+        End Sub
+        Public Sub SetCellValue(rowHandle As Integer, column As GridColumn, value As Object)
+            GridValores.Escribir(GetRow(rowHandle), column.RutaValor, value)
+        End Sub
+        Public Function GetCellValueByListIndex(listSourceRowIndex As Integer, column As GridColumn) As Object
+            Return GridValores.Leer(Lista(listSourceRowIndex), column.RutaValor)
+        End Function
+        Public Function GetCellDisplayText(rowHandle As Integer, column As GridColumn) As String
+            Return GridValores.Texto(GetCellValue(rowHandle, column))
+        End Function
+        Public Function GetCellDisplayTextByListIndex(listSourceRowIndex As Integer, column As GridColumn) As String
+            If column Is Nothing Then Return ""
+            Return GridValores.Texto(GetCellValueByListIndex(listSourceRowIndex, column))
+        End Function
+        Public Function GetCellDisplayTextByListIndex(listSourceRowIndex As Integer, fieldName As String) As String
+            Return GetCellDisplayTextByListIndex(listSourceRowIndex, BuscarColumna(fieldName))
+        End Function
+#End Region
+    End Class
+
+    Public Delegate Sub CurrentItemChangedEventHandler(sender As Object, e As CurrentItemChangedEventArgs)
+    Public Class CurrentItemChangedEventArgs
+        Inherits RoutedEventArgs
+        Public Sub New(oOld As Object, oNew As Object)
+            OldItem = oOld
+            NewItem = oNew
+        End Sub
+        Public ReadOnly Property OldItem As Object
+        Public ReadOnly Property NewItem As Object
+    End Class
+
+    Public Delegate Sub GridSelectionChangedEventHandler(sender As Object, e As GridSelectionChangedEventArgs)
+    Public Class GridSelectionChangedEventArgs
+        Inherits RoutedEventArgs
+        Public Sub New(nAction As CollectionChangeAction, nControllerRow As Integer)
+            Action = nAction
+            ControllerRow = nControllerRow
+        End Sub
+        Public ReadOnly Property Action As CollectionChangeAction
+        ''' <summary>The handle of the row selected or unselected.</summary>
+        Public ReadOnly Property ControllerRow As Integer
+    End Class
+
+    Public Delegate Sub AutoGeneratingColumnEventHandler(sender As Object, e As AutoGeneratingColumnEventArgs)
+    Public Class AutoGeneratingColumnEventArgs
+        Inherits RoutedEventArgs
+        Public Sub New(oColumn As GridColumn)
+            Column = oColumn
+        End Sub
+        Public Property Column As GridColumn
+        Public Property Cancel As Boolean
+    End Class
+
+    Public Delegate Sub RowFilterEventHandler(sender As Object, e As RowFilterEventArgs)
+    ''' <summary>Asks whether a source row passes the filter; Visible comes set to FilterCriteria's answer and counts only when Handled.</summary>
+    Public Class RowFilterEventArgs
+        Inherits EventArgs
+        Public Sub New(nListSourceRowIndex As Integer, lVisible As Boolean)
+            ListSourceRowIndex = nListSourceRowIndex
+            Visible = lVisible
+        End Sub
+        Public ReadOnly Property ListSourceRowIndex As Integer
+        Public Property Visible As Boolean
+        Public Property Handled As Boolean
+    End Class
+End Namespace
