@@ -5,6 +5,7 @@ Imports DevExpress.Xpf.Core
 
 Public Class DVConfig
     Public Enum eThemes
+        Ninguno = 0
         DXStyle = 1
         DeepBlue = 2
         LightGray = 3
@@ -21,11 +22,11 @@ Public Class DVConfig
 
     ''' <summary>
     ''' The member name itself is applied as the theme name, so each enum member must match a
-    ''' DevExpress theme name exactly.
+    ''' DevExpress theme name exactly; Ninguno applies no theme.
     ''' </summary>
     Public Shared Sub SetTheme(nTheme As eThemes)
         Try
-            ApplicationThemeHelper.ApplicationThemeName = [Enum].GetName(GetType(eThemes), nTheme)
+            ApplicationThemeHelper.ApplicationThemeName = If(nTheme = eThemes.Ninguno, Theme.NoneName, [Enum].GetName(GetType(eThemes), nTheme))
         Catch ex As Exception
 
         End Try
