@@ -20,3 +20,16 @@ Namespace DevExpress.Xpf.Office.UI
     End Class
 
 End Namespace
+
+Namespace DevExpress.Office
+
+    ''' <summary>The unit in which a document's measures (margins, page size, indents) are given.</summary>
+    Public Enum DocumentUnit
+        Document
+        Inch
+        Millimeter
+        Centimeter
+        Point
+    End Enum
+
+End Namespace
