@@ -1,0 +1,107 @@
+' Stand-in for EvnevioCtls' VCbtn and VCtogglebtn: the maker's buttons, which report the mouse button of each click.
+Imports System.Windows
+Imports System.Windows.Controls
+Imports System.Windows.Controls.Primitives
+Imports System.Windows.Input
+
+Namespace EvnevioCtls
+    Public Delegate Sub MouseClickEventHandler(sender As Object, e As MouseClickEventArgs)
+
+    ''' <summary>A click on a maker's button, with the mouse button that made it.</summary>
+    Public Class MouseClickEventArgs
+        Inherits RoutedEventArgs
+
+        Public Sub New(oEvento As RoutedEvent, oSource As Object, nBoton As MouseButton)
+            MyBase.New(oEvento, oSource)
+            MouseButton = nBoton
+        End Sub
+
+        Public ReadOnly Property MouseButton As MouseButton
+    End Class
+
+    Public Class VCbtn
+        Inherits Button
+
+        ''' <summary>Bubbles on every click: the left button's (Click) and, where VC_CommonProps enables it, the right one's.</summary>
+        Public Shared ReadOnly MouseClickEvent As RoutedEvent = EventManager.RegisterRoutedEvent("MouseClick", RoutingStrategy.Bubble, GetType(MouseClickEventHandler), GetType(VCbtn))
+        Public Shared ReadOnly CornerRadiusProperty As DependencyProperty = DependencyProperty.Register("CornerRadius", GetType(CornerRadius), GetType(VCbtn),
+            New FrameworkPropertyMetadata(New CornerRadius(0)))
+        ''' <summary>A number the caller gives the button (a row's id, an option...); Integer.MinValue when unset.</summary>
+        Public Shared ReadOnly IndiceProperty As DependencyProperty = DependencyProperty.Register("Indice", GetType(Integer), GetType(VCbtn),
+            New FrameworkPropertyMetadata(Integer.MinValue))
+
+        Public Custom Event MouseClick As MouseClickEventHandler
+            AddHandler(value As MouseClickEventHandler)
+                MyBase.AddHandler(MouseClickEvent, value)
+            End AddHandler
+            RemoveHandler(value As MouseClickEventHandler)
+                MyBase.RemoveHandler(MouseClickEvent, value)
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As MouseClickEventArgs)
+                MyBase.RaiseEvent(e)
+            End RaiseEvent
+        End Event
+
+        Public Property CornerRadius As CornerRadius
+            Get
+                Return CType(GetValue(CornerRadiusProperty), CornerRadius)
+            End Get
+            Set(value As CornerRadius)
+                SetValue(CornerRadiusProperty, value)
+            End Set
+        End Property
+
+        Public Property Indice As Integer
+            Get
+                Return CInt(GetValue(IndiceProperty))
+            End Get
+            Set(value As Integer)
+                SetValue(IndiceProperty, value)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnClick()
+            MyBase.OnClick()
+            MyBase.RaiseEvent(New MouseClickEventArgs(MouseClickEvent, Me, MouseButton.Left))
+        End Sub
+
+        Protected Overrides Sub OnMouseRightButtonUp(e As MouseButtonEventArgs)
+            MyBase.OnMouseRightButtonUp(e)
+            If IsEnabled AndAlso VC_CommonProps.GetIsMouseRightButtonEnabled(Me) Then
+                MyBase.RaiseEvent(New MouseClickEventArgs(MouseClickEvent, Me, MouseButton.Right))
+                e.Handled = True
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>The maker's toggle button; Valor is its checked state.</summary>
+    Public Class VCtogglebtn
+        Inherits ToggleButton
+
+        Public Shared ReadOnly ValorProperty As DependencyProperty = DependencyProperty.Register("Valor", GetType(Boolean), GetType(VCtogglebtn),
+            New FrameworkPropertyMetadata(False, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, AddressOf OnValorChanged))
+
+        Public Property Valor As Boolean
+            Get
+                Return CBool(GetValue(ValorProperty))
+            End Get
+            Set(value As Boolean)
+                SetValue(ValorProperty, value)
+            End Set
+        End Property
+
+        Private Shared Sub OnValorChanged(d As DependencyObject, e As DependencyPropertyChangedEventArgs)
+            DirectCast(d, VCtogglebtn).IsChecked = CBool(e.NewValue)
+        End Sub
+
+        Protected Overrides Sub OnChecked(e As RoutedEventArgs)
+            MyBase.OnChecked(e)
+            Valor = True
+        End Sub
+
+        Protected Overrides Sub OnUnchecked(e As RoutedEventArgs)
+            MyBase.OnUnchecked(e)
+            Valor = False
+        End Sub
+    End Class
+End Namespace
