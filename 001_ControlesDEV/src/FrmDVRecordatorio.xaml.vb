@@ -52,7 +52,7 @@ Public Class ReminderWindow
         ' Anchors the window to the top right corner, scaling the panel width by the zoom.
         ' With a right edge of 1920, a width of 390 and a zoom of 1.25, X is 1920 - 487.5 =
         ' 1432.5.
-        Dim nPosX As Double = oLimites.Right - bckPanel.Width * WindowZoom
+        Dim nPosX As Double = oLimites.Right - MainPanel.Width * WindowZoom
         Dim nPosY As Double = oLimites.Top
 
         Me.Internals.SetWindowPos(nPosX, nPosY, -1, -1)
@@ -212,7 +212,7 @@ Public Class ReminderWindow
             ' The custom action leaves the notification in the list. Only dismiss and snooze
             ' remove it.
             If DVRecordatorios.Accion Is Nothing Then Exit Sub
-            DVRecordatorios.Accion(oNotificaciones(nAvisoActual))
+            DVRecordatorios.Accion.Invoke(oNotificaciones(nAvisoActual))
         ElseIf e.OriginalSource Is btnDescartar Then
             If DVRecordatorios.Descartar IsNot Nothing Then
                 ' A callback returning False cancels the dismiss and keeps the notification.
