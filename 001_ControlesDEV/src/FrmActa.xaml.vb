@@ -2,7 +2,7 @@ Imports System.Windows
 Imports System.Windows.Threading
 Imports DevExpress.Xpf.Editors
 Imports DevExpress.Xpf.Grid
-Imports VerialCtls
+Imports EvnevioCtls
 Imports Task = System.Threading.Tasks.Task
 
 
@@ -10,9 +10,9 @@ Imports Task = System.Threading.Tasks.Task
 ''' Interaction logic for FrmActa.xaml
 ''' </summary>
 Partial Public Class PdfViewerWindow
-    Inherits VerialCtls.VWindow
+    Inherits EvnevioCtls.VWindow
 
-    Public Overloads Function Run(oParentWindow As VerialCtls.VWindowBase,
+    Public Overloads Function Run(oParentWindow As EvnevioCtls.VWindowBase,
                                   cRutaFichero As String) As Boolean
         WindowZoom = 1.0
         FrameZoom = 1.0
@@ -35,7 +35,7 @@ Partial Public Class PdfViewerWindow
         pdfView.CommandProvider.Actions.Add(New DevExpress.Xpf.Bars.RemoveBarItemAndLinkAction() With {.ItemName = "bOpenFromWeb"})
         pdfView.CommandProvider.Actions.Add(New DevExpress.Xpf.Bars.RemoveBarItemAndLinkAction() With {.ItemName = "bClose"})
 
-        Dim oRibbonControl = VerialCtls.HelperIVerialCtls.TryFindChild(Of DevExpress.Xpf.Ribbon.RibbonControl)(pdfView, Nothing, Nothing)
+        Dim oRibbonControl = EvnevioCtls.HelperIEvnevioCtls.TryFindChild(Of DevExpress.Xpf.Ribbon.RibbonControl)(pdfView, Nothing, Nothing)
         oRibbonControl.ShowApplicationButton = False
     End Sub
 

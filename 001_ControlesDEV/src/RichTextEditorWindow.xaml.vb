@@ -6,7 +6,7 @@ Imports DevExpress.Xpf.Bars
 Imports DevExpress.Xpf.RichEdit
 Imports DevExpress.XtraRichEdit
 Imports DevExpress.XtraRichEdit.Commands
-Imports VerialCtls
+Imports EvnevioCtls
 
 Public Class RichTextEditorWindow
     Inherits VWindow
@@ -217,7 +217,7 @@ Public Class RichTextEditorWindow
             Me.PARTS.RightPanel.Children.Insert(0, btnHelp)
             ' A HelpAction given by the caller replaces the default balloon entirely.
             If Opciones.HelpAction Is Nothing Then
-                Dim oPropiedades As New VCballoon.Properties() With {.ShowCloseButton = True, .PointerPlacement = VerialCtls.Shapes.Balloon.ePointerPlacements.TopRight}
+                Dim oPropiedades As New VCballoon.Properties() With {.ShowCloseButton = True, .PointerPlacement = EvnevioCtls.Shapes.Balloon.ePointerPlacements.TopRight}
                 Dim oAccion As New System.Action(Of VCbtn)(Sub(btn As VCbtn)
                                                                ' A new balloon is built on every click, each
                                                                ' showing the same help content and header elements.

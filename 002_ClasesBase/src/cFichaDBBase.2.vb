@@ -112,7 +112,7 @@ Partial Public Class cFichaDBBase
 		lSortedEvnevioID = True
 
 
-		Me.FormatoCampoComentario = FrmDVRichEdit.eTextFormat.RTF
+		Me.FormatoCampoComentario = RichTextEditorWindow.eTextFormat.RTF
 		Me.NombreCampoComentario = "Comentario"
 
 
@@ -278,7 +278,7 @@ Partial Public Class cFichaDBBase
 		End Set
 	End Property
 
-	Public Property FormatoCampoComentario As FrmDVRichEdit.eTextFormat
+	Public Property FormatoCampoComentario As RichTextEditorWindow.eTextFormat
 	Public Property NombreCampoComentario As String
 	''' <summary>
 	''' Nombre del campo utilizado para buscar el texto de la combo de búsqueda resultante de un enlace entre fichas (Ej. Sobre el pedido (Nº de Pedido))

@@ -295,13 +295,13 @@ Partial Public Class cFichaDBBase
 
     End Function
 
-    Public Sub Comentario(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.FrmDVRichEdit.eTextFormat = 1, Optional ByVal oOpciones As ControlesDEV.FrmDVRichEdit.Options = Nothing, Optional ByVal lAllowEditWhenReadOnly As Boolean = False)
+    Public Sub Comentario(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.RichTextEditorWindow.eTextFormat = 1, Optional ByVal oOpciones As ControlesDEV.RichTextEditorWindow.Options = Nothing, Optional ByVal lAllowEditWhenReadOnly As Boolean = False)
         Dim cQComentario As String = ""
         Dim oPrivateDS As DataSet = Nothing
         Dim lSoloLectura As Boolean
         Dim lAbortado As Boolean
         Dim lNoEditar As Boolean
-        Dim oDVEdit As ControlesDEV.FrmDVRichEdit
+        Dim oDVEdit As ControlesDEV.RichTextEditorWindow
         Dim cTextoSinFormato As String
 
 
@@ -315,7 +315,7 @@ Partial Public Class cFichaDBBase
         End Try
 
         If oOpciones Is Nothing Then
-            oOpciones = New ControlesDEV.FrmDVRichEdit.Options
+            oOpciones = New ControlesDEV.RichTextEditorWindow.Options
         End If
 
         ' AndAlso binds tighter than OrElse, so this reads (SoloLectura And Not
@@ -324,7 +324,7 @@ Partial Public Class cFichaDBBase
             oOpciones.IsReadOnly = True
         End If
 
-        oDVEdit = New ControlesDEV.FrmDVRichEdit
+        oDVEdit = New ControlesDEV.RichTextEditorWindow
         oDVEdit.Opciones = oOpciones
 
         ' The record is locked only when editing is possible. If the lock fails, the editor is
@@ -427,7 +427,7 @@ Partial Public Class cFichaDBBase
 
     End Sub
 
-    Private Sub MostrarComentarioEnPopup(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.FrmDVRichEdit.eTextFormat = 1, Optional ByVal cTitulo As String = Nothing)
+    Private Sub MostrarComentarioEnPopup(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.RichTextEditorWindow.eTextFormat = 1, Optional ByVal cTitulo As String = Nothing)
         Dim lAbortado As Boolean
         Dim lNoEditar As Boolean
         Dim oPopup As cPopupComentario

@@ -9,7 +9,7 @@ Public Class cPopupComentario
     Dim oBalloon As EvnevioCtls.VCballoon
     Dim oRichEdit As DevExpress.Xpf.RichEdit.RichEditControl
 
-    Public Property Format As ControlesDEV.FrmDVRichEdit.eTextFormat
+    Public Property Format As ControlesDEV.RichTextEditorWindow.eTextFormat
     Public Property TextContent As String
     Public Property Title As String
 
@@ -72,15 +72,15 @@ Public Class cPopupComentario
 
         ' There is no Case Else, so any other format leaves the editor empty.
         Select Case Me.Format
-            Case ControlesDEV.FrmDVRichEdit.eTextFormat.Plain
+            Case ControlesDEV.RichTextEditorWindow.eTextFormat.TextoPlano
                 oRichEdit.RtfText = TextContent
-            Case ControlesDEV.FrmDVRichEdit.eTextFormat.Rtf
+            Case ControlesDEV.RichTextEditorWindow.eTextFormat.Rtf
                 oRichEdit.RtfText = TextContent
-            Case ControlesDEV.FrmDVRichEdit.eTextFormat.Html
+            Case ControlesDEV.RichTextEditorWindow.eTextFormat.Html
                 oRichEdit.HtmlText = TextContent
-            Case ControlesDEV.FrmDVRichEdit.eTextFormat.Mht
+            Case ControlesDEV.RichTextEditorWindow.eTextFormat.Mht
                 oRichEdit.MhtText = TextContent
-            Case ControlesDEV.FrmDVRichEdit.eTextFormat.WordML
+            Case ControlesDEV.RichTextEditorWindow.eTextFormat.WordML
                 oRichEdit.WordMLText = TextContent
         End Select
 
