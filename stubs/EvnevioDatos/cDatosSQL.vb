@@ -554,12 +554,13 @@ Namespace EvnevioDatos
 #Region "Text"
         ''' <summary>
         ''' The T-SQL text of the pending statement, values quoted. lPuntoComa ends it with ";" and a line
-        ''' break; lLimpiar (default) clears the statement, keeping table, aliases and joins.
+        ''' break, otherwise with a space, so that texts joined one after another are a batch (cConfig.Save);
+        ''' lLimpiar (default) clears the statement, keeping table, aliases and joins.
         ''' </summary>
         Public Function GetSQL(Optional lPuntoComa As Boolean = False, Optional lX2 As Boolean = False, Optional lX3 As Boolean = False, Optional lLimpiar As Boolean = True) As String
             Dim oX = Generar(lPuntoComa)
             If lLimpiar Then st = New cEstado
-            Return oX.Materializar(Nothing, Nothing)
+            Return oX.Materializar(Nothing, Nothing) & If(lPuntoComa, "", " ")
         End Function
 
         ''' <summary>The text of the pending statement with its values, and the statement cleared.</summary>

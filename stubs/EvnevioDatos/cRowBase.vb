@@ -110,8 +110,14 @@ Namespace EvnevioDatos
                 For Each p In Me.GetType.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                     If p.DeclaringType Is GetType(cRowBase) OrElse Not p.CanRead OrElse Not p.CanWrite OrElse p.GetIndexParameters.Length > 0 Then Continue For
                     If GetType(cRowBase).IsAssignableFrom(p.PropertyType) OrElse GetType(IDatosList).IsAssignableFrom(p.PropertyType) Then Continue For
+                    ' A reference value already held stays; one never assigned (its getter throws) becomes Nothing.
+                    Dim oValor As Object = Nothing
                     Try
-                        p.SetValue(Me, If(p.PropertyType.IsValueType, Activator.CreateInstance(p.PropertyType), p.GetValue(Me)))
+                        If Not p.PropertyType.IsValueType Then oValor = p.GetValue(Me)
+                    Catch ex As TargetInvocationException
+                    End Try
+                    Try
+                        p.SetValue(Me, If(p.PropertyType.IsValueType, Activator.CreateInstance(p.PropertyType), oValor))
                     Catch ex As TargetInvocationException
                     End Try
                 Next
