@@ -68,6 +68,25 @@ Namespace EvnevioCtls
             End If
             Return Convert.ToString(xValor, oCultura)
         End Function
+
+        ''' <summary>
+        ''' The value a typed text stands for under the mask, read in the current culture: a Decimal for a number
+        ''' mask ("" gives 0), a Date for a date mask ("" gives the empty date 1/1/1753), the text itself otherwise or where it
+        ''' does not read as the mask's type.
+        ''' </summary>
+        Public Function Parse(cTexto As String) As Object
+            Dim oCultura = CultureInfo.CurrentCulture
+            If IsNumeric Then
+                If String.IsNullOrWhiteSpace(cTexto) Then Return 0D
+                Dim nValor As Decimal
+                If Decimal.TryParse(cTexto, NumberStyles.Number, oCultura, nValor) Then Return nValor
+            ElseIf IsDate AndAlso (Not Mascara.Contains("HHMMSS") OrElse Mascara.Contains("DDMMAAAA")) Then
+                If String.IsNullOrWhiteSpace(cTexto) Then Return #1/1/1753#
+                Dim dValor As Date
+                If Date.TryParse(cTexto, oCultura, DateTimeStyles.None, dValor) Then Return dValor
+            End If
+            Return cTexto
+        End Function
     End Class
 
     ''' <summary>Shows a bound value as the text its mask gives it (one-way: the text goes back unchanged).</summary>

@@ -1,4 +1,5 @@
 ' Stand-in for EvnevioCtls' VC_Mensaje: the maker's message box; Run shows it (FrmMsg) and returns the button chosen.
+Imports System.Runtime.CompilerServices
 Imports System.Windows
 
 Namespace EvnevioCtls
@@ -39,14 +40,16 @@ Namespace EvnevioCtls
 
         ''' <summary>Shows the message and waits for a button; the answer is also left in Result.</summary>
         Public Function Run() As Integer
-            If Responder IsNot Nothing Then
-                Result = Responder(Me)
-            Else
-                Dim oParametros As New FrmMsg.MessageParameters(Texto, Owner) With {.Titulo = Titulo, .BotonDefecto = BotonDefecto}
-                oParametros.Botones.AddRange(TextosBotones())
-                Result = FrmMsg.Mostrar(oParametros)
-            End If
+            Result = If(Responder IsNot Nothing, Responder(Me), Mostrar())
             Return Result
+        End Function
+
+        ''' <summary>Shows the message window (a method of its own, so that Run with a Responder touches no WPF type).</summary>
+        <MethodImpl(MethodImplOptions.NoInlining)>
+        Private Function Mostrar() As Integer
+            Dim oParametros As New FrmMsg.MessageParameters(Texto, Owner) With {.Titulo = Titulo, .BotonDefecto = BotonDefecto}
+            oParametros.Botones.AddRange(TextosBotones())
+            Return FrmMsg.Mostrar(oParametros)
         End Function
     End Class
 End Namespace

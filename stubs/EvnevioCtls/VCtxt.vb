@@ -28,7 +28,7 @@ Namespace EvnevioCtls
             Usar_Grid
         End Enum
 
-        ''' <summary>The value; its text is shown formatted by the mask, and typing sets it to the text.</summary>
+        ''' <summary>The value; its text is shown formatted by the mask, and typing sets it to what the text reads as under the mask.</summary>
         Public Shared ReadOnly ValorProperty As DependencyProperty = DependencyProperty.Register("Valor", GetType(Object), GetType(VCtxt),
             New FrameworkPropertyMetadata(Nothing, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, AddressOf OnValorChanged))
         ''' <summary>The mask: "C[n]" text, "N[(enteros[,decimales])]" number, "D"/"DZ" date... (see MaskInfo).</summary>
@@ -105,7 +105,7 @@ Namespace EvnevioCtls
             If lEscribiendoTexto Then Return
             lEscribiendoValor = True
             Try
-                Valor = Text
+                Valor = MaskInfo.Parse(Text)
             Finally
                 lEscribiendoValor = False
             End Try

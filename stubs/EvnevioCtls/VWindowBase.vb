@@ -80,15 +80,16 @@ Namespace EvnevioCtls
         End Sub
 
         ''' <summary>
-        ''' Loads the run-time content (once), shows the window unless Advanced.KeepWindowHiddenFromStart, and
-        ''' queues OnWindowReady on the dispatcher. True when the window is open.
+        ''' Loads the run-time content (once), shows the window unless Advanced.KeepWindowHiddenFromStart or the
+        ''' caller made it Hidden (it shows when its Visibility becomes Visible), and queues OnWindowReady on
+        ''' the dispatcher. True when the window is open.
         ''' </summary>
         Public Overridable Function Run() As Boolean
             If Not lContenidoCargado Then
                 lContenidoCargado = True
                 OnLoadRuntimeContent()
             End If
-            If Not Advanced.KeepWindowHiddenFromStart Then Show()
+            If Not Advanced.KeepWindowHiddenFromStart AndAlso Visibility <> Visibility.Hidden Then Show()
             Dispatcher.BeginInvoke(DispatcherPriority.Loaded, New Action(AddressOf OnWindowReady))
             Return True
         End Function
