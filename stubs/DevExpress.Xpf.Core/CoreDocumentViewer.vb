@@ -22,6 +22,6 @@ Namespace DevExpress.Xpf.DocumentViewer
 
         Public Property DocumentSource As Object
         Public Property ZoomMode As ZoomMode = ZoomMode.ActualSize
-        Public Property CommandBarStyle As CommandBarStyle = CommandBarStyle.Bars
+        Public Property CommandBarStyle As CommandBarStyle = CommandBarStyle.Ribbon
     End Class
 End Namespace
