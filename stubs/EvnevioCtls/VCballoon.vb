@@ -31,15 +31,13 @@ Namespace EvnevioCtls
 
         Private oPopup As Popup
 
-        ''' <summary>Opens the balloon below its target, its pointer (TopRight) at the target's right.</summary>
+        ''' <summary>Opens the balloon below its target; with the pointer at TopRight (the only placement) its right edge lines up with the target's.</summary>
         Public Sub Show(oTarget As UIElement, Optional oPropiedades As Properties = Nothing)
-            oPopup = New Popup With {.PlacementTarget = oTarget, .Placement = PlacementMode.Bottom, .StaysOpen = CloseOnlyWithButton,
+            oPopup = New Popup With {.PlacementTarget = oTarget, .Placement = PlacementMode.Custom, .StaysOpen = CloseOnlyWithButton,
                                      .AllowsTransparency = True, .Child = Me}
-            If oPropiedades IsNot Nothing AndAlso oPropiedades.PointerPlacement = Shapes.Balloon.ePointerPlacements.TopRight AndAlso TypeOf oTarget Is FrameworkElement Then
-                oPopup.HorizontalOffset = DirectCast(oTarget, FrameworkElement).ActualWidth
-                oPopup.Placement = PlacementMode.Left
-                oPopup.VerticalOffset = DirectCast(oTarget, FrameworkElement).ActualHeight
-            End If
+            oPopup.CustomPopupPlacementCallback = Function(oTamañoPopup As Size, oTamañoTarget As Size, oOffset As Point)
+                                                      Return {New CustomPopupPlacement(New Point(oTamañoTarget.Width - oTamañoPopup.Width, oTamañoTarget.Height), PopupPrimaryAxis.Horizontal)}
+                                                  End Function
             oPopup.IsOpen = True
         End Sub
     End Class
