@@ -274,6 +274,10 @@ Public Class DVGridColumn
         VCtoogle
         VCchk
         RichEdit
+        Texto
+        SiNo
+        Busqueda
+        MemoEditor
     End Enum
     ''' <summary>
     ''' Tipo de celda
@@ -477,7 +481,7 @@ Public Class DVGridColumn
                 End If
 
 
-            Case TipoControl.VCtxt
+            Case TipoControl.VCtxt, TipoControl.Texto, TipoControl.Busqueda, TipoControl.MemoEditor
                 oElemento = New FrameworkElementFactory(GetType(TextBlock), ColumnKey)
                 oElemento.SetValue(FrameworkElement.NameProperty, ColumnKey)
                 oElemento.SetValue(FrameworkElement.VerticalAlignmentProperty, VerticalAlignment.Center)
@@ -573,7 +577,7 @@ Public Class DVGridColumn
                     oElemento.SetBinding(FrameworkElement.TagProperty, New System.Windows.Data.Binding("Data." & CampoID))
                 End If
 
-            Case TipoControl.VCchk
+            Case TipoControl.VCchk, TipoControl.SiNo
                 oElemento = New FrameworkElementFactory(GetType(VCchk), ColumnKey)
                 oElemento.SetValue(FrameworkElement.NameProperty, ColumnKey)
                 oElemento.SetValue(FrameworkElement.HorizontalAlignmentProperty, HorizontalAlignment.Center)

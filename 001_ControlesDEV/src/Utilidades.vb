@@ -188,6 +188,10 @@ Public Class UtilidadesDes
 
     Public Shared LanguagesColors As ObservableCollection(Of Data)
 
+    ''' <summary>An entry of LanguagesColors; nothing in the repository fills or reads the list yet.</summary>
+    Public Class Data
+    End Class
+
 End Class
 
 ''' <summary>
@@ -207,7 +211,7 @@ Public Class ListTable
     Inherits List(Of DataTable)
 End Class
 
-Namespace ControlesDEV
+Namespace Global.ControlesDEV
 Public Class Global1
 End Class
 End Namespace
