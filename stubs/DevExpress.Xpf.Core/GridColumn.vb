@@ -122,14 +122,9 @@ Namespace DevExpress.Xpf.Grid
 
         ''' <summary>When set, the cell value is read through this binding's path from the row instead of FieldName.</summary>
         Public Property Binding As BindingBase
-        Public Property MinWidth As Double
-        Public Property MaxWidth As Double = Double.PositiveInfinity
         Public Property BestFitWidth As Double = Double.NaN
         Public Property AllowResizing As Boolean = True
         Public Property AllowFocus As Boolean = True
-        Public Property AllowEditing As Boolean = True
-        Public Property [ReadOnly] As Boolean
-        Public Property AllowSorting As Boolean = True
         Public Property AllowColumnFiltering As Boolean = True
         Public Property AllowAutoFilter As Boolean = True
         Public Property AllowConditionalFormattingMenu As Boolean?
@@ -137,7 +132,6 @@ Namespace DevExpress.Xpf.Grid
         Public Property Fixed As FixedStyle = FixedStyle.None
         Public Property CellStyle As Style
         Public Property ColumnHeaderContentStyle As Style
-        Public Property CellTemplate As DataTemplate
         Public Property CellTemplateSelector As DataTemplateSelector
         Public Property AutoFilterRowEditTemplate As ControlTemplate
         Public Property AutoFilterRowDisplayTemplate As ControlTemplate
@@ -178,7 +172,6 @@ Namespace DevExpress.Xpf.Grid
             End Set
         End Property
         Public Property GroupInterval As DevExpress.XtraGrid.ColumnGroupInterval = DevExpress.XtraGrid.ColumnGroupInterval.Default
-        Public Property AllowGrouping As Boolean = True
     End Class
 
     ''' <summary>The grid's columns; each one added gets the grid as its logical parent.</summary>
@@ -212,12 +205,6 @@ Namespace DevExpress.Xpf.Grid
                 oGrid.ColumnaQuitada(oCol)
             Next
         End Sub
-
-        Public Overloads ReadOnly Property Item(cFieldName As String) As GridColumn
-            Get
-                Return Me.FirstOrDefault(Function(c) c.FieldName = cFieldName)
-            End Get
-        End Property
     End Class
 
     ''' <summary>Names of the column menu's items, for ColumnMenuCustomizations.</summary>
@@ -226,7 +213,6 @@ Namespace DevExpress.Xpf.Grid
         Public Const SortDescending As String = "ItemSortDescending"
         Public Const ClearSorting As String = "ItemClearSorting"
         Public Const ColumnChooser As String = "ItemColumnChooser"
-        Public Const BestFit As String = "ItemBestFit"
     End Class
 
     Public Class DefaultColumnMenuItemNames

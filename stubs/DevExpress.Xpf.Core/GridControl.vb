@@ -167,7 +167,7 @@ Namespace DevExpress.Xpf.Grid
         Friend MustOverride ReadOnly Property VisibleRowCountCore As Integer
 
         ''' <summary>The handle of a row object, or InvalidRowHandle when it is not in the source.</summary>
-        Public Function GetRowHandleByItem(oItem As Object) As Integer
+        Friend Function GetRowHandleByItem(oItem As Object) As Integer
             If oItem Is Nothing Then Return InvalidRowHandle
             Dim n = Lista.IndexOf(oItem)
             Return If(n < 0, InvalidRowHandle, GetRowHandleByListIndex(n))
@@ -188,10 +188,6 @@ Namespace DevExpress.Xpf.Grid
             Dim oRow = If(rowHandle >= 0, GetRow(rowHandle), Nothing)
             If oRow Is Nothing OrElse Not SelectedItems.Remove(oRow) Then Return
             AvisarSeleccion(CollectionChangeAction.Remove, rowHandle)
-        End Sub
-        Public Sub UnselectAll()
-            SelectedItems.Clear()
-            AvisarSeleccion(CollectionChangeAction.Refresh, InvalidRowHandle)
         End Sub
         Public Function GetSelectedRowHandles() As Integer()
             Return SelectedItems.Select(Function(o) GetRowHandleByItem(o)).Where(Function(h) h <> InvalidRowHandle).ToArray
@@ -266,14 +262,6 @@ Namespace DevExpress.Xpf.Grid
             Next
         End Sub
 
-        Public Function GetRowListIndex(rowHandle As Integer) As Integer
-            Return GetListIndexByRowHandle(rowHandle)
-        End Function
-
-        Public Function GetFocusedRow() As Object
-            Return CurrentItem
-        End Function
-
 #Region "Columnas"
         Private lMoviendo As Boolean
 
@@ -341,11 +329,6 @@ Namespace DevExpress.Xpf.Grid
                 Return Columns.Where(Function(c) c.GroupIndex >= 0).Count
             End Get
         End Property
-        Public ReadOnly Property IsGrouped As Boolean
-            Get
-                Return GroupCount > 0
-            End Get
-        End Property
 #End Region
 
 #Region "Celdas"
@@ -367,21 +350,12 @@ Namespace DevExpress.Xpf.Grid
             Dim oCol = BuscarColumna(fieldName)
             GridValores.Escribir(GetRow(rowHandle), If(oCol Is Nothing, fieldName, oCol.RutaValor), value)
         End Sub
-        Public Sub SetCellValue(rowHandle As Integer, column As GridColumn, value As Object)
-            GridValores.Escribir(GetRow(rowHandle), column.RutaValor, value)
-        End Sub
         Public Function GetCellValueByListIndex(listSourceRowIndex As Integer, column As GridColumn) As Object
             Return GridValores.Leer(Lista(listSourceRowIndex), column.RutaValor)
-        End Function
-        Public Function GetCellDisplayText(rowHandle As Integer, column As GridColumn) As String
-            Return GridValores.Texto(GetCellValue(rowHandle, column))
         End Function
         Public Function GetCellDisplayTextByListIndex(listSourceRowIndex As Integer, column As GridColumn) As String
             If column Is Nothing Then Return ""
             Return GridValores.Texto(GetCellValueByListIndex(listSourceRowIndex, column))
-        End Function
-        Public Function GetCellDisplayTextByListIndex(listSourceRowIndex As Integer, fieldName As String) As String
-            Return GetCellDisplayTextByListIndex(listSourceRowIndex, BuscarColumna(fieldName))
         End Function
 #End Region
     End Class

@@ -72,11 +72,6 @@ Namespace DevExpress.Xpf.Grid
                 Return RowData?.Row
             End Get
         End Property
-        Public ReadOnly Property DisplayText As String
-            Get
-                Return GridValores.Texto(Value)
-            End Get
-        End Property
     End Class
 
     ''' <summary>A cell: the column's value in the row.</summary>

@@ -22,8 +22,6 @@ Namespace DevExpress.Xpf.Grid.DragDrop
         Inherits Behavior(Of DataControlBase)
 
         Public ReadOnly Property TemplatesContainer As New DragDropTemplatesContainer
-        Public Property AllowDrag As Boolean = True
-        Public Property AllowDrop As Boolean = True
     End Class
 
     Public Delegate Sub GridDropEventHandler(sender As Object, e As GridDropEventArgs)

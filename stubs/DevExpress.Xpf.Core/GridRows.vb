@@ -61,13 +61,6 @@ Namespace DevExpress.Xpf.Grid
         Public Function GetRowVisibleIndexByHandle(rowHandle As Integer) As Integer
             Return Filas.Visibles.IndexOf(rowHandle)
         End Function
-        Public Function IsRowVisible(rowHandle As Integer) As Boolean
-            Return GetRowVisibleIndexByHandle(rowHandle) >= 0
-        End Function
-
-        Public Shared Function IsGroupRowHandle(rowHandle As Integer) As Boolean
-            Return rowHandle < 0 AndAlso rowHandle <> InvalidRowHandle
-        End Function
         Public Function GetChildRowCount(rowHandle As Integer) As Integer
             Dim oGrupo = Filas.Grupo(rowHandle)
             Return If(oGrupo Is Nothing, 0, oGrupo.Hijos.Count)
@@ -76,10 +69,6 @@ Namespace DevExpress.Xpf.Grid
             Dim oGrupo = Filas.Grupo(rowHandle)
             If oGrupo Is Nothing OrElse childIndex < 0 OrElse childIndex >= oGrupo.Hijos.Count Then Return InvalidRowHandle
             Return oGrupo.Hijos(childIndex)
-        End Function
-        Public Function GetRowLevelByRowHandle(rowHandle As Integer) As Integer
-            Dim oGrupo = Filas.Grupo(rowHandle)
-            Return If(oGrupo Is Nothing, GroupCount, oGrupo.Nivel)
         End Function
 
         Public Sub ExpandAllGroups()

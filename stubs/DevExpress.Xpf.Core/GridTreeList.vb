@@ -41,7 +41,6 @@ Namespace DevExpress.Xpf.Grid
         Public Property KeyFieldName As String = ""
         Public Property ParentFieldName As String = ""
         Public Property FilteringMode As TreeListFilteringMode = TreeListFilteringMode.Default
-        Public Property AutoExpandAllNodes As Boolean
 
         ''' <summary>The root nodes.</summary>
         Public ReadOnly Property Nodes As TreeListNodeCollection
@@ -85,7 +84,7 @@ Namespace DevExpress.Xpf.Grid
             For i = 0 To oLista.Count - 1
                 Dim oNodo As New TreeListNode(oLista(i)) With {.RowHandle = i}
                 Dim oClave = GridValores.Leer(oLista(i), KeyFieldName)
-                oNodo.IsExpanded = AutoExpandAllNodes OrElse oExpandidos.Contains(If(oClave, DBNull.Value))
+                oNodo.IsExpanded = oExpandidos.Contains(If(oClave, DBNull.Value))
                 aNodos.Add(oNodo)
                 If Not CriteriaOperator.EsNulo(oClave) AndAlso Not dicPorClave.ContainsKey(oClave) Then dicPorClave(oClave) = oNodo
             Next
@@ -223,7 +222,6 @@ Namespace DevExpress.Xpf.Grid
         Public Property IsExpanded As Boolean
         Public Property IsExpandButtonVisible As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
         Public Property Image As ImageSource
-        Public Property IsChecked As Boolean?
 
         ''' <summary>0 for a root, one more for each parent above.</summary>
         Public ReadOnly Property Level As Integer
