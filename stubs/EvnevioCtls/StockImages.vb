@@ -21,20 +21,18 @@ Namespace EvnevioCtls
             Info16
         End Enum
 
-        Private Shared ReadOnly dicImagenes As New Dictionary(Of [Enum], ImageSource)
+        Private Shared ReadOnly oBlanco As ImageSource = CrearBlanco()
 
-        ''' <summary>The stock image named by the value (the image files are absent: each is a blank 16x16 placeholder of its own).</summary>
-        Public Shared Function GetImageSource(nImagen As [Enum]) As ImageSource
-            Dim oImagen As ImageSource = Nothing
-            SyncLock dicImagenes
-                If Not dicImagenes.TryGetValue(nImagen, oImagen) Then
-                    Const nLado As Integer = 16
-                    oImagen = BitmapSource.Create(nLado, nLado, 96, 96, PixelFormats.Bgra32, Nothing, New Byte(nLado * nLado * 4 - 1) {}, nLado * 4)
-                    oImagen.Freeze()
-                    dicImagenes.Add(nImagen, oImagen)
-                End If
-            End SyncLock
+        Private Shared Function CrearBlanco() As ImageSource
+            Const nLado As Integer = 16
+            Dim oImagen = BitmapSource.Create(nLado, nLado, 96, 96, PixelFormats.Bgra32, Nothing, New Byte(nLado * nLado * 4 - 1) {}, nLado * 4)
+            oImagen.Freeze()
             Return oImagen
+        End Function
+
+        ''' <summary>The stock image named by the value (the image files are absent: every one is the same blank 16x16 placeholder).</summary>
+        Public Shared Function GetImageSource(nImagen As [Enum]) As ImageSource
+            Return oBlanco
         End Function
     End Class
 
