@@ -1,9 +1,9 @@
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 ''' <summary>
 ''' Declares no members; the dialog's content comes entirely from its XAML.
 ''' </summary>
 Public Class FrmDefaults
-    Inherits VerialCtls.VWindowDialog
+    Inherits EvnevioCtls.VWindowDialog
 End Class

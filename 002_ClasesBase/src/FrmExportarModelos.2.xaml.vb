@@ -1,6 +1,6 @@
 Imports System.Windows
-Imports VerialAppBase
-Imports VerialCtls
+Imports EvnevioAppBase
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 ''' <summary>
@@ -8,7 +8,7 @@ Imports EvnevioDatos
 ''' query.
 ''' </summary>
 Public Class ExportModelsForm
-    Inherits VerialCtls.VWindowDialog
+    Inherits EvnevioCtls.VWindowDialog
 
     Private Sub OkCancel_Aceptar(sender As Object, e As RoutedEventArgs) Handles OkCancel.Aceptar
         If Not EvnevioDatos.RutTexto.YN_Message("¿Exportar los modelos actuales?", "Confirmación") Then Exit Sub

@@ -1,5 +1,5 @@
 Imports System.Windows
-Imports VerialCtls
+Imports EvnevioCtls
 
 
 Partial Public Class PresetsForm

@@ -21,10 +21,10 @@ Public Class InformesCfgX_G_Row
     Protected _Control As String, _Valor As String, _ValorHasta As String, _Campo As String, _Cabecera As String
     Protected l_TipoFiltroBusqueda As Boolean, l_TipoFiltroHasta As Boolean
     ''' <summary>
-    ''' Both filter types share VerialCtls.VCflt.eTipoFiltro, but each has its own l_ flag, so
+    ''' Both filter types share EvnevioCtls.VCflt.eTipoFiltro, but each has its own l_ flag, so
     ''' setting one does not make the other readable.
     ''' </summary>
-    Protected _TipoFiltroBusqueda As VerialCtls.VCflt.eTipoFiltro, _TipoFiltroHasta As VerialCtls.VCflt.eTipoFiltro
+    Protected _TipoFiltroBusqueda As EvnevioCtls.VCflt.eTipoFiltro, _TipoFiltroHasta As EvnevioCtls.VCflt.eTipoFiltro
 
     ''' <summary>
     ''' The linked rows carry no l_ flag, so reading them before assignment returns Nothing instead
@@ -140,7 +140,7 @@ Public Class InformesCfgX_G_Row
         End Set
     End Property
 
-    Public Property TipoFiltroBusqueda() As VerialCtls.VCflt.eTipoFiltro
+    Public Property TipoFiltroBusqueda() As EvnevioCtls.VCflt.eTipoFiltro
         Get
             If Me.l_TipoFiltroBusqueda Then
                 Return Me._TipoFiltroBusqueda
@@ -148,7 +148,7 @@ Public Class InformesCfgX_G_Row
                 Throw Me.NoInicializado("TipoFiltroBusqueda")
             End If
         End Get
-        Set(ByVal value As VerialCtls.VCflt.eTipoFiltro)
+        Set(ByVal value As EvnevioCtls.VCflt.eTipoFiltro)
             Me.l_TipoFiltroBusqueda = True
             If Not _TipoFiltroBusqueda = value Then
                 Me._TipoFiltroBusqueda = value
@@ -193,7 +193,7 @@ Public Class InformesCfgX_G_Row
         End Set
     End Property
 
-    Public Property TipoFiltroHasta() As VerialCtls.VCflt.eTipoFiltro
+    Public Property TipoFiltroHasta() As EvnevioCtls.VCflt.eTipoFiltro
         Get
             If Me.l_TipoFiltroHasta Then
                 Return Me._TipoFiltroHasta
@@ -201,7 +201,7 @@ Public Class InformesCfgX_G_Row
                 Throw Me.NoInicializado("TipoFiltroHasta")
             End If
         End Get
-        Set(ByVal value As VerialCtls.VCflt.eTipoFiltro)
+        Set(ByVal value As EvnevioCtls.VCflt.eTipoFiltro)
             Me.l_TipoFiltroHasta = True
             If Not _TipoFiltroHasta = value Then
                 Me._TipoFiltroHasta = value

@@ -1,12 +1,12 @@
 Imports System.Windows
 Imports System.Windows.Controls.Primitives
 Imports System.Windows.Input
-Imports VerialCtls
-Imports VerialCtls.VCdataGridHeader
-Imports VerialCtls.VCdataGridBase
-Imports VerialCtls.Internal
+Imports EvnevioCtls
+Imports EvnevioCtls.VCdataGridHeader
+Imports EvnevioCtls.VCdataGridBase
+Imports EvnevioCtls.Internal
 Imports EvnevioDatos
-Imports VerialDialogs
+Imports EvnevioDialogs
 
 Partial Public Class MultiSelectGridPopup
     Inherits VWindowNaked
@@ -27,7 +27,7 @@ Partial Public Class MultiSelectGridPopup
     Public Property ShowAlways As Boolean
 
     '[GLPI 0016468] Apariencia
-    Public Overloads Property OnAceptar As Action(Of List(Of Integer), VerialCtls.Data.DataSourceBase)
+    Public Overloads Property OnAceptar As Action(Of List(Of Integer), EvnevioCtls.Data.DataSourceBase)
 
     '[GLPI 0017328] PopupList semantics for combo box
     Private Property StartupPosMode As PopupList.ePositions
@@ -233,14 +233,14 @@ Partial Public Class MultiSelectGridPopup
     End Sub
 
     ''' <summary>
-    ''' A VWindowBase is its own parent; any other IVerialCtls supplies its ParentWindow. The Run
+    ''' A VWindowBase is its own parent; any other IEvnevioCtls supplies its ParentWindow. The Run
     ''' methods copy that window's zoom.
     ''' </summary>
     Private Sub Init(oControl As Controls.Control, cColumnIdentificadores As String)
         If TypeOf oControl Is VWindowBase Then
             Me.oVentanaPadre = CType(oControl, VWindowBase)
-        ElseIf TypeOf oControl Is IVerialCtls Then
-            Me.oVentanaPadre = CType(oControl, IVerialCtls).ParentWindow
+        ElseIf TypeOf oControl Is IEvnevioCtls Then
+            Me.oVentanaPadre = CType(oControl, IEvnevioCtls).ParentWindow
         Else
             Debugger.Break()
             Me.oVentanaPadre = Nothing

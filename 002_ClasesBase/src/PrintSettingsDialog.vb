@@ -1,4 +1,4 @@
-Imports VerialCtls
+Imports EvnevioCtls
 
 Partial Public Class PrintSettingsDialog : Inherits VWindowDialog
     ''' <summary>

@@ -1,7 +1,7 @@
 Imports System.ComponentModel
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
-Imports VerialCtls.VC_Mensaje
+Imports EvnevioCtls.VC_Mensaje
 
 Public MustInherit Class ValidationHandler
     Implements IDisposable
@@ -37,7 +37,7 @@ Public MustInherit Class ValidationHandler
     End Sub
     <NoDispose> Protected oFichaDB As cFichaDBBase
     <NoDispose> Public oClaseFicha As cFichaBase
-    <NoDispose> Protected oFrmPadre As VerialCtls.VWindowBase
+    <NoDispose> Protected oFrmPadre As EvnevioCtls.VWindowBase
     <NoDispose> Protected oReportForm As cReportFormBase
 
     <NoDispose> Public oClaseDlg As cDialogoBasePadre
@@ -95,7 +95,7 @@ Public MustInherit Class ValidationHandler
     End Property
     Dim dlgValidarControles As ValidarControles
 
-    Public Delegate Sub ValidarControles(oControl As VerialCtls.IVerialValorCtls, ByRef lCancel As Boolean, ByVal lForzar As Boolean, eValidar As VerialCtls.ValidarEventArgs, ByRef cMsgNoValidado As String)
+    Public Delegate Sub ValidarControles(oControl As EvnevioCtls.IEvnevioValorCtls, ByRef lCancel As Boolean, ByVal lForzar As Boolean, eValidar As EvnevioCtls.ValidarEventArgs, ByRef cMsgNoValidado As String)
 
 
     Sub ChangedHandler(Of T)(sender As Object, e As Windows.RoutedPropertyChangedEventArgs(Of T))
@@ -110,9 +110,9 @@ Public MustInherit Class ValidationHandler
     ''' later handling. Delete and insert zones get no post-click. Any other zone goes to the first
     ''' owner that is set: ficha, then dialog, then report.
     ''' </summary>
-    Sub ClickHandler(sender As Object, e As VerialCtls.VCget.ClickEventArgs)
+    Sub ClickHandler(sender As Object, e As EvnevioCtls.VCget.ClickEventArgs)
         Me.Click(sender, e)
-        If e.Zona = VerialCtls.VCget.eFlagsZonas.FlagFile Then
+        If e.Zona = EvnevioCtls.VCget.eFlagsZonas.FlagFile Then
             If Not oFichaClickZonaFile Is Nothing Then
                 With oFichaClickZonaFile
                     .Sender_PostClick = sender
@@ -120,7 +120,7 @@ Public MustInherit Class ValidationHandler
                     .DAV_PostClick = Me
                 End With
             End If
-        ElseIf e.Zona.InList(VerialCtls.VCget.eFlagsZonas.FlagDelete, VerialCtls.VCget.eFlagsZonas.FlagInsert) Then
+        ElseIf e.Zona.InList(EvnevioCtls.VCget.eFlagsZonas.FlagDelete, EvnevioCtls.VCget.eFlagsZonas.FlagInsert) Then
         Else
             If Not oClaseFicha Is Nothing Then
                 oClaseFicha.PostClickControl(sender, e)
@@ -132,7 +132,7 @@ Public MustInherit Class ValidationHandler
         End If
     End Sub
 
-    Sub ValidateHandler(sender As Object, e As VerialCtls.ValidarEventArgs)
+    Sub ValidateHandler(sender As Object, e As EvnevioCtls.ValidarEventArgs)
         Me.Validate(sender, e)
     End Sub
 
@@ -143,11 +143,11 @@ Public MustInherit Class ValidationHandler
     Public Overridable Sub Click(sender As Object, e As System.Windows.RoutedEventArgs)
 
     End Sub
-    Public Overridable Sub Click(sender As Object, e As VerialCtls.VCget.ClickEventArgs)
+    Public Overridable Sub Click(sender As Object, e As EvnevioCtls.VCget.ClickEventArgs)
 
     End Sub
 
-    Public Overridable Sub Validate(sender As Object, e As VerialCtls.ValidarEventArgs)
+    Public Overridable Sub Validate(sender As Object, e As EvnevioCtls.ValidarEventArgs)
 
     End Sub
 
@@ -173,7 +173,7 @@ Public MustInherit Class ValidationHandler
 
     End Sub
 
-    Public Overridable Sub Presets_FiltroListaAltText(oCtl As VerialCtls.VCflt, cFiltroLista As String)
+    Public Overridable Sub Presets_FiltroListaAltText(oCtl As EvnevioCtls.VCflt, cFiltroLista As String)
 
     End Sub
 
@@ -217,7 +217,7 @@ Public MustInherit Class ValidationHandler
     ''' If set, the alternative delegate replaces the parent entirely. Otherwise the first matching
     ''' interface is called, and a parent matching none of them is not asked at all.
     ''' </summary>
-    Protected Sub LlenakvVars(oControl As VerialCtls.IVerialValorCtls, Optional eValidar As VerialCtls.ValidarEventArgs = Nothing, Optional eClick As VerialCtls.VCget.ClickEventArgs = Nothing)
+    Protected Sub LlenakvVars(oControl As EvnevioCtls.IEvnevioValorCtls, Optional eValidar As EvnevioCtls.ValidarEventArgs = Nothing, Optional eClick As EvnevioCtls.VCget.ClickEventArgs = Nothing)
         If dlgGetVarsForDAVs Is Nothing Then
             If TypeOf oPadreObject Is IClaseFicha Then
                 DirectCast(oPadreObject, IClaseFicha).GetVarsForDAVs(oControl, eValidar, eClick)
@@ -233,7 +233,7 @@ Public MustInherit Class ValidationHandler
         End If
     End Sub
 
-    Protected Sub LlenakvVars(Of T As New)(oControl As VerialCtls.IVerialValorCtls, ByRef xFiltros As T, Optional eValidar As VerialCtls.ValidarEventArgs = Nothing, Optional eClick As VerialCtls.VCget.ClickEventArgs = Nothing)
+    Protected Sub LlenakvVars(Of T As New)(oControl As EvnevioCtls.IEvnevioValorCtls, ByRef xFiltros As T, Optional eValidar As EvnevioCtls.ValidarEventArgs = Nothing, Optional eClick As EvnevioCtls.VCget.ClickEventArgs = Nothing)
         ' Each validation starts from a fresh filter object and with inactive records excluded. A
         ' parent that wants inactive rows must set PermitirInactivosEnValidate again inside its
         ' GetVarsForDAVs, which runs after this reset.
@@ -255,17 +255,17 @@ Public MustInherit Class ValidationHandler
     ''' can ask for focus through oControlForzarFocus.
     ''' </summary>
     Public Structure sPostValidacion
-        Public oControl As VerialCtls.IVerialCtls
+        Public oControl As EvnevioCtls.IEvnevioCtls
 
-        Public ReadOnly Property TxtCtl As VerialCtls.IVCtxt
+        Public ReadOnly Property TxtCtl As EvnevioCtls.IVCtxt
             Get
-                Return TryCast(oControl, VerialCtls.IVCtxt)
+                Return TryCast(oControl, EvnevioCtls.IVCtxt)
             End Get
         End Property
         ''' <summary>
         ''' Controls that are not inside a grid give Nothing here instead of throwing.
         ''' </summary>
-        Public ReadOnly Property DataGrid As VerialCtls.VCdataGridBase
+        Public ReadOnly Property DataGrid As EvnevioCtls.VCdataGridBase
             Get
                 Try
                     If oControl Is Nothing Then Return Nothing
@@ -352,10 +352,10 @@ Public MustInherit Class ValidationHandler
     ''' focus and other changes would be made on a copy and lost.
     ''' </summary>
     Public Delegate Sub PostValidacionControles(ByRef e As sPostValidacion)
-    Public Delegate Sub GetVarsForDAVs(ByRef oControl As VerialCtls.IVerialValorCtls, eValidar As VerialCtls.ValidarEventArgs, eClick As VerialCtls.VCget.ClickEventArgs)
+    Public Delegate Sub GetVarsForDAVs(ByRef oControl As EvnevioCtls.IEvnevioValorCtls, eValidar As EvnevioCtls.ValidarEventArgs, eClick As EvnevioCtls.VCget.ClickEventArgs)
 
 
-    Function Raise_Validar_DAV(oControl As VerialCtls.IVCtxt, lForzar As Boolean, eValidar As VerialCtls.ValidarEventArgs, Optional nCodigoGetOld As Integer = 0) As eValidar_DAV
+    Function Raise_Validar_DAV(oControl As EvnevioCtls.IVCtxt, lForzar As Boolean, eValidar As EvnevioCtls.ValidarEventArgs, Optional nCodigoGetOld As Integer = 0) As eValidar_DAV
         Dim lCancel As Boolean
         Dim cMsgNoValidado As String = ""
 
@@ -422,8 +422,8 @@ Public MustInherit Class ValidationHandler
     ''' The balloon is closed and an empty VCget is reset to code 0 even when the value is
     ''' unchanged. The result is simply Not e.Unchanged.
     ''' </summary>
-    Public Function HaCambiado(e As VerialCtls.ValidarEventArgs) As Boolean
-        VerialCtls.Validacion.CloseBalloon()
+    Public Function HaCambiado(e As EvnevioCtls.ValidarEventArgs) As Boolean
+        EvnevioCtls.Validacion.CloseBalloon()
         Dim lUnchanged As Boolean = e.Unchanged
         If Not e.VCgetValidado Is Nothing AndAlso e.VCgetValidado.IsEmpty Then
             e.VCgetValidado.Codigo = 0
@@ -436,7 +436,7 @@ Public MustInherit Class ValidationHandler
         End If
     End Function
 
-    Public Property OnAceptarComboMultiSelect As Action(Of List(Of Integer), VerialCtls.Data.DataSourceBase)
+    Public Property OnAceptarComboMultiSelect As Action(Of List(Of Integer), EvnevioCtls.Data.DataSourceBase)
 
     Function PostValidacion(oGet As IVCtxt, lForzar As Boolean, e As ValidarEventArgs, nCodigoGetOld As Integer) As Boolean
         Dim ppCancelValidate As New sPostValidacion
@@ -458,14 +458,14 @@ Public MustInherit Class ValidationHandler
                 If TypeOf oGet Is VCget Then
                     With DirectCast(oGet, VCget)
                         If Not .VC_base.DataGrid Is Nothing Then
-                            Dim oVCItem As VerialCtls.Internal.VCRowItemBase = .VC_base.DataRowItemContainer
+                            Dim oVCItem As EvnevioCtls.Internal.VCRowItemBase = .VC_base.DataRowItemContainer
                             Dim lIsCustomTemplate As Boolean = Not oVCItem Is Nothing AndAlso oVCItem.IsCustomTemplate
                             If lIsCustomTemplate = False Then
                                 ' The grid row is written before the parent's
                                 ' PostValidacionControles runs, so the parent already sees the new
                                 ' code and value in the row.
                                 With .VC_base.DataGrid
-                                    Dim oColumn As VerialCtls.VCdataGridHeader = .Columns(DirectCast(oGet, System.Windows.FrameworkElement).Name)
+                                    Dim oColumn As EvnevioCtls.VCdataGridHeader = .Columns(DirectCast(oGet, System.Windows.FrameworkElement).Name)
                                     If Not DirectCast(oGet, VCget).VC_base.DataGrid.DataSource.NativeData_DataTable Is Nothing Then
                                         Dim datos As DataTable = .DataSource.NativeData_DataTable
                                         If Not oColumn Is Nothing Then
@@ -520,7 +520,7 @@ Public MustInherit Class ValidationHandler
         End If
         If Not e Is Nothing AndAlso Not ppCancelValidate.oControlForzarFocus Is Nothing Then e.ctlForzarFocus = ppCancelValidate.oControlForzarFocus
         If ppCancelValidate.cMsgCancelValidate <> "" Then
-            VerialCtls.Validacion.ShowBalloon(oGet, ppCancelValidate.cMsgCancelValidate, "<FONT SIZE='14'><B>Validación de datos</B></FONT>")
+            EvnevioCtls.Validacion.ShowBalloon(oGet, ppCancelValidate.cMsgCancelValidate, "<FONT SIZE='14'><B>Validación de datos</B></FONT>")
         End If
         ' rvBuscada is cleared on every exit, cancelled or not, so a later validation cannot pick
         ' up a stale found row.
@@ -529,7 +529,7 @@ Public MustInherit Class ValidationHandler
     End Function
 
     ''' <summary>
-    ''' This is for controls that are not IVerialCtls. It does no grid write-back, shows no balloon
+    ''' This is for controls that are not IEvnevioCtls. It does no grid write-back, shows no balloon
     ''' and passes no Tag in oOtherInfo.
     ''' </summary>
     Function PostValidacionTypeControl(oGet As System.Windows.Controls.Control, lForzar As Boolean, e As ValidarEventArgs, nCodigoGetOld As Integer) As Boolean
@@ -615,7 +615,7 @@ Public MustInherit Class ValidationHandler
         End If
     End Sub
 
-    Public Overridable Function ValidarSeleccionXBusqueda(rvDatos As cRowBase, oGet As VerialCtls.VCget) As Boolean
+    Public Overridable Function ValidarSeleccionXBusqueda(rvDatos As cRowBase, oGet As EvnevioCtls.VCget) As Boolean
         Return True
     End Function
 

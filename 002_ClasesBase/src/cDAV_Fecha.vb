@@ -1,7 +1,7 @@
 Imports System.Windows
 Imports EvnevioDatos
-Imports VerialCtls
-Imports VerialCtls.VCget
+Imports EvnevioCtls
+Imports EvnevioCtls.VCget
 
 
 Public Class cDAV_Fecha

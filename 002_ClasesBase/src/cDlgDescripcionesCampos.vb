@@ -1,4 +1,4 @@
-Imports VerialCtls, EvnevioDatos
+Imports EvnevioCtls, EvnevioDatos
 
 ''' <summary>
 ''' Dialog for editing the header, description and priority of a report's calculated fields. The
@@ -105,7 +105,7 @@ Public Class cDlgDescripcionesCampos
         End With
     End Sub
 
-    Public Sub GetVarsForDAVs(ByRef oControl As IVerialValorCtls, eValidar As ValidarEventArgs, eClick As VCget.ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
+    Public Sub GetVarsForDAVs(ByRef oControl As IEvnevioValorCtls, eValidar As ValidarEventArgs, eClick As VCget.ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
         Dim strName As String = oControl.Name
 
         Select Case strName
@@ -114,7 +114,7 @@ Public Class cDlgDescripcionesCampos
 
     End Sub
 
-    Public Sub ValidarControles(oControl As IVerialValorCtls, ByRef lCancel As Boolean, lForzar As Boolean, eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IClaseDialog.ValidarControles
+    Public Sub ValidarControles(oControl As IEvnevioValorCtls, ByRef lCancel As Boolean, lForzar As Boolean, eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IClaseDialog.ValidarControles
 
     End Sub
 

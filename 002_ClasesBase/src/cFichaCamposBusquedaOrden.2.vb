@@ -1,4 +1,4 @@
-Imports System.Windows.Controls, VerialCtls, EvnevioDatos, ControlesDEV, System.IO, System.Data.SqlClient, System.Collections.ObjectModel
+Imports System.Windows.Controls, EvnevioCtls, EvnevioDatos, ControlesDEV, System.IO, System.Data.SqlClient, System.Collections.ObjectModel
 
 
 Partial Public Class cFichaCamposBusquedaOrden

@@ -1,4 +1,4 @@
-Imports System.Data.SqlClient, EvnevioDatos, VerialCtls, System.Globalization, System.IO, ControlesDEV, System.Collections.ObjectModel
+Imports System.Data.SqlClient, EvnevioDatos, EvnevioCtls, System.Globalization, System.IO, ControlesDEV, System.Collections.ObjectModel
 Imports System.Windows
 
 Partial Public Class cFichaCamposBusquedaOrden
@@ -64,9 +64,9 @@ Partial Public Class cFichaCamposBusquedaOrden
         nProceso = xVars.oRptForm.Proceso
         '
         Me.FichaDB = New cFichaDBBase()
-        Me.FichaDB.xVars.oColumnsStructure = VerialAppBase.oColumnsStructureInformes
+        Me.FichaDB.xVars.oColumnsStructure = EvnevioAppBase.oColumnsStructureInformes
 
-        Me.FichaDB.Configure(Me, "InformesCFG", VerialAppBase.cBaseDatosInformes)
+        Me.FichaDB.Configure(Me, "InformesCFG", EvnevioAppBase.cBaseDatosInformes)
         With Me.FichaDB
             ' Only records of this report type, process and config type are browsed;
             ' GuardarFichaBegin writes the same three fields.
@@ -413,10 +413,10 @@ Partial Public Class cFichaCamposBusquedaOrden
     End Sub
     Protected Overrides Sub LoadControlsInRunTime()
         rutGeneral.EstadoVisibleCollapsed(False, Me.oFrmFicha.sayOpcionesOld)
-        rutGeneral.EstadoVisibleCollapsed(Aplicacion.IsInVerialHQ, Me.oFrmFicha.lblInfoDescripcion, Me.oFrmFicha.markFaltanDatos)
+        rutGeneral.EstadoVisibleCollapsed(Aplicacion.IsInEvnevioHQ, Me.oFrmFicha.lblInfoDescripcion, Me.oFrmFicha.markFaltanDatos)
         rutGeneral.EstadoVisibleCollapsed(False, Me.oFrmFicha.TabItemPuestos)
     End Sub
-    Protected Overrides Sub oFichaDB_CambiarEstadoControles(ByVal nEstado As cFichaDBBase.eCambiarEstadoControles, ByVal oControl As IVerialCtls)
+    Protected Overrides Sub oFichaDB_CambiarEstadoControles(ByVal nEstado As cFichaDBBase.eCambiarEstadoControles, ByVal oControl As IEvnevioCtls)
 
         With Me.oFrmFicha
             ' getFiltro is cleared on every state change, so a filter typed for one record
@@ -436,11 +436,11 @@ Partial Public Class cFichaCamposBusquedaOrden
                 ' The remove-in-conversion tick appears only in debug, on the DV#00001 reports
                 ' database and the development server named here. The same test guards every
                 ' other use of it.
-                EstadoVisible(Aplicacion.IsDebug And VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,"), .chkEliminarEnConversion)
+                EstadoVisible(Aplicacion.IsDebug And EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,"), .chkEliminarEnConversion)
                 Me.oFrmFicha.grdOrigen.Columns("Key").Visibility = If(Aplicacion.IsDebug, Visibility.Visible, Visibility.Collapsed)
                 Me.oFrmFicha.grdSeleccionados.Columns("Key").Visibility = If(Aplicacion.IsDebug, Visibility.Visible, Visibility.Collapsed)
                 EstadoVisible(Aplicacion.IsDebug, .btnShowColumnKey)
-                If Aplicacion.IsInVerialHQ Then
+                If Aplicacion.IsInEvnevioHQ Then
                     ' Flags source fields that have no Cabecera or no Descripcion.
                     EstadoVisible(Me.tvOrigen.SelectIndexRow(Function(rv) rv.Cabecera = "" OrElse rv.Descripcion = "") > -1, .markFaltanDatos)
                 End If
@@ -450,7 +450,7 @@ Partial Public Class cFichaCamposBusquedaOrden
                 ' Ha podido cambiar el nombre
                 ' mirar llamada a comprobar campos repetidos 
                 '
-                If Aplicacion.IsDebug And VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,") Then
+                If Aplicacion.IsDebug And EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,") Then
                     Call EstadoEnabled(Me.FichaDB.IsViewRecord And Me.FichaDB.IsValidRecord, .chkEliminarEnConversion)
                     If Me.FichaDB.IsViewRecord And Me.FichaDB.IsValidRecord Then
                         ' While viewing, the name stays editable only as long as OpcionesOld
@@ -520,7 +520,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         '
         ' Valor defecto 
         '
-        If Aplicacion.IsDebug And VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,") Then
+        If Aplicacion.IsDebug And EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,") Then
             Me.oFrmFicha.chkEliminarEnConversion.IsChecked = False
         End If
 
@@ -551,7 +551,7 @@ Partial Public Class cFichaCamposBusquedaOrden
             '
             ' Beta - experimental - puede dar problemas al conver el proceso esta daba problemas 
             '
-            If Aplicacion.IsDebug AndAlso VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" AndAlso FichaDB.IsEditRecord AndAlso Me.oFrmFicha.chkEliminarEnConversion.ValorAsBoolean Then
+            If Aplicacion.IsDebug AndAlso EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" AndAlso FichaDB.IsEditRecord AndAlso Me.oFrmFicha.chkEliminarEnConversion.ValorAsBoolean Then
                 ' rvInformesCfg holds the name as loaded. A rename here would leave the
                 ' InformesCfg_Borrar row, which is keyed by name, pointing at the old name.
                 If Me.rvInformesCfg.Nombre <> Me.oFrmFicha.getNombre.GetStr Then
@@ -602,21 +602,21 @@ Partial Public Class cFichaCamposBusquedaOrden
         Call FichaDB.AddUpdate("Tipo", Me.nTipoCFG)
         Call FichaDB.AddUpdate("Proceso", Me.nProceso)
         '
-        If VerialAppBase.xTablas.Dispositivos <> "" Then
+        If EvnevioAppBase.xTablas.Dispositivos <> "" Then
             ' Device links are rewritten only when the record is new, a workstation row
             ' changed, or the general device code differs from its previous value. The rewrite
             ' deletes this record's Tipo=2 rows and inserts them again; a new record has none
             ' to delete.
             If Me.FichaDB.IsNewRecord OrElse Me.tvPuestos.HaCambiado OrElse Me.oFrmFicha.getDispositivo.Codigo <> CInt(Me.oFrmFicha.getDispositivo.PreviousValue) Then
                 cOrigen = ""
-                If Me.FichaDB.IsEditRecord Then cOrigen = "DELETE FROM " & VerialAppBase.xTablas.InformesCFGX & " WHERE Tipo=2 AND ID_Origen=" & Me.FichaDB.ID & " ; "
+                If Me.FichaDB.IsEditRecord Then cOrigen = "DELETE FROM " & EvnevioAppBase.xTablas.InformesCFGX & " WHERE Tipo=2 AND ID_Origen=" & Me.FichaDB.ID & " ; "
 
                 ' The general device is stored with ID_Puesto 0. On load, FillDatosGridPuestos
                 ' puts any link that matches no listed workstation into getDispositivo.
                 If Me.oFrmFicha.getDispositivo.Codigo > 0 Then
                     ' @ID_Verial is the same parameter AddQuerysFichaDB uses to read the links
                     ' back.
-                    cOrigen &= "INSERT INTO " & VerialAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Verial, 0, " & Me.oFrmFicha.getDispositivo.Codigo & ") ; "
+                    cOrigen &= "INSERT INTO " & EvnevioAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Verial, 0, " & Me.oFrmFicha.getDispositivo.Codigo & ") ; "
                 End If
                 '
                 For Each rv As PuestosDispositivosRow In Me.tvPuestos
@@ -624,7 +624,7 @@ Partial Public Class cFichaCamposBusquedaOrden
                     ' 0 is dropped.
                     If Not rv.chkDato Then Continue For
                     If rv.ID_Dispositivo > 0 Then
-                        cOrigen &= "INSERT INTO " & VerialAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Verial, " &
+                        cOrigen &= "INSERT INTO " & EvnevioAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Verial, " &
                                                                           rv.verialID & ", " & rv.ID_Dispositivo & ") ; "
 
                     End If
@@ -679,11 +679,11 @@ Partial Public Class cFichaCamposBusquedaOrden
         '
         ' Ops list ENLAZANDO DESPUES DEL SHOW 
         '
-        If VerialAppBase.xTablas.Dispositivos <> "" Then
+        If EvnevioAppBase.xTablas.Dispositivos <> "" Then
             Me.tvPuestos = New PuestosDispositivosList
             ' Lists every workstation with the device columns zeroed; FillDatosGridPuestos
             ' fills them in from InformesCFGX.
-            Me.tvPuestos.Init("Select verialID, Nombre, 0 AS ID_Dispositivo, 0 AS chkDato, '' AS NombreDispositivo FROM " & VerialAppBase.xTablas.Puestos)
+            Me.tvPuestos.Init("Select verialID, Nombre, 0 AS ID_Dispositivo, 0 AS chkDato, '' AS NombreDispositivo FROM " & EvnevioAppBase.xTablas.Puestos)
             ' Change tracking feeds HaCambiado, which decides in GuardarFichaBegin whether the
             ' links are rewritten.
             Me.tvPuestos.ControlarCambios = True
@@ -694,7 +694,7 @@ Partial Public Class cFichaCamposBusquedaOrden
             Call FillDatosGridPuestos(False)
         End If
         If FichaDB.IsValidRecord Then
-            If Aplicacion.IsDebug And VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,") Then
+            If Aplicacion.IsDebug And EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DEVHOST.EXAMPLE\SQLDEV,") Then
                 ' Ticks the remove-in-conversion box when this name is listed in
                 ' InformesCfg_Borrar for the same report, process and type.
                 Dim cSQL As String = "SELECT COUNT(*) FROM Estadisticas..InformesCfg_Borrar WHERE TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND Proceso=" & nProceso & " AND Tipo=" & CInt(nTipoCFG) & " AND Nombre=" & Me.oFrmFicha.getNombre.GetStr.ToSQLString
@@ -770,7 +770,7 @@ Partial Public Class cFichaCamposBusquedaOrden
     ''' read wins in getDispositivo.
     ''' </summary>
     Private Sub FillDatosGridPuestos(ByVal lNew As Boolean)
-        If VerialAppBase.xTablas.Dispositivos = "" Then Return
+        If EvnevioAppBase.xTablas.Dispositivos = "" Then Return
 
         For Each rv In Me.tvPuestos
             rv.ID_Dispositivo = 0
@@ -812,12 +812,12 @@ Partial Public Class cFichaCamposBusquedaOrden
 #Region "  AddQuerys y PrimeraConsulta "
 
     Private Sub AddQuerysFichaDB() Implements IClaseFicha.AddQuerysFichaDB
-        If VerialAppBase.xTablas.Dispositivos <> "" Then
+        If EvnevioAppBase.xTablas.Dispositivos <> "" Then
             ' The LEFT JOIN keeps links whose device no longer exists; their NombreDispositivo
             ' comes back null.
             Dim cSQL As String = "SELECT I.ID_Puesto, I.ID_Dispositivo, D.Nombre as NombreDispositivo" &
-                            " FROM " & VerialAppBase.xTablas.InformesCFGX & " I" &
-                            " LEFT JOIN " & VerialAppBase.xTablas.Dispositivos & " D ON D.VerialID = I.ID_Dispositivo" &
+                            " FROM " & EvnevioAppBase.xTablas.InformesCFGX & " I" &
+                            " LEFT JOIN " & EvnevioAppBase.xTablas.Dispositivos & " D ON D.VerialID = I.ID_Dispositivo" &
                             " WHERE I.Tipo = 2 AND I.ID_Origen = @ID_Verial"
             FichaDB.AddQuery("InformesCFGX", cSQL)
 
@@ -831,7 +831,7 @@ Partial Public Class cFichaCamposBusquedaOrden
 
 #Region " There are DAVs Events "
 
-    Private Sub GetVarsForDAVs(ByRef oControl As IVerialValorCtls, ByVal eValidar As ValidarEventArgs, ByVal eClick As VCget.ClickEventArgs) Implements IFormWithDAVs.GetVarsForDAVs
+    Private Sub GetVarsForDAVs(ByRef oControl As IEvnevioValorCtls, ByVal eValidar As ValidarEventArgs, ByVal eClick As VCget.ClickEventArgs) Implements IFormWithDAVs.GetVarsForDAVs
         Select Case oControl.Name.ToUpper
 
         End Select
@@ -848,8 +848,8 @@ Partial Public Class cFichaCamposBusquedaOrden
     ''' name still shown.
     ''' </summary>
     Protected Overrides Sub oFichaDB_BorrarFicha(ByRef lBorrarRegistroDefinitivamente As Boolean)
-        Dim cSQL As String = "DELETE FROM " & VerialAppBase.xTablas.InformesCFG & " WHERE VerialID=" & Me.FichaDB.ID
-        cSQL &= " ; DELETE FROM " & VerialAppBase.xTablas.InformesCFGX & " WHERE ID_Origen=" & Me.FichaDB.ID
+        Dim cSQL As String = "DELETE FROM " & EvnevioAppBase.xTablas.InformesCFG & " WHERE VerialID=" & Me.FichaDB.ID
+        cSQL &= " ; DELETE FROM " & EvnevioAppBase.xTablas.InformesCFGX & " WHERE ID_Origen=" & Me.FichaDB.ID
         DatabaseAccess.ExecuteCommand(cSQL)
         lBorrarRegistroDefinitivamente = True
 
@@ -859,7 +859,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         Me.BorrarFicheroParaConversionDebug()
     End Sub
 
-    Public Sub ValidarControles(ByVal oControl As IVerialValorCtls, ByRef lCancel As Boolean, ByVal lForzar As Boolean, ByVal eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IFormWithDAVs.ValidarControles
+    Public Sub ValidarControles(ByVal oControl As IEvnevioValorCtls, ByRef lCancel As Boolean, ByVal lForzar As Boolean, ByVal eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IFormWithDAVs.ValidarControles
 
         Select Case oControl.Name.ToUpper
             Case Else
@@ -908,7 +908,7 @@ Partial Public Class cFichaCamposBusquedaOrden
 
                 If CBool(dlg.ShowDialog) Then
                     Dim cOPS As String = File.ReadAllText(dlg.FileName)
-                    Dim cSql = "UPDATE " & VerialAppBase.xTablas.InformesCFG & " SET Opciones=" & cOPS.Comillas & " WHERE VerialID=" & Me.FichaDB.ID
+                    Dim cSql = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Opciones=" & cOPS.Comillas & " WHERE VerialID=" & Me.FichaDB.ID
                     DatabaseAccess.ExecuteCommand(cSql)
                     FichaDB.FichaRefresh()
                 End If
@@ -941,31 +941,31 @@ Partial Public Class cFichaCamposBusquedaOrden
                 ' A named lock per report type and process serialises default changes,
                 ' retrying for 3 seconds. If the lock is not obtained, nothing is changed or
                 ' refreshed.
-                If DatabaseAccess.xLock(, True, VerialAppBase.xTablas.InformesCFG, , cCampoLock, cADO.eLocks_Retry._03_segundos) Then
+                If DatabaseAccess.xLock(, True, EvnevioAppBase.xTablas.InformesCFG, , cCampoLock, cADO.eLocks_Retry._03_segundos) Then
                     Dim cSQL As String
                     If nIndice = 1 Then
                         ' Clearing turns 3 into 1 and 2 into NULL, and leaves 1 as it is.
                         ' Setting then turns NULL into 2 and 1 into 3.
                         cSQL =
-                            "UPDATE " & VerialAppBase.xTablas.InformesCFG & " SET Defecto = " &
+                            "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = " &
                                 "(CASE WHEN (ISNULL(Defecto,0) & " & nMascaraBit & ")=0 THEN Defecto ELSE " &
                                     "(CASE WHEN (ISNULL(Defecto,0) - " & nMascaraBit & ")=0 THEN NULL ELSE " &
                                         "ISNULL(Defecto,0) - " & nMascaraBit & " END) " &
                                 "END)" &
                                 " WHERE TipoInforme=" & Me.xVars.oRptForm.nTipoInforme & " AND Proceso=" & Me.xVars.oRptForm.nTipoProcesoRpt & " AND Tipo =" & If(xVars.nTipoFrm = eTipoFrm.Busqueda, 2, 3) & " ; " &
-                                "UPDATE " & VerialAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & nMascaraBit & " WHERE verialID=" & Me.FichaDB.ID & " ; "
+                                "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & nMascaraBit & " WHERE verialID=" & Me.FichaDB.ID & " ; "
                     Else
                         ' Removing subtracts 2 without testing the bit, and stores NULL for
                         ' zero or less. This relies on the remove button being enabled only
                         ' while chkDefecto is ticked.
                         cSQL =
-                            "UPDATE " & VerialAppBase.xTablas.InformesCFG & " SET Defecto = " &
+                            "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = " &
                                 "(CASE WHEN ISNULL(Defecto,0) - " & nMascaraBit & "<=0 THEN NULL ELSE " &
                                     "ISNULL(Defecto,0) - " & nMascaraBit & " END)" &
                                 " WHERE verialID=" & Me.FichaDB.ID & " ; "
                     End If
                     DatabaseAccess.ExecuteCommand(cSQL)
-                    DatabaseAccess.xLock(,, VerialAppBase.xTablas.InformesCFG, , cCampoLock)
+                    DatabaseAccess.xLock(,, EvnevioAppBase.xTablas.InformesCFG, , cCampoLock)
 
                     FichaDB.FichaRefresh()
                 End If
@@ -1001,7 +1001,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         '
         ' Grabar fichero 
         '
-        If Aplicacion.IsDebug AndAlso VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And Not Me.oFrmFicha.chkPersonalizado.ValorAsBoolean Then
+        If Aplicacion.IsDebug AndAlso EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And Not Me.oFrmFicha.chkPersonalizado.ValorAsBoolean Then
             Dim cNombreFich As String
             If xVars.nTipoFrm = eTipoFrm.Orden Then cNombreFich = "Ordenes\" Else cNombreFich = "Campos busqueda\"
             If Not My.Computer.FileSystem.DirectoryExists(xVars.oRptForm.GetCarpetaDebug(False) & cNombreFich) Then
@@ -1022,7 +1022,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         '
         ' Borrar fichero 
         '
-        If Aplicacion.IsDebug AndAlso VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And Not Me.oFrmFicha.chkPersonalizado.ValorAsBoolean Then
+        If Aplicacion.IsDebug AndAlso EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And Not Me.oFrmFicha.chkPersonalizado.ValorAsBoolean Then
             Try
                 Dim cNombreFich As String
                 If xVars.nTipoFrm = eTipoFrm.Orden Then cNombreFich = xVars.oRptForm.GetCarpetaDebug(False) & "Ordenes\" Else cNombreFich = xVars.oRptForm.GetCarpetaDebug(False) & "Campos busqueda\"
@@ -1042,7 +1042,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         '
         ' Borrar fichero 
         '
-        If Aplicacion.IsDebug AndAlso VerialAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And Not Me.oFrmFicha.chkPersonalizado.ValorAsBoolean Then
+        If Aplicacion.IsDebug AndAlso EvnevioAppBase.cBaseDatosInformes.ToUpper = "DV#00001" And Not Me.oFrmFicha.chkPersonalizado.ValorAsBoolean Then
             If cNombreOld = Me.oFrmFicha.getNombre.GetStr Then Return
             Try
                 Dim cNombreFich As String
@@ -1100,7 +1100,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         Dim tvConjunto As New DatosList(Of cAnonima(Of Integer, String))
 
         Dim cSQL As String = "SELECT InformesCfg.verialID AS Item1, InformesCfg.Nombre AS Item2" &
-                             " FROM " & VerialAppBase.cBaseDatosInformes & ".dbo.InformesCfg InformesCfg" &
+                             " FROM " & EvnevioAppBase.cBaseDatosInformes & ".dbo.InformesCfg InformesCfg" &
                              " WHERE TipoInforme=" & Me.xVars.oRptForm.nTipoInforme &
                              " AND Proceso=" & Me.xVars.oRptForm.nTipoProcesoRpt &
                              " AND Tipo=" & CInt(Me.nTipoCFG)

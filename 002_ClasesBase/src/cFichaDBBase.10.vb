@@ -1,14 +1,14 @@
 Imports EvnevioDatos
-Imports VerialCtls
+Imports EvnevioCtls
 Imports ControlesDEV
 Imports DevExpress.Xpf.Grid
-Imports VerialGlobalResources
+Imports EvnevioGlobalResources
 Imports DevExpress.Utils.Controls
 Imports DevExpress.Xpf.Layout
 Imports System.Windows
 
 Partial Public Class cFichaDBBase
-    Implements IDisposable, VerialCtls.INotifyVWindowClosed
+    Implements IDisposable, EvnevioCtls.INotifyVWindowClosed
 
     Public Property Filter As String
 
@@ -123,8 +123,8 @@ Partial Public Class cFichaDBBase
 
                 ' On edit, every bound field is passed to the incidence log before the comparison,
                 ' whether it changed or not.
-                If Not VerialAppBase.oIncidencias Is Nothing AndAlso xVars.lGuardarIncidencias Then
-                    VerialAppBase.oIncidencias.AddCampo(cCampoLeft, RutDB.RowObj(drFichaBase, cKeyControl, Nothing),
+                If Not EvnevioAppBase.oIncidencias Is Nothing AndAlso xVars.lGuardarIncidencias Then
+                    EvnevioAppBase.oIncidencias.AddCampo(cCampoLeft, RutDB.RowObj(drFichaBase, cKeyControl, Nothing),
                                      oValorFicha, cTabla)
                 End If
 
@@ -276,9 +276,9 @@ Partial Public Class cFichaDBBase
                     Continue For
             End Select
 
-            Dim oIVerialBaseCtl As IVerialCtls = Nothing
+            Dim oIVerialBaseCtl As IEvnevioCtls = Nothing
 
-            ' Only the Verial control types get an IVerialCtls reference. A plain FrameworkElement
+            ' Only the Verial control types get an IEvnevioCtls reference. A plain FrameworkElement
             ' leaves it Nothing and is handled below.
             If Not oBinding.ControlObject.GetType Is GetType(FrameworkElement) Then oIVerialBaseCtl = oBinding.ControlObject
 
@@ -366,7 +366,7 @@ Partial Public Class cFichaDBBase
                 Dim cNameBinding = "bc" & oBindingGroupRow.Control.Replace("_", "").Substring(3)
                 Dim nAncho As Integer
                 If oBindingGroupRow.ControlObject.GetType Is GetType(VCget) Then
-                    If CType(oBindingGroupRow.ControlObject, VCget).Zonas And VerialCtls.VCget.eZona.Id Then
+                    If CType(oBindingGroupRow.ControlObject, VCget).Zonas And EvnevioCtls.VCget.eZona.Id Then
                         cNameBinding = "bcId" & oIVerialBaseCtl.Name.Replace("_", "").Substring(3)
                     End If
                     If CType(oBindingGroupRow.ControlObject, VCget).EditMode = VCtxt.eEditMode.ComboList Then
@@ -396,7 +396,7 @@ Partial Public Class cFichaDBBase
 
                 Dim cMascara As String = If(oBindingRow.Mascara = "", "", $", mask: {Chr(34)}{oBindingRow.Mascara}{Chr(34)}")
 
-                If oBindingGroupRow.ControlObject.GetType Is GetType(VCget) AndAlso (CType(oBindingGroupRow.ControlObject, VCget).Zonas And VerialCtls.VCget.eZona.Id) Then
+                If oBindingGroupRow.ControlObject.GetType Is GetType(VCget) AndAlso (CType(oBindingGroupRow.ControlObject, VCget).Zonas And EvnevioCtls.VCget.eZona.Id) Then
                     LstRemoveBindings.Add($"{cNameBinding} = addBindingId({cExpresion}, oCampoMainSQL: {(If(cNombreCampoObtenido = "", "null", cNombreCampoObtenido))}, label: " + Chr(34) + cTextoLabel + Chr(34) + ");")
                     ' The following binding has been used as this Id field's SQL column, so it is
                     ' recorded here and skipped when the loop reaches it.

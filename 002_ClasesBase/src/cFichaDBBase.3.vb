@@ -1,5 +1,5 @@
 Imports System.Windows
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 Partial Public Class cFichaDBBase
@@ -518,9 +518,9 @@ Partial Public Class cFichaDBBase
             ElseIf oBinding.Expresion.ToUpper.Contains(".ID_") Then
                 If RutObject.Comparar(oBinding.ValorOriginal, CType(oControl, VCget).Codigo) = 0 Then Exit Sub
             Else
-                If CType(oControl, IVerialValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cFloat Then
+                If CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cFloat Then
                     If RutObject.Comparar(oBinding.ValorOriginal, oControl.GetDec) = 0 Then Exit Sub
-                ElseIf CType(oControl, IVerialValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cDate Then
+                ElseIf CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cDate Then
                     If RutObject.Comparar(oBinding.ValorOriginal, oControl.GetDate) = 0 Then Exit Sub
                 Else
                     If RutObject.Comparar(oBinding.ValorOriginal, oControl.GetStr) = 0 Then Exit Sub
@@ -537,10 +537,10 @@ Partial Public Class cFichaDBBase
             ' count as repeated.
             cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & CType(oControl, VCget).Codigo
             If lPermitirVacios Then cSQL &= " AND ISNULL(" & cCampo & ",0)<>0"
-        ElseIf CType(oControl, IVerialValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cFloat Then
+        ElseIf CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cFloat Then
             cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & oControl.GetDec
             If lPermitirVacios Then cSQL &= " AND ISNULL(" & cCampo & ",0)<>0"
-        ElseIf CType(oControl, IVerialValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cDate Then
+        ElseIf CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cDate Then
             ' NULL dates are compared as the empty date, so with lPermitirVacios both NULL and
             ' the empty date are excluded.
             Dim cEmptyDate As String = VC_Constants.EmptyDate.ToSQLString(False, False)

@@ -6,7 +6,7 @@ Imports System.Windows
 Imports EvnevioDatos
 Imports System.Drawing
 Imports DevExpress.XtraReports
-Imports VerialCtls
+Imports EvnevioCtls
 
 Partial Public Class cReportFormBase
 	Implements IDisposable
@@ -48,9 +48,9 @@ Partial Public Class cReportFormBase
 			' (Tipo 2) and order (Tipo 3) drops by 1, and 1 becomes NULL. Then 1 is ORed into the
 			' chosen ones, so NULL becomes 1 and 2 becomes 3. Swapping the steps would clear the
 			' new mark.
-			Dim cSQL As String = "UPDATE " & VerialAppBase.xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & 1 & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & 1 & " END) WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo IN(" & 2 & "," & 3 & ") ; " & vbCrLf
-			cSQL &= "UPDATE " & VerialAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 2 & " AND Nombre=" & rptControl.getModelo.GetStr.Comillas & " ; " & vbCrLf
-			cSQL &= "UPDATE " & VerialAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 3 & " AND Nombre=" & rptControl.getOrden.GetStr.Comillas & " ; " & vbCrLf
+			Dim cSQL As String = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & 1 & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & 1 & " END) WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo IN(" & 2 & "," & 3 & ") ; " & vbCrLf
+			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 2 & " AND Nombre=" & rptControl.getModelo.GetStr.Comillas & " ; " & vbCrLf
+			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 3 & " AND Nombre=" & rptControl.getOrden.GetStr.Comillas & " ; " & vbCrLf
 
 			' Without a connection the update runs in the same batch as the selects; otherwise it
 			' runs at once.
@@ -97,7 +97,7 @@ Partial Public Class cReportFormBase
 			End With
 		Next
 		If tvDatosActuales Is Nothing Then
-			If VerialCtls.Aplicacion.ModoDepuracion AndAlso VerialCtls.Aplicacion.IsInVerialHQ AndAlso tvDatos IsNot Nothing Then
+			If EvnevioCtls.Aplicacion.ModoDepuracion AndAlso EvnevioCtls.Aplicacion.IsInEvnevioHQ AndAlso tvDatos IsNot Nothing Then
 				Try
 					System.Windows.Clipboard.SetText(tvDatos.SQLBase.GetSQL(True, False, False, False))
 				Catch ex As Exception
@@ -137,7 +137,7 @@ Partial Public Class cReportFormBase
 
 			' In debug builds exceptions propagate. Otherwise they cancel the report and return
 			' their text in cMsgCancel.
-			If VerialCtls.Aplicacion.IsDebug Then
+			If EvnevioCtls.Aplicacion.IsDebug Then
 				DirectCast(oClaseReport, IClaseReportForm).GenerarInforme(oAddDS, lCancel)
 			Else
 				Try

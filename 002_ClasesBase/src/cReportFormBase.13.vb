@@ -1,7 +1,7 @@
 Imports EvnevioDatos
-Imports VerialCtls
+Imports EvnevioCtls
 Imports System.Data.SqlClient
-Imports VerialGlobalResources
+Imports EvnevioGlobalResources
 Imports DevExpress.Xpo
 Imports DevExpress.Mvvm.Native
 Imports DevExpress.Xpf.Grid
@@ -869,7 +869,7 @@ Partial Public Class cReportFormBase
         Protected _TipoFiltroNuevaFicha As VCflt.eTipoFiltro
         Protected _TipoFiltroHastaNuevaFicha As VCflt.eTipoFiltro
         Protected _QueFrm As eQueFrm
-        Protected _ControlObject As VerialCtls.IVerialCtls
+        Protected _ControlObject As EvnevioCtls.IEvnevioCtls
 
         ''' <summary>
         ''' As in the other records, every flag is set only by its property setter, and reading

@@ -5,14 +5,14 @@ Imports System.Reflection
 Imports System.Reflection.Emit
 Imports System.Windows
 Imports System.Windows.Input
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 Partial Public Class cReportFormBase
 
     Implements IDisposable
 
-    <VerialCtls.NoDispose>
+    <EvnevioCtls.NoDispose>
     Public oClaseReport As cReportBase
 
     Private Function Buscar(ByRef xVarsBuscar As sBuscarReport) As Boolean

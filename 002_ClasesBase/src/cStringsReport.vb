@@ -1,4 +1,4 @@
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 ''' <summary>

@@ -1,4 +1,4 @@
-Imports VerialCtls
+Imports EvnevioCtls
 
 
 Public Class RichTextDialog: Inherits VWindowDialog
@@ -9,7 +9,7 @@ Public Class RichTextDialog: Inherits VWindowDialog
     ''' A zoom of 0 or Nothing keeps the default window zoom. Giving a parent disables it and makes
     ''' this call wait.
     ''' </summary>
-    Public Overloads Function Run(ByVal cTexto As String, Optional ByVal oFrmPadre As VerialCtls.VWindowBase=Nothing, Optional ByVal nWindowZoom As Double = Nothing) As Boolean
+    Public Overloads Function Run(ByVal cTexto As String, Optional ByVal oFrmPadre As EvnevioCtls.VWindowBase=Nothing, Optional ByVal nWindowZoom As Double = Nothing) As Boolean
 
         oFrmPadreWait=oFrmPadre
         If oFrmPadre IsNot Nothing Then

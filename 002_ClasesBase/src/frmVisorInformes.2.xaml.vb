@@ -1,4 +1,4 @@
-Imports VerialCtls
+Imports EvnevioCtls
 Imports DevExpress.Xpf.Printing
 Imports DevExpress.Xpf.Bars
 
@@ -6,6 +6,6 @@ Imports DevExpress.Xpf.Bars
 ''' Base type for the partial class whose logic is in the vb file.
 ''' </summary>
 Public Class ReportViewerWindow
-    Inherits VerialCtls.VWindow
+    Inherits EvnevioCtls.VWindow
     
 End Class

@@ -11,7 +11,7 @@ Imports System.Runtime
 Imports System.Windows
 Imports System.Windows.Input
 Imports System.Windows.Threading
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 Partial Public Class ReportViewerWindow
