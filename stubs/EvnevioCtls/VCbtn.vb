@@ -60,6 +60,11 @@ Namespace EvnevioCtls
             End Set
         End Property
 
+        ''' <summary>Clicks the button from code: Click and MouseClick, as a click of the left mouse button.</summary>
+        Public Sub RaiseClickEvent()
+            OnClick()
+        End Sub
+
         Protected Overrides Sub OnClick()
             MyBase.OnClick()
             MyBase.RaiseEvent(New MouseClickEventArgs(MouseClickEvent, Me, MouseButton.Left))

@@ -10,6 +10,31 @@ Namespace EvnevioCtls
     ''' <summary>The maker's group box (a header over its content).</summary>
     Public Class VCgroup
         Inherits GroupBox
+
+        ''' <summary>How the group's value filters a report.</summary>
+        Public Enum eModoFiltro
+            No_Usar
+            eIN
+            [AND]
+            stoCodigos
+        End Enum
+
+        Public Delegate Sub ValorChangedEventHandler(sender As Object, e As ValorChangedEventArgs)
+
+        ''' <summary>The group's value changed: from OldValue to NewValue.</summary>
+        Public Class ValorChangedEventArgs
+            Inherits EventArgs
+
+            Public Sub New(nAnterior As Integer, nNuevo As Integer)
+                OldValue = nAnterior
+                NewValue = nNuevo
+            End Sub
+
+            Public ReadOnly Property OldValue As Integer
+            Public ReadOnly Property NewValue As Integer
+        End Class
+
+        Public Event ValorChanged As ValorChangedEventHandler
     End Class
 
     ''' <summary>The maker's panel of data fields, laid out in rows (a label and its field).</summary>

@@ -5,10 +5,16 @@ Imports System.Windows.Controls.Primitives
 Imports System.Windows.Input
 
 Namespace EvnevioCtls
-    Public Class VWindowAutoHandlers
+    Partial Public Class VWindowAutoHandlers
         Private ReadOnly lstQuitar As New List(Of Action)
 
+        Public ReadOnly Property Window As New WindowHandlers(Me)
         Public ReadOnly Property Button As New ButtonHandlers(Me)
+        Public ReadOnly Property ButtonPanel As New ButtonPanelHandlers(Me)
+        Public ReadOnly Property OkCancel As New OkCancelHandlers(Me)
+        Public ReadOnly Property DataGrid As New DataGridHandlers(Me)
+        Public ReadOnly Property Ficha As New FichaHandlers(Me)
+        Public ReadOnly Property Group As New GroupHandlers(Me)
         Public ReadOnly Property Element As New ElementHandlers(Me)
 
         ''' <summary>Attaches oHandler to the event cEvento (declared by tipo) of each object.</summary>
@@ -22,8 +28,8 @@ Namespace EvnevioCtls
             Next
         End Sub
 
-        ''' <summary>Adds the routed event handler to each element.</summary>
-        Friend Sub AddRouted(oEvento As RoutedEvent, oHandler As [Delegate], oElementos() As UIElement)
+        ''' <summary>Attaches oHandler to the routed event on each element.</summary>
+        Public Sub Add(oEvento As RoutedEvent, oHandler As [Delegate], ParamArray oElementos() As UIElement)
             For Each oElemento In oElementos
                 Dim oEl = oElemento
                 oEl.AddHandler(oEvento, oHandler)
@@ -48,6 +54,22 @@ Namespace EvnevioCtls
             End Sub
         End Class
 
+        Public Class WindowHandlers
+            Inherits HandlerGroup
+
+            Friend Sub New(oAutoHandlers As VWindowAutoHandlers)
+                MyBase.New(oAutoHandlers)
+            End Sub
+
+            Public Sub Ready(oHandler As RoutedEventHandler, ParamArray oVentanas() As VWindowBase)
+                oOwner.Add(VWindowBase.ReadyEvent, oHandler, oVentanas)
+            End Sub
+
+            Public Sub LoadRuntimeContent(oHandler As RoutedEventHandler, ParamArray oVentanas() As VWindowBase)
+                oOwner.Add(VWindowBase.LoadRuntimeContentEvent, oHandler, oVentanas)
+            End Sub
+        End Class
+
         Public Class ButtonHandlers
             Inherits HandlerGroup
 
@@ -57,7 +79,100 @@ Namespace EvnevioCtls
 
             ''' <summary>Handles the Click of each button.</summary>
             Public Sub Click(oHandler As RoutedEventHandler, ParamArray oBotones() As UIElement)
-                oOwner.AddRouted(ButtonBase.ClickEvent, oHandler, oBotones)
+                oOwner.Add(ButtonBase.ClickEvent, oHandler, oBotones)
+            End Sub
+
+            ''' <summary>Handles every click (left, and right where enabled) of each button.</summary>
+            Public Sub MouseClick(oHandler As MouseClickEventHandler, ParamArray oBotones() As UIElement)
+                oOwner.Add(VCbtn.MouseClickEvent, oHandler, oBotones)
+            End Sub
+        End Class
+
+        Public Class ButtonPanelHandlers
+            Inherits HandlerGroup
+
+            Friend Sub New(oAutoHandlers As VWindowAutoHandlers)
+                MyBase.New(oAutoHandlers)
+            End Sub
+
+            Public Sub Click(oHandler As VCbuttonPanel.ClickEventHandler, ParamArray oPaneles() As VCbuttonPanel)
+                oOwner.Add(VCbuttonPanel.ClickEvent, oHandler, oPaneles)
+            End Sub
+        End Class
+
+        Public Class OkCancelHandlers
+            Inherits HandlerGroup
+
+            Friend Sub New(oAutoHandlers As VWindowAutoHandlers)
+                MyBase.New(oAutoHandlers)
+            End Sub
+
+            Public Sub Aceptar(oHandler As RoutedEventHandler, ParamArray oControles() As VCOkCancel)
+                oOwner.Add(VCOkCancel.AceptarEvent, oHandler, oControles)
+            End Sub
+
+            Public Sub Cancelar(oHandler As RoutedEventHandler, ParamArray oControles() As VCOkCancel)
+                oOwner.Add(VCOkCancel.CancelarEvent, oHandler, oControles)
+            End Sub
+        End Class
+
+        Public Class DataGridHandlers
+            Inherits HandlerGroup
+
+            Friend Sub New(oAutoHandlers As VWindowAutoHandlers)
+                MyBase.New(oAutoHandlers)
+            End Sub
+
+            Public Sub ClickCelda(oHandler As VCdataGridBase.ClickCeldaEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(ClickCelda), oHandler, oGrids)
+            End Sub
+
+            Public Sub CellContextMenuActions(oHandler As VCdataGridBase.CellContextMenuActionsEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(CellContextMenuActions), oHandler, oGrids)
+            End Sub
+
+            Public Sub CurrentRowChanged(oHandler As VCdataGridBase.CurrentRowChangedEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(CurrentRowChanged), oHandler, oGrids)
+            End Sub
+
+            Public Sub DesiredSizeChanged(oHandler As VCdataGridBase.DesiredSizeChangedEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(DesiredSizeChanged), oHandler, oGrids)
+            End Sub
+
+            Public Sub ItemTemplateApplied(oHandler As VCdataGridBase.ItemTemplateAppliedEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(ItemTemplateApplied), oHandler, oGrids)
+            End Sub
+
+            Public Sub ValidarItem(oHandler As VCdataGridBase.ValidarItemEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(ValidarItem), oHandler, oGrids)
+            End Sub
+
+            Public Sub CalcularCelda(oHandler As VCdataGridBase.CalcularCeldaEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(CalcularCelda), oHandler, oGrids)
+            End Sub
+        End Class
+
+        Public Class FichaHandlers
+            Inherits HandlerGroup
+
+            Friend Sub New(oAutoHandlers As VWindowAutoHandlers)
+                MyBase.New(oAutoHandlers)
+            End Sub
+
+            Public Sub Click(oHandler As VCficha.VCficha_ClickEventHandler, ParamArray oFichas() As VCficha)
+                oOwner.Add(GetType(VCficha), NameOf(Click), oHandler, oFichas)
+            End Sub
+        End Class
+
+        Public Class GroupHandlers
+            Inherits HandlerGroup
+
+            Friend Sub New(oAutoHandlers As VWindowAutoHandlers)
+                MyBase.New(oAutoHandlers)
+            End Sub
+
+            Public Sub ValorChanged(oHandler As VCgroup.ValorChangedEventHandler, ParamArray oGrupos() As VCgroup)
+                oOwner.Add(GetType(VCgroup), NameOf(ValorChanged), oHandler, oGrupos)
             End Sub
         End Class
 
@@ -70,7 +185,7 @@ Namespace EvnevioCtls
 
             ''' <summary>Handles MouseDown on each element.</summary>
             Public Sub MouseDown(oHandler As MouseButtonEventHandler, ParamArray oElementos() As UIElement)
-                oOwner.AddRouted(UIElement.MouseDownEvent, oHandler, oElementos)
+                oOwner.Add(UIElement.MouseDownEvent, oHandler, oElementos)
             End Sub
         End Class
     End Class

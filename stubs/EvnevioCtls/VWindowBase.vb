@@ -5,7 +5,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Threading
 
 Namespace EvnevioCtls
-    Public Class VWindowBase
+    Partial Public Class VWindowBase
         Inherits Window
         Implements IDisposable
 
@@ -16,6 +16,14 @@ Namespace EvnevioCtls
             CloseMainApp
             ForceQuitApp
             MinimizeWindows
+        End Enum
+
+        ''' <summary>Switches of a window's run.</summary>
+        <Flags>
+        Public Enum eWindowOptions
+            None = 0
+            ''' <summary>Run opens the window although another of its class is open (as AllowMultipleInstances).</summary>
+            IgnoreCheckRunning = 1
         End Enum
 
         Public Class ClosingEventArgs
@@ -32,6 +40,8 @@ Namespace EvnevioCtls
         Public Shared ReadOnly ReadyEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Ready", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VWindowBase))
         ''' <summary>Raised when Run first loads the window's content made at run time.</summary>
         Public Shared ReadOnly LoadRuntimeContentEvent As RoutedEvent = EventManager.RegisterRoutedEvent("LoadRuntimeContent", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VWindowBase))
+        ''' <summary>Raised when the window is closing and nothing cancelled it.</summary>
+        Public Shared ReadOnly ClosingEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Closing", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VWindowBase))
 
         Public Custom Event Ready As RoutedEventHandler
             AddHandler(value As RoutedEventHandler)
@@ -57,10 +67,30 @@ Namespace EvnevioCtls
             End RaiseEvent
         End Event
 
+        ''' <summary>The window's closing, once nobody cancelled it (Window.Closing is the cancellable one before it).</summary>
+        Public Shadows Custom Event Closing As RoutedEventHandler
+            AddHandler(value As RoutedEventHandler)
+                MyBase.AddHandler(ClosingEvent, value)
+            End AddHandler
+            RemoveHandler(value As RoutedEventHandler)
+                MyBase.RemoveHandler(ClosingEvent, value)
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As RoutedEventArgs)
+                MyBase.RaiseEvent(e)
+            End RaiseEvent
+        End Event
+
         ''' <summary>Scale of the window's content (1 = 100%); callers size and place the window with it.</summary>
         Public Property WindowZoom As Double = 1.0
         ''' <summary>Scale of the window's frame (title bar and side panels).</summary>
         Public Property FrameZoom As Double = 1.0
+        ''' <summary>Run opens the window although another window of its class is open.</summary>
+        Public Property AllowMultipleInstances As Boolean
+        Public Property WindowOptions As eWindowOptions
+        ''' <summary>Run centres the window on this one.</summary>
+        Public Property WindowToBeCenteredOn As Window
+        ''' <summary>Told of the closing (it can cancel it) before the window closes.</summary>
+        Public Property NotifyVWindowClosed As INotifyVWindowClosed
 
         Public ReadOnly Property AutoHandlers As VWindowAutoHandlers
         Public ReadOnly Property Advanced As VWindowAdvanced
@@ -71,27 +101,45 @@ Namespace EvnevioCtls
         Private nCloseMode As eCloseModes = eCloseModes.CloseWindow
         Private ReadOnly stkFrames As New Stack(Of DispatcherFrame)
         Private nLiberacionesPendientes As Integer
+        Private ReadOnly lstAlCerrar As New List(Of Action)
 
         Public Sub New()
             AutoHandlers = New VWindowAutoHandlers
-            Advanced = New VWindowAdvanced
+            Advanced = New VWindowAdvanced(Me)
             Internals = New VWindowInternals(Me)
             PARTS = New VWindowParts
         End Sub
 
         ''' <summary>
-        ''' Loads the run-time content (once), shows the window unless Advanced.KeepWindowHiddenFromStart or the
-        ''' caller made it Hidden (it shows when its Visibility becomes Visible), and queues OnWindowReady on
-        ''' the dispatcher. True when the window is open.
+        ''' Opens the window: unless multiple instances are allowed, an open window of the same class is activated
+        ''' instead and Run returns False. Loads the run-time content (once), centres the window on
+        ''' WindowToBeCenteredOn, shows it unless Advanced.KeepWindowHiddenFromStart or the caller made it Hidden
+        ''' (it shows when its Visibility becomes Visible), and queues OnWindowReady on the dispatcher.
+        ''' True when the window is open.
         ''' </summary>
         Public Overridable Function Run() As Boolean
+            Dim oAbierta = VentanaAbiertaDeLaMismaClase()
+            If oAbierta IsNot Nothing Then
+                oAbierta.Activate()
+                Return False
+            End If
             If Not lContenidoCargado Then
                 lContenidoCargado = True
                 OnLoadRuntimeContent()
             End If
+            If WindowToBeCenteredOn IsNot Nothing Then RepositionWindow(WindowToBeCenteredOn)
             If Not Advanced.KeepWindowHiddenFromStart AndAlso Visibility <> Visibility.Hidden Then Show()
             Dispatcher.BeginInvoke(DispatcherPriority.Loaded, New Action(AddressOf OnWindowReady))
             Return True
+        End Function
+
+        ''' <summary>Another open window of this class, when this one may not open beside it.</summary>
+        Private Function VentanaAbiertaDeLaMismaClase() As Window
+            If AllowMultipleInstances OrElse (WindowOptions And eWindowOptions.IgnoreCheckRunning) <> 0 OrElse Application.Current Is Nothing Then Return Nothing
+            For Each oVentana As Window In Application.Current.Windows
+                If oVentana IsNot Me AndAlso oVentana.GetType Is Me.GetType AndAlso oVentana.IsVisible Then Return oVentana
+            Next
+            Return Nothing
         End Function
 
         ''' <summary>Raises LoadRuntimeContent; windows override it to build the content made in code.</summary>
@@ -124,6 +172,11 @@ Namespace EvnevioCtls
             End If
         End Sub
 
+        ''' <summary>Calls oAccion with the window once it has closed (in the order registered).</summary>
+        Public Sub RunWhenClosed(Of T As VWindowBase)(oAccion As Action(Of T))
+            lstAlCerrar.Add(Sub() oAccion(DirectCast(CObj(Me), T)))
+        End Sub
+
         ''' <summary>
         ''' Enables or disables the window (while a child window is in front of it). With lMostrarEncima the
         ''' child window is owned by this one, so it stays above it.
@@ -132,6 +185,11 @@ Namespace EvnevioCtls
                                  Optional lMostrarEncima As Boolean = False, Optional lModal As Boolean = False)
             IsEnabled = lEnabled
             If Not lEnabled AndAlso lMostrarEncima AndAlso oVentanaHija IsNot Nothing AndAlso oVentanaHija IsNot Me Then oVentanaHija.Owner = Me
+        End Sub
+
+        ''' <summary>Runs oAccion on the window's dispatcher, after the work already queued at that priority.</summary>
+        Public Sub BeginInvoke(oAccion As Action, Optional nPrioridad As DispatcherPriority = DispatcherPriority.Normal)
+            Dispatcher.BeginInvoke(nPrioridad, oAccion)
         End Sub
 
         ''' <summary>Closes the window with a close mode; Inmediate closes now, the others at the given priority.</summary>
@@ -148,21 +206,35 @@ Namespace EvnevioCtls
             End If
         End Sub
 
+        ''' <summary>Closes the window once the work already queued on its dispatcher is done.</summary>
+        Public Sub CloseAsync()
+            Close(eCloseModes.CloseWindow)
+        End Sub
+
         ''' <summary>Called while closing, with the close mode; set Cancel to keep the window open.</summary>
         Public Overridable Overloads Sub OnClosing(e As ClosingEventArgs)
         End Sub
 
+        ''' <summary>The window's own OnClosing, then NotifyVWindowClosed; when neither cancels, the routed Closing.</summary>
         Protected Overrides Sub OnClosing(e As CancelEventArgs)
             Dim oArgs As New ClosingEventArgs(nCloseMode)
             OnClosing(oArgs)
+            NotifyVWindowClosed?.Closing(Me, oArgs)
             nCloseMode = eCloseModes.CloseWindow
             e.Cancel = oArgs.Cancel
             MyBase.OnClosing(e)
+            If Not e.Cancel Then MyBase.RaiseEvent(New RoutedEventArgs(ClosingEvent, Me))
         End Sub
 
+        ''' <summary>Detaches the AutoHandlers and runs what RunWhenClosed registered.</summary>
         Protected Overrides Sub OnClosed(e As EventArgs)
             AutoHandlers.RemoveAll()
             MyBase.OnClosed(e)
+            Dim lstAcciones = lstAlCerrar.ToList
+            lstAlCerrar.Clear()
+            For Each oAccion In lstAcciones
+                oAccion()
+            Next
         End Sub
 
         ''' <summary>Centres the window on oRelativeToWindow, or else on the desktop's work area.</summary>
@@ -172,6 +244,7 @@ Namespace EvnevioCtls
                                       GetDesktopLimits(Me))
             Dim nAncho As Double = If(ActualWidth > 0, ActualWidth, Width)
             Dim nAlto As Double = If(ActualHeight > 0, ActualHeight, Height)
+            If Double.IsNaN(nAncho) OrElse Double.IsNaN(nAlto) Then Return
             Internals.SetWindowPos(rLimites.Left + (rLimites.Width - nAncho) / 2, rLimites.Top + (rLimites.Height - nAlto) / 2, -1, -1)
         End Sub
 
@@ -179,6 +252,13 @@ Namespace EvnevioCtls
         Public Shared Function GetDesktopLimits(oWindow As Window) As Rect
             Return SystemParameters.WorkArea
         End Function
+
+        ''' <summary>
+        ''' Translates the control's texts into the application's language. The program's texts are written in it
+        ''' and there is no other language's catalogue, so they stay as they are.
+        ''' </summary>
+        Public Sub TraducirCtl(oControl As FrameworkElement)
+        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Dispose(True)
@@ -189,12 +269,6 @@ Namespace EvnevioCtls
         Protected Overridable Sub Dispose(lDisposing As Boolean)
             If lDisposing Then AutoHandlers.RemoveAll()
         End Sub
-    End Class
-
-    ''' <summary>Less common window switches.</summary>
-    Public Class VWindowAdvanced
-        ''' <summary>Run does not show the window; it appears when its Visibility is set to Visible.</summary>
-        Public Property KeepWindowHiddenFromStart As Boolean
     End Class
 
     ''' <summary>Direct placement of the window.</summary>
