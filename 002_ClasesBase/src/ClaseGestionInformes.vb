@@ -820,6 +820,15 @@ Public Class InformesCfgX_G_SQL
 	Public TipoFiltroBusqueda As cFieldSQL(Of VCflt.eTipoFiltro)
 	Public TipoFiltroHasta As cFieldSQL(Of VCflt.eTipoFiltro)
 	''' <summary>
+	''' The kinds of row in the Tipo column, the same numbers as cReportFormBase.eInformesCFGX_Tipo.
+	''' </summary>
+	Public Enum eTipo
+		PreSetsCampos = cReportFormBase.eInformesCFGX_Tipo.PreSetsCampos
+		Dispositivos = cReportFormBase.eInformesCFGX_Tipo.Dispositivos
+		Defecto = cReportFormBase.eInformesCFGX_Tipo.Defaults
+		CamposExcel = cReportFormBase.eInformesCFGX_Tipo.CamposExcel
+	End Enum
+	''' <summary>
 	''' evnevioID is the column that identifies a row of this table.
 	''' </summary>
 	Protected Overrides ReadOnly Property IdentificadorTabla As cAliasSQL

@@ -18,7 +18,7 @@ Public Class ExportModelsForm
         Dim w As New ModelosList
         ' Rows with no design, or with Personalizado set to a nonzero value, are excluded; a null
         ' Personalizado counts as standard.
-        Dim sql = $"SELECT I.verialID, I.Nombre, I.TipoInforme, I.Proceso, I.Design AS Contenido FROM {xTablas.InformesCFG} I " &
+        Dim sql = $"SELECT I.evnevioID, I.Nombre, I.TipoInforme, I.Proceso, I.Design AS Contenido FROM {xTablas.InformesCFG} I " &
             "WHERE NOT I.Design IS NULL AND ISNULL(I.Personalizado,0)=0"
         w.Init(sql)
 
@@ -55,7 +55,7 @@ Public Class ExportModelsForm
     Public Class ModelosRow
         Inherits EvnevioDatos.cRowBase
 
-        Protected _verialID As Integer
+        Protected _evnevioID As Integer
         Protected _TipoInforme As Integer
         Protected _Proceso As Integer
         Protected _Nombre As String
@@ -64,23 +64,23 @@ Public Class ExportModelsForm
         ''' Each l_ flag records that its property was assigned; until then the getter throws
         ''' NoInicializado.
         ''' </summary>
-        Protected l_verialID As Boolean
+        Protected l_evnevioID As Boolean
         Protected l_TipoInforme As Boolean
         Protected l_Proceso As Boolean
         Protected l_Nombre As Boolean
         Protected l_Contenido As Boolean
 
-        Public Property verialID() As Integer
+        Public Property evnevioID() As Integer
             Get
-                If l_verialID Then Return _verialID Else Throw NoInicializado("verialID")
+                If l_evnevioID Then Return _evnevioID Else Throw NoInicializado("evnevioID")
             End Get
             Set(v As Integer)
                 ' The flag is set before comparing, so assigning the current value still marks it
                 ' initialized without raising PropertyChanged.
-                l_verialID = True
-                If _verialID <> v Then
-                    _verialID = v
-                    OnPropertyChanged("verialID")
+                l_evnevioID = True
+                If _evnevioID <> v Then
+                    _evnevioID = v
+                    OnPropertyChanged("evnevioID")
                 End If
             End Set
         End Property

@@ -14,9 +14,9 @@ Public Class InformesCfgX_G_Row
     ''' The l_ flags are the only way to tell an unset field from one set to 0 or Nothing, because
     ''' the backing fields start at those defaults.
     ''' </summary>
-    Protected l_verialID As Boolean, l_Tipo As Boolean, l_ID_Origen As Boolean,
+    Protected l_evnevioID As Boolean, l_Tipo As Boolean, l_ID_Origen As Boolean,
         l_TipoFecha As Boolean, l_EsRango As Boolean, l_ID_Puesto As Boolean, l_ID_Dispositivo As Boolean, l_ID_Presets As Boolean
-    Protected _verialID As Integer, _Tipo As Integer, _ID_Origen As Integer, _TipoFecha As Integer, _EsRango As Integer, _ID_Puesto As Integer, _ID_Dispositivo As Integer, _ID_Presets As Integer
+    Protected _evnevioID As Integer, _Tipo As Integer, _ID_Origen As Integer, _TipoFecha As Integer, _EsRango As Integer, _ID_Puesto As Integer, _ID_Dispositivo As Integer, _ID_Presets As Integer
     Protected l_Control As Boolean, l_Valor As Boolean, l_ValorHasta As Boolean, l_Campo As Boolean, l_Cabecera As Boolean
     Protected _Control As String, _Valor As String, _ValorHasta As String, _Campo As String, _Cabecera As String
     Protected l_TipoFiltroBusqueda As Boolean, l_TipoFiltroHasta As Boolean
@@ -33,23 +33,23 @@ Public Class InformesCfgX_G_Row
     Protected _InformesCfg As InformesCfg_G_Row
     Protected _InformesCfg_Presets As InformesCfg_G_Row
 
-    Public Property verialID() As Integer
+    Public Property evnevioID() As Integer
         Get
-            If Me.l_verialID Then
-                Return Me._verialID
+            If Me.l_evnevioID Then
+                Return Me._evnevioID
             Else
                 ' NoInicializado builds the exception from the property name and the getter throws
                 ' it, so callers must set the value before reading it.
-                Throw Me.NoInicializado("verialID")
+                Throw Me.NoInicializado("evnevioID")
             End If
         End Get
         Set(ByVal value As Integer)
             ' The flag is set before the comparison. Assigning the current value, for example 0 on
             ' a fresh row, still marks the field as set without raising PropertyChanged.
-            Me.l_verialID = True
-            If Not _verialID = value Then
-                Me._verialID = value
-                OnPropertyChanged("verialID")
+            Me.l_evnevioID = True
+            If Not _evnevioID = value Then
+                Me._evnevioID = value
+                OnPropertyChanged("evnevioID")
             End If
         End Set
     End Property

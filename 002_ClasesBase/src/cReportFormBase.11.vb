@@ -26,7 +26,7 @@ Partial Public Class cReportFormBase
 		'GET DE VALORES
 		Dim oValores As New ValoresInformesCfg_G_List
 		Dim loValores As IEvnevioValorCtls
-		Dim oDAV As cDAV
+		Dim oDAV As ValidationHandler
 		Dim oCtrl As VCget
         Dim oADP As New cDataList
         Dim oRowValor As ValoresInformesCfg_G_Row
@@ -214,7 +214,7 @@ Partial Public Class cReportFormBase
 
 
 	End Sub
-	Overridable Function GetDAV_Dispositivo(oPadre As Object) As cDAV
+	Overridable Function GetDAV_Dispositivo(oPadre As Object) As ValidationHandler
 		'Función para sobrescribir en las renovaciones
 		'Mostrar un navegador con los dispositivos disponibles
 		Return Nothing

@@ -112,9 +112,6 @@ Partial Public Class cReportFormBase
     Public Event SeleccionarImpresoras As SeleccionarImpresorasEventHandler
     Public Event SeleccionarModelo As SeleccionarModeloEventHandler
 
-    Friend dicOpcionesInfoAdicional As Dictionary(Of Integer, List(Of [Enum]))
-    Friend dicOpcionesInfoOcultar As Dictionary(Of Integer, List(Of [Enum]))
-
     Public ReadOnly Property Datos As cDataListReport
         Get
             Return oDlDatos

@@ -16,7 +16,7 @@ Partial Public Class cReportFormBase
 
     Public Sub AddControl(ByVal oControl As IEvnevioCtls,
                       Optional ByVal oExpresion As EvnevioDatos.cAliasSQL = Nothing,
-                      Optional ByVal oDAV As cDAV = Nothing,
+                      Optional ByVal oDAV As ValidationHandler = Nothing,
                       Optional ByVal nTipoBinding As eBindingRpt = eBindingRpt.BindingNormal,
                       Optional ByVal cDescripcionPresets As String = "",
                       Optional ByVal nMascaraBits As Integer = 0,
@@ -416,7 +416,7 @@ Partial Public Class cReportFormBase
     ''' <summary>
     ''' This registers the control with bitmask binding, using nMascaraBits.
     ''' </summary>
-    Public Sub AddControlTriState(ByVal oControl As IEvnevioCtls, ByVal oExpresion As EvnevioDatos.cAliasSQL, ByVal nMascaraBits As Integer, Optional ByVal oDAV As cDAV = Nothing, Optional ByVal cDescripcionPresets As String = "", Optional lAddToSelectFields As Boolean = True, Optional cCabecera As String = "", Optional cDescripcion As String = "")
+    Public Sub AddControlTriState(ByVal oControl As IEvnevioCtls, ByVal oExpresion As EvnevioDatos.cAliasSQL, ByVal nMascaraBits As Integer, Optional ByVal oDAV As ValidationHandler = Nothing, Optional ByVal cDescripcionPresets As String = "", Optional lAddToSelectFields As Boolean = True, Optional cCabecera As String = "", Optional cDescripcion As String = "")
         AddControl(oControl, oExpresion, oDAV, eBindingRpt.BindingMascaraBits, cDescripcionPresets, nMascaraBits, , , lAddToSelectFields, cCabecera:=cCabecera, cDescripcion:=cDescripcion)
     End Sub
 
@@ -571,7 +571,6 @@ Partial Public Class cReportFormBase
 
 #Region "propiedades ==========================================================================================================="
 
-    Public Property Modo As eModoImprimir
 #End Region
 
 End Class

@@ -7,7 +7,6 @@ Partial Public Class cReportFormBase
   Implements IDisposable
 #Region "Variables"
 
-  Friend dicOpcionesInfoOcultar As Dictionary(Of Integer, List(Of [Enum]))
 #End Region
 
   Public Sub AddOtrosDatos(ByVal cNombreTabla As String, ByVal tvOtrosDatos As EvnevioDatos.IDatosList)
@@ -286,8 +285,9 @@ Partial Public Class cReportFormBase
     oListaGetModelo.Clear()
     lstModelosOcultos.Clear()
     Dim nProceso As Integer = If(oClaseReport.CargarFormularioInformes, rptControl.getTipoProceso.Codigo, nTipoProcesoRpt)
-    ' Only configurations of the current process are offered as models.
-    For Each rowInformesCfg As InformesCfg_G_Row In tvInformesCFG.SelectRows(Function(rCfg) rCfg.Proceso.EN(nProceso))
+    ' Only the models (Tipo Modelo) of the current process are offered; its orders, presets and
+    ' defaults share the table.
+    For Each rowInformesCfg As InformesCfg_G_Row In tvInformesCFG.SelectRows(Function(rCfg) rCfg.Proceso.EN(nProceso) AndAlso rCfg.Tipo = eInformesCFG_Tipo.Modelo)
       oListaGetModelo.AddCodigoValorLista(rowInformesCfg.evnevioID, rowInformesCfg.Nombre,, True, rowInformesCfg.Personalizado = 0)
     Next
 
@@ -370,7 +370,7 @@ Partial Public Class cReportFormBase
     rptControl.getModelo.SetValueForList(nID_ModeloForzado)
   End Sub
 
-  Private Sub ModeloChanged(ByVal nNew As Integer, ByVal nOld As Integer)
+  Private Sub ModeloChanged(ByVal nNew As Integer, Optional ByVal nOld As Integer = 0)
     ' Stops the combo handler and the direct calls from refreshing and raising the event twice for
     ' the same model.
     If nID_ModeloGet = nNew Then Exit Sub
@@ -421,6 +421,120 @@ Partial Public Class cReportFormBase
         End If
       End If
     End With
+  End Sub
+
+  ''' <summary>
+  ''' Set by a report screen (usually in its ShowForm handler) whose process imposes its own
+  ''' order; TipoProcesoChanged clears it on every process change. While it is set, or while the
+  ''' model has the "Orden forzado" mark, the order combo is disabled and presets do not store it.
+  ''' </summary>
+  Public Property OrdenForzado As Boolean
+    Get
+      Return lOrdenForzadoPorProceso
+    End Get
+    Set(value As Boolean)
+      lOrdenForzadoPorProceso = value
+      AplicarOrdenForzado()
+    End Set
+  End Property
+
+  Friend Sub AplicarOrdenForzado()
+    If oClaseReport Is Nothing OrElse Not oClaseReport.CargarFormularioInformes OrElse rptControl Is Nothing Then Exit Sub
+    rutGeneral.EstadoEnabled(Not (lOrdenForzadoPorProceso OrElse xFieldsInformesCfg.lOrdenForzado), rptControl.getOrden)
+  End Sub
+
+  ''' <summary>
+  ''' Fills the order combo with the orders (Tipo Orden) of the current process and selects nID,
+  ''' or, when nID is 0 or not in the list, the default one (GetDefaultItemCombo).
+  ''' </summary>
+  Public Sub CFG_Orden(Optional ByVal nID As Integer = 0)
+    oListaGetOrden.Clear()
+    Dim nProceso As Integer = If(oClaseReport.CargarFormularioInformes, rptControl.getTipoProceso.Codigo, nTipoProcesoRpt)
+    For Each rowInformesCfg As InformesCfg_G_Row In tvInformesCFG.SelectRows(Function(rCfg) rCfg.Proceso = nProceso AndAlso rCfg.Tipo = eInformesCFG_Tipo.Orden)
+      oListaGetOrden.AddCodigoValorLista(rowInformesCfg.evnevioID, rowInformesCfg.Nombre,, True, rowInformesCfg.Personalizado = 0)
+    Next
+    If oClaseReport.CargarFormularioInformes Then rptControl.getOrden.DatosLista = oListaGetOrden.ToDataSource
+
+    Dim nID_Buscar As Integer = nID
+    If oListaGetOrden.SelectIndexRow(Function(rLista) rLista.CodigoLista = nID_Buscar) = -1 Then nID = 0
+    If nID = 0 AndAlso oListaGetOrden.Count > 0 Then nID = GetDefaultItemCombo(oListaGetOrden, eInformesCFG_Tipo.Orden)
+
+    If oClaseReport.CargarFormularioInformes Then
+      If nID = 0 Then
+        rptControl.getOrden.SetCodeAndValue(0, "(Ninguna ordenación)")
+      Else
+        rptControl.getOrden.SetValueForList(nID, False)
+      End If
+    End If
+    OrdenChanged(nID)
+  End Sub
+
+  Private Sub OrdenChanged(ByVal sender As Object, ByVal e As VCget.CodigoChangedEventArgs)
+    OrdenChanged(rptControl.getOrden.Codigo, e.OldValue)
+  End Sub
+
+  ''' <summary>
+  ''' The chosen order's Opciones ("Fecha DESC YEAR|Cliente ASC") becomes the process order that
+  ''' the query and SortDatos use; no order (0) leaves it empty.
+  ''' </summary>
+  Private Sub OrdenChanged(ByVal nNew As Integer, Optional ByVal nOld As Integer = 0)
+    Dim row As InformesCfg_G_Row = If(nNew > 0, tvInformesCFG.SelectRow(Function(rCfg) rCfg.evnevioID = nNew), Nothing)
+    cOrdenProceso = If(row Is Nothing, "", row.Opciones)
+  End Sub
+
+  ''' <summary>
+  ''' Fills the preset combo with "(Ninguna configuración)" and the presets of the current process
+  ''' (those of other delegations left out when the user may not configure them), selects nID
+  ''' when it is listed and applies it to the controls.
+  ''' </summary>
+  Public Sub CFG_PreSets(Optional ByVal nID As Integer = 0)
+    Dim nProceso As Integer = Proceso
+    Dim oListaPreSets As New CodigoValorList
+    oListaPreSets.AddCodigoValorLista(0, "(Ninguna configuración)", "", True, False)
+
+    Dim dicDelegacion As Dictionary(Of Integer, String) = Nothing
+    If Not xVarsRpt.lPuedeConfigurarDelegaciones AndAlso xVarsRpt.nID_DelegacionActual > 0 Then
+      dicDelegacion = GetDicInformesCfgXDelegacion(tvInformesCFG.Fn.DistinctValues(Function(rv) rv.evnevioID).ToList)
+    End If
+    For Each rCfg As InformesCfg_G_Row In tvInformesCFG.SelectRows(Function(rv) rv.Proceso = nProceso AndAlso rv.Tipo = eInformesCFG_Tipo.Preset)
+      If dicDelegacion IsNot Nothing AndAlso dicDelegacion.ContainsKey(rCfg.evnevioID) AndAlso
+         Not ("," & dicDelegacion(rCfg.evnevioID) & "," Like "*," & xVarsRpt.nID_DelegacionActual & ",*") Then Continue For
+      oListaPreSets.AddCodigoValorLista(rCfg.evnevioID, rCfg.Nombre, "", True, False)
+    Next
+
+    If oListaPreSets.SelectIndexRow(Function(rLista) rLista.CodigoLista = nID) = -1 Then nID = 0
+    If oClaseReport.CargarFormularioInformes Then
+      rptControl.getPreSets.DatosLista = oListaPreSets.ToDataSource
+      rptControl.getPreSets.SetValueForList(nID, False)
+    End If
+    If nID > 0 Then ActualizaControlesWithPreSet(nID)
+  End Sub
+
+  ''' <summary>
+  ''' The item a combo shows when nothing else is asked for: the one the user marked as default,
+  ''' else the last used one (Defecto bits of InformesCfg rows of type nTipo), else the first.
+  ''' </summary>
+  Friend Function GetDefaultItemCombo(ByVal oLista As CodigoValorList, ByVal nTipo As eInformesCFG_Tipo) As Integer
+    Dim nID_UltimoUsado As Integer
+    For Each rLista As CodigoValorRow In oLista
+      Dim nID As Integer = rLista.CodigoLista
+      Dim rCfg As InformesCfg_G_Row = tvInformesCFG.SelectRow(Function(rv) rv.evnevioID = nID AndAlso rv.Tipo = nTipo)
+      If rCfg Is Nothing Then Continue For
+      If (rCfg.Defecto And eInformesCfg_Defecto.MarcadoPorUsuario) <> 0 Then Return nID
+      If nID_UltimoUsado = 0 AndAlso (rCfg.Defecto And eInformesCfg_Defecto.UltimoUsado) <> 0 Then nID_UltimoUsado = nID
+    Next
+    If nID_UltimoUsado > 0 Then Return nID_UltimoUsado
+    Return If(oLista.Count > 0, oLista(0).CodigoLista, 0)
+  End Function
+
+  ''' <summary>
+  ''' The defaults buttons: per-process (and per-workstation) preset and focus control. The
+  ''' defaults are read again when the dialog closes.
+  ''' </summary>
+  Private Sub FichaDefaults(ByVal sender As Object, ByVal e As RoutedEventArgs)
+    Dim oDlgDefaults As New cDlgDefaults
+    oDlgDefaults.WhenClosed = Sub() LeeInformesCFG()
+    oDlgDefaults.Run(oFrmPadre, Me, Proceso)
   End Sub
 
 End Class

@@ -222,12 +222,14 @@ Partial Public Class cReportFormBase
 			Else
 				If oXtraReport Is Nothing Then
 					oXtraReport = New cXtraReport
-					oXtraReportAux.PrintingSystem.ReplaceService(Of DevExpress.XtraPrinting.Native.BackgroundPageBuildEngineStrategy)(New DevExpress.Xpf.Printing.Native.DispatcherPageBuildStrategy)
 					oXtraReportAux = New cXtraReport
+					oXtraReportAux.PrintingSystem.ReplaceService(Of DevExpress.XtraPrinting.Native.BackgroundPageBuildEngineStrategy)(New DevExpress.Xpf.Printing.Native.DispatcherPageBuildStrategy)
 					LoadNewModelo = True
 				End If
 				oXtraReport.LoadLayout(Descomprimir(oFileStream))
 			End If
+			nID_DesignCargado = nID_Design
+			CloneModelo()
 		Else
 			WaitLoadingModelo()
 			If EsScheduler Then
@@ -270,7 +272,84 @@ Partial Public Class cReportFormBase
 					oXtraReport.Bands.Add(New PageFooterBand)
 				End If
 			End If
+			nID_DesignCargado = nID_Design
+			CloneModelo()
 		End If
+	End Sub
+
+	''' <summary>
+	''' The InformesCfg row whose Design the last LoadModelo loaded (0 for a file or an empty
+	''' design); the model editor saves the design back to it.
+	''' </summary>
+	Friend nID_DesignCargado As Integer
+
+	''' <summary>
+	''' Builds the report from a stored design (compressed bytes) and puts the header and footer
+	''' designs, when given, in its page header and page footer bands; the new report replaces
+	''' the current one and ReportAux is cloned from it. A load cancelled by WaitLoadingModelo(True)
+	''' leaves the current report as it was.
+	''' </summary>
+	Private Sub LoadingModelo(ByVal Contenido As Object, ByVal Cabecera As Object, ByVal Pie As Object, ByVal nID_Design As Integer)
+		Dim oNuevo As XtraReport = If(EsScheduler, DirectCast(New cXtraSchedulerReport, XtraReport), New cXtraReport)
+		oNuevo.LoadLayout(Descomprimir(New IO.MemoryStream(CType(Contenido, Byte()))))
+		PonerBandaDeDiseño(oNuevo, Cabecera, BandKind.PageHeader)
+		PonerBandaDeDiseño(oNuevo, Pie, BandKind.PageFooter)
+		If lCancelLoadingModelo Then
+			oNuevo.Dispose()
+			Exit Sub
+		End If
+
+		If EsScheduler Then
+			If oXtraSchedulerReport IsNot Nothing Then oXtraSchedulerReport.Dispose()
+			oXtraSchedulerReport = DirectCast(oNuevo, cXtraSchedulerReport)
+		Else
+			If oXtraReport IsNot Nothing Then oXtraReport.Dispose()
+			oXtraReport = DirectCast(oNuevo, cXtraReport)
+			LoadNewModelo = True
+		End If
+		nID_DesignCargado = nID_Design
+		CloneModelo(True)
+	End Sub
+
+	''' <summary>
+	''' A header or footer design (a report holding that band) lends its band to oReport, in place
+	''' of the band of that kind oReport had. No design (Nothing or DBNull) changes nothing.
+	''' </summary>
+	Private Sub PonerBandaDeDiseño(oReport As XtraReport, Diseño As Object, nTipoBanda As BandKind)
+		If Not TypeOf Diseño Is Byte() Then Exit Sub
+		Using oDiseño As New XtraReport
+			oDiseño.LoadLayout(Descomprimir(New IO.MemoryStream(DirectCast(Diseño, Byte()))))
+			Dim oBanda As Band = oDiseño.Bands(nTipoBanda)
+			If oBanda Is Nothing Then Exit Sub
+			oDiseño.Bands.Remove(oBanda)
+			If oReport.Bands(nTipoBanda) IsNot Nothing Then oReport.Bands.Remove(oReport.Bands(nTipoBanda))
+			oReport.Bands.Add(oBanda)
+		End Using
+	End Sub
+
+	''' <summary>
+	''' ReportAux, the copy that is bound to the data and printed or previewed, is made again from
+	''' the loaded report's layout; the copy used before is thrown away. Nothing is cloned while
+	''' NoClonarModelo has the report itself printed, unless lForzar (a new model was loaded).
+	''' </summary>
+	Public Sub CloneModelo(Optional lForzar As Boolean = False)
+		If NoClonarModelo AndAlso Not lForzar Then Exit Sub
+		If Not lForzar Then WaitLoadingModelo(False)
+		If Report Is Nothing Then Exit Sub
+		Using oLayout As New IO.MemoryStream
+			Report.SaveLayout(oLayout)
+			oLayout.Position = 0
+			If EsScheduler Then
+				If oXtraSchedulerReportAux IsNot Nothing Then oXtraSchedulerReportAux.Dispose()
+				oXtraSchedulerReportAux = New cXtraSchedulerReport
+				oXtraSchedulerReportAux.LoadLayout(oLayout)
+			Else
+				If oXtraReportAux IsNot Nothing Then oXtraReportAux.Dispose()
+				oXtraReportAux = New cXtraReport
+				oXtraReportAux.PrintingSystem.ReplaceService(Of DevExpress.XtraPrinting.Native.BackgroundPageBuildEngineStrategy)(New DevExpress.Xpf.Printing.Native.DispatcherPageBuildStrategy)
+				oXtraReportAux.LoadLayout(oLayout)
+			End If
+		End Using
 	End Sub
 
 	Private Sub LoadingModeloThread(ByVal xReportContent As Object)

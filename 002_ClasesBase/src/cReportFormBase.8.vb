@@ -12,9 +12,6 @@ Partial Public Class cReportFormBase
 
     Implements IDisposable
 
-    <EvnevioCtls.NoDispose>
-    Public oClaseReport As cReportBase
-
     Private Function Buscar(ByRef xVarsBuscar As sBuscarReport) As Boolean
         Dim s = New GridSelectionDialog
         Dim nWidth As Integer

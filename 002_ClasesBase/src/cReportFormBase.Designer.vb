@@ -195,22 +195,6 @@ Partial Public Class cReportFormBase
         Pie = 2
     End Enum
 
-    Public Enum eChkFechaObligatoria
-        Ninguna = 0
-        Inicio = 1
-        Fin = 2
-        Alguna = 3
-        Ambas = 4
-    End Enum
-
-    Public Enum eChkFechaPeriodo
-        NoComprobar = 0
-        MesEntero = 1
-        AñoEntero = 2
-        Maximo31Dias = 3
-        Maximo1Año = 4
-    End Enum
-
     Public Enum eEstadoRetSubQuery
         AplicarFiltro = 1
         BorrarFiltro = 2
@@ -253,6 +237,68 @@ Partial Public Class cReportFormBase
         <NoDispose> Dim oADO_ConsultaDatos As cADO
 
     End Structure
+
+    ''' <summary>
+    ''' The filter operators a preset can store, named as the preset screen lists them; each is the
+    ''' VCflt operator it stands for. NoUsar is a filter left neutral (it filters nothing).
+    ''' </summary>
+    Public NotInheritable Class cTiposFiltros
+        Public Const Ninguno As VCflt.eTipoFiltro = VCflt.eTipoFiltro.None
+        Public Const NoUsar As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Neutro
+        Public Const Igual As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Igual
+        Public Const Distinto As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Distinto
+        Public Const Empieza As VCflt.eTipoFiltro = VCflt.eTipoFiltro.EmpiezaPor
+        Public Const NoEmpieza As VCflt.eTipoFiltro = VCflt.eTipoFiltro.NoEmpiezaPor
+        Public Const Acaba As VCflt.eTipoFiltro = VCflt.eTipoFiltro.AcabaEn
+        Public Const NoAcaba As VCflt.eTipoFiltro = VCflt.eTipoFiltro.NoAcabaEn
+        Public Const Contiene As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Contiene
+        Public Const NoContiene As VCflt.eTipoFiltro = VCflt.eTipoFiltro.NoContiene
+        Public Const Palabras As VCflt.eTipoFiltro = VCflt.eTipoFiltro.PorPalabras
+        Public Const ValorLista As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Lista
+        Public Const Range As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Rango
+        Public Const MayorIgualQue As VCflt.eTipoFiltro = VCflt.eTipoFiltro.MayorIgual
+        Public Const MayorQue As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Mayor
+        Public Const MenorIgualQue As VCflt.eTipoFiltro = VCflt.eTipoFiltro.MenorIgual
+        Public Const MenorQue As VCflt.eTipoFiltro = VCflt.eTipoFiltro.Menor
+    End Class
+
+    ''' <summary>
+    ''' Report layouts (InformesCfg.Design, .repx files) are stored GZip-compressed. Reads oDatos
+    ''' from its start; the result's buffer is exactly the compressed bytes, so GetBuffer can be
+    ''' saved as it is.
+    ''' </summary>
+    Public Shared Function Comprimir(oDatos As IO.Stream) As IO.MemoryStream
+        If oDatos.CanSeek Then oDatos.Position = 0
+        Dim aComprimido As Byte()
+        Using oMS As New IO.MemoryStream
+            Using oGZip As New GZipStream(oMS, CompressionLevel.Optimal, True)
+                oDatos.CopyTo(oGZip)
+            End Using
+            aComprimido = oMS.ToArray
+        End Using
+        Return New IO.MemoryStream(aComprimido, 0, aComprimido.Length, False, True)
+    End Function
+
+    ''' <summary>
+    ''' The layout held in oDatos (from its start), uncompressed and positioned at 0. A layout that
+    ''' was stored without compression (no GZip header) comes back as it is.
+    ''' </summary>
+    Public Shared Function Descomprimir(oDatos As IO.Stream) As IO.MemoryStream
+        If oDatos.CanSeek Then oDatos.Position = 0
+        Dim oLeido As New IO.MemoryStream
+        oDatos.CopyTo(oLeido)
+        Dim aLeido As Byte() = oLeido.ToArray
+        If aLeido.Length < 2 OrElse aLeido(0) <> &H1F OrElse aLeido(1) <> &H8B Then
+            oLeido.Position = 0
+            Return oLeido
+        End If
+        Dim oResultado As New IO.MemoryStream
+        Using oGZip As New GZipStream(New IO.MemoryStream(aLeido), CompressionMode.Decompress)
+            oGZip.CopyTo(oResultado)
+        End Using
+        oResultado.Position = 0
+        Return oResultado
+    End Function
 
     Public Structure sBuscarReport
         Public lModoLista As Boolean
