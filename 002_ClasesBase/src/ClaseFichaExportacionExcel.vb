@@ -30,7 +30,7 @@ Implements IClaseFicha
 	Private Function CanExecute() As Boolean Implements IClaseFicha.CanExecute
 		Return True
 	End Function
-	Public Sub Run() Implements IClaseFicha.Run
+	Public Sub Run(Optional FrmPadre As VWindowBase = Nothing) Implements IClaseFicha.Run
 		If Not CanExecute() Then
 			WhenClosed_Invoke()
 			Exit Sub
@@ -70,7 +70,7 @@ Implements IClaseFicha
 
 		' The list must be chosen before Init, because InitVars builds the field list and the
 		' record filter from cNombrePropiedadLista.
-		Init(Me, oFrmFicha, xVars.oRptForm.oFrmPadre, False, NameOf(oFrmFicha.getNombre), 4, False, "Abriendo la ficha...", 0)
+		Init(Me, oFrmFicha, If(FrmPadre, xVars.oRptForm.oFrmPadre), False, NameOf(oFrmFicha.getNombre), 4, False, "Abriendo la ficha...", 0)
 	End Sub
 
 	Private Sub IClaseFicha_InitVars() Implements IClaseFicha.InitVars

@@ -14,7 +14,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         Return True
     End Function
 
-    Public Overloads Sub Run() Implements IClaseFicha.Run
+    Public Overloads Sub Run(Optional FrmPadre As VWindowBase = Nothing) Implements IClaseFicha.Run
         If Not CanExecute() Then
             WhenClosed_Invoke()
             Return
@@ -24,7 +24,7 @@ Partial Public Class cFichaCamposBusquedaOrden
 
         Me.oFrmFicha = New CamposBusquedaOrdenForm()
         ' xVars.oRptForm must be assigned before Run, because its parent form is read here.
-        Me.Init(Me, Me.oFrmFicha, Me.xVars.oRptForm.oFrmPadre, False, "getNombre", 2, False, "Abriendo la ficha...", 0)
+        Me.Init(Me, Me.oFrmFicha, If(FrmPadre, Me.xVars.oRptForm.oFrmPadre), False, "getNombre", 2, False, "Abriendo la ficha...", 0)
 
     End Sub
     ''' <summary>

@@ -42,7 +42,7 @@ Public Class cFichaPresets
   Private Function CanExecute() As Boolean Implements IClaseFicha.CanExecute
     Return True
   End Function
-  Public Sub Run()
+  Public Sub Run(Optional FrmPadre As VWindowBase = Nothing) Implements IClaseFicha.Run
     ' WhenClosed_Invoke still runs the close handling when the form is not opened.
     If Not CanExecute() Then
       WhenClosed_Invoke()
@@ -50,7 +50,7 @@ Public Class cFichaPresets
     End If
     lFichaDllClasesBase = True
     oFrmFicha = New PresetsForm
-    Init(Me, oFrmFicha, xVars.oRptForm.oFrmPadre, False, "getNombre", 3, False, "Abriendo la ficha...")
+    Init(Me, oFrmFicha, If(FrmPadre, xVars.oRptForm.oFrmPadre), False, "getNombre", 3, False, "Abriendo la ficha...")
   End Sub
   Private Sub cFichaPresets_EvenRunWhenClosed() Handles Me.EventRunWhenClosed
     xVars.oRptForm.LeeInformesCFG()
