@@ -36,13 +36,13 @@ Partial Public Class cFichaCamposBusquedaOrden
     ''' </summary>
     Public Class PuestosDispositivosRow : Inherits cRowBase
         Protected _ID_Dispositivo As Integer
-        Protected _verialID As Integer
+        Protected _evnevioID As Integer
         Protected _chkDato As Boolean
         Protected _NombreDispositivo As String
         Protected _Nombre As String
 
         Protected l_ID_Dispositivo As Boolean
-        Protected l_verialID As Boolean
+        Protected l_evnevioID As Boolean
         Protected l_chkDato As Boolean
         Protected l_NombreDispositivo As Boolean
         Protected l_Nombre As Boolean
@@ -59,15 +59,15 @@ Partial Public Class cFichaCamposBusquedaOrden
                 End If
             End Set
         End Property
-        Property verialID() As Integer
+        Property evnevioID() As Integer
             Get
-                If Not Me.l_verialID Then Throw Me.NoInicializado("verialID") Else Return Me._verialID
+                If Not Me.l_evnevioID Then Throw Me.NoInicializado("evnevioID") Else Return Me._evnevioID
             End Get
             Set(ByVal Value As Integer)
-                Me.l_verialID = True
-                If Me._verialID <> Value Then
-                    Me._verialID = Value
-                    Me.OnPropertyChanged("verialID")
+                Me.l_evnevioID = True
+                If Me._evnevioID <> Value Then
+                    Me._evnevioID = Value
+                    Me.OnPropertyChanged("evnevioID")
                 End If
             End Set
         End Property

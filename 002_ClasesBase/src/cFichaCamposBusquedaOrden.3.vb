@@ -394,7 +394,7 @@ Partial Public Class cFichaCamposBusquedaOrden
     ''' </summary>
     Private Sub BindingControls() Implements IClaseFicha.BindingControls
         With Me.sqlInformesCFG
-            FichaDB.AddBinding(Me.oFrmFicha.sayVerialID, .verialID, "N(7)", 0, Nothing, Nothing, Nothing, cFichaDBBase.eBindingFicha.BindingNoSave, SqlDbType.BigInt, True)
+            FichaDB.AddBinding(Me.oFrmFicha.sayEvnevioID, .evnevioID, "N(7)", 0, Nothing, Nothing, Nothing, cFichaDBBase.eBindingFicha.BindingNoSave, SqlDbType.BigInt, True)
             FichaDB.AddBinding(Me.oFrmFicha.sayNombre, .Nombre, "C200", 0, Nothing, Nothing, Nothing, cFichaDBBase.eBindingFicha.BindingNoSave, SqlDbType.BigInt, True)
             FichaDB.AddBinding(Me.oFrmFicha.getFechaAlta, .FechaAlta, "D(DDMMAAAA HHMMSS)", 0, Nothing, Nothing, Nothing, cFichaDBBase.eBindingFicha.BindingNoSave, SqlDbType.BigInt, True)
             FichaDB.AddBinding(Me.oFrmFicha.getFechaModificacion, .FechaModificacion, "D(DDMMAAAA HHMMSS)", 0, Nothing, Nothing, Nothing, cFichaDBBase.eBindingFicha.BindingNoSave, SqlDbType.BigInt, True)
@@ -614,9 +614,9 @@ Partial Public Class cFichaCamposBusquedaOrden
                 ' The general device is stored with ID_Puesto 0. On load, FillDatosGridPuestos
                 ' puts any link that matches no listed workstation into getDispositivo.
                 If Me.oFrmFicha.getDispositivo.Codigo > 0 Then
-                    ' @ID_Verial is the same parameter AddQuerysFichaDB uses to read the links
+                    ' @ID_Evnevio is the same parameter AddQuerysFichaDB uses to read the links
                     ' back.
-                    cOrigen &= "INSERT INTO " & EvnevioAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Verial, 0, " & Me.oFrmFicha.getDispositivo.Codigo & ") ; "
+                    cOrigen &= "INSERT INTO " & EvnevioAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Evnevio, 0, " & Me.oFrmFicha.getDispositivo.Codigo & ") ; "
                 End If
                 '
                 For Each rv As PuestosDispositivosRow In Me.tvPuestos
@@ -624,8 +624,8 @@ Partial Public Class cFichaCamposBusquedaOrden
                     ' 0 is dropped.
                     If Not rv.chkDato Then Continue For
                     If rv.ID_Dispositivo > 0 Then
-                        cOrigen &= "INSERT INTO " & EvnevioAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Verial, " &
-                                                                          rv.verialID & ", " & rv.ID_Dispositivo & ") ; "
+                        cOrigen &= "INSERT INTO " & EvnevioAppBase.xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) VALUES (2, @ID_Evnevio, " &
+                                                                          rv.evnevioID & ", " & rv.ID_Dispositivo & ") ; "
 
                     End If
                 Next
@@ -683,7 +683,7 @@ Partial Public Class cFichaCamposBusquedaOrden
             Me.tvPuestos = New PuestosDispositivosList
             ' Lists every workstation with the device columns zeroed; FillDatosGridPuestos
             ' fills them in from InformesCFGX.
-            Me.tvPuestos.Init("Select verialID, Nombre, 0 AS ID_Dispositivo, 0 AS chkDato, '' AS NombreDispositivo FROM " & EvnevioAppBase.xTablas.Puestos)
+            Me.tvPuestos.Init("Select evnevioID, Nombre, 0 AS ID_Dispositivo, 0 AS chkDato, '' AS NombreDispositivo FROM " & EvnevioAppBase.xTablas.Puestos)
             ' Change tracking feeds HaCambiado, which decides in GuardarFichaBegin whether the
             ' links are rewritten.
             Me.tvPuestos.ControlarCambios = True
@@ -786,7 +786,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         tvOps.InitDataTable(FichaDB.dsFichas.Tables("InformesCFGX"), False)
         With tvOps
             For Each rvOps In tvOps
-                Dim rv As PuestosDispositivosRow = Me.tvPuestos.SelectRow(Function(a) a.verialID = rvOps.ID_Puesto)
+                Dim rv As PuestosDispositivosRow = Me.tvPuestos.SelectRow(Function(a) a.evnevioID = rvOps.ID_Puesto)
                 If rv Is Nothing Then
                     '
                     ' Podrian haberse borrado puestos  
@@ -817,8 +817,8 @@ Partial Public Class cFichaCamposBusquedaOrden
             ' comes back null.
             Dim cSQL As String = "SELECT I.ID_Puesto, I.ID_Dispositivo, D.Nombre as NombreDispositivo" &
                             " FROM " & EvnevioAppBase.xTablas.InformesCFGX & " I" &
-                            " LEFT JOIN " & EvnevioAppBase.xTablas.Dispositivos & " D ON D.VerialID = I.ID_Dispositivo" &
-                            " WHERE I.Tipo = 2 AND I.ID_Origen = @ID_Verial"
+                            " LEFT JOIN " & EvnevioAppBase.xTablas.Dispositivos & " D ON D.evnevioID = I.ID_Dispositivo" &
+                            " WHERE I.Tipo = 2 AND I.ID_Origen = @ID_Evnevio"
             FichaDB.AddQuery("InformesCFGX", cSQL)
 
         End If
@@ -848,7 +848,7 @@ Partial Public Class cFichaCamposBusquedaOrden
     ''' name still shown.
     ''' </summary>
     Protected Overrides Sub oFichaDB_BorrarFicha(ByRef lBorrarRegistroDefinitivamente As Boolean)
-        Dim cSQL As String = "DELETE FROM " & EvnevioAppBase.xTablas.InformesCFG & " WHERE VerialID=" & Me.FichaDB.ID
+        Dim cSQL As String = "DELETE FROM " & EvnevioAppBase.xTablas.InformesCFG & " WHERE evnevioID=" & Me.FichaDB.ID
         cSQL &= " ; DELETE FROM " & EvnevioAppBase.xTablas.InformesCFGX & " WHERE ID_Origen=" & Me.FichaDB.ID
         DatabaseAccess.ExecuteCommand(cSQL)
         lBorrarRegistroDefinitivamente = True
@@ -908,7 +908,7 @@ Partial Public Class cFichaCamposBusquedaOrden
 
                 If CBool(dlg.ShowDialog) Then
                     Dim cOPS As String = File.ReadAllText(dlg.FileName)
-                    Dim cSql = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Opciones=" & cOPS.Comillas & " WHERE VerialID=" & Me.FichaDB.ID
+                    Dim cSql = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Opciones=" & cOPS.Comillas & " WHERE evnevioID=" & Me.FichaDB.ID
                     DatabaseAccess.ExecuteCommand(cSql)
                     FichaDB.FichaRefresh()
                 End If
@@ -953,7 +953,7 @@ Partial Public Class cFichaCamposBusquedaOrden
                                         "ISNULL(Defecto,0) - " & nMascaraBit & " END) " &
                                 "END)" &
                                 " WHERE TipoInforme=" & Me.xVars.oRptForm.nTipoInforme & " AND Proceso=" & Me.xVars.oRptForm.nTipoProcesoRpt & " AND Tipo =" & If(xVars.nTipoFrm = eTipoFrm.Busqueda, 2, 3) & " ; " &
-                                "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & nMascaraBit & " WHERE verialID=" & Me.FichaDB.ID & " ; "
+                                "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & nMascaraBit & " WHERE evnevioID=" & Me.FichaDB.ID & " ; "
                     Else
                         ' Removing subtracts 2 without testing the bit, and stores NULL for
                         ' zero or less. This relies on the remove button being enabled only
@@ -962,7 +962,7 @@ Partial Public Class cFichaCamposBusquedaOrden
                             "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = " &
                                 "(CASE WHEN ISNULL(Defecto,0) - " & nMascaraBit & "<=0 THEN NULL ELSE " &
                                     "ISNULL(Defecto,0) - " & nMascaraBit & " END)" &
-                                " WHERE verialID=" & Me.FichaDB.ID & " ; "
+                                " WHERE evnevioID=" & Me.FichaDB.ID & " ; "
                     End If
                     DatabaseAccess.ExecuteCommand(cSQL)
                     DatabaseAccess.xLock(,, EvnevioAppBase.xTablas.InformesCFG, , cCampoLock)
@@ -1090,7 +1090,7 @@ Partial Public Class cFichaCamposBusquedaOrden
 
     ''' <summary>
     ''' Lists the records of the same report, process and config type. A negative selection
-    ''' means nothing was chosen; Item1 is the verialID to load.
+    ''' means nothing was chosen; Item1 is the evnevioID to load.
     ''' </summary>
     Protected Overrides Sub oFichaDB_BuscarFicha()
         Dim oHelp As New GridSelectionDialog()
@@ -1099,7 +1099,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         Dim nConjuntoSeleccionado As Integer
         Dim tvConjunto As New DatosList(Of cAnonima(Of Integer, String))
 
-        Dim cSQL As String = "SELECT InformesCfg.verialID AS Item1, InformesCfg.Nombre AS Item2" &
+        Dim cSQL As String = "SELECT InformesCfg.evnevioID AS Item1, InformesCfg.Nombre AS Item2" &
                              " FROM " & EvnevioAppBase.cBaseDatosInformes & ".dbo.InformesCfg InformesCfg" &
                              " WHERE TipoInforme=" & Me.xVars.oRptForm.nTipoInforme &
                              " AND Proceso=" & Me.xVars.oRptForm.nTipoProcesoRpt &

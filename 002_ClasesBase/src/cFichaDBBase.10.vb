@@ -10,7 +10,6 @@ Imports System.Windows
 Partial Public Class cFichaDBBase
     Implements IDisposable, EvnevioCtls.INotifyVWindowClosed
 
-    Public Property Filter As String
 
 
     Public Function GetDateValorQuery(cTabla As String, Optional dValorDefecto As Date = #1/1/1753#, Optional cCampo As String = "") As Date
@@ -50,9 +49,9 @@ Partial Public Class cFichaDBBase
     End Property
     Public ReadOnly Property ID As Integer
         Get
-            ' Reads VerialID from drFichaBase, while IsValidRecord only checks that the main table
+            ' Reads evnevioID from drFichaBase, while IsValidRecord only checks that the main table
             ' has rows. Returns 0 when there is no record.
-            If IsValidRecord Then Return drFichaBase("VerialID")
+            If IsValidRecord Then Return drFichaBase("evnevioID")
             Return 0
         End Get
     End Property
@@ -156,8 +155,8 @@ Partial Public Class cFichaDBBase
             ' UPDATE also sets it, and dicCampos is never empty.
             If lID_Delegacion Then dicCampos.Add("ID_delegacion", GetID_Delegacion())
 
-            ' The link column always comes first and takes the @ID_Verial parameter, for example
-            ' INSERT INTO T (ID_X, A, B) VALUES (@ID_Verial, a, b). The caller must supply that
+            ' The link column always comes first and takes the @ID_Evnevio parameter, for example
+            ' INSERT INTO T (ID_X, A, B) VALUES (@ID_Evnevio, a, b). The caller must supply that
             ' parameter.
             cSqlInsert = "INSERT INTO " & cTabla & " (" & cIDRemoto
 
@@ -166,7 +165,7 @@ Partial Public Class cFichaDBBase
                 cValuesFuente &= ", " & RutObject.ToSQL(KeyPair.Value)
             Next
 
-            cSqlInsert &= cCamposFuente & ") VALUES (@ID_Verial" & cValuesFuente & ")"
+            cSqlInsert &= cCamposFuente & ") VALUES (@ID_Evnevio" & cValuesFuente & ")"
         End If
 
         If lIsNuevoRegistroX Then
@@ -182,14 +181,14 @@ Partial Public Class cFichaDBBase
             Next
             ' Removes the trailing ", " left by the loop before the WHERE on the link column is
             ' added.
-            cSqlUpdate = RutTexto.LeftChar(cSqlUpdate, ", ", True) & " WHERE " & cIDRemoto & " = @ID_Verial"
+            cSqlUpdate = RutTexto.LeftChar(cSqlUpdate, ", ", True) & " WHERE " & cIDRemoto & " = @ID_Evnevio"
         End If
 
         If lTablaPermiteNuevoRegistro1 Then
             If lID_Delegacion Then
                 ' The batch updates the row for this article and delegation if it exists and
                 ' inserts it otherwise, so the same text serves both new and edited records.
-                SaveRegistroX = "IF EXISTS (SELECT VerialID FROM " & cTabla & " WHERE " & cIDRemoto & "=@ID_Verial AND ID_Delegacion=" & CStr(GetID_Delegacion()) & ")" & vbNewLine &
+                SaveRegistroX = "IF EXISTS (SELECT evnevioID FROM " & cTabla & " WHERE " & cIDRemoto & "=@ID_Evnevio AND ID_Delegacion=" & CStr(GetID_Delegacion()) & ")" & vbNewLine &
                                 cSqlUpdate & vbNewLine & " ELSE" & vbNewLine & cSqlInsert
 
 
@@ -476,9 +475,9 @@ Partial Public Class cFichaDBBase
     End Sub
 
     Private Function IsMainIdField(oCampoOrden As CamposOrdenRow) As Boolean
-        ' Compares the column's SQL text with "<main table>.verialID", ignoring case only; any
+        ' Compares the column's SQL text with "<main table>.evnevioID", ignoring case only; any
         ' other spacing or quoting is not recognised. CType throws if Sentencia is not a cSQLBase.
-        Return CType(oCampoOrden.Campo.Sentencia, cSQLBase).GetSQL().ToUpper() = (cMainTable & ".verialID").ToUpper()
+        Return CType(oCampoOrden.Campo.Sentencia, cSQLBase).GetSQL().ToUpper() = (cMainTable & ".evnevioID").ToUpper()
     End Function
 
     Public Class CamposOrdenList
@@ -565,7 +564,7 @@ Partial Public Class cFichaDBBase
 
     End Class
     ''' <summary>
-    ''' Converts a PascalCase column name to lower snake case. VerialID becomes id, and an
+    ''' Converts a PascalCase column name to lower snake case. evnevioID becomes id, and an
     ''' underscore goes before each capital that starts a run, so FechaAlta gives fecha_alta and
     ''' CodigoISO gives codigo_iso. A table prefix before the dot is kept unchanged.
     ''' </summary>
@@ -576,7 +575,7 @@ Partial Public Class cFichaDBBase
         End If
         cNombre = RutTexto.RightChar(cNombre, ".", False)
 
-        If cNombre.ToUpper = "VERIALID" Then Return "id"
+        If cNombre.ToUpper = "EVNEVIOID" Then Return "id"
         Dim cSalida = ""
         ' For ID_ names, the output starts with a literal "id_" and the scan begins at the fourth
         ' character, so ID_Cliente gives id_cliente.

@@ -5,16 +5,8 @@ Imports EvnevioDatos
 Partial Public Class cFichaDBBase
     Implements IDisposable, INotifyVWindowClosed
 
-    Public cMainTable As String,
-        cTableFromSQL As String,
-        nEstadoFicha As eEstadoFicha,
-        drFichaBase As DataRow
-    Private cDescripcionBorrado As String,
-        cCausaBorrado As String
-
-    Private ReadOnly dicUpdates As Dictionary(Of String, String),
-        dicUpdates_rvDatos As Dictionary(Of String, Object),
-        dicSQLUpdates As Dictionary(Of Integer, String)
+    Public cMainTable As String
+    Private cDescripcionBorrado As String
 
     Public Property RecordStatus(ParamArray aTablasX() As String) As eDBStatus
         Get
@@ -52,7 +44,7 @@ Partial Public Class cFichaDBBase
             End If
             ' Activo 0 is written as NULL and any other value as its integer. When incidences
             ' are kept, the incidence SQL is appended so both statements run in one batch.
-            Dim cSQL As String = "UPDATE " & cTableFromSQL & " SET Activo=" & If(CInt(value) = 0, "NULL", CStr(CInt(value))) & " WHERE verialID = " & ID & " ; "
+            Dim cSQL As String = "UPDATE " & cTableFromSQL & " SET Activo=" & If(CInt(value) = 0, "NULL", CStr(CInt(value))) & " WHERE evnevioID = " & ID & " ; "
             If (oIncidencias IsNot Nothing) AndAlso (xVars.lGuardarIncidencias) Then
                 cSQL &= GetSQLIncidenciaBorrado(aTablasX)
             End If
@@ -552,7 +544,7 @@ Partial Public Class cFichaDBBase
         End If
 
         ' In edit mode the current record is excluded, so it never counts itself.
-        If nEstadoFicha = cFichaDBBase.eEstadoFicha.EditRecord Then cSQL &= " AND VerialID<>" & ID.ToString
+        If nEstadoFicha = cFichaDBBase.eEstadoFicha.EditRecord Then cSQL &= " AND evnevioID<>" & ID.ToString
         If cWhere <> "" Then cSQL &= " AND " & cWhere
 
         ' The check is only queued here; the stored SQL runs later, when the screen is
@@ -577,7 +569,7 @@ Partial Public Class cFichaDBBase
         ' Empty codes are always excluded, so a blank value never counts as a repeat.
         Dim cSQL As String = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE " & cCampo & "=" & Comillas(cValue, False, False) & " AND " & cCampo & "<>''"
 
-        If nEstadoFicha = cFichaDBBase.eEstadoFicha.EditRecord Then cSQL &= " AND VerialID<>" & ID.ToString
+        If nEstadoFicha = cFichaDBBase.eEstadoFicha.EditRecord Then cSQL &= " AND evnevioID<>" & ID.ToString
         If cWhere <> "" Then cSQL &= " AND " & cWhere
 
         With tvCheckRepetidos.AddNew
@@ -586,6 +578,21 @@ Partial Public Class cFichaDBBase
             .CadenaSQL = cSQL
             .MsgDatoRepetido = cMsgDatoRepetido
         End With
+    End Sub
+
+    ''' <summary>
+    ''' Runs the checks queued by AddComprobarCampoRepetido, then empties the queue (GuardarFichaComprobaciones
+    ''' may be raised twice in one save). A check whose count is above 0 registers an error on its control in
+    ''' oValidaciones: the check's message, then the repeated value.
+    ''' </summary>
+    Public Sub ExecuteComprobarCampoRepetido(ByVal oValidaciones As VWindowFicha.VALIDATIONS_TYPE)
+        For Each rv As ComprobarCamposRepetidosRow In tvCheckRepetidos
+            If DatabaseAccess.ReturnSQLInt(rv.CadenaSQL) > 0 Then
+                Dim cMsg As String = If(rv.MsgDatoRepetido <> "", rv.MsgDatoRepetido, "El dato ya existe en otra ficha")
+                oValidaciones.Begin.RegistrarError(rv.Control, cMsg & ": <B>" & CType(rv.Control, IVCtxt).GetStr & "</B>")
+            End If
+        Next
+        tvCheckRepetidos.Clear()
     End Sub
 
 End Class

@@ -10,19 +10,7 @@ Imports EvnevioDatos
 Partial Public Class cFichaDBBase
     Implements INotifyVWindowClosed, IDisposable
 
-    Private ReadOnly dicUpdates As Dictionary(Of String, String)
-    Private ReadOnly dicUpdates_rvDatos As Dictionary(Of String, Object)
-    Private ReadOnly dicSQLUpdates As Dictionary(Of Integer, String)
-    Private ReadOnly kvVarsSQLUpdate As Dictionary(Of String, sVarsSQLUpdate)
-    Private oDAV_Validacion As cDAV_Validacion
     Public xVars As sVarsFichaDB		' Almacena nReg, nID y Datos al conjunto de funciones IniFicha, Accept_DataFicha y Close_Ficha del padre
-
-    Private DatabaseName As String
-    Public tvBindings As BindingList
-    Public cMainTable As String
-    Public cTableFromSQL As String
-    Public nEstadoFicha As eEstadoFicha
-    Event EditarIncidencia As EditarIncidenciaEventHandler
 
 
 

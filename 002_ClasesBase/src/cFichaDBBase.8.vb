@@ -601,9 +601,9 @@ Partial Public Class cFichaDBBase
         Form.Ctls.PanelFicha.IsEditMode = nEstadoFicha <> eEstadoFicha.ViewRecord
 
         Try
-            ' The event reports whether the form is opening or being refreshed, so handlers can
+            ' The event reports whether the form is opening or its state changed, so handlers can
             ' adjust their own controls after the standard ones.
-            RaiseEvent CambiarEstadoControles(If(lAbriendoFicha, eCambiarEstadoControles.AbriendoFicha, eCambiarEstadoControles.RefrescandoFicha), Nothing)
+            RaiseEvent CambiarEstadoControles(If(lAbriendoFicha, eCambiarEstadoControles.Abriendo, eCambiarEstadoControles.CambiandoEstadoFicha), Nothing)
         Catch ex As Exception
             If VC_Error.Show(ex) Then Stop
         End Try

@@ -77,7 +77,6 @@ Partial Public Class cFichaDBBase : Implements IDisposable, EvnevioCtls.INotifyV
     <NoDispose>
     Private oFichaBase As cFichaBase
     Private oDAV_Validacion As cDAV_Validacion
-    Public Property NoEstablecerFoco() As Boolean
 
     ''' <summary>
     ''' Starts True, so the window may close unless something sets it to False.
@@ -99,7 +98,6 @@ Partial Public Class cFichaDBBase : Implements IDisposable, EvnevioCtls.INotifyV
 
 #Region "Variables Read/Write Públicas"
 
-    Public xVars As sVarsFichaDB
     Private _SoloLectura As Boolean
     ''' <summary>
     ''' Shared, so the value applies to every record window at once, and changing it from one
@@ -111,7 +109,6 @@ Partial Public Class cFichaDBBase : Implements IDisposable, EvnevioCtls.INotifyV
 
     Private _EjecutandoNuevoDefaults As Boolean
     Private _IsDeleteRecord As Boolean
-    Private _ModifierKeys As ModifierKeys
     Private lGuardando As Boolean
 
 #Region "Custom events"
