@@ -5,20 +5,6 @@ Imports System.Windows.Controls.Primitives
 Imports System.Windows.Input
 
 Namespace EvnevioCtls
-    Public Delegate Sub MouseClickEventHandler(sender As Object, e As MouseClickEventArgs)
-
-    ''' <summary>A click on a maker's button, with the mouse button that made it.</summary>
-    Public Class MouseClickEventArgs
-        Inherits RoutedEventArgs
-
-        Public Sub New(oEvento As RoutedEvent, oSource As Object, nBoton As MouseButton)
-            MyBase.New(oEvento, oSource)
-            MouseButton = nBoton
-        End Sub
-
-        Public ReadOnly Property MouseButton As MouseButton
-    End Class
-
     Public Class VCbtn
         Inherits Button
 
