@@ -1,5 +1,6 @@
 ' Stand-in for the maker's data layer EvnevioDatos: readers of DataRow and DataTable values (RutDB).
 Imports System.Data
+Imports System.Runtime.CompilerServices
 
 Namespace EvnevioDatos
     Public Module RutDB
@@ -24,24 +25,30 @@ Namespace EvnevioDatos
             Return Convert.ToDateTime(RowObj(dr, cCampo, dDefecto))
         End Function
 
+        ' The Field* readers are also called as methods of the table (dt.FieldInt("ID", n)).
+
         ''' <summary>Row nFila of the table, or Nothing when the table is missing or shorter.</summary>
         Private Function Fila(dt As DataTable, nFila As Integer) As DataRow
             If dt Is Nothing OrElse nFila < 0 OrElse nFila >= dt.Rows.Count Then Return Nothing
             Return dt.Rows(nFila)
         End Function
 
+        <Extension>
         Public Function FieldStr(dt As DataTable, cCampo As String, Optional nFila As Integer = 0, Optional cDefecto As String = "") As String
             Return RowStr(Fila(dt, nFila), cCampo, cDefecto)
         End Function
 
+        <Extension>
         Public Function FieldInt(dt As DataTable, cCampo As String, Optional nFila As Integer = 0, Optional nDefecto As Integer = 0) As Integer
             Return RowInt(Fila(dt, nFila), cCampo, nDefecto)
         End Function
 
+        <Extension>
         Public Function FieldDec(dt As DataTable, cCampo As String, Optional nFila As Integer = 0, Optional nDefecto As Decimal = 0D) As Decimal
             Return Convert.ToDecimal(RowObj(Fila(dt, nFila), cCampo, nDefecto))
         End Function
 
+        <Extension>
         Public Function FieldDate(dt As DataTable, cCampo As String, Optional nFila As Integer = 0, Optional dDefecto As Date = #1/1/1753#) As Date
             Return RowDate(Fila(dt, nFila), cCampo, dDefecto)
         End Function

@@ -34,8 +34,8 @@ Namespace EvnevioDatos
         ''' <summary>The empty time of day (a TIME value of 00:00:00).</summary>
         Public ReadOnly tHoraEmpty As TimeSpan = TimeSpan.Zero
 
-        ''' <summary>The empty date of the data layer, the lowest date SQL Server's datetime takes.</summary>
-        Private ReadOnly dFechaVacia As Date = #1/1/1753#
+        ''' <summary>The empty date of the data layer, the lowest date SQL Server's datetime takes (what a blank date field holds).</summary>
+        Public ReadOnly kFechaEnBlanco As Date = #1/1/1753#
 
         ''' <summary>The date (without time) that the code stands for today; the two Blanco codes give the empty date.</summary>
         Public Function FechaAjustada(nAjuste As eFechaAjustada) As Date
@@ -65,7 +65,7 @@ Namespace EvnevioDatos
                 Case eFechaAjustada.UltimoDiaTrimestreAnterior : Return dTrimestre.AddDays(-1)
                 Case eFechaAjustada.PrimerDiaAñoAnterior : Return dAño.AddYears(-1)
                 Case eFechaAjustada.UltimoDiaAñoAnterior : Return dAño.AddDays(-1)
-                Case eFechaAjustada.BlancoDesde, eFechaAjustada.BlancoHasta : Return dFechaVacia
+                Case eFechaAjustada.BlancoDesde, eFechaAjustada.BlancoHasta : Return kFechaEnBlanco
                 Case Else : Throw New ArgumentOutOfRangeException(NameOf(nAjuste), nAjuste, "Código de fecha ajustada desconocido")
             End Select
         End Function

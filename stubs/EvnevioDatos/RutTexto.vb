@@ -84,5 +84,14 @@ Namespace EvnevioDatos
             End Using
         End Sub
 
+        ''' <summary>The content of the WPF rich text box as RTF (the reverse of SetRtf).</summary>
+        Public Function GetRtf(oRichTextBox As System.Windows.Controls.RichTextBox) As String
+            Dim oRango As New System.Windows.Documents.TextRange(oRichTextBox.Document.ContentStart, oRichTextBox.Document.ContentEnd)
+            Using ms As New IO.MemoryStream
+                oRango.Save(ms, System.Windows.DataFormats.Rtf)
+                Return Text.Encoding.GetEncoding(28591).GetString(ms.ToArray)
+            End Using
+        End Function
+
     End Module
 End Namespace

@@ -62,6 +62,11 @@ Namespace EvnevioDatos
             Next
         End Sub
 
+        ''' <summary>Lets the list controls (a VCget's list) be opened and chosen from, or not: they are enabled or disabled.</summary>
+        Public Sub EstadoList(lEnabled As Boolean, ParamArray oControles() As Object)
+            EstadoEnabled(lEnabled, oControles)
+        End Sub
+
         ''' <summary>Lets the controls be edited or not: read-only where the control has IsReadOnly, disabled otherwise.</summary>
         Public Sub EstadoEdit(lEdit As Boolean, ParamArray oControles() As Object)
             For Each o In oControles

@@ -52,6 +52,7 @@ Namespace StructsEvnevio
         Public UsuariosPerfilesX As String = "UsuariosPerfilesX"
         Public WebClients As String = "WebClients"
         Public XSettings As String = "XSettings"
+        Public XSettings_Grupo As String = "XSettings"
         Public Zonas As String = "Zonas"
     End Class
 End Namespace

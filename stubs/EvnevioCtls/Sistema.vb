@@ -1,0 +1,59 @@
+' Stand-in for EvnevioCtls' Sistema: disposal of the members an object owns.
+Imports System.Reflection
+
+Namespace EvnevioCtls
+    Public NotInheritable Class Sistema
+        Private Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' Disposes every IDisposable held in a field of oObjeto (of its class and of its bases) and clears the
+        ''' field, except the members marked &lt;NoDispose&gt;, which belong to someone else. A WithEvents
+        ''' variable counts as its property. Each object is disposed once, and never oObjeto itself.
+        ''' </summary>
+        Public Shared Sub DisposeAllMembersOfClass(oObjeto As Object)
+            If oObjeto Is Nothing Then Exit Sub
+            Dim oHechos As New HashSet(Of Object)(ReferenceEqualityComparer.Instancia) From {oObjeto}
+            Dim tTipo As Type = oObjeto.GetType
+            Const eFlags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+            While tTipo IsNot Nothing AndAlso tTipo IsNot GetType(Object)
+                For Each oCampo As FieldInfo In tTipo.GetFields(eFlags)
+                    If oCampo.FieldType.IsValueType OrElse EsNoDispose(tTipo, oCampo, eFlags) Then Continue For
+                    Dim oValor = TryCast(oCampo.GetValue(oObjeto), IDisposable)
+                    If oValor Is Nothing OrElse Not oHechos.Add(oValor) Then Continue For
+                    Try
+                        oValor.Dispose()
+                    Catch ex As Exception
+                        Aplicacion.Log.WriteLine("DisposeAllMembersOfClass: {0}.{1}: {2}", tTipo.Name, oCampo.Name, ex.Message)
+                    End Try
+                    If Not oCampo.IsInitOnly Then oCampo.SetValue(oObjeto, Nothing)
+                Next
+                tTipo = tTipo.BaseType
+            End While
+        End Sub
+
+        Private Shared Function EsNoDispose(tTipo As Type, oCampo As FieldInfo, eFlags As BindingFlags) As Boolean
+            If oCampo.IsDefined(GetType(NoDisposeAttribute), True) Then Return True
+            ' WithEvents x is a property x over a field _x; the attribute stays on the property.
+            If oCampo.Name.StartsWith("_") Then
+                Dim oPropiedad = tTipo.GetProperty(oCampo.Name.Substring(1), eFlags)
+                If oPropiedad IsNot Nothing AndAlso oPropiedad.IsDefined(GetType(NoDisposeAttribute), True) Then Return True
+            End If
+            Return False
+        End Function
+
+        ''' <summary>Compares objects by reference (a disposed object may no longer answer Equals).</summary>
+        Private NotInheritable Class ReferenceEqualityComparer
+            Implements IEqualityComparer(Of Object)
+            Public Shared ReadOnly Instancia As New ReferenceEqualityComparer
+
+            Public Overloads Function Equals(x As Object, y As Object) As Boolean Implements IEqualityComparer(Of Object).Equals
+                Return x Is y
+            End Function
+
+            Public Overloads Function GetHashCode(obj As Object) As Integer Implements IEqualityComparer(Of Object).GetHashCode
+                Return Runtime.CompilerServices.RuntimeHelpers.GetHashCode(obj)
+            End Function
+        End Class
+    End Class
+End Namespace
