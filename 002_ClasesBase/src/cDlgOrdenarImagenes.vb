@@ -24,7 +24,7 @@ Partial Public Class cDlgOrdenarImagenes
 	End Function
 
 
-	Sub Run(Optional FrmPadre As VWindowBase = Nothing) Implements IClaseDialog.Run
+	Sub Run(Optional FrmPadre As VWindowBase = Nothing)
 		If Not CanExecute() Then
 			WhenClosed_Invoke()
 			Exit Sub
@@ -55,7 +55,7 @@ Partial Public Class cDlgOrdenarImagenes
 	End Sub
 
 
-	Public Sub ReConfigureControls()
+	Public Sub ReConfigureControls() Implements IClaseDialog.ReConfigureControls
 		With oFrmDlg
 			With .grdImagenes
 				' The grid shows tvImagenes through its view, so re-sorting the list reorders the

@@ -20,7 +20,7 @@ Partial Public Class cDlgcalendario
 	Private Function CanExecute() As Boolean Implements IClaseDialog.CanExecute
 		Return True
 	End Function
-	Public Sub Run(Optional FrmPadre As VWindowBase = Nothing) Implements IClaseDialog.Run
+	Public Sub Run(Optional FrmPadre As VWindowBase = Nothing)
 		If Not CanExecute() Then
 			WhenClosed_Invoke()
 			Exit Sub
@@ -35,7 +35,7 @@ Partial Public Class cDlgcalendario
 	End Sub
 	Public Sub InitDAVs() Implements IClaseDialog.InitDAVs
 	End Sub
-	Public Sub ReConfigureControls()
+	Public Sub ReConfigureControls() Implements IClaseDialog.ReConfigureControls
 
 		'Fecha inicial para navegar
 

@@ -11,6 +11,16 @@ Namespace EvnevioCtls
 
         Public Enum Misc
             ArbolBlu
+            Cogwheels_G
+            DollarMedal_G
+            EMail
+            Filter1616
+            FilterX1616
+            Find
+            Lock
+            Mail
+            MapaLupa128
+            Unlock
         End Enum
 
         Public Enum Logos
@@ -19,6 +29,26 @@ Namespace EvnevioCtls
 
         Public Enum Status
             Info16
+            Green
+            Orange
+        End Enum
+
+        Public Enum Ficha
+            Ficha_Table_G
+            Informacion
+            Roja
+            Tb_Coment_G
+            Windows_G
+        End Enum
+
+        Public Enum File
+            CopyToFolder
+            Save_G
+        End Enum
+
+        Public Enum Hardware
+            Pieza
+            Printer_G
         End Enum
 
         Private Shared ReadOnly oBlanco As ImageSource = CrearBlanco()
@@ -34,15 +64,87 @@ Namespace EvnevioCtls
         Public Shared Function GetImageSource(nImagen As [Enum]) As ImageSource
             Return oBlanco
         End Function
+
+        ''' <summary>The stock image of that name (as above, the blank placeholder).</summary>
+        Public Shared Function GetImageSource(cNombre As String) As ImageSource
+            Return oBlanco
+        End Function
     End Class
 
-    ''' <summary>The maker's image; the Img* properties show a stock image.</summary>
+    ''' <summary>The maker's image; the Img* properties show a stock image, SourceFullPath an image file.</summary>
     Public Class VCimage
         Inherits Image
 
-        Public WriteOnly Property ImgStatus As StockImages.Status
+        Private oStock As [Enum]
+        Private cRuta As String
+
+        Private Sub MostrarStock(nImagen As [Enum])
+            oStock = nImagen
+            Source = StockImages.GetImageSource(nImagen)
+        End Sub
+
+        Public Property ImgStatus As StockImages.Status
+            Get
+                Return CType(oStock, StockImages.Status)
+            End Get
             Set(value As StockImages.Status)
-                Source = StockImages.GetImageSource(value)
+                MostrarStock(value)
+            End Set
+        End Property
+
+        Public Property ImgMisc As StockImages.Misc
+            Get
+                Return CType(oStock, StockImages.Misc)
+            End Get
+            Set(value As StockImages.Misc)
+                MostrarStock(value)
+            End Set
+        End Property
+
+        Public Property ImgFicha As StockImages.Ficha
+            Get
+                Return CType(oStock, StockImages.Ficha)
+            End Get
+            Set(value As StockImages.Ficha)
+                MostrarStock(value)
+            End Set
+        End Property
+
+        Public Property ImgFile As StockImages.File
+            Get
+                Return CType(oStock, StockImages.File)
+            End Get
+            Set(value As StockImages.File)
+                MostrarStock(value)
+            End Set
+        End Property
+
+        Public Property ImgHardware As StockImages.Hardware
+            Get
+                Return CType(oStock, StockImages.Hardware)
+            End Get
+            Set(value As StockImages.Hardware)
+                MostrarStock(value)
+            End Set
+        End Property
+
+        ''' <summary>The image file shown, by its full path (read whole on load, so the file is not kept open).</summary>
+        Public Property SourceFullPath As String
+            Get
+                Return cRuta
+            End Get
+            Set(value As String)
+                cRuta = value
+                If String.IsNullOrEmpty(value) Then
+                    Source = Nothing
+                    Return
+                End If
+                Dim oImagen As New BitmapImage
+                oImagen.BeginInit()
+                oImagen.CacheOption = BitmapCacheOption.OnLoad
+                oImagen.UriSource = New Uri(value, UriKind.RelativeOrAbsolute)
+                oImagen.EndInit()
+                Source = oImagen
             End Set
         End Property
     End Class

@@ -51,6 +51,81 @@ Namespace EvnevioCtls
             OnClick()
         End Sub
 
+        Private oParentWindow As VWindowBase
+        Private oImageLeft As VCimage
+
+        ''' <summary>The window the button belongs to: the one set, else the window that holds it.</summary>
+        Public Property ParentWindow As VWindowBase
+            Get
+                Return If(oParentWindow, TryCast(Window.GetWindow(Me), VWindowBase))
+            End Get
+            Set(value As VWindowBase)
+                oParentWindow = value
+            End Set
+        End Property
+
+        ''' <summary>The image shown at the left of the caption.</summary>
+        Public Property ImageLeft As VCimage
+            Get
+                Return oImageLeft
+            End Get
+            Set(value As VCimage)
+                oImageLeft = value
+            End Set
+        End Property
+
+        ''' <summary>The image at the left of the caption, as an image source.</summary>
+        Public Property Image As Media.ImageSource
+            Get
+                Return oImageLeft?.Source
+            End Get
+            Set(value As Media.ImageSource)
+                If oImageLeft Is Nothing Then oImageLeft = New VCimage
+                oImageLeft.Source = value
+            End Set
+        End Property
+
+        ''' <summary>The button's icon (the image at the left of the caption).</summary>
+        Public Property Icon As Media.ImageSource
+            Get
+                Return Image
+            End Get
+            Set(value As Media.ImageSource)
+                Image = value
+            End Set
+        End Property
+
+        ''' <summary>The stock image shown at the left of the caption, by name ("New", "Movie/TurnRight"...).</summary>
+        Public Property ImageName As String
+            Get
+                Return cImageName
+            End Get
+            Set(value As String)
+                cImageName = value
+                Image = If(String.IsNullOrEmpty(value), Nothing, StockImages.GetImageSource(value))
+            End Set
+        End Property
+        Private cImageName As String
+
+        ''' <summary>The tool tip as a text ("&lt;B&gt;" marks bold).</summary>
+        Public Property TextoTooltip As String
+            Get
+                Return TryCast(ToolTip, String)
+            End Get
+            Set(value As String)
+                ToolTip = value
+            End Set
+        End Property
+
+        ''' <summary>Called once the button's parts (its template) are in place; subclasses finish their look here.</summary>
+        Public Overridable Sub OnPARTS_Loaded()
+        End Sub
+
+        Public Overrides Sub OnApplyTemplate()
+            MyBase.OnApplyTemplate()
+            OnPARTS_Loaded()
+        End Sub
+
         Protected Overrides Sub OnClick()
             MyBase.OnClick()
             MyBase.RaiseEvent(New MouseClickEventArgs(MouseClickEvent, Me, MouseButton.Left))

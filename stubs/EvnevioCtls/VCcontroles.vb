@@ -5,6 +5,19 @@ Namespace EvnevioCtls
     ''' <summary>The maker's check box.</summary>
     Public Class VCchk
         Inherits CheckBox
+
+        ''' <summary>The field of the record the box stands for.</summary>
+        Public Property DataField As String
+        ''' <summary>The caption goes at the left of the box (right to left).</summary>
+        <ComponentModel.TypeConverter(GetType(BooleanTFConverter))>
+        Public Property IsR2L As Boolean
+            Get
+                Return FlowDirection = Windows.FlowDirection.RightToLeft
+            End Get
+            Set(value As Boolean)
+                FlowDirection = If(value, Windows.FlowDirection.RightToLeft, Windows.FlowDirection.LeftToRight)
+            End Set
+        End Property
     End Class
 
     ''' <summary>The maker's group box (a header over its content).</summary>

@@ -131,7 +131,7 @@ Namespace EvnevioCtls
 
     ''' <summary>The panel that holds a record window's record area.</summary>
     Public Class VCfichaPanel
-        Inherits StackPanel
+        Inherits VCwrapPanel
     End Class
 
     ''' <summary>A text on the frame of a window.</summary>
@@ -176,7 +176,7 @@ Namespace EvnevioCtls
                 If String.IsNullOrEmpty(value) Then
                     Source = Nothing
                 Else
-                    Dim oBase = DirectCast(Me, Markup.IUriContext).BaseUri
+                    Dim oBase = DirectCast(Me, System.Windows.Markup.IUriContext).BaseUri
                     Source = New Imaging.BitmapImage(If(oBase IsNot Nothing, New Uri(oBase, value), New Uri(value, UriKind.RelativeOrAbsolute)))
                 End If
             End Set

@@ -108,6 +108,7 @@ Namespace EvnevioCtls
             Advanced = New VWindowAdvanced(Me)
             Internals = New VWindowInternals(Me)
             PARTS = New VWindowParts
+            AddHandler Loaded, Sub() OnLoaded()
         End Sub
 
         ''' <summary>
@@ -128,10 +129,19 @@ Namespace EvnevioCtls
                 OnLoadRuntimeContent()
             End If
             If WindowToBeCenteredOn IsNot Nothing Then RepositionWindow(WindowToBeCenteredOn)
-            If Not Advanced.KeepWindowHiddenFromStart AndAlso Visibility <> Visibility.Hidden Then Show()
+            If Not Advanced.KeepWindowHiddenFromStart AndAlso Visibility <> Visibility.Hidden Then MakeWindowVisible()
             Dispatcher.BeginInvoke(DispatcherPriority.Loaded, New Action(AddressOf OnWindowReady))
             Return True
         End Function
+
+        ''' <summary>Shows the window when Run opens it; a window that shows itself later overrides it.</summary>
+        Protected Overridable Sub MakeWindowVisible()
+            Show()
+        End Sub
+
+        ''' <summary>Called when the window has been loaded (laid out for the first time).</summary>
+        Protected Overridable Sub OnLoaded()
+        End Sub
 
         ''' <summary>Another open window of this class, when this one may not open beside it.</summary>
         Private Function VentanaAbiertaDeLaMismaClase() As Window
@@ -293,4 +303,19 @@ Namespace EvnevioCtls
         ''' <summary>The panel at the right of the title bar, for extra buttons.</summary>
         Public ReadOnly Property RightPanel As New StackPanel With {.Orientation = Orientation.Horizontal}
     End Class
+End Namespace
+
+Namespace EvnevioCtls.Internal
+    ''' <summary>Helpers of the maker's windows.</summary>
+    Public Module VWindow_Internals
+        ''' <summary>The mouse pointer's position on the screen (device-independent units of the main window), or (0,0) without one.</summary>
+        Public Sub GetMousePosition(ByRef oPosicion As Point)
+            Dim oVentana = Application.Current?.MainWindow
+            If oVentana Is Nothing OrElse PresentationSource.FromVisual(oVentana) Is Nothing Then
+                oPosicion = New Point(0, 0)
+            Else
+                oPosicion = oVentana.PointToScreen(Input.Mouse.GetPosition(oVentana))
+            End If
+        End Sub
+    End Module
 End Namespace

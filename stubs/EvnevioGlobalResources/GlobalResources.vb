@@ -1,0 +1,67 @@
+' Stand-in for EvnevioGlobalResources: its images (blank placeholders), the application's bitmaps dictionary, ThemedWindow and the namespaces the code imports.
+Imports System.Windows
+Imports System.Windows.Media
+Imports System.Windows.Threading
+
+Namespace EvnevioGlobalResources
+    ''' <summary>The library's images by name.</summary>
+    Public Enum eGlobalImages
+        Aplicar
+        Cancelar
+        oImgCancel
+        oImgGuardar
+        SaveModificationTrack
+        WizardTextCommandButtonStop
+    End Enum
+
+    Public NotInheritable Class GlobalResources
+        Private Sub New()
+        End Sub
+
+        ''' <summary>The image (every one is the library's blank placeholder).</summary>
+        Public Shared Function GetImageSource(nImagen As eGlobalImages) As ImageSource
+            Return EvnevioCtls.StockImages.GetImageSource(nImagen)
+        End Function
+
+        ''' <summary>
+        ''' Merges the application's dictionary of bitmaps (a XAML resource dictionary at cRuta) into the application's
+        ''' resources, so its keys serve every window; with lSustituir, dictionaries merged before from the same
+        ''' path go first.
+        ''' </summary>
+        Public Shared Sub AddAppBitmaps(cRuta As String, nTipoUri As UriKind, lSustituir As Boolean)
+            Dim oUri As New Uri(cRuta, nTipoUri)
+            Dim oRecursos = Application.Current.Resources.MergedDictionaries
+            If lSustituir Then
+                For Each oAnterior In oRecursos.Where(Function(d) d.Source = oUri).ToList
+                    oRecursos.Remove(oAnterior)
+                Next
+            End If
+            oRecursos.Add(New ResourceDictionary With {.Source = oUri})
+        End Sub
+    End Class
+
+    ''' <summary>The library's themed window.</summary>
+    Public Class ThemedWindow
+        Inherits Window
+
+        ''' <summary>Shows oVentana and waits (the dispatcher keeps running) until it closes.</summary>
+        Public Sub Wait(oVentana As Window)
+            Dim oFrame As New DispatcherFrame
+            AddHandler oVentana.Closed, Sub() oFrame.Continue = False
+            If Not oVentana.IsVisible Then oVentana.Show()
+            Dispatcher.PushFrame(oFrame)
+        End Sub
+    End Class
+
+    ''' <summary>The library's tools (the code imports the class; no member of it is called).</summary>
+    Public NotInheritable Class cTools
+        Private Sub New()
+        End Sub
+    End Class
+
+    ''' <summary>The library's localization helpers (the code imports the class; no member of it is called).</summary>
+    Public NotInheritable Class InternalLocalizeUtilities
+        Private Sub New()
+        End Sub
+    End Class
+End Namespace
