@@ -22,6 +22,8 @@ Namespace DevExpress.Xpf.DocumentViewer
 
         Public Property DocumentSource As Object
         Public Property ZoomMode As ZoomMode = ZoomMode.ActualSize
+        ''' <summary>The zoom used when ZoomMode is Custom: 1 is 100%.</summary>
+        Public Property ZoomFactor As Double = 1
         Public Property CommandBarStyle As CommandBarStyle = CommandBarStyle.Ribbon
     End Class
 End Namespace

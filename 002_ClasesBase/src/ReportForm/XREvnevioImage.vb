@@ -121,7 +121,7 @@ Public Class XREvnevioImage
 
             Dim Row As cRowBase = listado(Indice)
 
-            Dim MStream As New IO.MemoryStream(Row.GetItem(ElName))
+            Dim MStream As New IO.MemoryStream(CType(Row.GetItem(ElName), Byte()))
             Dim myFile As New Drawing.Bitmap(MStream)
 
             ImageSource = New ImageSource(myFile)

@@ -1,0 +1,96 @@
+' Stand-in for DevExpress 19.1's small shared pieces the reports use: bar-code generators, IDisplayNameProvider, XtraSerializableProperty, HorzAlignment, UserLookAndFeel and the WinForms bars' ItemClickEventArgs.
+Namespace DevExpress.XtraPrinting.BarCode
+    Public Enum BarCodeOrientation
+        Normal
+        UpsideDown
+        RotateLeft
+        RotateRight
+    End Enum
+
+    Public Enum Code128Charset
+        CharsetA
+        CharsetB
+        CharsetC
+        CharsetAuto
+    End Enum
+
+    ''' <summary>The symbology a bar code is drawn in.</summary>
+    Public MustInherit Class BarCodeGeneratorBase
+        Public Property CalcCheckSum As Boolean = True
+    End Class
+
+    Public Class Code39Generator
+        Inherits BarCodeGeneratorBase
+    End Class
+
+    Public Class EAN13Generator
+        Inherits BarCodeGeneratorBase
+    End Class
+
+    Public Class EAN8Generator
+        Inherits BarCodeGeneratorBase
+    End Class
+
+    Public Class EAN128Generator
+        Inherits BarCodeGeneratorBase
+        Public Property CharacterSet As Code128Charset = Code128Charset.CharsetAuto
+    End Class
+
+    Public Class UPCSupplemental2Generator
+        Inherits BarCodeGeneratorBase
+    End Class
+
+    Public Class UPCSupplemental5Generator
+        Inherits BarCodeGeneratorBase
+    End Class
+End Namespace
+
+Namespace DevExpress.Data
+    ''' <summary>Names a data source and its fields for the designer's field list.</summary>
+    Public Interface IDisplayNameProvider
+        Function GetDataSourceDisplayName() As String
+        Function GetFieldDisplayName(fieldAccessors As String()) As String
+    End Interface
+End Namespace
+
+Namespace DevExpress.Utils.Serializing
+    ''' <summary>Marks a property that goes into a saved report layout.</summary>
+    <AttributeUsage(AttributeTargets.Property)>
+    Public Class XtraSerializablePropertyAttribute
+        Inherits Attribute
+    End Class
+End Namespace
+
+Namespace DevExpress.Utils
+    Public Enum HorzAlignment
+        [Default]
+        Near
+        Center
+        Far
+    End Enum
+End Namespace
+
+Namespace DevExpress.LookAndFeel
+    ''' <summary>The look of DevExpress WinForms windows.</summary>
+    Public Class UserLookAndFeel
+        Public Shared ReadOnly Property [Default] As New UserLookAndFeel
+    End Class
+End Namespace
+
+Namespace DevExpress.XtraBars
+    ''' <summary>An item (button, menu…) of the WinForms bars.</summary>
+    Public Class BarItem
+        Inherits System.ComponentModel.Component
+        Public Property Name As String = ""
+    End Class
+
+    ''' <summary>Click on an item of the WinForms bars: the item clicked.</summary>
+    Public Class ItemClickEventArgs
+        Inherits EventArgs
+
+        Public Sub New(item As BarItem)
+            Me.Item = item
+        End Sub
+        Public ReadOnly Property Item As BarItem
+    End Class
+End Namespace
