@@ -252,6 +252,14 @@ Public Class AppBlobs
 	End Enum
 
 	''' <summary>
+	''' The origins under which a program keeps blobs of its own: Otros holds the company's logo, which the
+	''' import stores under LogoEmpresa.
+	''' </summary>
+	Public Enum eTipoOrigen
+		Otros = eAppBlobs_TipoOrigen.LogoEmpresa
+	End Enum
+
+	''' <summary>
 	''' Stored in the TipoRecurso column, so the numbers must not change. Compress and
 	''' UncompressString accept only ZIP_Text1252 and ZIP_TextUTF8.
 	''' </summary>

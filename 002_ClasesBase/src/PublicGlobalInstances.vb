@@ -14,4 +14,15 @@ Public Module PublicGlobalInstances
 			Return EvnevioDatos.rutGeneral.GetPropertySesion(_oADO, _lstoADO)
 		End Get
 	End Property
+	''' <summary>
+	''' The same connection under the name TabletTPV uses: it reads and sets DatabaseAccess's value.
+	''' </summary>
+	Public Property oADO As EvnevioDatos.cADO
+		Get
+			Return DatabaseAccess
+		End Get
+		Set(value As EvnevioDatos.cADO)
+			DatabaseAccess = value
+		End Set
+	End Property
 End Module

@@ -448,6 +448,8 @@ Public Class cProcesosBotonesBase
 
 	Public Enum eBtn_Icono
 		Ninguno = 0
+		''' <summary>A button left with the default look, which is no icon.</summary>
+		Defecto = Ninguno
 		Ficha = 1
 		Informe = 2
 		TablaInforme = 3

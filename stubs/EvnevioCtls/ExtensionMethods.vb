@@ -32,10 +32,10 @@ Namespace EvnevioCtls
             Return Not InList(xValor, aLista)
         End Function
 
-        ''' <summary>True when the value is none of its enum's declared members (a stored number the program no longer knows).</summary>
+        ''' <summary>True when the enum value is none of the members listed.</summary>
         <Extension>
-        Public Function NotInEnumList(xValor As [Enum]) As Boolean
-            Return Not [Enum].IsDefined(xValor.GetType, xValor)
+        Public Function NotInEnumList(Of T As Structure)(xValor As T, ParamArray aLista() As T) As Boolean
+            Return Not InList(xValor, aLista)
         End Function
 
         Private Function Iguales(x As Object, y As Object) As Boolean
@@ -52,8 +52,9 @@ Namespace EvnevioCtls
 
         ''' <summary>True when every bit of nBit is set in the value (flags held in a number or an enum); False for 0.</summary>
         <Extension>
-        Public Function TestBit(nValor As Long, nBit As Long) As Boolean
-            Return nBit <> 0 AndAlso (nValor And nBit) = nBit
+        Public Function TestBit(Of T As Structure)(nValor As T, nBit As T) As Boolean
+            Dim nBits As Long = Convert.ToInt64(nBit)
+            Return nBits <> 0 AndAlso (Convert.ToInt64(nValor) And nBits) = nBits
         End Function
 
         ''' <summary>The smaller of two values.</summary>
@@ -228,6 +229,11 @@ Namespace EvnevioCtls
             End If
             nValor = Math.Round(nValor, If(lDecimales AndAlso nUnidad > 0, 2, 0), MidpointRounding.AwayFromZero)
             Return nValor.ToString("0.##", Globalizacion.CurrentCulture) & If(lSinEspacio, "", " ") & aUnidades(nUnidad)
+        End Function
+
+        <Extension>
+        Public Function MemSizeStr(nBytes As Integer, Optional lDecimales As Boolean = True, Optional lSoloKB As Boolean = False, Optional lSinEspacio As Boolean = False) As String
+            Return MemSizeStr(CLng(nBytes), lDecimales, lSoloKB, lSinEspacio)
         End Function
 
         ''' <summary>True when aPatron is found in aDatos at nPosicion (a file's signature: JPEG, PNG...).</summary>

@@ -1,17 +1,15 @@
-' Stand-in for EvnevioCtls' Sistema: disposal of the members an object owns.
+' Stand-in for EvnevioCtls' Sistema: disposal of the members an object owns (also called without the module's name).
 Imports System.Reflection
 
 Namespace EvnevioCtls
-    Public NotInheritable Class Sistema
-        Private Sub New()
-        End Sub
+    Public Module Sistema
 
         ''' <summary>
         ''' Disposes every IDisposable held in a field of oObjeto (of its class and of its bases) and clears the
         ''' field, except the members marked &lt;NoDispose&gt;, which belong to someone else. A WithEvents
         ''' variable counts as its property. Each object is disposed once, and never oObjeto itself.
         ''' </summary>
-        Public Shared Sub DisposeAllMembersOfClass(oObjeto As Object)
+        Public Sub DisposeAllMembersOfClass(oObjeto As Object)
             If oObjeto Is Nothing Then Exit Sub
             Dim oHechos As New HashSet(Of Object)(ReferenceEqualityComparer.Instancia) From {oObjeto}
             Dim tTipo As Type = oObjeto.GetType
@@ -32,7 +30,7 @@ Namespace EvnevioCtls
             End While
         End Sub
 
-        Private Shared Function EsNoDispose(tTipo As Type, oCampo As FieldInfo, eFlags As BindingFlags) As Boolean
+        Private Function EsNoDispose(tTipo As Type, oCampo As FieldInfo, eFlags As BindingFlags) As Boolean
             If oCampo.IsDefined(GetType(NoDisposeAttribute), True) Then Return True
             ' WithEvents x is a property x over a field _x; the attribute stays on the property.
             If oCampo.Name.StartsWith("_") Then
@@ -55,5 +53,5 @@ Namespace EvnevioCtls
                 Return Runtime.CompilerServices.RuntimeHelpers.GetHashCode(obj)
             End Function
         End Class
-    End Class
+    End Module
 End Namespace
