@@ -274,7 +274,7 @@ Namespace DevExpress.XtraReports.UI
         <XtraSerializableProperty, DefaultValue(BorderDashStyle.Solid)>
         Public Property BorderDashStyle As BorderDashStyle = BorderDashStyle.Solid
 
-        <XtraSerializableProperty>
+        <XtraSerializableProperty, DefaultValue(GetType(PaddingInfo), "0;0;0;0;0")>
         Public Property Padding As PaddingInfo
 
         <XtraSerializableProperty, DefaultValue(True)>

@@ -321,7 +321,7 @@ Namespace DevExpress.XtraReports.UI
                 Dim v = p.GetValue(oControl)
                 If v Is Nothing Then Continue For
                 Dim oDefecto = DirectCast(Attribute.GetCustomAttribute(p, GetType(DefaultValueAttribute), True), DefaultValueAttribute)
-                If oDefecto IsNot Nothing AndAlso Object.Equals(oDefecto.Value, v) Then Continue For
+                If oDefecto IsNot Nothing AndAlso Object.Equals(Normalizar(oDefecto.Value, p.PropertyType), v) Then Continue For
                 x.Add(New XElement("Property", New XAttribute("Name", p.Name), ATexto(v, p.PropertyType)))
             Next
             For Each b In oControl.DataBindings
@@ -348,6 +348,11 @@ Namespace DevExpress.XtraReports.UI
                 Cargar(oHijo, xc)
             Next
         End Sub
+
+        ''' <summary>A DefaultValue given as a number for an enum property, as that enum's value.</summary>
+        Private Function Normalizar(oDefecto As Object, t As Type) As Object
+            Return If(t.IsEnum AndAlso oDefecto IsNot Nothing AndAlso Not t.IsInstanceOfType(oDefecto), [Enum].ToObject(t, oDefecto), oDefecto)
+        End Function
 
         Private Function Tipo(cNombre As String) As Type
             Dim t = Type.GetType(cNombre)
