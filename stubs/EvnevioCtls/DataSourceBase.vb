@@ -1,141 +1,129 @@
-' Stand-in for EvnevioCtls.Data's DataSourceBase and DataSourceColumnInfo: the rows a list field or a grid shows (a list of objects or a DataTable), read by column name.
+' Stand-in for EvnevioCtls.Data's DataSourceBase: the data a grid or look-up list shows (a DataTable or a list of rows), read and written by field and row.
 Imports System.ComponentModel
-Imports System.Data
+Imports System.Reflection
 
 Namespace EvnevioCtls.Data
-    ''' <summary>A column of a data source.</summary>
+    ''' <summary>A field of the data: its name and type.</summary>
     Public Class DataSourceColumnInfo
-        Public Sub New(cNombre As String, oTipo As Type)
+        Public Sub New(cNombre As String, tTipo As Type)
             Name = cNombre
-            DataType = oTipo
+            Type = tTipo
         End Sub
 
         Public ReadOnly Property Name As String
-        Public ReadOnly Property DataType As Type
+        Public ReadOnly Property Type As Type
     End Class
 
-    ''' <summary>
-    ''' The rows of a list field or a grid: a list of objects (their properties are the columns) or a DataTable.
-    ''' The code and text of a list entry are read from the first column named as a code (CodigoLista, Codigo,
-    ''' Code, evnevioID, verialID, ID) and as a text (ValorLista, Valor, Nombre, Value, Name).
-    ''' </summary>
     Public Class DataSourceBase
-        Implements IDisposable
-
-        Private Shared ReadOnly aNombresCodigo As String() = {"CODIGOLISTA", "CODIGO", "CODE", "EVNEVIOID", "VERIALID", "ID"}
-        Private Shared ReadOnly aNombresValor As String() = {"VALORLISTA", "VALOR", "NOMBRE", "VALUE", "NAME"}
-
-        Public Sub New(oDatos As Object)
-            NativeData = oDatos
+        ''' <summary>Data as a table: a DataTable, or the table behind a DataView.</summary>
+        Public Sub New(oTabla As DataTable)
+            NativeData = oTabla
+            NativeData_DataTable = oTabla
         End Sub
 
-        ''' <summary>The rows as given (the list or the DataTable).</summary>
+        ''' <summary>Data as a list of row objects (their properties are the fields); oOrigen is what the list came from.</summary>
+        Public Sub New(oLista As IList, Optional oOrigen As Object = Nothing)
+            NativeData = If(oOrigen, oLista)
+            NativeData_List = oLista
+        End Sub
+
+        ''' <summary>What the data was made from (the list or table as the caller gave it).</summary>
         Public ReadOnly Property NativeData As Object
-
-        Public ReadOnly Property NativeData_List As IList
-            Get
-                Return If(TypeOf NativeData Is DataTable, Nothing, TryCast(NativeData, IList))
-            End Get
-        End Property
-
+        ''' <summary>The table, when the data is a table; else Nothing.</summary>
         Public ReadOnly Property NativeData_DataTable As DataTable
-            Get
-                Return TryCast(NativeData, DataTable)
-            End Get
-        End Property
+        ''' <summary>The list of rows, when the data is a list; else Nothing.</summary>
+        Public ReadOnly Property NativeData_List As IList
+
+        ''' <summary>A data source for the list or table (a DataView gives its rows in view order), or Nothing.</summary>
+        Public Shared Function Crear(oDatos As Object) As DataSourceBase
+            If oDatos Is Nothing Then Return Nothing
+            If TypeOf oDatos Is DataSourceBase Then Return DirectCast(oDatos, DataSourceBase)
+            If TypeOf oDatos Is DataTable Then Return New DataSourceBase(DirectCast(oDatos, DataTable))
+            If TypeOf oDatos Is IList Then Return New DataSourceBase(DirectCast(oDatos, IList))
+            If TypeOf oDatos Is IListSource Then Return New DataSourceBase(DirectCast(oDatos, IListSource).GetList, oDatos)
+            Throw New ArgumentException("Origen de datos no admitido: " & oDatos.GetType.Name, NameOf(oDatos))
+        End Function
 
         Public ReadOnly Property Count As Integer
             Get
                 If NativeData_DataTable IsNot Nothing Then Return NativeData_DataTable.Rows.Count
-                Return If(NativeData_List Is Nothing, 0, NativeData_List.Count)
+                Return NativeData_List.Count
             End Get
         End Property
 
+        ''' <summary>The row object at nRow (a DataRow for a table).</summary>
+        Public ReadOnly Property Row(nRow As Integer) As Object
+            Get
+                If NativeData_DataTable IsNot Nothing Then Return NativeData_DataTable.Rows(nRow)
+                Return NativeData_List(nRow)
+            End Get
+        End Property
+
+        ''' <summary>The fields: the table's columns, or the public properties of the list's rows.</summary>
         Public ReadOnly Property Columns As List(Of DataSourceColumnInfo)
             Get
-                Dim lst As New List(Of DataSourceColumnInfo)
                 If NativeData_DataTable IsNot Nothing Then
-                    For Each oCol As DataColumn In NativeData_DataTable.Columns
-                        lst.Add(New DataSourceColumnInfo(oCol.ColumnName, oCol.DataType))
-                    Next
-                Else
-                    For Each oProp As PropertyDescriptor In Propiedades()
-                        lst.Add(New DataSourceColumnInfo(oProp.Name, oProp.PropertyType))
-                    Next
+                    Return NativeData_DataTable.Columns.Cast(Of DataColumn).Select(Function(c) New DataSourceColumnInfo(c.ColumnName, c.DataType)).ToList
                 End If
-                Return lst
+                Dim tFila = TipoDeFila()
+                If tFila Is Nothing Then Return New List(Of DataSourceColumnInfo)
+                Return tFila.GetProperties(BindingFlags.Public Or BindingFlags.Instance).
+                    Where(Function(p) p.CanRead AndAlso p.GetIndexParameters.Length = 0).
+                    Select(Function(p) New DataSourceColumnInfo(p.Name, p.PropertyType)).ToList
             End Get
         End Property
 
-        ''' <summary>The value of a column in a row (0-based).</summary>
-        Default Public Property Item(cColumna As String, nFila As Integer) As Object
+        Private Function TipoDeFila() As Type
+            Dim tLista = NativeData_List.GetType
+            For Each tInterfaz In tLista.GetInterfaces
+                If tInterfaz.IsGenericType AndAlso tInterfaz.GetGenericTypeDefinition Is GetType(IList(Of )) Then Return tInterfaz.GetGenericArguments(0)
+            Next
+            Return If(NativeData_List.Count > 0, NativeData_List(0)?.GetType, Nothing)
+        End Function
+
+        ''' <summary>The value of field cCampo (any case) in row nRow; writing it sets the field.</summary>
+        Default Public Property Item(cCampo As String, nRow As Integer) As Object
             Get
-                If NativeData_DataTable IsNot Nothing Then Return NativeData_DataTable.Rows(nFila)(cColumna)
-                Dim oProp = Propiedades.Find(cColumna, True)
-                Return If(oProp Is Nothing, Nothing, oProp.GetValue(NativeData_List(nFila)))
+                Dim oFila = Row(nRow)
+                If TypeOf oFila Is DataRow Then Return DirectCast(oFila, DataRow)(cCampo)
+                Return LeerCampo(oFila, cCampo)
             End Get
             Set(value As Object)
-                If NativeData_DataTable IsNot Nothing Then
-                    NativeData_DataTable.Rows(nFila)(cColumna) = If(value, DBNull.Value)
+                Dim oFila = Row(nRow)
+                If TypeOf oFila Is DataRow Then
+                    DirectCast(oFila, DataRow)(cCampo) = If(value, DBNull.Value)
                 Else
-                    Propiedades.Find(cColumna, True)?.SetValue(NativeData_List(nFila), value)
+                    EscribirCampo(oFila, cCampo, value)
                 End If
             End Set
         End Property
 
-        ''' <summary>The column that holds the code of an entry ("" when none is named as one).</summary>
-        Public ReadOnly Property CodeColumn As String
-            Get
-                Return BuscarColumna(aNombresCodigo)
-            End Get
-        End Property
-
-        ''' <summary>The column that holds the text of an entry ("" when none is named as one).</summary>
-        Public ReadOnly Property ValueColumn As String
-            Get
-                Return BuscarColumna(aNombresValor)
-            End Get
-        End Property
-
-        ''' <summary>The row whose code is nCodigo, or -1.</summary>
-        Public Function IndexOfCodigo(nCodigo As Integer) As Integer
-            Dim cColumna = CodeColumn
-            If cColumna = "" Then Return -1
-            For nFila = 0 To Count - 1
-                Dim xCodigo = Item(cColumna, nFila)
-                If xCodigo IsNot Nothing AndAlso Not IsDBNull(xCodigo) AndAlso Convert.ToInt64(xCodigo) = nCodigo Then Return nFila
-            Next
-            Return -1
+        ''' <summary>A field of a row object: a DataRowView's column, a property (any case), or the row's own GetItem.</summary>
+        Public Shared Function LeerCampo(oFila As Object, cCampo As String) As Object
+            If oFila Is Nothing Then Return Nothing
+            If TypeOf oFila Is DataRowView Then Return DirectCast(oFila, DataRowView)(cCampo)
+            If TypeOf oFila Is DataRow Then Return DirectCast(oFila, DataRow)(cCampo)
+            Dim oPropiedad = Propiedad(oFila, cCampo)
+            If oPropiedad IsNot Nothing Then Return oPropiedad.GetValue(oFila, Nothing)
+            Return CallByName(oFila, "GetItem", CallType.Method, cCampo)
         End Function
 
-        ''' <summary>The text of the entry in a row ("" when the source names no text column).</summary>
-        Public Function Valor(nFila As Integer) As Object
-            Dim cColumna = ValueColumn
-            Return If(cColumna = "", "", Item(cColumna, nFila))
-        End Function
-
-        Private Function BuscarColumna(aNombres As String()) As String
-            Dim lstColumnas = Columns
-            For Each cNombre In aNombres
-                Dim oCol = lstColumnas.FirstOrDefault(Function(c) c.Name.ToUpperInvariant = cNombre)
-                If oCol IsNot Nothing Then Return oCol.Name
-            Next
-            Return ""
-        End Function
-
-        ''' <summary>The columns of a list: those it declares (ITypedList), else the properties of its rows' type.</summary>
-        Private Function Propiedades() As PropertyDescriptorCollection
-            Dim oLista = NativeData_List
-            If oLista Is Nothing Then Return PropertyDescriptorCollection.Empty
-            If TypeOf oLista Is ITypedList Then Return DirectCast(oLista, ITypedList).GetItemProperties(Nothing)
-            Dim oTipoFila = oLista.GetType.GetInterfaces.Where(Function(t) t.IsGenericType AndAlso t.GetGenericTypeDefinition Is GetType(IList(Of ))).Select(Function(t) t.GetGenericArguments(0)).FirstOrDefault
-            If oTipoFila IsNot Nothing AndAlso oTipoFila IsNot GetType(Object) Then Return TypeDescriptor.GetProperties(oTipoFila)
-            Return If(oLista.Count = 0, PropertyDescriptorCollection.Empty, TypeDescriptor.GetProperties(oLista(0)))
-        End Function
-
-        ''' <summary>Disposes the rows when they are disposable.</summary>
-        Public Sub Dispose() Implements IDisposable.Dispose
-            If TypeOf NativeData Is IDisposable Then DirectCast(NativeData, IDisposable).Dispose()
+        ''' <summary>Sets a field of a row object, as LeerCampo reads it.</summary>
+        Public Shared Sub EscribirCampo(oFila As Object, cCampo As String, xValor As Object)
+            If TypeOf oFila Is DataRowView Then
+                DirectCast(oFila, DataRowView)(cCampo) = If(xValor, DBNull.Value)
+                Return
+            End If
+            Dim oPropiedad = Propiedad(oFila, cCampo)
+            If oPropiedad IsNot Nothing AndAlso oPropiedad.CanWrite Then
+                oPropiedad.SetValue(oFila, xValor, Nothing)
+            Else
+                CallByName(oFila, "SetItem", CallType.Method, cCampo, xValor)
+            End If
         End Sub
+
+        Private Shared Function Propiedad(oFila As Object, cCampo As String) As PropertyInfo
+            Return oFila.GetType.GetProperty(cCampo, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+        End Function
     End Class
 End Namespace

@@ -200,9 +200,7 @@ Namespace EvnevioCtls
         Public Property FiltroHasta As VCflt
             Get
                 If _FiltroHasta IsNot Nothing Then Return _FiltroHasta
-                If Name = "" Then Return Nothing
-                Dim oPartner = TryCast(BuscarPorNombre(Name & "Hasta"), VCflt)
-                Return If(oPartner Is Me, Nothing, oPartner)
+                Return If(Name = "", Nothing, Pareja(Name & "Hasta"))
             End Get
             Set(value As VCflt)
                 _FiltroHasta = value
@@ -214,8 +212,7 @@ Namespace EvnevioCtls
             Get
                 If _FiltroDesde IsNot Nothing Then Return _FiltroDesde
                 If Not Name.EndsWith("Hasta") OrElse Name.Length = 5 Then Return Nothing
-                Dim oPartner = TryCast(BuscarPorNombre(Name.Substring(0, Name.Length - 5)), VCflt)
-                Return If(oPartner Is Me, Nothing, oPartner)
+                Return Pareja(Name.Substring(0, Name.Length - 5))
             End Get
             Set(value As VCflt)
                 _FiltroDesde = value
@@ -276,6 +273,12 @@ Namespace EvnevioCtls
                 Return eCtlType.Filter
             End Get
         End Property
+
+        ''' <summary>The other VCflt named cNombre in this field's tree, or Nothing.</summary>
+        Private Function Pareja(cNombre As String) As VCflt
+            Dim oPartner = TryCast(BuscarPorNombre(cNombre), VCflt)
+            Return If(oPartner Is Me, Nothing, oPartner)
+        End Function
 
         ''' <summary>The element named cNombre in the tree this field belongs to (its window, or the topmost element above it).</summary>
         Private Function BuscarPorNombre(cNombre As String) As DependencyObject

@@ -152,6 +152,9 @@ Namespace EvnevioCtls
         Public Shared ReadOnly ZonasProperty As DependencyProperty = DependencyProperty.Register("Zonas", GetType(eFlagsZonas), GetType(VCget),
             New FrameworkPropertyMetadata(eFlagsZonas.No_Tiene_Zona))
 
+        Private Shared ReadOnly aCamposCodigo As String() = {"CodigoLista", "Codigo", "Code", "evnevioID", "verialID", "ID"}
+        Private Shared ReadOnly aCamposValor As String() = {"ValorLista", "Valor", "Nombre", "Value", "Name"}
+
         Private _DatosLista As Data.DataSourceBase
         Private lDatosPropios As Boolean
         Private nSinEventos As Integer
@@ -219,7 +222,7 @@ Namespace EvnevioCtls
             End Set
         End Property
 
-        ''' <summary>Takes the list as the field's own: it is disposed with the field or when another list replaces it.</summary>
+        ''' <summary>Takes the list as the field's own: its data is disposed with the field or when another list replaces it.</summary>
         Public Sub SetDisposableData(oDatos As Data.DataSourceBase)
             DatosLista = oDatos
             lDatosPropios = oDatos IsNot Nothing
@@ -227,12 +230,36 @@ Namespace EvnevioCtls
 
         ''' <summary>
         ''' Shows the list entry with the code: Codigo takes it and the text the entry's; a code the list does not
-        ''' hold leaves the text empty. lLanzarEventos False changes the code without raising CodigoChanged.
+        ''' hold leaves the text empty. The entry's code and text are the list's first fields named as such
+        ''' (CodigoLista, Codigo, Code, evnevioID, verialID, ID; ValorLista, Valor, Nombre, Value, Name).
+        ''' lLanzarEventos False changes the code without raising CodigoChanged.
         ''' </summary>
         Public Sub SetValueForList(nCodigo As Integer, Optional lLanzarEventos As Boolean = True)
-            Dim nFila As Integer = If(_DatosLista Is Nothing, -1, _DatosLista.IndexOfCodigo(nCodigo))
-            SetCodeAndValue(nCodigo, If(nFila < 0, "", CStr(_DatosLista.Valor(nFila))), True, lLanzarEventos)
+            Dim cTexto As String = ""
+            If _DatosLista IsNot Nothing Then
+                Dim cCampoCodigo = CampoLista(aCamposCodigo)
+                Dim cCampoValor = CampoLista(aCamposValor)
+                If cCampoCodigo <> "" Then
+                    For nFila = 0 To _DatosLista.Count - 1
+                        Dim xCodigo = _DatosLista(cCampoCodigo, nFila)
+                        If xCodigo Is Nothing OrElse IsDBNull(xCodigo) OrElse Convert.ToInt64(xCodigo) <> nCodigo Then Continue For
+                        If cCampoValor <> "" Then cTexto = Convert.ToString(_DatosLista(cCampoValor, nFila))
+                        Exit For
+                    Next
+                End If
+            End If
+            SetCodeAndValue(nCodigo, cTexto, True, lLanzarEventos)
         End Sub
+
+        ''' <summary>The first field of DatosLista with one of the names (any case), or "".</summary>
+        Private Function CampoLista(aNombres As String()) As String
+            Dim lstCampos = _DatosLista.Columns
+            For Each cNombre In aNombres
+                Dim oCampo = lstCampos.FirstOrDefault(Function(c) String.Equals(c.Name, cNombre, StringComparison.OrdinalIgnoreCase))
+                If oCampo IsNot Nothing Then Return oCampo.Name
+            Next
+            Return ""
+        End Function
 
         ''' <summary>Sets the code and the text together; lResetOriginalText takes the text as accepted.</summary>
         Public Sub SetCodeAndValue(nCodigo As Integer, cValor As String, Optional lResetOriginalText As Boolean = True, Optional lLanzarEventos As Boolean = True)
@@ -301,7 +328,7 @@ Namespace EvnevioCtls
         End Sub
 
         Private Sub LiberarDatosLista()
-            If lDatosPropios AndAlso _DatosLista IsNot Nothing Then _DatosLista.Dispose()
+            If lDatosPropios AndAlso _DatosLista IsNot Nothing AndAlso TypeOf _DatosLista.NativeData Is IDisposable Then DirectCast(_DatosLista.NativeData, IDisposable).Dispose()
             lDatosPropios = False
         End Sub
 
