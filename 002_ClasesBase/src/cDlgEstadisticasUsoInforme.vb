@@ -44,7 +44,7 @@ Public Class cDlgEstadisticasUsoInforme
         Return True
     End Function
 
-    Public Sub Run(Optional FrmPadre As VWindowBase = Nothing) Implements ClasesBase.IClaseDialog.Run
+    Public Sub Run(Optional FrmPadre As VWindowBase = Nothing)
         If CanExecute() Then
             oFrmDlg = New UsageStatisticsWindow
             oFrmPadre = FrmPadre

@@ -1202,6 +1202,61 @@ Partial Public Class cFichaModelos
         End With
     End Sub
 
+    ''' <summary>
+    ''' Opens the report designer (ReportEditorWindow) on the layout that LoadModelo has just put in
+    ''' the report form, bound to the data of the current filters (headers and footers, and models
+    ''' whose query brings nothing, to the delegation and company only) so that the field list shows.
+    ''' The design panel registers the XREvnevio toolbox items (DesignMdiController_DesignPanelLoaded),
+    ''' the "Otras opciones" menu (itemOtrasOpciones_Click) and SaveCommandHandler, which stores the
+    ''' layout in the record whose design was loaded, or in this record for a copy, an import or a
+    ''' new design. A copy or a new empty header/footer counts as changed, so closing offers to save
+    ''' it. lDisenioModificado: the layout was saved.
+    ''' </summary>
+    Private Sub EditarModelo(ByVal lEstablecerModeloCopia As Boolean, ByRef lDisenioModificado As Boolean, ByVal lCopiarCabecera As Boolean)
+        Dim oReport As DevExpress.XtraReports.UI.XtraReport = xVars.oRptForm.Report
+        lDisenioModificado = False
+        If oReport Is Nothing Then Exit Sub
+
+        Dim lSoloDelegacionYEmpresa As Boolean = xVars.nTipo <> cReportFormBase.eInformesCFG_Tipo.Modelo
+        If lSoloDelegacionYEmpresa OrElse Not xVars.oRptForm.CrearInforme(Nothing, False, True, False, rvInformesCfg) Then
+            xVars.oRptForm.CrearInforme(Nothing, True, True, False, rvInformesCfg)
+        End If
+
+        Dim nID_Design As Integer = If(lEstablecerModeloCopia OrElse xVars.oRptForm.nID_DesignCargado = 0, FichaDB.ID, xVars.oRptForm.nID_DesignCargado)
+        Dim oDesignMdiController As New DevExpress.XtraReports.UserDesigner.XRDesignMdiController
+        AddHandler oDesignMdiController.DesignPanelLoaded, AddressOf DesignMdiController_DesignPanelLoaded
+        oDesignMdiController.OpenReport(oReport)
+        Panel = oDesignMdiController.ActiveDesignPanel
+        Dim oSaveCommandHandler As New SaveCommandHandler(Panel, nID_Design, nID_InformesCfg_XPSERVER, oADO_XPSERVER, Me)
+        Panel.AddCommandHandler(oSaveCommandHandler)
+        If lEstablecerModeloCopia OrElse lCopiarCabecera Then Panel.ReportState = DevExpress.XtraReports.UserDesigner.ReportState.Changed
+        If TypeOf oReport Is cXtraReport Then DirectCast(oReport, cXtraReport).DesignPanel = Panel Else DirectCast(oReport, cXtraSchedulerReport).DesignPanel = Panel
+
+        Dim oBarManager As New DevExpress.XtraReports.UserDesigner.XRDesignBarManager With {.XRDesignPanel = Panel}
+        Dim oOtrasOpciones As New DevExpress.XtraBars.BarSubItem(oBarManager, "Otras opciones")
+        For Each aOpcion As String() In {New String() {"btnReglasFormato", "Reglas de formato"}, New String() {"btnHojasReglas", "Hojas de reglas de formato"}, New String() {"btnXML", "Datos del informe en XML"}}
+            Dim oItem As New DevExpress.XtraBars.BarButtonItem(oBarManager, aOpcion(1)) With {.Name = aOpcion(0)}
+            AddHandler oItem.ItemClick, AddressOf itemOtrasOpciones_Click
+            oOtrasOpciones.AddItem(oItem)
+        Next
+
+        Dim oEditor As New ReportEditorWindow
+        oEditor.Title = "Diseño de " & rvInformesCfg.Nombre
+        oEditor.rdEditor.OpenDocument(oReport)
+        ' Closing the designer is the designer's Closing command: with unsaved changes it asks to
+        ' save them, discard them or stay.
+        AddHandler oEditor.Closing, Sub(sender As Object, e As System.ComponentModel.CancelEventArgs)
+                                        oSaveCommandHandler.HandleCommand(DevExpress.XtraReports.UserDesigner.ReportCommand.Closing, {oEditor, e})
+                                    End Sub
+        oEditor.Run()
+
+        lDisenioModificado = Panel.ReportState = DevExpress.XtraReports.UserDesigner.ReportState.Saved
+        If TypeOf oReport Is cXtraReport Then DirectCast(oReport, cXtraReport).DesignPanel = Nothing Else DirectCast(oReport, cXtraSchedulerReport).DesignPanel = Nothing
+        oBarManager.Dispose()
+        oDesignMdiController.Dispose()
+        Panel = Nothing
+    End Sub
+
     Private Sub itemOtrasOpciones_Click(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
         Dim lstControles As List(Of DevExpress.XtraReports.UI.XRControl)
         Select Case e.Item.Name.ToUpper
