@@ -60,6 +60,7 @@ Namespace EvnevioCtls
         Public Event DesiredSizeChanged As DesiredSizeChangedEventHandler
         Public Event HeaderToggleClicking As HeaderToggleClickEventHandler
         Public Event CalcularCelda As CalcularCeldaEventHandler
+        Public Event ValidarCelda As ValidarCeldaEventHandler
 
         Private nCurrentRow As Integer = -1
         Private oTamañoAnterior As Size
@@ -218,6 +219,11 @@ Namespace EvnevioCtls
             If cColumnKey IsNot Nothing Then RaiseEvent ClickCelda(Me, New ClickCeldaEventArgs(Me, nRow, cColumnKey, oParametrosGet))
         End Sub
 
+        ''' <summary>A cell's field is validated: ValidarCelda may cancel it.</summary>
+        Friend Sub OnValidarCelda(oItem As VCdataGridRowItem, cColumnKey As String, e As ValidarEventArgs)
+            RaiseEvent ValidarCelda(Me, New ValidarCeldaEventArgs(Me, ItemContainerGenerator.IndexFromContainer(oItem), cColumnKey, e))
+        End Sub
+
         ''' <summary>A chosen option of a cell's context menu.</summary>
         Friend Sub OnMenuCelda(oItem As VCdataGridRowItem, cColumnKey As String, cItemKey As String)
             RaiseEvent CellContextMenuActions(Me, New CellContextMenuActionsEventArgs(Me, ItemContainerGenerator.IndexFromContainer(oItem), cColumnKey, cItemKey))
@@ -289,6 +295,11 @@ Namespace EvnevioCtls
                 Dim oControl = oColumna.CrearControlCelda()
                 oControl.Visibility = oColumna.Visibility
                 If oColumna.ColumnKey <> "" Then dicColumnas(oColumna.ColumnKey) = oControl
+                If TypeOf oControl Is VCtxtCore Then
+                    Dim cKey = oColumna.ColumnKey
+                    DirectCast(oControl, VCtxtCore).ColumnKey = cKey
+                    Validacion.AddValidarHandler(DirectCast(oControl, VCtxtCore), Sub(s, e) oGrid.OnValidarCelda(Me, cKey, e))
+                End If
                 Children.Add(oControl)
             Next
         End Sub

@@ -14,6 +14,7 @@ Namespace EvnevioCtls
         Public Delegate Sub DesiredSizeChangedEventHandler(sender As Object, e As DesiredSizeChangedEventArgs)
         Public Delegate Sub HeaderToggleClickEventHandler(sender As Object, e As HeaderToggleClickEventArgs)
         Public Delegate Sub CalcularCeldaEventHandler(sender As Object, e As CalcularCeldaEventArgs)
+        Public Delegate Sub ValidarCeldaEventHandler(sender As Object, e As ValidarCeldaEventArgs)
         ''' <summary>Gives the background of a row (Nothing: the grid's own).</summary>
         Public Delegate Function ItemBackgroundSelectionEventHandler(oGrid As VCdataGridBase, nRow As Integer, oDatos As Object) As Media.Brush
 
@@ -112,6 +113,20 @@ Namespace EvnevioCtls
             Public Sub New(oGrid As VCdataGridBase, nRow As Integer)
                 MyBase.New(oGrid, nRow)
             End Sub
+        End Class
+
+        ''' <summary>The validation of a cell's field: its column and the field's validation (Cancel keeps the user in it).</summary>
+        Public Class ValidarCeldaEventArgs
+            Inherits RowEventArgs
+
+            Public Sub New(oGrid As VCdataGridBase, nRow As Integer, cColumnKey As String, oValidar As EvnevioCtls.ValidarEventArgs)
+                MyBase.New(oGrid, nRow)
+                ColumnKey = cColumnKey
+                ValidarEventArgs = oValidar
+            End Sub
+
+            Public ReadOnly Property ColumnKey As String
+            Public ReadOnly Property ValidarEventArgs As EvnevioCtls.ValidarEventArgs
         End Class
 
         Public Class ValidarItemEventArgs

@@ -17,9 +17,23 @@ Namespace EvnevioCtls
         End Property
     End Class
 
-    ''' <summary>A tab; RightItem is an element shown at the right of its header (a VCcounter, say).</summary>
+    ''' <summary>A tab whose page is a grid of the elements it holds; RightItem is an element shown at the right of its header (a VCcounter, say).</summary>
+    <System.Windows.Markup.ContentProperty("Children")>
     Public Class VCtabItem
         Inherits TabItem
+
+        Private ReadOnly oPagina As New Grid
+
+        Public Sub New()
+            Content = oPagina
+        End Sub
+
+        ''' <summary>The elements of the tab's page.</summary>
+        Public ReadOnly Property Children As UIElementCollection
+            Get
+                Return oPagina.Children
+            End Get
+        End Property
 
         Public Property RightItem As FrameworkElement
     End Class

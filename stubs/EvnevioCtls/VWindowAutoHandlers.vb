@@ -147,6 +147,10 @@ Namespace EvnevioCtls
                 oOwner.Add(GetType(VCdataGridBase), NameOf(ValidarItem), oHandler, oGrids)
             End Sub
 
+            Public Sub ValidarCelda(oHandler As VCdataGridBase.ValidarCeldaEventHandler, ParamArray oGrids() As VCdataGridBase)
+                oOwner.Add(GetType(VCdataGridBase), NameOf(ValidarCelda), oHandler, oGrids)
+            End Sub
+
             Public Sub CalcularCelda(oHandler As VCdataGridBase.CalcularCeldaEventHandler, ParamArray oGrids() As VCdataGridBase)
                 oOwner.Add(GetType(VCdataGridBase), NameOf(CalcularCelda), oHandler, oGrids)
             End Sub

@@ -3,7 +3,7 @@ Imports System.Windows
 Imports System.Windows.Controls
 
 Namespace EvnevioCtls
-    Public Class VWindowFicha
+    Partial Public Class VWindowFicha
         Inherits VWindow
 
         ''' <summary>The parts of a record window: its record area and the panels of its frame.</summary>
@@ -38,10 +38,10 @@ Namespace EvnevioCtls
 
         Public Sub New()
             Ctls = New FichaControls(Me)
-            Validations = New VWindowValidations(Me)
+            Validations = New VALIDATIONS_TYPE(Me)
         End Sub
 
         Public ReadOnly Property Ctls As FichaControls
-        Public ReadOnly Property Validations As VWindowValidations
+        Public ReadOnly Property Validations As VALIDATIONS_TYPE
     End Class
 End Namespace
