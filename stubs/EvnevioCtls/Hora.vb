@@ -40,6 +40,18 @@ Namespace EvnevioCtls
             Return "'" & ToString() & "'"
         End Function
 
+        ''' <summary>The T-SQL literal; lConFecha writes it as a datetime of SQL Server's base day, '1900-01-01 hh:mm:ss' (for a time kept in a DATETIME column).</summary>
+        Public Function ToSQLString(lConFecha As Boolean) As String
+            Return If(lConFecha, "'1900-01-01 " & ToString() & "'", ToSQLString())
+        End Function
+
+        ''' <summary>True for 00:00:00, the time of a blank field.</summary>
+        Public ReadOnly Property IsEmpty As Boolean
+            Get
+                Return _Tiempo = TimeSpan.Zero
+            End Get
+        End Property
+
         Public Overrides Function Equals(obj As Object) As Boolean
             Return TypeOf obj Is Hora AndAlso DirectCast(obj, Hora)._Tiempo = _Tiempo
         End Function

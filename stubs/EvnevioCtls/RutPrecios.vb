@@ -12,5 +12,10 @@ Namespace EvnevioCtls
         Public Function AplicarIVA(nImporte As Decimal, nPorcentajeIVA As Decimal, nPorcentajeRE As Decimal) As Decimal
             Return (nImporte * (1 + (nPorcentajeIVA + nPorcentajeRE) / 100)).Redondear(nDecimalesDivisa)
         End Function
+
+        ''' <summary>The amount without the VAT and surcharge (percentages) it includes, rounded to nDecimales decimals.</summary>
+        Public Function QuitarIVA(nImporte As Decimal, nPorcentajeIVA As Decimal, nPorcentajeRE As Decimal, nDecimales As Integer) As Decimal
+            Return (nImporte / (1 + (nPorcentajeIVA + nPorcentajeRE) / 100)).Redondear(nDecimales)
+        End Function
     End Module
 End Namespace
