@@ -78,10 +78,48 @@ Namespace DevExpress.LookAndFeel
 End Namespace
 
 Namespace DevExpress.XtraBars
-    ''' <summary>An item (button, menu…) of the WinForms bars.</summary>
-    Public Class BarItem
+    ''' <summary>Holds the items of a WinForms window's menus and toolbars.</summary>
+    Public Class BarManager
         Inherits System.ComponentModel.Component
+
+        Public ReadOnly Property Items As New List(Of BarItem)
+    End Class
+
+    ''' <summary>An item (button, menu…) of the WinForms bars, kept by its bar manager.</summary>
+    Public MustInherit Class BarItem
+        Inherits System.ComponentModel.Component
+
+        Protected Sub New(manager As BarManager, caption As String)
+            Me.Caption = caption
+            manager.Items.Add(Me)
+        End Sub
+
         Public Property Name As String = ""
+        Public Property Caption As String
+        Public Event ItemClick As ItemClickEventHandler
+    End Class
+
+    Public Class BarButtonItem
+        Inherits BarItem
+
+        Public Sub New(manager As BarManager, caption As String)
+            MyBase.New(manager, caption)
+        End Sub
+    End Class
+
+    ''' <summary>A submenu: the items it opens.</summary>
+    Public Class BarSubItem
+        Inherits BarItem
+
+        Public Sub New(manager As BarManager, caption As String)
+            MyBase.New(manager, caption)
+        End Sub
+
+        Public ReadOnly Property Items As New List(Of BarItem)
+
+        Public Sub AddItem(item As BarItem)
+            Items.Add(item)
+        End Sub
     End Class
 
     ''' <summary>Click on an item of the WinForms bars: the item clicked.</summary>
@@ -93,4 +131,5 @@ Namespace DevExpress.XtraBars
         End Sub
         Public ReadOnly Property Item As BarItem
     End Class
+    Public Delegate Sub ItemClickEventHandler(sender As Object, e As ItemClickEventArgs)
 End Namespace

@@ -260,6 +260,10 @@ Namespace DevExpress.XtraReports.UI
         Protected Overridable Sub OnDesignerLoaded(e As UserDesigner.DesignerLoadedEventArgs)
         End Sub
 
+        Friend Sub RaiseDesignerLoaded(e As UserDesigner.DesignerLoadedEventArgs)
+            OnDesignerLoaded(e)
+        End Sub
+
         ''' <summary>Lets a subclass add its own values to the saved layout.</summary>
         Protected Overridable Sub SerializeProperties(serializer As Serialization.XRSerializer)
         End Sub

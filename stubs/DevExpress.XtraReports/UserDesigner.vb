@@ -35,18 +35,33 @@ Namespace DevExpress.XtraReports.UserDesigner
         Public ReadOnly Property DesignerHost As IDesignerHost
     End Class
 
+    Public Delegate Sub DesignerLoadedEventHandler(sender As Object, e As DesignerLoadedEventArgs)
+
     ''' <summary>
-    ''' Holds the report being designed and its state, and runs commands through the handlers added with
-    ''' AddCommandHandler (the last added first, while they ask for the next). No design surface is present,
-    ''' so nothing is ever selected.
+    ''' Holds the report being designed, its state and the command handlers added to it. There is no design
+    ''' surface to draw on: the panel's services (designer host, selection, toolbox) come from a .NET
+    ''' DesignSurface that holds no component, so nothing is ever selected.
     ''' </summary>
     Public Class XRDesignPanel
         Inherits System.ComponentModel.Component
 
+        Private ReadOnly oSuperficie As DesignSurface
         Private ReadOnly lstHandlers As New List(Of ICommandHandler)
+
+        Public Sub New()
+            Dim oServicios As New ServiceContainer
+            oServicios.AddService(GetType(System.Drawing.Design.IToolboxService), New XRToolboxService)
+            oSuperficie = New DesignSurface(oServicios)
+        End Sub
 
         Public ReadOnly Property Report As XtraReport
         Public Property ReportState As ReportState
+
+        Friend ReadOnly Property DesignerHost As IDesignerHost
+            Get
+                Return GetService(Of IDesignerHost)()
+            End Get
+        End Property
 
         Public Sub OpenReport(report As XtraReport)
             _Report = report
@@ -57,39 +72,74 @@ Namespace DevExpress.XtraReports.UserDesigner
             lstHandlers.Add(handler)
         End Sub
 
-        Public Sub RemoveCommandHandler(handler As ICommandHandler)
-            lstHandlers.Remove(handler)
-        End Sub
-
-        ''' <summary>Runs a command through the handlers; False when none of them took it.</summary>
-        Public Function ExecCommand(command As ReportCommand, args As Object()) As Boolean
-            For nPos = lstHandlers.Count - 1 To 0 Step -1
-                Dim lSiguiente As Boolean = True
-                If lstHandlers(nPos).CanHandleCommand(command, lSiguiente) Then
-                    lstHandlers(nPos).HandleCommand(command, args)
-                    If Not lSiguiente Then Return True
-                End If
-            Next
-            Return False
-        End Function
-
-        ''' <summary>Closes the report through the Closing command; False when a handler cancelled it.</summary>
-        Public Function CloseReport() As Boolean
-            Dim e As New System.Windows.Forms.FormClosingEventArgs(System.Windows.Forms.CloseReason.UserClosing, False)
-            ExecCommand(ReportCommand.Closing, {Me, e})
-            If e.Cancel Then Return False
-            _Report = Nothing
-            ReportState = ReportState.None
-            Return True
-        End Function
-
         Public Function GetSelectedComponents() As Object()
-            Return New Object() {}
+            Dim oSeleccion = GetService(Of ISelectionService)()
+            Return If(oSeleccion Is Nothing, New Object() {}, oSeleccion.GetSelectedComponents.Cast(Of Object).ToArray)
         End Function
 
         Public Overloads Function GetService(Of T)() As T
-            Return DirectCast(MyBase.GetService(GetType(T)), T)
+            Return DirectCast(oSuperficie.GetService(GetType(T)), T)
         End Function
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then oSuperficie.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+    End Class
+
+    ''' <summary>The designer's toolbox: the items added to it, in one category.</summary>
+    Friend Class XRToolboxService
+        Inherits System.Drawing.Design.ToolboxService
+
+        Private ReadOnly lstItems As New List(Of System.Drawing.Design.ToolboxItemContainer)
+
+        Protected Overrides ReadOnly Property CategoryNames As System.Drawing.Design.CategoryNameCollection
+            Get
+                Return New System.Drawing.Design.CategoryNameCollection({""})
+            End Get
+        End Property
+
+        Protected Overrides Property SelectedCategory As String = ""
+        Protected Overrides Property SelectedItemContainer As System.Drawing.Design.ToolboxItemContainer
+
+        Protected Overrides Function GetItemContainers() As IList
+            Return lstItems
+        End Function
+
+        Protected Overrides Function GetItemContainers(categoryName As String) As IList
+            Return lstItems
+        End Function
+
+        Protected Overrides Sub Refresh()
+        End Sub
+    End Class
+
+    ''' <summary>Opens reports in design panels and tells when a panel has loaded its report.</summary>
+    Public Class XRDesignMdiController
+        Inherits System.ComponentModel.Component
+
+        Public Event DesignPanelLoaded As DesignerLoadedEventHandler
+        Public ReadOnly Property ActiveDesignPanel As XRDesignPanel
+
+        Public Sub OpenReport(report As XtraReport)
+            _ActiveDesignPanel = New XRDesignPanel
+            _ActiveDesignPanel.OpenReport(report)
+            Dim e As New DesignerLoadedEventArgs(_ActiveDesignPanel.DesignerHost)
+            report.RaiseDesignerLoaded(e)
+            RaiseEvent DesignPanelLoaded(_ActiveDesignPanel, e)
+        End Sub
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then _ActiveDesignPanel?.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+    End Class
+
+    ''' <summary>The menus and toolbars of a design panel.</summary>
+    Public Class XRDesignBarManager
+        Inherits DevExpress.XtraBars.BarManager
+
+        Public Property XRDesignPanel As XRDesignPanel
     End Class
 End Namespace
 
