@@ -98,6 +98,41 @@ Public MustInherit Class ValidationHandler
     Public Delegate Sub ValidarControles(oControl As EvnevioCtls.IEvnevioValorCtls, ByRef lCancel As Boolean, ByVal lForzar As Boolean, eValidar As EvnevioCtls.ValidarEventArgs, ByRef cMsgNoValidado As String)
 
 
+    ''' <summary>
+    ''' Wires the validator to the control: every control is validated through it when the user leaves it; a
+    ''' VCget (or VCflt) also sends it the clicks of its zones, and a button or check box its clicks. A panel of
+    ''' buttons (VCbuttonPanel) is wired by its caller through Changed.
+    ''' </summary>
+    Public Shared Sub AddHandlersControl(oDAV As ValidationHandler, oControl As Object)
+        EnlazarControl(oDAV, oControl, True)
+    End Sub
+
+    ''' <summary>Undoes AddHandlersControl.</summary>
+    Public Shared Sub RemoveHandlersControl(oDAV As ValidationHandler, oControl As Object)
+        EnlazarControl(oDAV, oControl, False)
+    End Sub
+
+    Private Shared Sub EnlazarControl(oDAV As ValidationHandler, oControl As Object, lEnlazar As Boolean)
+        Dim oCtl = TryCast(oControl, System.Windows.Controls.Control)
+        If oDAV Is Nothing OrElse oCtl Is Nothing Then Return
+        Dim oEvento As System.Windows.RoutedEvent = Nothing
+        Dim oHandler As [Delegate] = Nothing
+        If TypeOf oCtl Is VCget Then
+            oEvento = VCget.ClickEvent
+            oHandler = New VCget.ClickEventHandler(AddressOf oDAV.ClickHandler)
+        ElseIf TypeOf oCtl Is System.Windows.Controls.Primitives.ButtonBase Then
+            oEvento = System.Windows.Controls.Primitives.ButtonBase.ClickEvent
+            oHandler = New System.Windows.RoutedEventHandler(AddressOf oDAV.ClickHandler)
+        End If
+        If lEnlazar Then
+            If oEvento IsNot Nothing Then oCtl.AddHandler(oEvento, oHandler)
+            Validacion.AddValidarHandler(oCtl, AddressOf oDAV.ValidateHandler)
+        Else
+            If oEvento IsNot Nothing Then oCtl.RemoveHandler(oEvento, oHandler)
+            Validacion.RemoveValidarHandler(oCtl, AddressOf oDAV.ValidateHandler)
+        End If
+    End Sub
+
     Sub ChangedHandler(Of T)(sender As Object, e As Windows.RoutedPropertyChangedEventArgs(Of T))
         Me.Changed(Of T)(sender, e)
     End Sub
@@ -438,7 +473,7 @@ Public MustInherit Class ValidationHandler
 
     Public Property OnAceptarComboMultiSelect As Action(Of List(Of Integer), EvnevioCtls.Data.DataSourceBase)
 
-    Function PostValidacion(oGet As IVCtxt, lForzar As Boolean, e As ValidarEventArgs, nCodigoGetOld As Integer) As Boolean
+    Function PostValidacion(oGet As IVCtxt, lForzar As Boolean, e As ValidarEventArgs, Optional nCodigoGetOld As Integer = 0) As Boolean
         Dim ppCancelValidate As New sPostValidacion
         With ppCancelValidate
             .lCombo = lForzar
@@ -473,9 +508,9 @@ Public MustInherit Class ValidationHandler
                                                 ' In DataTable mode the code goes to
                                                 ' SecondaryBindingKey, if the column has one, and
                                                 ' Valor goes to Binding, both in CurrentRow.
-                                                datos(.CurrentRow)(oColumn.SecondaryBindingKey) = DirectCast(oGet, VCget).Codigo
+                                                datos.Rows(.CurrentRow)(oColumn.SecondaryBindingKey) = DirectCast(oGet, VCget).Codigo
                                             End If
-                                            datos(.CurrentRow)(oColumn.Binding) = DirectCast(oGet, VCget).Valor
+                                            datos.Rows(.CurrentRow)(oColumn.Binding) = DirectCast(oGet, VCget).Valor
                                         End If
                                     ElseIf Not DirectCast(oGet, VCget).VC_base.DataGrid.DataSource.NativeData_List Is Nothing Then
                                         ' In list mode the bound property decides what is stored.

@@ -11,7 +11,7 @@ Public Class cDAV_ModeloInforme
   Inherits ValidationHandler
   '---------------------------------------------------------------
   Public xFiltros As sFiltros
-  Public xTablas As sTablas
+  Public xTablas As EvnevioAppBase.sTablas
   Private ReadOnly nTipo As cReportFormBase.eInformesCFG_Tipo
   <NoDispose>
   Public oRptForm As cReportFormBase

@@ -296,7 +296,7 @@ FiltroDetectadoSalir:
     '** Funciones por codigo puro.
 
     Public Shared Function WhereStr(oExpresion As cSentencia, xFltValor As Object,
-                      Optional oFieldID As cField = Nothing,
+                      Optional oFieldID As cAliasSQL = Nothing,
                       Optional nModo As eWhere = eWhere.None,
                       Optional lBuscarPorCodigos As Boolean = True,
                       Optional oExpresionFinPeriodo As cSentencia = Nothing,
@@ -1501,7 +1501,7 @@ FiltroDetectadoSalir:
     End Function
 
     Public Shared Function HayFiltroEnFlt(oFlt As VCflt,
-                            Optional oFieldID As cField = Nothing,
+                            Optional oFieldID As cAliasSQL = Nothing,
                             Optional lBuscarPorCodigos As Boolean = True,
                             Optional oExpresionFinPeriodo As cSentencia = Nothing,
                             Optional lModoWhereCodigosCampoTexto As Boolean = False) As Boolean

@@ -338,6 +338,15 @@ Namespace EvnevioCtls
         End Sub
     End Class
 
+    ''' <summary>The zones of a field that bring its data from elsewhere (the same flags as VCget.eFlagsZonas).</summary>
+    <Flags>
+    Public Enum eZonas
+        ''' <summary>The validator (DAV) button.</summary>
+        DAV = VCget.eFlagsZonas.DAV
+        ''' <summary>A drop container: the data comes, by code, from what is dropped on the field.</summary>
+        DC = &H200000
+    End Enum
+
     ''' <summary>One of a VCget's own buttons, of a kind (search, operate, a custom option).</summary>
     Public Class VCbtnGet
         Inherits Button
