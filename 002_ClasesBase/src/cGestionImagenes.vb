@@ -307,7 +307,7 @@ Public Class cGestionImagenes
     ''' When both sizes are given, each axis is scaled on its own and the aspect ratio is not kept.
     ''' When both are 0 or less, the image is returned at scale 1.
     ''' </summary>
-    Public Shared Function ChangeImageSize(oBitmap As BitmapSource, nSizeW As Integer, Optional nSizeH As Integer = 0) As BitmapSource
+    Public Shared Function ChangeImageSize(oBitmap As BitmapSource, Optional nSizeW As Integer = 0, Optional nSizeH As Integer = 0) As BitmapSource
         Dim dScaleX As Double
         Dim dScaleY As Double
         Dim dValue As Double

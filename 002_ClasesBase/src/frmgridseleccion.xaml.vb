@@ -271,7 +271,7 @@ Partial Public Class GridSelectionDialog
                 .VistaTabla.ShowAutoFilterRow = True
                 .VistaTabla.PermitirAgrupar = True
 
-                .TipoNavegacion = DVGrid.eTipoNavegacion.Rejilla
+                .TipoNavegacion = DVGrid.eTipoNavegacion.Celda
                 .MinHeight = 175
             End If
 

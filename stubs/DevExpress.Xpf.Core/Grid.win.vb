@@ -1,5 +1,7 @@
-' Stand-in for DevExpress 19.1's grid: unbound columns (UnboundType) and the CustomUnboundColumnData event that gives and takes their values.
+' Stand-in for DevExpress 19.1's grid: unbound columns, the members of columns and views that ClasesBase's selection grid sets (check boxes of a tree, best fit, grouping).
 ' A part of its own (win): the grid's files belong to the ControlesDEV stand-in, which is not to be edited now.
+Imports System.Windows
+
 Namespace DevExpress.Data
     Public Enum UnboundColumnType
         Bound
@@ -48,5 +50,85 @@ Namespace DevExpress.Xpf.Grid
     Partial Public Class GridControl
         ''' <summary>Raised for the values of unbound columns (the stand-in's grid draws no cells, so it asks for none).</summary>
         Public Event CustomUnboundColumnData As GridColumnDataEventHandler
+    End Class
+End Namespace
+
+Namespace DevExpress.Xpf.Core
+    ''' <summary>Which rows a column's best fit measures.</summary>
+    Public Enum BestFitMode
+        [Default]
+        AllRows
+        VisibleRows
+        Smart
+        DistinctValues
+    End Enum
+End Namespace
+
+Namespace DevExpress.Xpf.Grid
+    Partial Public Class GridColumn
+        ''' <summary>The cells of the column cannot be edited.</summary>
+        Public Property [ReadOnly] As Boolean
+        Public Property AllowEditing As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
+        ''' <summary>The widest the column may be (best fit included).</summary>
+        Public Property MaxWidth As Double = Double.PositiveInfinity
+    End Class
+
+    Partial Public Class GridControl
+        ''' <summary>Raised when the user starts grouping by a column.</summary>
+        Public Shared ReadOnly StartGroupingEvent As RoutedEvent = EventManager.RegisterRoutedEvent("StartGrouping", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(GridControl))
+
+        ''' <summary>Some column groups the rows.</summary>
+        Public ReadOnly Property IsGrouped As Boolean
+            Get
+                Return Columns.Any(Function(c) c.GroupIndex >= 0)
+            End Get
+        End Property
+
+        ''' <summary>Reads the rows again (as RefreshData).</summary>
+        Public Sub Refresh()
+            RefreshData()
+        End Sub
+    End Class
+
+    Partial Public Class TableView
+        ''' <summary>Sorting scrolls to the focused row.</summary>
+        Public Property AutoScrollOnSorting As Boolean = True
+        Public Property BestFitMode As DevExpress.Xpf.Core.BestFitMode = DevExpress.Xpf.Core.BestFitMode.Default
+        Public Property AllowBestFit As Boolean
+
+        ''' <summary>Gives each column its best-fit width (BestFitWidth, where known), no wider than its MaxWidth.</summary>
+        Public Sub BestFitColumns()
+            AjustarColumnas(Grid)
+        End Sub
+
+        ''' <summary>Opens the editor of the focused cell (the stand-in draws no cells: nothing to open).</summary>
+        Public Sub ShowEditor()
+        End Sub
+
+        Friend Shared Sub AjustarColumnas(oGrid As GridControl)
+            If oGrid Is Nothing Then Return
+            For Each oColumna In oGrid.Columns.Where(Function(c) Not Double.IsNaN(c.BestFitWidth))
+                oColumna.Width = Math.Min(oColumna.BestFitWidth, oColumna.MaxWidth)
+            Next
+        End Sub
+    End Class
+
+    Partial Public Class TreeListView
+        ''' <summary>Sorting scrolls to the focused node.</summary>
+        Public Property AutoScrollOnSorting As Boolean = True
+        Public Property BestFitMode As DevExpress.Xpf.Core.BestFitMode = DevExpress.Xpf.Core.BestFitMode.Default
+        ''' <summary>The field that holds each node's check (with ShowCheckboxes).</summary>
+        Public Property CheckBoxFieldName As String = ""
+        Public Property ShowCheckboxes As Boolean
+        Public Property AllowIndeterminateCheckState As Boolean
+        ''' <summary>Checking a node checks its children (and a parent follows them).</summary>
+        Public Property AllowRecursiveNodeChecking As Boolean
+        ''' <summary>Converts the field's value to the node's check.</summary>
+        Public Property CheckBoxValueConverter As System.Windows.Data.IValueConverter
+
+        ''' <summary>Gives each column its best-fit width, as TableView does.</summary>
+        Public Sub BestFitColumns()
+            TableView.AjustarColumnas(Grid)
+        End Sub
     End Class
 End Namespace

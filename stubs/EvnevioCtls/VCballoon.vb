@@ -28,6 +28,37 @@ Namespace EvnevioCtls
 
         ''' <summary>Only the close button closes the balloon; otherwise a click outside it closes it too.</summary>
         Public Property CloseOnlyWithButton As Boolean = True
+        ''' <summary>The icon shown by the header.</summary>
+        Public Property Icon As Windows.Media.ImageSource
+
+        Public Shared ReadOnly OpenedEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Opened", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VCballoon))
+        Public Shared ReadOnly ClosedEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Closed", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VCballoon))
+
+        ''' <summary>Raised once the balloon is open.</summary>
+        Public Custom Event Opened As RoutedEventHandler
+            AddHandler(value As RoutedEventHandler)
+                MyBase.AddHandler(OpenedEvent, value)
+            End AddHandler
+            RemoveHandler(value As RoutedEventHandler)
+                MyBase.RemoveHandler(OpenedEvent, value)
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As RoutedEventArgs)
+                MyBase.RaiseEvent(e)
+            End RaiseEvent
+        End Event
+
+        ''' <summary>Raised once the balloon has closed.</summary>
+        Public Custom Event Closed As RoutedEventHandler
+            AddHandler(value As RoutedEventHandler)
+                MyBase.AddHandler(ClosedEvent, value)
+            End AddHandler
+            RemoveHandler(value As RoutedEventHandler)
+                MyBase.RemoveHandler(ClosedEvent, value)
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As RoutedEventArgs)
+                MyBase.RaiseEvent(e)
+            End RaiseEvent
+        End Event
 
         Private oPopup As Popup
 
@@ -38,7 +69,27 @@ Namespace EvnevioCtls
             oPopup.CustomPopupPlacementCallback = Function(oTamañoPopup As Size, oTamañoTarget As Size, oOffset As Point)
                                                       Return {New CustomPopupPlacement(New Point(oTamañoTarget.Width - oTamañoPopup.Width, oTamañoTarget.Height), PopupPrimaryAxis.Horizontal)}
                                                   End Function
+            AddHandler oPopup.Opened, Sub() MyBase.RaiseEvent(New RoutedEventArgs(OpenedEvent, Me))
+            AddHandler oPopup.Closed, Sub()
+                                          oPopup.Child = Nothing
+                                          MyBase.RaiseEvent(New RoutedEventArgs(ClosedEvent, Me))
+                                      End Sub
             oPopup.IsOpen = True
+        End Sub
+
+        ''' <summary>Opens the balloon by a maker control.</summary>
+        Public Sub Show(oTarget As IEvnevioCtls, Optional oPropiedades As Properties = Nothing)
+            Show(oTarget.AsControl, oPropiedades)
+        End Sub
+
+        ''' <summary>Closes the balloon (lAnimado: it fades out first; the stand-in draws no fade, so it closes at once).</summary>
+        Public Sub ClosePopup(lAnimado As Boolean)
+            If oPopup IsNot Nothing Then oPopup.IsOpen = False
+        End Sub
+
+        ''' <summary>Runs oAccion on the balloon's dispatcher at that priority.</summary>
+        Public Sub BeginInvoke(oAccion As Action, nPrioridad As Windows.Threading.DispatcherPriority)
+            Dispatcher.BeginInvoke(nPrioridad, oAccion)
         End Sub
     End Class
 End Namespace

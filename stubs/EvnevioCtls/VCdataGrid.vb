@@ -66,10 +66,11 @@ Namespace EvnevioCtls
         Private oTamañoAnterior As Size
 
         Public Sub New()
+            Columns = New VCdataGridColumns(Me)
             AddHandler Columns.CollectionChanged, Sub() Items.Refresh()
         End Sub
 
-        Public ReadOnly Property Columns As New VCdataGridColumns
+        Public ReadOnly Property Columns As VCdataGridColumns
         Public ReadOnly Property PARTS As New GridParts
         ''' <summary>The data shown (set by SetDataSource); Nothing before.</summary>
         Public ReadOnly Property DataSource As Data.DataSourceBase

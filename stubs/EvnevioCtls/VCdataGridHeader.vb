@@ -40,11 +40,23 @@ Namespace EvnevioCtls
             CheckNone
         End Enum
 
-        ''' <summary>The buttons of a CheckAll_CheckNone header.</summary>
+        ''' <summary>The boxes of a CheckAll_CheckNone header: clicking one checks (or unchecks) the column in every row.</summary>
         Public Class HeaderParts
-            Public ReadOnly Property CheckAll As New VCbtn With {.Content = "Todos"}
-            Public ReadOnly Property UncheckAll As New VCbtn With {.Content = "Ninguno"}
+            Public ReadOnly Property CheckAll As New VCchk With {.Content = "Todos"}
+            Public ReadOnly Property UncheckAll As New VCchk With {.Content = "Ninguno"}
+
+            Friend Sub New(oColumna As VCdataGridHeader)
+                AddHandler CheckAll.Click, Sub() oColumna.Grid?.OnHeaderToggle(oColumna, ClickedButton.CheckAll)
+                AddHandler UncheckAll.Click, Sub() oColumna.Grid?.OnHeaderToggle(oColumna, ClickedButton.CheckNone)
+            End Sub
         End Class
+
+        Public Sub New()
+            PARTS = New HeaderParts(Me)
+        End Sub
+
+        ''' <summary>The grid whose column this is (set when the column joins its Columns).</summary>
+        Public Property Grid As VCdataGridBase
 
         ''' <summary>The key that names the column (Columns(key)); the binding when not set.</summary>
         Public Property ColumnKey As String
@@ -67,7 +79,7 @@ Namespace EvnevioCtls
         ''' <summary>The mask of the cells' values (see MaskInfo).</summary>
         Public Property Mascara As String = ""
         Public Property IsClickable As Boolean
-        Public ReadOnly Property PARTS As New HeaderParts
+        Public ReadOnly Property PARTS As HeaderParts
 
         ''' <summary>The field the binding names, without the "@" of a calculated cell.</summary>
         Public ReadOnly Property BindingKey As String
@@ -191,6 +203,17 @@ Namespace EvnevioCtls
     ''' <summary>The columns of a grid, by position or by key (any case).</summary>
     Public Class VCdataGridColumns
         Inherits ObservableCollection(Of VCdataGridHeader)
+
+        Private ReadOnly oGrid As VCdataGridBase
+
+        Friend Sub New(oGridPropio As VCdataGridBase)
+            oGrid = oGridPropio
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As VCdataGridHeader)
+            item.Grid = oGrid
+            MyBase.InsertItem(index, item)
+        End Sub
 
         Default Public Overloads ReadOnly Property Item(cKey As String) As VCdataGridHeader
             Get

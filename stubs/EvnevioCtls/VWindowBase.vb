@@ -182,9 +182,17 @@ Namespace EvnevioCtls
             End If
         End Sub
 
+        ''' <summary>What runs with a window once it has closed.</summary>
+        Public Delegate Sub WhenWindowIsClosed(Of T As VWindowBase)(oVentana As T)
+
         ''' <summary>Calls oAccion with the window once it has closed (in the order registered).</summary>
-        Public Sub RunWhenClosed(Of T As VWindowBase)(oAccion As Action(Of T))
+        Public Sub RunWhenClosed(Of T As VWindowBase)(oAccion As WhenWindowIsClosed(Of T))
             lstAlCerrar.Add(Sub() oAccion(DirectCast(CObj(Me), T)))
+        End Sub
+
+        ''' <summary>As above, for a method that takes the window as its own class (AddressOf without a type argument).</summary>
+        Public Sub RunWhenClosed(oAccion As WhenWindowIsClosed(Of VWindowBase))
+            lstAlCerrar.Add(Sub() oAccion(Me))
         End Sub
 
         ''' <summary>

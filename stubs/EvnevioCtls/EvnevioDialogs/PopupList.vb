@@ -104,27 +104,10 @@ Namespace EvnevioDialogs
             DataGrid.SetCurrentItem(nRowActual)
             nResultado = -1
             cFiltro = ""
-            Colocar()
+            PosicionarVentana(nPosicion, oRelativoA)
             If MyBase.Run() Then Wait()
             Return nResultado
         End Function
-
-        Private Sub Colocar()
-            If oRelativoA Is Nothing OrElse nPosicion = ePositions.Programmatically OrElse PresentationSource.FromVisual(oRelativoA) Is Nothing Then Return
-            Dim oArriba = oRelativoA.PointToScreen(New Point(0, 0))
-            Dim oAbajo = oRelativoA.PointToScreen(New Point(oRelativoA.ActualWidth, oRelativoA.ActualHeight))
-            WindowStartupLocation = WindowStartupLocation.Manual
-            Top = oAbajo.Y
-            Select Case nPosicion
-                Case ePositions.RelativeTo_SelfBelowRightAligned_Exact
-                    Left = oAbajo.X - If(ActualWidth > 0, ActualWidth, Width)
-                Case ePositions.MarcoBottomLeft
-                    Left = oArriba.X
-                    Top = oAbajo.Y - If(ActualHeight > 0, ActualHeight, Height)
-                Case Else
-                    Left = oArriba.X
-            End Select
-        End Sub
 
         Private Sub Aceptar(nRow As Integer)
             nResultado = nRow
