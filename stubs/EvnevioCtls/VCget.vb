@@ -248,7 +248,7 @@ Namespace EvnevioCtls
                     Next
                 End If
             End If
-            SetCodeAndValue(nCodigo, cTexto, True, lLanzarEventos)
+            SetCodeAndValue(nCodigo, cTexto, lLanzarEventos)
         End Sub
 
         ''' <summary>The first field of DatosLista with one of the names (any case), or "".</summary>
@@ -261,8 +261,11 @@ Namespace EvnevioCtls
             Return ""
         End Function
 
-        ''' <summary>Sets the code and the text together; lResetOriginalText takes the text as accepted.</summary>
-        Public Sub SetCodeAndValue(nCodigo As Integer, cValor As String, Optional lResetOriginalText As Boolean = True, Optional lLanzarEventos As Boolean = True)
+        ''' <summary>
+        ''' Sets the code and the text together; lLanzarEventos False without raising CodigoChanged, lValidar True
+        ''' has the field validated afterwards (an indirect validation).
+        ''' </summary>
+        Public Sub SetCodeAndValue(nCodigo As Integer, cValor As String, Optional lLanzarEventos As Boolean = True, Optional lValidar As Boolean = False)
             If Not lLanzarEventos Then nSinEventos += 1
             Try
                 Codigo = nCodigo
@@ -270,7 +273,7 @@ Namespace EvnevioCtls
             Finally
                 If Not lLanzarEventos Then nSinEventos -= 1
             End Try
-            If lResetOriginalText Then ResetOriginalText()
+            If lValidar Then Validacion.Validar(Me)
         End Sub
 
         ''' <summary>Empties the text and the code.</summary>

@@ -243,7 +243,7 @@ Namespace EvnevioCtls
         ''' <summary>The text the field held when it was last accepted; a validation compares the text with it.</summary>
         Public ReadOnly Property OriginalText As String = ""
 
-        ''' <summary>True (the default) takes the text as the original once a validation accepts it; False leaves that to ResetOriginalText.</summary>
+        ''' <summary>True (the default) takes the text as the original when the program sets a value and once a validation accepts it; False leaves that to ResetOriginalText until the validation is over.</summary>
         Public Property AutoResetOriginalText As Boolean = True Implements IVCtxt.AutoResetOriginalText
 
         Public Sub ResetOriginalText() Implements IVCtxt.ResetOriginalText
@@ -363,7 +363,10 @@ Namespace EvnevioCtls
             DirectCast(d, VCtxtCore).IsReadOnly = CType(e.NewValue, eEditMode) = eEditMode.Bloqueado
         End Sub
 
-        ''' <summary>Writes the value into the text, formatted by the mask (not while the text itself is setting the value).</summary>
+        ''' <summary>
+        ''' Writes the value into the text, formatted by the mask (not while the text itself is setting the value);
+        ''' a value the program sets is the field's original text too, unless AutoResetOriginalText is off.
+        ''' </summary>
         Protected Sub MostrarValor()
             If lEscribiendoValor Then Return
             lEscribiendoTexto = True
@@ -372,6 +375,7 @@ Namespace EvnevioCtls
             Finally
                 lEscribiendoTexto = False
             End Try
+            If AutoResetOriginalText Then ResetOriginalText()
         End Sub
 
         ''' <summary>The text a value is shown as (the mask's format).</summary>
@@ -402,7 +406,7 @@ Namespace EvnevioCtls
         ''' <summary>Leaving the field validates it; a handler that cancels keeps the focus in it.</summary>
         Protected Overrides Sub OnPreviewLostKeyboardFocus(e As KeyboardFocusChangedEventArgs)
             MyBase.OnPreviewLostKeyboardFocus(e)
-            If e.Handled OrElse (e.NewFocus IsNot Nothing AndAlso TypeOf e.NewFocus Is DependencyObject AndAlso IsAncestorOf(DirectCast(e.NewFocus, DependencyObject))) Then Return
+            If e.Handled OrElse (TypeOf e.NewFocus Is Media.Visual AndAlso IsAncestorOf(DirectCast(e.NewFocus, Media.Visual))) Then Return
             If Not Validacion.Validar(Me, TryCast(e.NewFocus, Control), False) Then e.Handled = True
         End Sub
     End Class
