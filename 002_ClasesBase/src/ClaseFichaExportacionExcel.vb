@@ -519,7 +519,7 @@ Implements IClaseFicha
 		lBorrarRegistroDefinitivamente = True
 	End Sub
 
-	Public Sub ValidarControles(oControl As IEvnevioValorCtls, ByRef lCancel As Boolean, lForzar As Boolean, eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String)
+	Public Sub ValidarControles(oControl As IEvnevioValorCtls, ByRef lCancel As Boolean, lForzar As Boolean, eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IFormWithDAVs.ValidarControles
 	End Sub
 
 	Private Sub IFormWithDAVs_PostValidacionControles(ByRef e As ValidationHandler.sPostValidacion) Implements IFormWithDAVs.PostValidacionControles

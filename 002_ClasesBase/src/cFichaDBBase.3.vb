@@ -585,7 +585,7 @@ Partial Public Class cFichaDBBase
     ''' may be raised twice in one save). A check whose count is above 0 registers an error on its control in
     ''' oValidaciones: the check's message, then the repeated value.
     ''' </summary>
-    Public Sub ExecuteComprobarCampoRepetido(ByVal oValidaciones As VWindowFicha.VALIDATIONS_TYPE)
+    Public Sub ExecuteComprobarCampoRepetido(ByVal oValidaciones As VWindowValidations)
         For Each rv As ComprobarCamposRepetidosRow In tvCheckRepetidos
             If DatabaseAccess.ReturnSQLInt(rv.CadenaSQL) > 0 Then
                 Dim cMsg As String = If(rv.MsgDatoRepetido <> "", rv.MsgDatoRepetido, "El dato ya existe en otra ficha")
