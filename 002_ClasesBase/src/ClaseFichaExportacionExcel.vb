@@ -90,7 +90,7 @@ Implements IClaseFicha
 		FichaDB = New cFichaDBBase
 		FichaDB.xVars.oColumnsStructure = EvnevioAppBase.oColumnsStructureInformes
 
-		FichaDB.Configure(Me, NameOf(InformesCFG), EvnevioAppBase.cBaseDatosInformes)
+		FichaDB.Configure(Me, NameOf(EvnevioAppBase.xTablas.InformesCFG), EvnevioAppBase.cBaseDatosInformes)
 
 		With FichaDB
 			' Limits the configurations to this report type, process, Excel export and sublist.
@@ -454,7 +454,7 @@ Implements IClaseFicha
 			rvInformesCfg.Init()
 		End If
 
-		tvInformesCfgX.InitDataTable(FichaDB.dsFichas.Tables(NameOf(InformesCfgX)), False)
+		tvInformesCfgX.InitDataTable(FichaDB.dsFichas.Tables(NameOf(EvnevioAppBase.xTablas.InformesCFGX)), False)
 		FillDatosGridSeleccionados(False)
 	End Sub
 
@@ -499,7 +499,7 @@ Implements IClaseFicha
 			' rows in this order, and AddSeleccion numbers Orden from it.
 			.ORDER_BY(.evnevioID)
 
-			FichaDB.AddQuery(NameOf(InformesCfgX), .GetSQL(True, False, False, True), "", False)
+			FichaDB.AddQuery(NameOf(EvnevioAppBase.xTablas.InformesCFGX), .GetSQL(True, False, False, True), "", False)
 
 		End With
 	End Sub

@@ -124,7 +124,7 @@ Public MustInherit Class cFichaBase
          ' Lets pending dispatcher work at Background priority or higher run before the record
          ' enters new or modify mode.
          Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
-         FichaDB.Nuevo()
+         FichaDB.Nuevo(False)
       ElseIf lModificarFicha Then
          Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
          FichaDB.Modificar()

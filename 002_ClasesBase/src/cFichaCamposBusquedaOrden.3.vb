@@ -667,7 +667,7 @@ Partial Public Class cFichaCamposBusquedaOrden
         Dim drFicha As DataRow = FichaDB.GetRowTablaFicha()
 
         If drFicha IsNot Nothing Then
-            Dim drFichaNode As DataRow = drFicha.Table.Copy()(0)
+            Dim drFichaNode As DataRow = drFicha.Table.Copy().Rows(0)
             Me.rvInformesCfg.Init(drFichaNode)
         Else
             Me.rvInformesCfg.Init()

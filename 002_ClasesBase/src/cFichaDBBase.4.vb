@@ -290,7 +290,7 @@ Partial Public Class cFichaDBBase
 									If rBind.DAV Is Nothing Then
 										' Zonas is a flag set; a GET with the DAV zone but no DAV
 										' in its binding is marked.
-										If CInt(.Zonas) And eZonas.DAV Then
+										If CInt(.Zonas) And VCget.eZonas.DAV Then
 											If Aplicacion.IsDebug Then
 												.PARTS.Text.PARTS.Border.Effect = ltBlackBorder
 												.PARTS.Text.BorderBrush = Brushes.Green ''El control text Part
@@ -601,7 +601,7 @@ Partial Public Class cFichaDBBase
 									''No hay lista, el valor mostrado será el código que aparece en BBDD si el control es Codigos.
 									''Si el control no es de código se le da la 'Expresion' entera.
 
-									If (CInt(.Zonas) And eZonas.DC) > 0 Or (CInt(.Zonas) And eZonas.DAV) > 0 Then
+									If (CInt(.Zonas) And VCget.eZonas.DC) > 0 Or (CInt(.Zonas) And VCget.eZonas.DAV) > 0 Then
 										''Si tiene dropcontainer, saca los datos a través del código
 										''La seleccion de elementos desde dropcontainer viene con ID_
 										.Codigo = CInt(vDato)

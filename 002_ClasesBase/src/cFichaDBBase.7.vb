@@ -205,7 +205,7 @@ Partial Public Class cFichaDBBase
 
         ' A zero process writes a table-based audit entry. Otherwise the entry is tied to the
         ' configured process.
-        If CInt(xVars.nProcesoIncidencias) = 0 Then
+        If Convert.ToInt32(xVars.nProcesoIncidencias) = 0 Then
             EvnevioAppBase.oIncidencias.BeginAdd(cMainTable, cIncidenciasBase.eIncidencias_Tipo.Borrado, DatabaseName, GetID_Puesto, GetID_Usuario)
         Else
             EvnevioAppBase.oIncidencias.BeginAdd(xVars.nProcesoIncidencias, Nothing, cIncidenciasBase.eIncidencias_Tipo.Borrado, GetID_Puesto, GetID_Usuario)
@@ -363,7 +363,7 @@ Partial Public Class cFichaDBBase
             If EvnevioAppBase.oIncidencias IsNot Nothing AndAlso xVars.lGuardarIncidencias Then
                 With EvnevioAppBase.oIncidencias
 
-                    If CInt(xVars.nProcesoIncidencias) = 0 Then
+                    If Convert.ToInt32(xVars.nProcesoIncidencias) = 0 Then
                         .BeginAdd(cMainTable, cIncidenciasBase.eIncidencias_Tipo.Modificacion, DatabaseName, GetID_Puesto, GetID_Usuario)
                     Else
                         .BeginAdd(xVars.nProcesoIncidencias, Nothing, cIncidenciasBase.eIncidencias_Tipo.Modificacion, GetID_Puesto, GetID_Usuario)

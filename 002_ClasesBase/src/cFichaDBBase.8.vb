@@ -393,7 +393,7 @@ Partial Public Class cFichaDBBase
     End Sub
 
     'Añadir controles a dejar con valores por defecto cuando se está creando un nuevo registro
-    Public Sub AddNuevoDefaults(oControl As Control, oValor As Object, lCodigoGet As Boolean, Optional lTambienDuplicando As Boolean = False, Optional lActualizarDefaultPrevio As Boolean = False)
+    Public Sub AddNuevoDefaults(oControl As Control, oValor As Object, Optional lCodigoGet As Boolean = False, Optional lTambienDuplicando As Boolean = False, Optional lActualizarDefaultPrevio As Boolean = False)
         ' A Nothing control is never stored. Because of that, an empty oControl in the lookup
         ' below means no match.
         If oControl Is Nothing Then Exit Sub

@@ -221,7 +221,7 @@ Public Class cFichaPresets
       FichaDB.AddBinding(oFrmFicha.chkDefecto, .Defecto, "", 2, , , , cFichaDBBase.eBindingFicha.BindingNoSave)
 
       ' getDispositivo has no field; it is saved by hand in GuardarFichaBegin.
-      FichaDB.AddBinding(oFrmFicha.getDispositivo, , "C", , , oDAV_Dispositivo, , cFichaDBBase.eBindingFicha.NoExistControl)
+      FichaDB.AddBinding(oFrmFicha.getDispositivo, Nothing, "C", , , oDAV_Dispositivo, , cFichaDBBase.eBindingFicha.NoExistControl)
 
       FichaDB.ConfigureControls()
     End With
@@ -847,13 +847,13 @@ Public Class cFichaPresets
             ' NULL. Only then is the bit set on this record. Example: a row holding the default
             ' bit plus one other bit keeps just the other bit, and a row holding only the default
             ' bit becomes NULL.
-            cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN (ISNULL(Defecto,0) & " & eInformesCFG_Defecto.Defecto & ")=0 THEN Defecto ELSE (CASE WHEN (ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Defecto & ")=0 THEN NULL ELSE ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Defecto & " END) END) " &
+            cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN (ISNULL(Defecto,0) & " & cReportFormBase.eInformesCfg_Defecto.MarcadoPorUsuario & ")=0 THEN Defecto ELSE (CASE WHEN (ISNULL(Defecto,0) - " & cReportFormBase.eInformesCfg_Defecto.MarcadoPorUsuario & ")=0 THEN NULL ELSE ISNULL(Defecto,0) - " & cReportFormBase.eInformesCfg_Defecto.MarcadoPorUsuario & " END) END) " &
                    "WHERE TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND Proceso=" & xVars.oRptForm.nTipoProcesoRpt & " AND Tipo =" & cReportFormBase.eInformesCFG_Tipo.Preset & " ; " &
-                   "UPDATE " & xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & eInformesCFG_Defecto.Defecto & " WHERE evnevioID=" & FichaDB.ID & " ; "
+                   "UPDATE " & xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & cReportFormBase.eInformesCfg_Defecto.MarcadoPorUsuario & " WHERE evnevioID=" & FichaDB.ID & " ; "
           Else
             ' The bit is subtracted without being tested, because the removal button is enabled
             ' only while chkDefecto is set. Any result of 0 or less is written as NULL.
-            cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Defecto & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Defecto & " END) WHERE evnevioID=" & FichaDB.ID & " ; "
+            cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & cReportFormBase.eInformesCfg_Defecto.MarcadoPorUsuario & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & cReportFormBase.eInformesCfg_Defecto.MarcadoPorUsuario & " END) WHERE evnevioID=" & FichaDB.ID & " ; "
           End If
           DatabaseAccess.ExecuteCommand(cSQL)
 
