@@ -40,6 +40,7 @@ Namespace EvnevioCtls
             ClickZonaTicket = &H40000
             FlagDelete = &H80000
             FlagInsert = &H100000
+            DropContainer = &H200000
         End Enum
 
         ''' <summary>The parts of the field (the same flags as eFlagsZonas).</summary>
@@ -50,6 +51,8 @@ Namespace EvnevioCtls
             Botones = eFlagsZonas.Botones
             Solapa = eFlagsZonas.Solapa
             DAV = eFlagsZonas.DAV
+            ''' <summary>A drop container: the data comes, by code, from what is dropped on the field.</summary>
+            DC = eFlagsZonas.DropContainer
         End Enum
 
         Public Enum eZona
@@ -340,15 +343,6 @@ Namespace EvnevioCtls
             _DatosLista = Nothing
         End Sub
     End Class
-
-    ''' <summary>The zones of a field that bring its data from elsewhere (the same flags as VCget.eFlagsZonas).</summary>
-    <Flags>
-    Public Enum eZonas
-        ''' <summary>The validator (DAV) button.</summary>
-        DAV = VCget.eFlagsZonas.DAV
-        ''' <summary>A drop container: the data comes, by code, from what is dropped on the field.</summary>
-        DC = &H200000
-    End Enum
 
     ''' <summary>One of a VCget's own buttons, of a kind (search, operate, a custom option).</summary>
     Public Class VCbtnGet
