@@ -246,8 +246,10 @@ Namespace EvnevioCtls
         ''' <summary>True (the default) takes the text as the original when the program sets a value and once a validation accepts it; False leaves that to ResetOriginalText until the validation is over.</summary>
         Public Property AutoResetOriginalText As Boolean = True Implements IVCtxt.AutoResetOriginalText
 
+        ''' <summary>Takes the text as the original one, and turns AutoResetOriginalText back on.</summary>
         Public Sub ResetOriginalText() Implements IVCtxt.ResetOriginalText
             _OriginalText = GetStr
+            AutoResetOriginalText = True
         End Sub
 
         ''' <summary>True when the text differs from the original one.</summary>
