@@ -38,10 +38,10 @@ Namespace EvnevioCtls
 
         Public Sub New()
             Ctls = New FichaControls(Me)
-            Validations = New VALIDATIONS_TYPE(Me)
+            Validations = New VWindowValidations(Me)
         End Sub
 
         Public ReadOnly Property Ctls As FichaControls
-        Public ReadOnly Property Validations As VALIDATIONS_TYPE
+        Public ReadOnly Property Validations As VWindowValidations
     End Class
 End Namespace

@@ -2,38 +2,36 @@
 Imports System.Windows
 
 Namespace EvnevioCtls
-    Partial Public Class VWindowFicha
-        ''' <summary>A record window's validations: the set in use, begun and ended by the checks of one save.</summary>
-        Public Class VALIDATIONS_TYPE
-            Private oSet As ValidationSet
-            Private ReadOnly oWindow As Window
+    ''' <summary>A record window's validations (VWindowFicha.Validations): the set in use, begun and ended by the checks of one save.</summary>
+    Public Class VWindowValidations
+        Private oSet As ValidationSet
+        Private ReadOnly oWindow As Window
 
-            Friend Sub New(oVentana As Window)
-                oWindow = oVentana
-            End Sub
+        Friend Sub New(oVentana As Window)
+            oWindow = oVentana
+        End Sub
 
-            ''' <summary>The set of the save under way (a new one when none is).</summary>
-            Public ReadOnly Property CurrentSet As ValidationSet
-                Get
-                    If oSet Is Nothing Then oSet = New ValidationSet(oWindow)
-                    Return oSet
-                End Get
-            End Property
+        ''' <summary>The set of the save under way (a new one when none is).</summary>
+        Public ReadOnly Property CurrentSet As ValidationSet
+            Get
+                If oSet Is Nothing Then oSet = New ValidationSet(oWindow)
+                Return oSet
+            End Get
+        End Property
 
-            ''' <summary>Starts a block of checks; they go into the current set.</summary>
-            Public Function Begin() As ValidationSet
-                Return CurrentSet
-            End Function
+        ''' <summary>Starts a block of checks; they go into the current set.</summary>
+        Public Function Begin() As ValidationSet
+            Return CurrentSet
+        End Function
 
-            ''' <summary>Ends a block of checks begun with Begin (its errors stay in the set until the save reads them).</summary>
-            Public Sub [End]()
-            End Sub
+        ''' <summary>Ends a block of checks begun with Begin (its errors stay in the set until the save reads them).</summary>
+        Public Sub [End]()
+        End Sub
 
-            ''' <summary>Ends the save's validations: the set, with its errors and answers, is dropped.</summary>
-            Public Sub Finish()
-                oSet = Nothing
-            End Sub
-        End Class
+        ''' <summary>Ends the save's validations: the set, with its errors and answers, is dropped.</summary>
+        Public Sub Finish()
+            oSet = Nothing
+        End Sub
     End Class
 
     ''' <summary>The errors and questions of one save.</summary>
