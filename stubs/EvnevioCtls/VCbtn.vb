@@ -140,12 +140,12 @@ Namespace EvnevioCtls
         End Sub
     End Class
 
-    ''' <summary>The maker's toggle button; Valor is its checked state.</summary>
+    ''' <summary>The maker's toggle button, a VCbtn that stays pressed; Valor is its state.</summary>
     Public Class VCtogglebtn
-        Inherits ToggleButton
+        Inherits VCbtn
 
         Public Shared ReadOnly ValorProperty As DependencyProperty = DependencyProperty.Register("Valor", GetType(Boolean), GetType(VCtogglebtn),
-            New FrameworkPropertyMetadata(False, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, AddressOf OnValorChanged))
+            New FrameworkPropertyMetadata(False, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault))
 
         Public Property Valor As Boolean
             Get
@@ -156,18 +156,10 @@ Namespace EvnevioCtls
             End Set
         End Property
 
-        Private Shared Sub OnValorChanged(d As DependencyObject, e As DependencyPropertyChangedEventArgs)
-            DirectCast(d, VCtogglebtn).IsChecked = CBool(e.NewValue)
-        End Sub
-
-        Protected Overrides Sub OnChecked(e As RoutedEventArgs)
-            MyBase.OnChecked(e)
-            Valor = True
-        End Sub
-
-        Protected Overrides Sub OnUnchecked(e As RoutedEventArgs)
-            MyBase.OnUnchecked(e)
-            Valor = False
+        ''' <summary>A click turns the button on or off (Valor), then reports the click.</summary>
+        Protected Overrides Sub OnClick()
+            Valor = Not Valor
+            MyBase.OnClick()
         End Sub
     End Class
 End Namespace

@@ -17,8 +17,16 @@ Namespace EvnevioCtls
         Inherits CheckBox
         Implements IEvnevioValorCtls
 
+        ''' <summary>The parts of the box's template (the stand-in draws none: loose elements that stand for them).</summary>
+        Public Class ChkParts
+            ''' <summary>The box itself (the mark).</summary>
+            Public ReadOnly Property Bullet As New Border
+        End Class
+
         Private ReadOnly oComun As New ValorCtlComun
         Private nBitMaskValue As Integer
+
+        Public ReadOnly Property PARTS As New ChkParts
 
         ''' <summary>The field of the record the box stands for.</summary>
         Public Property DataField As String

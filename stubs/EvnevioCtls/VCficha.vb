@@ -110,6 +110,21 @@ Namespace EvnevioCtls
         Public Property HayComentario As Boolean
         ''' <summary>The navigation buttons move through the rows of the last search instead of the whole table.</summary>
         Public Property NavegarPorUltimaBusqueda As Boolean
+        ''' <summary>A search has left rows to move through.</summary>
+        Public Property HayResultadosBusqueda As Boolean
+        ''' <summary>The bar shows whether the record has a comment (HayComentario).</summary>
+        Public Property MostrarComentario As Boolean = True
+
+        ''' <summary>The record is being edited (new or changed): the panel that holds the area says so.</summary>
+        Public ReadOnly Property IsEditMode As Boolean
+            Get
+                Dim o As DependencyObject = Me
+                Do While o IsNot Nothing AndAlso TypeOf o IsNot VCfichaPanel
+                    o = LogicalTreeHelper.GetParent(o)
+                Loop
+                Return o IsNot Nothing AndAlso DirectCast(o, VCfichaPanel).IsEditMode
+            End Get
+        End Property
 
         ''' <summary>The button of the bar (made on first use); clicking it raises Click.</summary>
         Default Public ReadOnly Property Item(nBoton As eBotones) As VCbtn
@@ -132,6 +147,9 @@ Namespace EvnevioCtls
     ''' <summary>The panel that holds a record window's record area.</summary>
     Public Class VCfichaPanel
         Inherits VCwrapPanel
+
+        ''' <summary>The record shown is being edited (new or changed), not just viewed.</summary>
+        Public Property IsEditMode As Boolean
     End Class
 
     ''' <summary>A text on the frame of a window.</summary>

@@ -9,6 +9,9 @@ Namespace EvnevioCtls
     Public Class VCtabControl
         Inherits TabControl
 
+        ''' <summary>The tabs' headers get access keys (Alt+letter) of their own.</summary>
+        Public Property AutoAccessKeys As Boolean
+
         ''' <summary>The control's tabs, in order.</summary>
         Public ReadOnly Property TabItems As List(Of VCtabItem)
             Get

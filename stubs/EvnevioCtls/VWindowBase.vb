@@ -40,8 +40,6 @@ Namespace EvnevioCtls
         Public Shared ReadOnly ReadyEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Ready", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VWindowBase))
         ''' <summary>Raised when Run first loads the window's content made at run time.</summary>
         Public Shared ReadOnly LoadRuntimeContentEvent As RoutedEvent = EventManager.RegisterRoutedEvent("LoadRuntimeContent", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VWindowBase))
-        ''' <summary>Raised when the window is closing and nothing cancelled it.</summary>
-        Public Shared ReadOnly ClosingEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Closing", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(VWindowBase))
 
         Public Custom Event Ready As RoutedEventHandler
             AddHandler(value As RoutedEventHandler)
@@ -61,19 +59,6 @@ Namespace EvnevioCtls
             End AddHandler
             RemoveHandler(value As RoutedEventHandler)
                 MyBase.RemoveHandler(LoadRuntimeContentEvent, value)
-            End RemoveHandler
-            RaiseEvent(sender As Object, e As RoutedEventArgs)
-                MyBase.RaiseEvent(e)
-            End RaiseEvent
-        End Event
-
-        ''' <summary>The window's closing, once nobody cancelled it (Window.Closing is the cancellable one before it).</summary>
-        Public Shadows Custom Event Closing As RoutedEventHandler
-            AddHandler(value As RoutedEventHandler)
-                MyBase.AddHandler(ClosingEvent, value)
-            End AddHandler
-            RemoveHandler(value As RoutedEventHandler)
-                MyBase.RemoveHandler(ClosingEvent, value)
             End RemoveHandler
             RaiseEvent(sender As Object, e As RoutedEventArgs)
                 MyBase.RaiseEvent(e)
@@ -233,7 +218,7 @@ Namespace EvnevioCtls
         Public Overridable Overloads Sub OnClosing(e As ClosingEventArgs)
         End Sub
 
-        ''' <summary>The window's own OnClosing, then NotifyVWindowClosed; when neither cancels, the routed Closing.</summary>
+        ''' <summary>The window's own OnClosing, then NotifyVWindowClosed, then Window.Closing's handlers.</summary>
         Protected Overrides Sub OnClosing(e As CancelEventArgs)
             Dim oArgs As New ClosingEventArgs(nCloseMode)
             OnClosing(oArgs)
@@ -241,7 +226,6 @@ Namespace EvnevioCtls
             nCloseMode = eCloseModes.CloseWindow
             e.Cancel = oArgs.Cancel
             MyBase.OnClosing(e)
-            If Not e.Cancel Then MyBase.RaiseEvent(New RoutedEventArgs(ClosingEvent, Me))
         End Sub
 
         ''' <summary>Detaches the AutoHandlers and runs what RunWhenClosed registered.</summary>

@@ -28,6 +28,13 @@ Namespace EvnevioCtls
                 End Get
             End Property
 
+            ''' <summary>The field that shows the record's id (named sayEvnevioID), or Nothing.</summary>
+            Public ReadOnly Property sayEvnevioID As VCtxtCore
+                Get
+                    Return oWindow.GetElementByName(Of VCtxtCore)(NameOf(sayEvnevioID))
+                End Get
+            End Property
+
             ''' <summary>The frame's panel around the content (title bar and lower bar).</summary>
             Public ReadOnly Property BackgroundPanel As New VCWindowBackgroundPanel
             ''' <summary>The frame's mark of a deleted record.</summary>
