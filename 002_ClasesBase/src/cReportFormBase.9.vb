@@ -241,9 +241,9 @@ Partial Public Class cReportFormBase
                             ' Catch below reports the error and returns False.
                             tvDatos_DataMember = rDatosPrincipal.GetType.GetProperty(DataMember).GetValue(rDatosPrincipal, Nothing)
                             If tvDatos_DataMember.Count = 0 Then
-                                ' The message is suppressed only when the mode is not NoSi and
-                                ' lNoMostrarMensajesModoSilencioso is True.
-                                If oClaseReport.ModoSilencioso = eModoSilencioso.NoSi OrElse xVarsRpt.lNoMostrarMensajesModoSilencioso = False Then
+                                ' The message is suppressed only in a silent mode (not No) with
+                                ' lNoMostrarMensajesModoSilencioso set.
+                                If oClaseReport.ModoSilencioso = cReportBase.eModoSilenciosoRpt.No OrElse xVarsRpt.lNoMostrarMensajesModoSilencioso = False Then
                                     'OJO, SI ES MODO SILENCIOSO NO MOSTRAR
                                     RutTexto.OK_Message("No se han seleccionado datos", "Información", VC_Mensaje.eBotones.Aceptar, VC_Mensaje.eIconos.Informacion, 0)
                                 End If

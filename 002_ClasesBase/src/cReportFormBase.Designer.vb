@@ -62,6 +62,14 @@ Partial Public Class cReportFormBase
         ReturnFilter = 4
     End Enum
 
+    ''' <summary>
+    ''' Process codes with a meaning of their own: Informe (0) is a report screen without a list of
+    ''' processes, whose only process is the report itself.
+    ''' </summary>
+    Public Enum eTipoProcesoRpt
+        Informe = 0
+    End Enum
+
     Public Enum eBindingRpt
         NoExist = 0
         BindingNormal = 1
@@ -95,9 +103,15 @@ Partial Public Class cReportFormBase
         BusquedaOrden = 3
     End Enum
 
+    ''' <summary>
+    ''' Bits of InformesCfg.Defecto. The default mark a user sets is called Informe in the models
+    ''' form and Defecto in the presets form.
+    ''' </summary>
     Public Enum eInformesCfg_Defecto
         UltimoUsado = 1
         MarcadoPorUsuario = 2
+        Informe = MarcadoPorUsuario
+        Defecto = MarcadoPorUsuario
     End Enum
 
     <Flags>
@@ -240,7 +254,8 @@ Partial Public Class cReportFormBase
 
     ''' <summary>
     ''' The filter operators a preset can store, named as the preset screen lists them; each is the
-    ''' VCflt operator it stands for. NoUsar is a filter left neutral (it filters nothing).
+    ''' VCflt operator it stands for. NoUsar is a filter left as it starts, neutral (an untouched
+    ''' filter is not stored in a preset); the control has one value for that and for Ninguno.
     ''' </summary>
     Public NotInheritable Class cTiposFiltros
         Public Const Ninguno As VCflt.eTipoFiltro = VCflt.eTipoFiltro.None
@@ -360,8 +375,6 @@ Public Class cDAV_CombosReport
                         .xVars.nTipo = cReportFormBase.eInformesCFG_Tipo.Modelo
                         .WhenClosed = Sub()
                                           oRptForm.SelectModelo(0, True, False)
-                                      End Sub
-                        .WhenClosed = Sub()
                                           oRptForm.oClaseReport.ModelosInformesModificados()
                                       End Sub
                         .Run(oReportForm.oFrmPadre)
