@@ -190,11 +190,11 @@ Public Class cDlgAjustes
         LlenarOpcionesImpresora()
     End Sub
 
-    Private Sub btnRefresh_Click(sender As Object, e As Windows.RoutedEventArgs)
+    Private Sub btnRefresh_Click(sender As Object, e As RoutedEventArgs)
         LlenarImpresoras(ImpresoraSeleccionada())
     End Sub
 
-    Private Sub btnOpenPrintersFolder_Click(sender As Object, e As Windows.RoutedEventArgs)
+    Private Sub btnOpenPrintersFolder_Click(sender As Object, e As RoutedEventArgs)
         Try
             Process.Start("explorer.exe", "shell:PrintersFolder")
         Catch ex As Exception
@@ -210,7 +210,7 @@ Public Class cDlgAjustes
         EstadoControles()
     End Sub
 
-    Private Sub Opciones_Click(sender As Object, e As Windows.RoutedEventArgs)
+    Private Sub Opciones_Click(sender As Object, e As RoutedEventArgs)
         EstadoControles()
     End Sub
 

@@ -45,7 +45,7 @@ Public Class cDlgEstadisticasUsoInforme
     End Function
 
     Public Sub Run(Optional FrmPadre As VWindowBase = Nothing)
-        If CanExecute() Then
+        If IClaseDialog_CanExecute() Then
             oFrmDlg = New UsageStatisticsWindow
             oFrmPadre = FrmPadre
             Init(Me, oFrmDlg, oFrmPadre, True, True, True, False, "Abriendo la pantalla...", False, True)

@@ -43,7 +43,7 @@ Partial Public Class cFichaModelos
     Public Overloads Sub Run(Optional FrmPadre As VWindowBase = Nothing) Implements IClaseFicha.Run
         ' When the form cannot run, the close event is still raised so callers waiting for the
         ' close are released.
-        If Me.CanExecute = False Then
+        If IClaseFicha_CanExecute() = False Then
             WhenClosed_Invoke()
             Exit Sub
         End If
@@ -99,7 +99,7 @@ Partial Public Class cFichaModelos
         If xVars.nTipo = cReportFormBase.eInformesCFG_Tipo.Modelo Then
             ' Models are limited to the current report type and process. Headers and footers are
             ' filtered by Tipo alone, so they are shared by every process.
-            cFilter = "InformesCfg.TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND InformesCfg.Proceso=" & xVars.oRptForm.nTipoProcesoRpt & " AND InformesCfg.Tipo=" & eInformesCFG_Tipo.Modelo
+            cFilter = "InformesCfg.TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND InformesCfg.Proceso=" & xVars.oRptForm.nTipoProcesoRpt & " AND InformesCfg.Tipo=" & cReportFormBase.eInformesCFG_Tipo.Modelo
         Else
             cFilter = "InformesCfg.Tipo=" & xVars.nTipo
         End If
@@ -165,15 +165,15 @@ Partial Public Class cFichaModelos
             FichaDB.AddBinding(.optOpcionesPie, sql.OpcionesPie, "N(1)", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
             FichaDB.AddBinding(.getModeloDesign, sql.ID_ModeloDesign, "C100", , sql.InformesCfg_ModeloDesign.Nombre, oDAV_ModeloDesign, , cFichaDBBase.eBindingFicha.NoExistControl)
             FichaDB.AddBinding(.getTituloInforme, sql.TituloInforme, "C100", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
-            FichaDB.AddBinding(.optTipoDesign, sql.TipoDesign, , , , , , cFichaDBBase.eBindingFicha.NoExistControl)
-            FichaDB.AddBinding(.chkScheduler, sql.Scheduler, , , , , , cFichaDBBase.eBindingFicha.NoExistControl)
-            FichaDB.AddBinding(.chkPersonalizado, sql.Personalizado, , , , , , cFichaDBBase.eBindingFicha.NoExistControl)
-            FichaDB.AddBinding(.chkBloqueado, sql.Bloqueado, , , , , , cFichaDBBase.eBindingFicha.NoExistControl)
+            FichaDB.AddBinding(.optTipoDesign, sql.TipoDesign, "", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
+            FichaDB.AddBinding(.chkScheduler, sql.Scheduler, "", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
+            FichaDB.AddBinding(.chkPersonalizado, sql.Personalizado, "", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
+            FichaDB.AddBinding(.chkBloqueado, sql.Bloqueado, "", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
             ' Defecto is never saved from the form. It changes only through the default-mark
             ' buttons.
-            FichaDB.AddBinding(.chkDefecto, sql.Defecto, , 2, , , , cFichaDBBase.eBindingFicha.BindingNoSave)
-            FichaDB.AddBinding(.chkOrdenForzado, sql.OrdenForzado, , , , , , cFichaDBBase.eBindingFicha.NoExistControl)
-            FichaDB.AddBinding(.chkModeloTicadora, sql.ModeloTicadora, , , , , , cFichaDBBase.eBindingFicha.NoExistControl)
+            FichaDB.AddBinding(.chkDefecto, sql.Defecto, "", 2, , , , cFichaDBBase.eBindingFicha.BindingNoSave)
+            FichaDB.AddBinding(.chkOrdenForzado, sql.OrdenForzado, "", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
+            FichaDB.AddBinding(.chkModeloTicadora, sql.ModeloTicadora, "", , , , , cFichaDBBase.eBindingFicha.NoExistControl)
 
             ' These fields are loaded without controls so that duplication and the conversion
             ' files can read them from rvInformesCfg.
@@ -219,7 +219,7 @@ Partial Public Class cFichaModelos
             ' leaves its old row behind and shows the box unchecked.
             If Aplicacion.IsDebug And cBaseDatosInformes.ToUpper = "DV#00001" And DatabaseAccess.cServer.ToUpper.StartsWith("DBHOST.EXAMPLE\SQL2014,") = True And xVars.nTipo = cReportFormBase.eInformesCFG_Tipo.Modelo Then
                 Dim cSQL As String
-                cSQL = "SELECT COUNT(*) FROM Estadisticas..InformesCfg_Borrar WHERE TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND Proceso=" & xVars.oRptForm.nTipoProcesoRpt & " AND Tipo=" & eInformesCFG_Tipo.Modelo & " AND Nombre=" & oFrmFicha.getNombre.GetStr.ToSQLString
+                cSQL = "SELECT COUNT(*) FROM Estadisticas..InformesCfg_Borrar WHERE TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND Proceso=" & xVars.oRptForm.nTipoProcesoRpt & " AND Tipo=" & cReportFormBase.eInformesCFG_Tipo.Modelo & " AND Nombre=" & oFrmFicha.getNombre.GetStr.ToSQLString
                 oFrmFicha.chkEliminarEnConversion.IsChecked = (DatabaseAccess.ReturnSQLInt(cSQL) > 0)
             End If
 
@@ -387,7 +387,7 @@ Partial Public Class cFichaModelos
         If Not Aplicacion.IsDebug OrElse lDuplicando Then
             ' Outside debug every new record is personalised, and a duplicate always is. A plain
             ' new record in debug keeps the box as it is.
-            FichaDB.AddNuevoDefaults(oFrmFicha.chkPersonalizado, 1, , Not Aplicacion.IsDebug)
+            FichaDB.AddNuevoDefaults(oFrmFicha.chkPersonalizado, 1, False, Not Aplicacion.IsDebug)
         End If
     End Sub
 
@@ -813,16 +813,16 @@ Partial Public Class cFichaModelos
                         ' becomes NULL. A row that also held other bits keeps them. The second
                         ' statement then ORs the bit into the current record, so at most one model
                         ' per report and process carries the default mark.
-                        cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN (ISNULL(Defecto,0) & " & eInformesCFG_Defecto.Informe & ")=0 THEN Defecto ELSE " &
-                                                                                    "(CASE WHEN (ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Informe & ")=0 THEN NULL ELSE ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Informe & " END) END) WHERE " &
+                        cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN (ISNULL(Defecto,0) & " & cReportFormBase.eInformesCFG_Defecto.Informe & ")=0 THEN Defecto ELSE " &
+                                                                                    "(CASE WHEN (ISNULL(Defecto,0) - " & cReportFormBase.eInformesCFG_Defecto.Informe & ")=0 THEN NULL ELSE ISNULL(Defecto,0) - " & cReportFormBase.eInformesCFG_Defecto.Informe & " END) END) WHERE " &
                                                                                     "TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND Proceso=" & xVars.oRptForm.nTipoProcesoRpt & " AND Tipo =" & cReportFormBase.eInformesCFG_Tipo.Modelo & " ; " &
-                                                                                    "UPDATE " & xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & eInformesCFG_Defecto.Informe & " WHERE evnevioID=" & FichaDB.ID & " ; "
+                                                                                    "UPDATE " & xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & cReportFormBase.eInformesCFG_Defecto.Informe & " WHERE evnevioID=" & FichaDB.ID & " ; "
                     Else
                         ' The subtraction assumes the Informe bit is already set. This button is
                         ' only enabled when chkDefecto is checked (see
                         ' oFichaDB_BotonesFichaEnabled). A result of zero or less is stored as
                         ' NULL rather than 0.
-                        cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Informe & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & eInformesCFG_Defecto.Informe & " END) " &
+                        cSQL = "UPDATE " & xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & cReportFormBase.eInformesCFG_Defecto.Informe & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & cReportFormBase.eInformesCFG_Defecto.Informe & " END) " &
                                                                  "WHERE evnevioID=" & FichaDB.ID & " ; "
                     End If
                     DatabaseAccess.ExecuteCommand(cSQL)
@@ -1243,9 +1243,9 @@ Partial Public Class cFichaModelos
         Dim oEditor As New ReportEditorWindow
         oEditor.Title = "Diseño de " & rvInformesCfg.Nombre
         oEditor.rdEditor.OpenDocument(oReport)
-        ' Closing the designer is the designer's Closing command: with unsaved changes it asks to
-        ' save them, discard them or stay.
-        AddHandler oEditor.Closing, Sub(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        ' Closing the designer (the window's cancellable closing) is the designer's Closing command:
+        ' with unsaved changes it asks to save them, discard them or stay.
+        AddHandler DirectCast(oEditor, Window).Closing, Sub(sender As Object, e As System.ComponentModel.CancelEventArgs)
                                         oSaveCommandHandler.HandleCommand(DevExpress.XtraReports.UserDesigner.ReportCommand.Closing, {oEditor, e})
                                     End Sub
         oEditor.Run()
@@ -1321,10 +1321,10 @@ Partial Public Class cFichaModelos
             ' Checking inserts the marker row and unchecking deletes it. The row is matched by the
             ' current name, as when the box is read.
             cSQL = "INSERT INTO Estadisticas..InformesCfg_Borrar (TipoInforme, Proceso, Tipo, Nombre) VALUES(" &
-                   xVars.oRptForm.nTipoInforme & "," & xVars.oRptForm.nTipoProcesoRpt & "," & eInformesCFG_Tipo.Modelo & "," & oFrmFicha.getNombre.GetStr.ToSQLString & ")"
+                   xVars.oRptForm.nTipoInforme & "," & xVars.oRptForm.nTipoProcesoRpt & "," & cReportFormBase.eInformesCFG_Tipo.Modelo & "," & oFrmFicha.getNombre.GetStr.ToSQLString & ")"
         Else
             cSQL = "DELETE FROM Estadisticas..InformesCfg_Borrar WHERE TipoInforme=" & xVars.oRptForm.nTipoInforme & " AND Proceso=" & xVars.oRptForm.nTipoProcesoRpt &
-                   " AND Tipo=" & eInformesCFG_Tipo.Modelo & " AND Nombre=" & oFrmFicha.getNombre.GetStr.ToSQLString
+                   " AND Tipo=" & cReportFormBase.eInformesCFG_Tipo.Modelo & " AND Nombre=" & oFrmFicha.getNombre.GetStr.ToSQLString
         End If
         DatabaseAccess.ExecuteCommand(cSQL)
     End Sub

@@ -192,7 +192,7 @@ Partial Public Class cReportFormBase
 		If oFiltro.TablaName.ToUpper = "VARIABLES" Then Stop : Return
 		With tvVariables
 			' An existing variable with the same table and name is updated rather than duplicated.
-			Dim oRowV As VariablesEventosRptRow = .SelectRow(New Predicate(Of VariablesEventosRptRow)(AddressOf oFiltro.MatchesTablaNombre),)
+			Dim oRowV As VariablesEventosRptRow = .SelectRow(New Func(Of VariablesEventosRptRow, Boolean)(AddressOf oFiltro.MatchesTablaNombre),)
 			If oRowV Is Nothing Then
 				oRowV = .AddNew
 				oRowV.Tabla = oFiltro.TablaName
@@ -204,6 +204,18 @@ Partial Public Class cReportFormBase
 
 		End With
 	End Sub
+
+	''' <summary>
+	''' The variable AddVariable looks for: the one of table TablaName named Nombre2.
+	''' </summary>
+	Private Class TablaNombreFilter
+		Public Nombre2 As String
+		Public TablaName As String
+
+		Public Function MatchesTablaNombre(oRow As VariablesEventosRptRow) As Boolean
+			Return oRow.Tabla = TablaName AndAlso oRow.Nombre = Nombre2
+		End Function
+	End Class
 
 	''' <summary>
 	''' A repeated name throws ArgumentException.

@@ -60,7 +60,7 @@ Partial Public Class cReportFormBase
 			With oPresets
 
 				Dim cControl As String = .Control
-				Dim oBinding As BindingControlsRow = tvBindingsControls.SelectRow(Function(oB) oB.Binding = cControl)
+				Dim oBinding As BindingControlsRow = tvBindingsControls.SelectRow(Function(oB) oB.Nombre = cControl)
 
 				' Preset values with no bound control are passed to the report class so it can
 				' apply them itself.

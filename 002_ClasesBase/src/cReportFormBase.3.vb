@@ -140,10 +140,11 @@ Partial Public Class cReportFormBase
                 End With
             ElseIf TypeOf oControl Is IVCtxt Then
                 ' The label is found only by naming convention, from "lbl" plus the control name
-                ' taken from Mid(3). A VCtexto label is tried first, then a VClbl.
-                Dim oLbl As VCtexto = oFrmPadre.GetElementByName(Of VCtexto)("lbl" & oControl.Name.Mid(3))
+                ' after its three-letter prefix (getCliente: lblCliente). A VCtexto label is tried
+                ' first, then a VClbl.
+                Dim oLbl As VCtexto = oFrmPadre.GetElementByName(Of VCtexto)("lbl" & oControl.Name.Substring(3))
                 If oLbl Is Nothing Then
-                    Dim oLblQ As VClbl = oFrmPadre.GetElementByName(Of VClbl)("lbl" & oControl.Name.Mid(3))
+                    Dim oLblQ As VClbl = oFrmPadre.GetElementByName(Of VClbl)("lbl" & oControl.Name.Substring(3))
                     If oLblQ IsNot Nothing Then
                         If cDescripcion = "" Then cDescripcion = oLblQ.Content.ToString
                         If cDescripcionPresets = "" Then cDescripcionPresets = oLblQ.Content.ToString

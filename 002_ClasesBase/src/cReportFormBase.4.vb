@@ -311,16 +311,16 @@ Partial Public Class cReportFormBase
     End Sub
 
     Public Sub AddCampo(oCampo1 As cAlias, oCampo2 As cAlias, ParamArray aCampos() As cAlias)
-        AddCampo(oCampo1, "", "", "", -1, "", "", True, True)
-        AddCampo(oCampo2, "", "", "", -1, "", "", True, True)
+        AddCampo(oCampo1, "", "", "", CType(-1, SqlDbType), "", "", True, True)
+        AddCampo(oCampo2, "", "", "", CType(-1, SqlDbType), "", "", True, True)
         For Each oCampo In aCampos
-            AddCampo(oCampo, "", "", "", -1, "", "", True, True)
+            AddCampo(oCampo, "", "", "", CType(-1, SqlDbType), "", "", True, True)
         Next
     End Sub
 
     Public Sub AddCampoNoOrdenable(ParamArray aCampos() As cAlias)
         For Each oCampo In aCampos
-            AddCampo(oCampo, "", "", "", -1, "", "", False, True)
+            AddCampo(oCampo, "", "", "", CType(-1, SqlDbType), "", "", False, True)
         Next
     End Sub
 

@@ -287,7 +287,7 @@ Partial Public Class cReportFormBase
     Dim nProceso As Integer = If(oClaseReport.CargarFormularioInformes, rptControl.getTipoProceso.Codigo, nTipoProcesoRpt)
     ' Only the models (Tipo Modelo) of the current process are offered; its orders, presets and
     ' defaults share the table.
-    For Each rowInformesCfg As InformesCfg_G_Row In tvInformesCFG.SelectRows(Function(rCfg) rCfg.Proceso.EN(nProceso) AndAlso rCfg.Tipo = eInformesCFG_Tipo.Modelo)
+    For Each rowInformesCfg As InformesCfg_G_Row In tvInformesCFG.SelectRows(Function(rCfg) rCfg.Proceso = nProceso AndAlso rCfg.Tipo = eInformesCFG_Tipo.Modelo)
       oListaGetModelo.AddCodigoValorLista(rowInformesCfg.evnevioID, rowInformesCfg.Nombre,, True, rowInformesCfg.Personalizado = 0)
     Next
 

@@ -51,10 +51,10 @@ Partial Public Class cReportFormBase
                     If o.SqlDbType = SqlDbType.Bit Then xTipoControl = ControlesDEV.DVGridColumn.TipoControl.SiNo
                 Else
                     ' Columns absent from the bindings fall back to the ordering properties,
-                    ' matched by Orden.
-                    If tvPropiedadesBusquedaOrden.Any(Function(p) p.Orden = cColumnaReport) Then
+                    ' matched by Key.
+                    If tvPropiedadesBusquedaOrden.Any(Function(p) p.Key = cColumnaReport) Then
                         lLoBusca = True
-                        Dim oPropiedades = tvPropiedadesBusquedaOrden.SelectRow(Function(p) p.Orden = cColumnaReport, Nothing, Nothing)
+                        Dim oPropiedades = tvPropiedadesBusquedaOrden.SelectRow(Function(p) p.Key = cColumnaReport, Nothing, Nothing)
                         cNombreCabecera = oPropiedades.Cabecera
                         If cNombreCabecera = "" Then cNombreCabecera = oPropiedades.Key
                         cMascara = oPropiedades.Mascara

@@ -326,7 +326,7 @@ Partial Public Class cReportFormBase
                                 ' When closing time is not after opening time, the close moves to
                                 ' the next day. 22:00 to 06:00 becomes 22:00 to 30:00. Equal hours
                                 ' give a full 24-hour interval.
-                                printAdapter.WorkTime = New WorkTimeInterval(Me.HoraApertura, If(Me.HoraCierre <= Me.HoraApertura, Me.HoraCierre.ToTimeSpan + TimeSpan.FromDays(1), Me.HoraCierre.ToTimeSpan))
+                                printAdapter.WorkTime = New WorkTimeInterval(Me.HoraApertura, If(Me.HoraCierre.ToTimeSpan <= Me.HoraApertura.ToTimeSpan, Me.HoraCierre.ToTimeSpan + TimeSpan.FromDays(1), Me.HoraCierre.ToTimeSpan))
                                 printAdapter.TimeInterval = New DevExpress.XtraScheduler.TimeInterval(Me.FechaInicio, Me.FechaFin)
                                 'PARA IMPRIMIR UN MES ENTERO EL PRIMER DÍA DE LA SEMANA ES EL LUNES
                                 printAdapter.FirstDayOfWeek = DevExpress.XtraScheduler.FirstDayOfWeek.Monday

@@ -409,7 +409,7 @@ Public Class cDAV_CombosReport
             nMaxLongitud = 0
             tvLista = CType(oGet.DatosLista.NativeData, DatosList(Of CodigoValorRow))
             For Each rvValor As CodigoValorRow In tvLista
-                nMaxLongitud = rvValor.ValorLista.Length.Max(nMaxLongitud)
+                nMaxLongitud = Math.Max(rvValor.ValorLista.Length, nMaxLongitud)
             Next
             Using oValidCombo As New cValidCombo()
                 Dim oCombo As cValidCombo = oValidCombo
