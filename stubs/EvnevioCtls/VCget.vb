@@ -40,6 +40,7 @@ Namespace EvnevioCtls
             ClickZonaTicket = &H40000
             FlagDelete = &H80000
             FlagInsert = &H100000
+            DropContainer = &H200000
         End Enum
 
         ''' <summary>The parts of the field (the same flags as eFlagsZonas).</summary>
@@ -50,6 +51,8 @@ Namespace EvnevioCtls
             Botones = eFlagsZonas.Botones
             Solapa = eFlagsZonas.Solapa
             DAV = eFlagsZonas.DAV
+            ''' <summary>A drop container: the data comes, by code, from what is dropped on the field.</summary>
+            DC = eFlagsZonas.DropContainer
         End Enum
 
         Public Enum eZona
@@ -248,7 +251,7 @@ Namespace EvnevioCtls
                     Next
                 End If
             End If
-            SetCodeAndValue(nCodigo, cTexto, True, lLanzarEventos)
+            SetCodeAndValue(nCodigo, cTexto, lLanzarEventos)
         End Sub
 
         ''' <summary>The first field of DatosLista with one of the names (any case), or "".</summary>
@@ -261,8 +264,11 @@ Namespace EvnevioCtls
             Return ""
         End Function
 
-        ''' <summary>Sets the code and the text together; lResetOriginalText takes the text as accepted.</summary>
-        Public Sub SetCodeAndValue(nCodigo As Integer, cValor As String, Optional lResetOriginalText As Boolean = True, Optional lLanzarEventos As Boolean = True)
+        ''' <summary>
+        ''' Sets the code and the text together; lLanzarEventos False without raising CodigoChanged, lValidar True
+        ''' has the field validated afterwards (an indirect validation).
+        ''' </summary>
+        Public Sub SetCodeAndValue(nCodigo As Integer, cValor As String, Optional lLanzarEventos As Boolean = True, Optional lValidar As Boolean = False)
             If Not lLanzarEventos Then nSinEventos += 1
             Try
                 Codigo = nCodigo
@@ -270,7 +276,7 @@ Namespace EvnevioCtls
             Finally
                 If Not lLanzarEventos Then nSinEventos -= 1
             End Try
-            If lResetOriginalText Then ResetOriginalText()
+            If lValidar Then Validacion.Validar(Me)
         End Sub
 
         ''' <summary>Empties the text and the code.</summary>
@@ -337,15 +343,6 @@ Namespace EvnevioCtls
             _DatosLista = Nothing
         End Sub
     End Class
-
-    ''' <summary>The zones of a field that bring its data from elsewhere (the same flags as VCget.eFlagsZonas).</summary>
-    <Flags>
-    Public Enum eZonas
-        ''' <summary>The validator (DAV) button.</summary>
-        DAV = VCget.eFlagsZonas.DAV
-        ''' <summary>A drop container: the data comes, by code, from what is dropped on the field.</summary>
-        DC = &H200000
-    End Enum
 
     ''' <summary>One of a VCget's own buttons, of a kind (search, operate, a custom option).</summary>
     Public Class VCbtnGet
