@@ -57,9 +57,22 @@ Namespace EvnevioCtls
             Return nBits <> 0 AndAlso (Convert.ToInt64(nValor) And nBits) = nBits
         End Function
 
+        ''' <summary>True when the value equals one of the list's (InList under the name of the SQL builder's IN).</summary>
+        <Extension>
+        Public Function EN(Of T)(xValor As T, ParamArray aLista() As T) As Boolean
+            Return InList(xValor, aLista)
+        End Function
+
         ''' <summary>The smaller of two values.</summary>
+        <Extension>
         Public Function Min(Of T As IComparable)(x As T, y As T) As T
             Return If(x.CompareTo(y) <= 0, x, y)
+        End Function
+
+        ''' <summary>The greater of two values (also called unqualified, as in MultiSelectGridPopup).</summary>
+        <Extension>
+        Public Function Max(Of T As IComparable)(x As T, y As T) As T
+            Return If(x.CompareTo(y) >= 0, x, y)
         End Function
 
         ''' <summary>The value, or nDefecto where it is NaN.</summary>
@@ -85,6 +98,14 @@ Namespace EvnevioCtls
             If cTexto Is Nothing OrElse nLongitud <= 0 Then Return ""
             If cTexto.Length <= nLongitud Then Return cTexto
             Return cTexto.Substring(cTexto.Length - nLongitud)
+        End Function
+
+        ''' <summary>As VB's Mid: the text from character nInicio (1 = the first), nLongitud characters or to the end; "" past the end.</summary>
+        <Extension>
+        Public Function Mid(cTexto As String, nInicio As Integer, Optional nLongitud As Integer = -1) As String
+            If cTexto Is Nothing OrElse nInicio > cTexto.Length Then Return ""
+            Dim n As Integer = Math.Max(nInicio, 1) - 1
+            Return If(nLongitud < 0, cTexto.Substring(n), cTexto.Substring(n, Math.Min(nLongitud, cTexto.Length - n)))
         End Function
 
         ''' <summary>

@@ -52,6 +52,36 @@ Namespace EvnevioCtls
             End Get
         End Property
 
+        ''' <summary>Compares two times (Nothing is the earliest).</summary>
+        Private Shared Function Comparar(x As Hora, y As Hora) As Integer
+            If x Is Nothing OrElse y Is Nothing Then Return If(x Is Nothing, If(y Is Nothing, 0, -1), 1)
+            Return x._Tiempo.CompareTo(y._Tiempo)
+        End Function
+
+        Public Shared Operator =(x As Hora, y As Hora) As Boolean
+            Return Comparar(x, y) = 0
+        End Operator
+
+        Public Shared Operator <>(x As Hora, y As Hora) As Boolean
+            Return Comparar(x, y) <> 0
+        End Operator
+
+        Public Shared Operator <(x As Hora, y As Hora) As Boolean
+            Return Comparar(x, y) < 0
+        End Operator
+
+        Public Shared Operator >(x As Hora, y As Hora) As Boolean
+            Return Comparar(x, y) > 0
+        End Operator
+
+        Public Shared Operator <=(x As Hora, y As Hora) As Boolean
+            Return Comparar(x, y) <= 0
+        End Operator
+
+        Public Shared Operator >=(x As Hora, y As Hora) As Boolean
+            Return Comparar(x, y) >= 0
+        End Operator
+
         Public Overrides Function Equals(obj As Object) As Boolean
             Return TypeOf obj Is Hora AndAlso DirectCast(obj, Hora)._Tiempo = _Tiempo
         End Function

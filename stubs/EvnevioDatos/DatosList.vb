@@ -273,6 +273,11 @@ Namespace EvnevioDatos
             Return Nothing
         End Function
 
+        ''' <summary>The same with a condition built as another delegate type (a Predicate(Of T)): it is called with each row and answers True or False.</summary>
+        Public Function SelectRow(oCondicion As [Delegate], Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As T
+            Return SelectRow(Function(r As T) CBool(oCondicion.DynamicInvoke(r)), oX1, oX2)
+        End Function
+
         Private Function SelectRowI(oCondicion As Func(Of Object, Boolean), Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As cRowBase Implements IDatosList.SelectRow
             Return SelectRow(Function(r) oCondicion(r))
         End Function

@@ -40,10 +40,13 @@ Namespace EvnevioDatos
             Return cTexto.Substring(nPos + cSeparador.Length)
         End Function
 
+        ' Also called as methods of a text (cImpresora.IsNullOrWhitespace), where String's shared methods of those names take no argument.
+        <Extension>
         Public Function IsNullOrEmpty(cTexto As String) As Boolean
             Return String.IsNullOrEmpty(cTexto)
         End Function
 
+        <Extension>
         Public Function IsNullOrWhitespace(cTexto As String) As Boolean
             Return String.IsNullOrWhiteSpace(cTexto)
         End Function
