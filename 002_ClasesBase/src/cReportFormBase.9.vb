@@ -241,9 +241,9 @@ Partial Public Class cReportFormBase
                             ' Catch below reports the error and returns False.
                             tvDatos_DataMember = rDatosPrincipal.GetType.GetProperty(DataMember).GetValue(rDatosPrincipal, Nothing)
                             If tvDatos_DataMember.Count = 0 Then
-                                ' The message is suppressed only when the mode is not NoSi and
-                                ' lNoMostrarMensajesModoSilencioso is True.
-                                If oClaseReport.ModoSilencioso = eModoSilencioso.NoSi OrElse xVarsRpt.lNoMostrarMensajesModoSilencioso = False Then
+                                ' The message is suppressed only in a silent mode (not No) with
+                                ' lNoMostrarMensajesModoSilencioso set.
+                                If oClaseReport.ModoSilencioso = cReportBase.eModoSilenciosoRpt.No OrElse xVarsRpt.lNoMostrarMensajesModoSilencioso = False Then
                                     'OJO, SI ES MODO SILENCIOSO NO MOSTRAR
                                     RutTexto.OK_Message("No se han seleccionado datos", "Información", VC_Mensaje.eBotones.Aceptar, VC_Mensaje.eIconos.Informacion, 0)
                                 End If
@@ -326,7 +326,7 @@ Partial Public Class cReportFormBase
                                 ' When closing time is not after opening time, the close moves to
                                 ' the next day. 22:00 to 06:00 becomes 22:00 to 30:00. Equal hours
                                 ' give a full 24-hour interval.
-                                printAdapter.WorkTime = New WorkTimeInterval(Me.HoraApertura, If(Me.HoraCierre <= Me.HoraApertura, Me.HoraCierre.ToTimeSpan + TimeSpan.FromDays(1), Me.HoraCierre.ToTimeSpan))
+                                printAdapter.WorkTime = New WorkTimeInterval(Me.HoraApertura, If(Me.HoraCierre.ToTimeSpan <= Me.HoraApertura.ToTimeSpan, Me.HoraCierre.ToTimeSpan + TimeSpan.FromDays(1), Me.HoraCierre.ToTimeSpan))
                                 printAdapter.TimeInterval = New DevExpress.XtraScheduler.TimeInterval(Me.FechaInicio, Me.FechaFin)
                                 'PARA IMPRIMIR UN MES ENTERO EL PRIMER DÍA DE LA SEMANA ES EL LUNES
                                 printAdapter.FirstDayOfWeek = DevExpress.XtraScheduler.FirstDayOfWeek.Monday

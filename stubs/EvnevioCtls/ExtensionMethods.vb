@@ -69,12 +69,6 @@ Namespace EvnevioCtls
             Return If(x.CompareTo(y) <= 0, x, y)
         End Function
 
-        ''' <summary>The greater of two values (also called unqualified, as in MultiSelectGridPopup).</summary>
-        <Extension>
-        Public Function Max(Of T As IComparable)(x As T, y As T) As T
-            Return If(x.CompareTo(y) >= 0, x, y)
-        End Function
-
         ''' <summary>The value, or nDefecto where it is NaN.</summary>
         <Extension>
         Public Function IfNaN(nValor As Single, nDefecto As Single) As Single
