@@ -215,8 +215,8 @@ Public MustInherit Class ValidationHandler
     Function NameByIDSQL(nID As Integer, Optional cFields As String = "") As String
         ' cFields is appended right after the name column, so it must start with a comma. For
         ' example, cFields ", Codigo" with nID 5 gives "SELECT Nombre, Codigo FROM <cTabla> WHERE
-        ' VerialID=5".
-        Return "SELECT " & cCampoNombre & cFields & " FROM " & cTabla & " WHERE VerialID=" & nID
+        ' evnevioID=5".
+        Return "SELECT " & cCampoNombre & cFields & " FROM " & cTabla & " WHERE evnevioID=" & nID
     End Function
     ''' <summary>
     ''' The type tests run in order and only the first match applies. A report parent is the only
@@ -681,8 +681,8 @@ Public MustInherit Class ValidationHandler
                             ' When an existing record is edited, an inactive row (Activo = 1) is
                             ' still accepted if it is the one the record already held. With alias
                             ' "c" and an original value of 57, this yields "(IsNull(c.Activo,0) =
-                            ' 0 OR (IsNull(c.Activo,0) = 1 AND c.VerialID=57))".
-                            cCampoActivo = "(IsNull(" & cAlias & "Activo,0) = 0 OR (IsNull(" & cAlias & "Activo,0) = 1 AND " & cAlias & "VerialID=" & nCodigo & "))"
+                            ' 0 OR (IsNull(c.Activo,0) = 1 AND c.evnevioID=57))".
+                            cCampoActivo = "(IsNull(" & cAlias & "Activo,0) = 0 OR (IsNull(" & cAlias & "Activo,0) = 1 AND " & cAlias & "evnevioID=" & nCodigo & "))"
                         End If
                     End If
                 End If

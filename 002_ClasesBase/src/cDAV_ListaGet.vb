@@ -122,7 +122,7 @@ Public Class cDAV_ListaGet
                     ' last one wins, and when none match the name stays "".
                     For Each oColumnInfo As DataSourceColumnInfo In oGet.DatosLista.Columns
                         Select Case oColumnInfo.Name.ToUpper()
-                            Case "CODIGOLISTA", "CODIGO", "CODE", "VERIALID", "ID"
+                            Case "CODIGOLISTA", "CODIGO", "CODE", "EVNEVIOID", "ID"
                                 CodeFieldName = oColumnInfo.Name
                             Case "VALORLISTA", "VALOR", "NOMBRE", "VALUE", "NAME"
                                 cValueColumnName = oColumnInfo.Name

@@ -264,7 +264,7 @@ Partial Public Class cReportFormBase
                     .Nombre = oControl.Name
                     .Control = oControl
                     ' This name is compared case-insensitively.
-                    If oControl.Name.ToUpper = "GETVERIALID" Then
+                    If oControl.Name.ToUpper = "GETEVNEVIOID" Then
                         DirectCast(oControl, EvnevioCtls.IVCtxt).Mascara = "C"
                     End If
                 End If
