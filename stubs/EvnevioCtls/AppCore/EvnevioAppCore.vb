@@ -148,7 +148,7 @@ Namespace EvnevioCtls
             Dim oINI As New AppINI
             Dim nError As Integer = oINI.ReadDataFile(oOpciones.PathINI)
             If nError <> INIFile.INI_OK Then
-                If lAvisarSiFalla AndAlso VC_Error.Show("No se pudo leer el fichero INI ""{0}"" (error {1})", oOpciones.PathINI, nError) Then Stop
+                If lAvisarSiFalla Then VC_Error.Show("No se pudo leer el fichero INI ""{0}"" (error {1})", oOpciones.PathINI, nError)
                 Return False
             End If
             ReadINI(oOpciones, oINI)
