@@ -94,14 +94,6 @@ Namespace EvnevioCtls
             Return cTexto.Substring(cTexto.Length - nLongitud)
         End Function
 
-        ''' <summary>As VB's Mid: the text from character nInicio (1 = the first), nLongitud characters or to the end; "" past the end.</summary>
-        <Extension>
-        Public Function Mid(cTexto As String, nInicio As Integer, Optional nLongitud As Integer = -1) As String
-            If cTexto Is Nothing OrElse nInicio > cTexto.Length Then Return ""
-            Dim n As Integer = Math.Max(nInicio, 1) - 1
-            Return If(nLongitud < 0, cTexto.Substring(n), cTexto.Substring(n, Math.Min(nLongitud, cTexto.Length - n)))
-        End Function
-
         ''' <summary>
         ''' The text after cSeparador (its first occurrence; its last with lUltimo), "" where it is absent
         ''' (the whole text with lTodoSiNoEsta); lIgnorarMayusculas finds the separator in any case.

@@ -19,6 +19,8 @@ Namespace EvnevioCtls
             Public ReadOnly Property Botones As New List(Of String)
             ''' <summary>The button (1 = the first) that Enter presses; 0 also the first.</summary>
             Public Property BotonDefecto As Integer
+            ''' <summary>What is shown between the text and the buttons (options, fields), or Nothing.</summary>
+            Public Property Contenido As UIElement
         End Class
 
         ''' <summary>The number (1 = the first) of the button pressed; 0 while none.</summary>
@@ -31,6 +33,7 @@ Namespace EvnevioCtls
             If oParametros.Owner IsNot Nothing Then Owner = oParametros.Owner
             Dim oPanel As New StackPanel With {.Margin = New Thickness(12)}
             oPanel.Children.Add(New TextBlock With {.Text = If(oParametros.Texto, "").Replace("<BR>", vbCrLf), .TextWrapping = TextWrapping.Wrap, .MaxWidth = 600})
+            If oParametros.Contenido IsNot Nothing Then oPanel.Children.Add(oParametros.Contenido)
             Dim oBotones As New StackPanel With {.Orientation = Orientation.Horizontal, .HorizontalAlignment = HorizontalAlignment.Right, .Margin = New Thickness(0, 12, 0, 0)}
             For i = 0 To oParametros.Botones.Count - 1
                 Dim nBoton = i + 1

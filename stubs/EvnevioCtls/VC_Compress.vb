@@ -16,12 +16,10 @@ Namespace EvnevioCtls
             IOError = 3
         End Enum
 
-        Public ReadOnly Property Mode As eModes
         ''' <summary>The reason of the last failure ("" after a success).</summary>
         Public ReadOnly Property LastErrorMessage As String = ""
 
         Public Sub New(nMode As eModes)
-            Mode = nMode
         End Sub
 
         ''' <summary>True: zip archives are always at hand (System.IO.Compression).</summary>

@@ -1,6 +1,7 @@
 ' Stand-in for EvnevioCtls' VC_Mensaje: the maker's message box; Run shows it (FrmMsg) and returns the button chosen.
 Imports System.Runtime.CompilerServices
 Imports System.Windows
+Imports System.Windows.Controls
 Imports System.Windows.Media
 
 Namespace EvnevioCtls
@@ -171,12 +172,39 @@ Namespace EvnevioCtls
             Return Result
         End Function
 
-        ''' <summary>Shows the message window (a method of its own, so that Run with a Responder touches no WPF type).</summary>
+        ''' <summary>
+        ''' Shows the message window (a method of its own, so that Run with a Responder touches no WPF type): under the
+        ''' text the options of AddOpcion (radio buttons, under CaptionRadioGroup), the check boxes of AddChk and the
+        ''' fields of AddCampo (label and control); when it closes ValorRadioButtons and ValorCheckBoxes say what was chosen.
+        ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
         Private Function Mostrar() As Integer
             Dim oParametros As New FrmMsg.MessageParameters(Texto, Owner) With {.Titulo = Titulo, .BotonDefecto = BotonDefecto}
             oParametros.Botones.AddRange(TextosBotones())
-            Return FrmMsg.Mostrar(oParametros)
+            Dim oPanel As New StackPanel With {.Margin = New Thickness(0, 8, 0, 0)}
+            If Opciones.Count > 0 AndAlso CaptionRadioGroup <> "" Then oPanel.Children.Add(New TextBlock With {.Text = CaptionRadioGroup})
+            Dim aRadios = Opciones.Select(Function(c, i) New RadioButton With {.Content = c, .IsChecked = (i + 1 = ValorRadioButtons)}).ToArray
+            Dim aChecks = Checks.Select(Function(c, i) New CheckBox With {.Content = c, .IsChecked = (ValorCheckBoxes And (1 << i)) <> 0}).ToArray
+            For Each oCasilla As UIElement In aRadios.Cast(Of UIElement).Concat(aChecks)
+                oPanel.Children.Add(oCasilla)
+            Next
+            Dim lstFilas As New List(Of StackPanel)
+            For Each oCampo In Campos
+                Dim oFila As New StackPanel With {.Orientation = Orientation.Horizontal, .Margin = New Thickness(0, 4, 0, 0)}
+                oFila.Children.Add(New TextBlock With {.Text = oCampo.Etiqueta, .MinWidth = 80, .VerticalAlignment = VerticalAlignment.Center})
+                oFila.Children.Add(oCampo.Control)
+                oPanel.Children.Add(oFila)
+                lstFilas.Add(oFila)
+            Next
+            oParametros.Contenido = oPanel
+            Dim nBoton = FrmMsg.Mostrar(oParametros)
+            ' The fields' controls are the caller's, who reads them (and may show them again): they leave the panel.
+            For Each oFila In lstFilas
+                oFila.Children.RemoveAt(1)
+            Next
+            If aRadios.Length > 0 Then ValorRadioButtons = Array.FindIndex(aRadios, Function(r) r.IsChecked.GetValueOrDefault) + 1
+            If aChecks.Length > 0 Then ValorCheckBoxes = Enumerable.Range(0, aChecks.Length).Where(Function(i) aChecks(i).IsChecked.GetValueOrDefault).Sum(Function(i) 1 << i)
+            Return nBoton
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

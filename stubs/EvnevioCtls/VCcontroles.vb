@@ -500,10 +500,6 @@ Namespace EvnevioCtls
         Public Shared ReadOnly NewRowProperty As DependencyProperty = DependencyProperty.RegisterAttached("NewRow", GetType(eNewRowOptions), GetType(VCdataPanel),
             New FrameworkPropertyMetadata(eNewRowOptions.No, FrameworkPropertyMetadataOptions.AffectsParentMeasure))
 
-        Public Shared Function GetNewRow(o As DependencyObject) As eNewRowOptions
-            Return CType(o.GetValue(NewRowProperty), eNewRowOptions)
-        End Function
-
         Public Shared Sub SetNewRow(o As DependencyObject, value As eNewRowOptions)
             o.SetValue(NewRowProperty, value)
         End Sub

@@ -134,10 +134,14 @@ Namespace EvnevioCtls
             End Get
         End Property
 
-        ''' <summary>Makes nRow the current row (and focuses the cell of cColumnKey when shown); raises CurrentRowChanged when it changes.</summary>
+        ''' <summary>
+        ''' Makes nRow the current row (and focuses the cell of cColumnKey when shown); raises CurrentRowChanged when it
+        ''' changes. The row left is validated first (ValidarItem): a handler that cancels keeps it current.
+        ''' </summary>
         Public Sub SetCurrentItem(nRow As Integer, Optional cColumnKey As String = Nothing)
             If DataSource Is Nothing OrElse nRow >= DataSource.Count Then nRow = -1
             Dim lCambia = nRow <> nCurrentRow
+            If lCambia AndAlso DataSource IsNot Nothing AndAlso nCurrentRow >= 0 AndAlso nCurrentRow < DataSource.Count AndAlso Not ValidarFila(nCurrentRow) Then Return
             nCurrentRow = nRow
             If cColumnKey IsNot Nothing Then CurrentItemContainer?.FindColumn(Of UIElement)(cColumnKey)?.Focus()
             If lCambia Then RaiseEvent CurrentRowChanged(Me, New CurrentRowChangedEventArgs(Me, nRow))
@@ -225,13 +229,8 @@ Namespace EvnevioCtls
             RaiseEvent ValidarCelda(Me, New ValidarCeldaEventArgs(Me, ItemContainerGenerator.IndexFromContainer(oItem), cColumnKey, e))
         End Sub
 
-        ''' <summary>A chosen option of a cell's context menu.</summary>
-        Friend Sub OnMenuCelda(oItem As VCdataGridRowItem, cColumnKey As String, cItemKey As String)
-            RaiseEvent CellContextMenuActions(Me, New CellContextMenuActionsEventArgs(Me, ItemContainerGenerator.IndexFromContainer(oItem), cColumnKey, cItemKey))
-        End Sub
-
         ''' <summary>Asks ValidarItem whether the row's values stand; False when a handler cancels.</summary>
-        Public Function ValidarFila(nRow As Integer) As Boolean
+        Private Function ValidarFila(nRow As Integer) As Boolean
             Dim oArgs As New ValidarItemEventArgs(Me, nRow)
             RaiseEvent ValidarItem(Me, oArgs)
             Return Not oArgs.Cancel

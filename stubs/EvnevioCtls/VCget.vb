@@ -306,12 +306,8 @@ Namespace EvnevioCtls
             End Get
         End Property
 
-        ''' <summary>True while the inner zone on that side is folded away (a mark such as VCSemaforo takes its place).</summary>
-        Public ReadOnly Property ZonaInternaIzquierdaColapsada As Boolean
-        Public ReadOnly Property ZonaInternaDerechaColapsada As Boolean
-
+        ''' <summary>Folds the inner zone on that side away (a mark such as VCSemaforo takes its place); the stand-in draws no zones.</summary>
         Public Sub CollapseInternalZone(lColapsar As Boolean, lIzquierda As Boolean)
-            If lIzquierda Then _ZonaInternaIzquierdaColapsada = lColapsar Else _ZonaInternaDerechaColapsada = lColapsar
         End Sub
 
         ' What the XAML of older windows names on the field: where its list comes from, kept as given.

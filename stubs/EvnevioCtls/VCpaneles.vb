@@ -94,10 +94,6 @@ Namespace EvnevioCtls
             Return CBool(o.GetValue(BreakAfterProperty))
         End Function
 
-        Public Shared Sub SetBreakAfter(o As DependencyObject, value As Boolean)
-            o.SetValue(BreakAfterProperty, value)
-        End Sub
-
         ''' <summary>The strips of the visible items for a width (each item's desired width).</summary>
         Private Function Tiras(nAncho As Double) As List(Of List(Of UIElement))
             Dim lst As New List(Of List(Of UIElement))

@@ -40,13 +40,11 @@ Namespace EvnevioCtls
         Public Class TextoChangedEventArgs
             Inherits RoutedEventArgs
 
-            Public Sub New(oEvento As RoutedEvent, oSource As Object, cOldText As String, cNewText As String)
+            Public Sub New(oEvento As RoutedEvent, oSource As Object, cNewText As String)
                 MyBase.New(oEvento, oSource)
-                OldText = cOldText
                 NewText = cNewText
             End Sub
 
-            Public ReadOnly Property OldText As String
             Public ReadOnly Property NewText As String
         End Class
 
@@ -397,7 +395,7 @@ Namespace EvnevioCtls
                     lEscribiendoValor = False
                 End Try
             End If
-            If cAnterior <> cTextoAnterior Then MyBase.RaiseEvent(New TextoChangedEventArgs(TextoChangedEvent, Me, cAnterior, cTextoAnterior))
+            If cAnterior <> cTextoAnterior Then MyBase.RaiseEvent(New TextoChangedEventArgs(TextoChangedEvent, Me, cTextoAnterior))
         End Sub
 
         ''' <summary>The value a typed text stands for (the mask's reading).</summary>

@@ -26,13 +26,6 @@ Namespace EvnevioCtls
             End Set
         End Property
 
-        ''' <summary>True between SuspendUpdates and its matching ResumeUpdates.</summary>
-        Public ReadOnly Property UpdatesSuspended As Boolean
-            Get
-                Return nSuspensiones > 0
-            End Get
-        End Property
-
         ''' <summary>Holds back the window's layout while many changes are made (nested calls pair with ResumeUpdates).</summary>
         Public Sub SuspendUpdates()
             nSuspensiones += 1

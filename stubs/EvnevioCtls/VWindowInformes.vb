@@ -7,14 +7,8 @@ Namespace EvnevioCtls
 
         ''' <summary>The controls of the frame that code sets.</summary>
         Public Class FrameControlsSet
-            ''' <summary>The icon of the frame's menu button.</summary>
-            Public Property MenuIcon As ImageSource
-            ''' <summary>The menu button shows its icon (lMostrarMenu: the menu opens when it is clicked).</summary>
-            Public Property MenuEnabled As Boolean
-
+            ''' <summary>The icon of the frame's menu button (lMostrarMenu: the menu opens when it is clicked); the stand-in draws no frame.</summary>
             Public Sub SetMenuIcon(oIcono As ImageSource, lMostrarMenu As Boolean)
-                MenuIcon = oIcono
-                MenuEnabled = lMostrarMenu
             End Sub
         End Class
 

@@ -30,12 +30,6 @@ Namespace EvnevioCtls
         ''' <summary>False while the program fills fields: leaving a field then validates nothing.</summary>
         Public Shared Property ValidacionesHabilitadas As Boolean = True
 
-        ''' <summary>The control the balloon is shown by, or Nothing when none is open.</summary>
-        Public Shared ReadOnly Property BalloonControl As Object
-        ''' <summary>The text of the open balloon ("" when none is open).</summary>
-        Public Shared ReadOnly Property BalloonTexto As String = ""
-        Public Shared ReadOnly Property BalloonTitulo As String = ""
-
         Public Shared Sub AddValidarHandler(oControl As Control, oHandler As ValidarEventHandler)
             dicHandlers.GetOrCreateValue(oControl).Add(oHandler)
         End Sub
@@ -74,17 +68,11 @@ Namespace EvnevioCtls
             Return Not e.Cancel
         End Function
 
-        ''' <summary>Shows a balloon with the message by the control (oControl: the control or its text part); one balloon at a time.</summary>
+        ''' <summary>Shows a balloon with the message by the control (oControl: the control or its text part); the stand-in draws no balloon.</summary>
         Public Shared Sub ShowBalloon(oControl As Object, cMensaje As String, Optional cTitulo As String = "", Optional oImagen As Object = Nothing, Optional nSegundos As Double = 5)
-            _BalloonControl = oControl
-            _BalloonTexto = If(cMensaje, "")
-            _BalloonTitulo = If(cTitulo, "")
         End Sub
 
         Public Shared Sub CloseBalloon()
-            _BalloonControl = Nothing
-            _BalloonTexto = ""
-            _BalloonTitulo = ""
         End Sub
     End Class
 
