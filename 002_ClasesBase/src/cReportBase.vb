@@ -380,7 +380,7 @@ Public MustInherit Class cReportBase
         ' A silent screen that was shown is only hidden, so it can be run again later.
         If nModoSilencioso <> eModoSilenciosoRpt.No AndAlso lMostrarFormularioModoSilencioso Then
             e.Cancel = True
-            oFrmBase.Visibility = System.Windows.Visibility.Hidden
+            oFrmBase.Visibility = Windows.Visibility.Hidden
         Else
 
             If Not e.Cancel Then ClosingRpt(e)
@@ -419,7 +419,7 @@ Public MustInherit Class cReportBase
             oFrmBase.AutoHandlers.Window.Ready(AddressOf oFrmBase_Ready, oFrmBase)
             oFrmBase.AutoHandlers.Window.LoadRuntimeContent(AddressOf oFrmBase_LoadRuntimeContent, oFrmBase)
 
-            oFrmBase.AutoHandlers.Add(System.Windows.UIElement.KeyDownEvent, New System.Windows.Input.KeyEventHandler(AddressOf oFrmBase_KeyDown), oFrmBase)
+            oFrmBase.AutoHandlers.Add(Windows.UIElement.KeyDownEvent, New Windows.Input.KeyEventHandler(AddressOf oFrmBase_KeyDown), oFrmBase)
         End If
 
         lAddHandlers = True
@@ -477,7 +477,7 @@ Public MustInherit Class cReportBase
             ' the requested action straight away, unless only loading was asked for.
             If nModoSilencioso Then
                 If Not lMostrarFormularioModoSilencioso Then
-                    oFrmBase.Visibility = System.Windows.Visibility.Hidden
+                    oFrmBase.Visibility = Windows.Visibility.Hidden
                     oFrmBase.GetElementByName(Of VCReport)("rptControl").IsEnabled = False
                     If Not lSoloCargarFormularioInformesModoSilencioso Then
 
@@ -537,7 +537,7 @@ Public MustInherit Class cReportBase
     End Sub
 
     Private Sub oFrmBase_KeyDown(sender As Object, e As Windows.Input.KeyEventArgs)
-        If e.Key = System.Windows.Input.Key.Escape Then
+        If e.Key = Windows.Input.Key.Escape Then
             ' Escape closes the screen only in interactive mode.
             If nModoSilencioso = eModoSilenciosoRpt.No Then oFrmBase.Close()
         End If
@@ -871,9 +871,9 @@ Public MustInherit Class cReportBase
 
         ' Only when nothing has focus, the ficha's NWReport button is focused at background
         ' priority, after pending layout. A ficha without that button is skipped.
-        If System.Windows.Input.Keyboard.FocusedElement Is Nothing Then
+        If Windows.Input.Keyboard.FocusedElement Is Nothing Then
             With xVarsRpt.oFicha.Formulario
-                .BeginInvoke(Sub() .Ctls.Ficha?(EvnevioCtls.VCficha.eBotones.NWReport)?.Focus(), System.Windows.Threading.DispatcherPriority.Background)
+                .BeginInvoke(Sub() .Ctls.Ficha?(EvnevioCtls.VCficha.eBotones.NWReport)?.Focus(), Windows.Threading.DispatcherPriority.Background)
             End With
         End If
 
@@ -1144,7 +1144,7 @@ Public MustInherit Class cReportBase
         ' the system default printer, which is what an empty printer name relies on.
         If cOldPrinterName <> oOpcionesImpresion.Impresora Then oPrinter = Nothing
 
-        If Not String.IsNullOrWhiteSpace(oOpcionesImpresion.Impresora) Then
+        If Not oOpcionesImpresion.Impresora.IsNullOrWhitespace Then
             If oPrinter Is Nothing Then
                 oPrinter = New Drawing.Printing.PrinterSettings
                 oPrinter.PrinterName = oOpcionesImpresion.Impresora
@@ -1281,7 +1281,7 @@ Public MustInherit Class cReportBase
     Private Sub report_StartPrint(ByVal sender As Object, ByVal e As DevExpress.XtraPrinting.PrintDocumentEventArgs)
         Dim oOpcionesImpresion As PrintOptions = oReportForm.OpcionesImpresion
         Dim oPrinter As Drawing.Printing.PrinterSettings = e.PrintDocument.PrinterSettings
-        If Not String.IsNullOrWhiteSpace(oOpcionesImpresion.Impresora) Then
+        If Not oOpcionesImpresion.Impresora.IsNullOrWhitespace Then
             oPrinter.PrinterName = oReportForm.OpcionesImpresion.Impresora
         Else
             '//Se va a usar la impresora por defecto
@@ -1316,7 +1316,7 @@ Public MustInherit Class cReportBase
 
         ' Paper sources are looked up by name in fresh settings for the same printer, and the
         ' match is copied into the first source entry. An unknown name changes nothing.
-        If Not String.IsNullOrWhiteSpace(oOpcionesImpresion.FuentePapel) Then
+        If Not oOpcionesImpresion.FuentePapel.IsNullOrWhitespace Then
             For x = 0 To oPrinter2.PaperSources.Count - 1
                 If oPrinter2.PaperSources(x).SourceName = oOpcionesImpresion.FuentePapel Then
                     Dim oFuentePapel As Drawing.Printing.PaperSource = oPrinter2.PaperSources(x)
@@ -1696,7 +1696,7 @@ Public MustInherit Class cReportBase
             ' Polls at SystemIdle priority instead of blocking, so the dispatcher keeps working
             ' while the document is still being created. EndWait runs only once creation has
             ' finished.
-            oFrmBase.Dispatcher.BeginInvoke(System.Windows.Threading.DispatcherPriority.SystemIdle, New Action(AddressOf CheckCreatedFinalized))
+            oFrmBase.Dispatcher.BeginInvoke(Windows.Threading.DispatcherPriority.SystemIdle, New Action(AddressOf CheckCreatedFinalized))
             Exit Sub
         End If
         oFrmBase.EndWait()

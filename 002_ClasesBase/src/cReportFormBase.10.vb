@@ -192,7 +192,7 @@ Partial Public Class cReportFormBase
 		If oFiltro.TablaName.ToUpper = "VARIABLES" Then Stop : Return
 		With tvVariables
 			' An existing variable with the same table and name is updated rather than duplicated.
-			Dim oRowV As VariablesEventosRptRow = .SelectRow(New Func(Of VariablesEventosRptRow, Boolean)(AddressOf oFiltro.MatchesTablaNombre),)
+			Dim oRowV As VariablesEventosRptRow = .SelectRow(New Predicate(Of VariablesEventosRptRow)(AddressOf oFiltro.MatchesTablaNombre),)
 			If oRowV Is Nothing Then
 				oRowV = .AddNew
 				oRowV.Tabla = oFiltro.TablaName

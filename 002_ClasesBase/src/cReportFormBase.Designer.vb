@@ -409,7 +409,7 @@ Public Class cDAV_CombosReport
             nMaxLongitud = 0
             tvLista = CType(oGet.DatosLista.NativeData, DatosList(Of CodigoValorRow))
             For Each rvValor As CodigoValorRow In tvLista
-                nMaxLongitud = Math.Max(rvValor.ValorLista.Length, nMaxLongitud)
+                nMaxLongitud = rvValor.ValorLista.Length.Max(nMaxLongitud)
             Next
             Using oValidCombo As New cValidCombo()
                 Dim oCombo As cValidCombo = oValidCombo
