@@ -1,7 +1,6 @@
-' Stand-in for EvnevioGlobalResources: its images (blank placeholders), the application's bitmaps dictionary, ThemedWindow and the namespaces the code imports.
+' Stand-in for EvnevioGlobalResources: its images (blank placeholders), the application's bitmaps dictionary and the namespaces the code imports.
 Imports System.Windows
 Imports System.Windows.Media
-Imports System.Windows.Threading
 
 Namespace EvnevioGlobalResources
     ''' <summary>The library's images by name.</summary>
@@ -26,7 +25,7 @@ Namespace EvnevioGlobalResources
         ''' <summary>
         ''' Merges the application's dictionary of bitmaps (a XAML resource dictionary at cRuta) into the application's
         ''' resources, so its keys serve every window; with lSustituir, dictionaries merged before from the same
-        ''' path go first.
+        ''' path are taken out first.
         ''' </summary>
         Public Shared Sub AddAppBitmaps(cRuta As String, nTipoUri As UriKind, lSustituir As Boolean)
             Dim oUri As New Uri(cRuta, nTipoUri)
@@ -37,19 +36,6 @@ Namespace EvnevioGlobalResources
                 Next
             End If
             oRecursos.Add(New ResourceDictionary With {.Source = oUri})
-        End Sub
-    End Class
-
-    ''' <summary>The library's themed window.</summary>
-    Public Class ThemedWindow
-        Inherits Window
-
-        ''' <summary>Shows oVentana and waits (the dispatcher keeps running) until it closes.</summary>
-        Public Sub Wait(oVentana As Window)
-            Dim oFrame As New DispatcherFrame
-            AddHandler oVentana.Closed, Sub() oFrame.Continue = False
-            If Not oVentana.IsVisible Then oVentana.Show()
-            Dispatcher.PushFrame(oFrame)
         End Sub
     End Class
 
