@@ -820,13 +820,11 @@ Public Class InformesCfgX_G_SQL
 	Public TipoFiltroBusqueda As cFieldSQL(Of VCflt.eTipoFiltro)
 	Public TipoFiltroHasta As cFieldSQL(Of VCflt.eTipoFiltro)
 	''' <summary>
-	''' The kinds of row in the Tipo column, the same numbers as cReportFormBase.eInformesCFGX_Tipo.
+	''' The kind of row in the Tipo column that the report form reads by this name (the defaults), the same
+	''' number as cReportFormBase.eInformesCFGX_Tipo.Defaults.
 	''' </summary>
 	Public Enum eTipo
-		PreSetsCampos = cReportFormBase.eInformesCFGX_Tipo.PreSetsCampos
-		Dispositivos = cReportFormBase.eInformesCFGX_Tipo.Dispositivos
 		Defecto = cReportFormBase.eInformesCFGX_Tipo.Defaults
-		CamposExcel = cReportFormBase.eInformesCFGX_Tipo.CamposExcel
 	End Enum
 	''' <summary>
 	''' evnevioID is the column that identifies a row of this table.

@@ -40,7 +40,7 @@ Namespace EvnevioDatos
             Return cTexto.Substring(nPos + cSeparador.Length)
         End Function
 
-        ' Also called as methods of a text (cImpresora.IsNullOrWhitespace), where String's shared methods of those names take no argument.
+        ' Also called as methods of a text (Impresora.IsNullOrWhitespace, rv.Direccion.IsNullOrEmpty), where String's shared methods of those names take no argument.
         <Extension>
         Public Function IsNullOrEmpty(cTexto As String) As Boolean
             Return String.IsNullOrEmpty(cTexto)
