@@ -6,9 +6,6 @@ Imports System.Windows.Controls
 Namespace DevExpress.Xpf.Editors.DateNavigator
     Public Enum DateNavigatorCalendarView
         Month
-        Year
-        Years
-        YearsGroup
     End Enum
 
     ''' <summary>The calendar: focusing a date (in code or by a click on its cell) selects it alone.</summary>
@@ -60,10 +57,6 @@ Namespace DevExpress.Xpf.Editors.DateNavigator.Controls
         Public Shared Function GetDateTime(o As DependencyObject) As Date
             Return CDate(o.GetValue(DateTimeProperty))
         End Function
-
-        Public Shared Sub SetDateTime(o As DependencyObject, value As Date)
-            o.SetValue(DateTimeProperty, value)
-        End Sub
     End Class
 
     ''' <summary>A day (month, year) cell of the calendar.</summary>

@@ -5,12 +5,8 @@ Imports System.Windows
 Namespace DevExpress.Data
     Public Enum UnboundColumnType
         Bound
-        [Integer]
-        [Decimal]
-        DateTime
         [String]
         [Boolean]
-        [Object]
     End Enum
 End Namespace
 
@@ -57,7 +53,6 @@ Namespace DevExpress.Xpf.Core
     ''' <summary>Which rows a column's best fit measures.</summary>
     Public Enum BestFitMode
         [Default]
-        AllRows
         VisibleRows
         Smart
         DistinctValues

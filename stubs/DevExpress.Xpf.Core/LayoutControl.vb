@@ -16,9 +16,7 @@ Namespace DevExpress.Xpf.LayoutControl
 
     Public Enum ItemLabelsAlignMode
         [Default]
-        AlignInGroup
         AlignWithItems
-        AlignLocally
     End Enum
 
     Public Enum LayoutItemLabelPosition
@@ -28,15 +26,12 @@ Namespace DevExpress.Xpf.LayoutControl
 
     Public Enum GroupBoxState
         Normal
-        Minimized
         Maximized
     End Enum
 
     Public Enum TileSize
         Small
         Large
-        ExtraSmall
-        ExtraLarge
     End Enum
 
     ''' <summary>A group of layout items, stacked in its Orientation; View shows it plain, framed with its Header, or as tabs.</summary>

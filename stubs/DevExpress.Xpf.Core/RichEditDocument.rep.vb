@@ -1,21 +1,17 @@
 ' Stand-in for DevExpress 19.1's rich edit document (DevExpress.XtraRichEdit.API.Native): ranges and character updates, which the rich-text report control uses.
 ' (Partial parts beside RichEditDocument.vb and RichEdit.vb, added by the reporting helper.)
 Namespace DevExpress.XtraRichEdit.API.Native
-    ''' <summary>A stretch of the document's text, from Start for Length characters.</summary>
+    ''' <summary>A stretch of the document's text (the document formats its text as a whole, so only the whole is handed out).</summary>
     Public Class DocumentRange
-        Friend Sub New(nInicio As Integer, nLongitud As Integer)
-            Start = New DocumentPosition(nInicio)
-            Length = nLongitud
+        Friend Sub New()
         End Sub
-        Public ReadOnly Property Start As DocumentPosition
-        Public ReadOnly Property Length As Integer
     End Class
 
     Partial Public Class Document
         ''' <summary>The whole content.</summary>
         Public ReadOnly Property Range As DocumentRange
             Get
-                Return New DocumentRange(0, cTexto.Length)
+                Return New DocumentRange
             End Get
         End Property
 

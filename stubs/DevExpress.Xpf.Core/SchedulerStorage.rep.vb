@@ -1,18 +1,11 @@
 ' Stand-in for DevExpress 19.1's scheduler storage (DevExpress.XtraScheduler), the part scheduler reports use: resources, labels, statuses, all the mappings, work time.
 ' (Partial parts added by the reporting helper beside SchedulerStorage.vb, which holds the appointments and their reminders.)
 Imports System.Collections.ObjectModel
-Imports System.Drawing
 
 Namespace DevExpress.XtraScheduler
     Public Enum FirstDayOfWeek
         SystemSettings
-        Sunday
         Monday
-        Tuesday
-        Wednesday
-        Thursday
-        Friday
-        Saturday
     End Enum
 
     Partial Public Class AppointmentMappingInfo
@@ -28,8 +21,6 @@ Namespace DevExpress.XtraScheduler
     End Class
 
     Public Class AppointmentLabel
-        Public Property DisplayName As String = ""
-        Public Property Color As Color
     End Class
 
     Public Class AppointmentLabelCollection
@@ -37,8 +28,6 @@ Namespace DevExpress.XtraScheduler
     End Class
 
     Public Class AppointmentStatus
-        Public Property DisplayName As String = ""
-        Public Property Color As Color
     End Class
 
     Public Class AppointmentStatusCollection
@@ -62,13 +51,9 @@ Namespace DevExpress.XtraScheduler
         Public ReadOnly Property Resources As New ResourceStorage
     End Class
 
-    ''' <summary>The working hours of a day: from Start to End (past 24:00 when the day ends after midnight).</summary>
+    ''' <summary>The working hours of a day (past 24:00 when the day ends after midnight); nothing here reads them.</summary>
     Public Class WorkTimeInterval
         Public Sub New(start As TimeSpan, [end] As TimeSpan)
-            Me.Start = start
-            Me.End = [end]
         End Sub
-        Public ReadOnly Property Start As TimeSpan
-        Public ReadOnly Property [End] As TimeSpan
     End Class
 End Namespace

@@ -9,26 +9,16 @@ Imports DevExpress.XtraPrinting
 Namespace DevExpress.XtraReports.UI
     Public Enum SummaryFunc
         Sum
-        Avg
-        Count
-        Min
-        Max
-        RecordNumber
-        Custom
     End Enum
 
     Public Enum SummaryRunning
         None
-        Group
-        Page
-        Report
     End Enum
 
     Public Enum ValueSuppressType
         Leave
         Suppress
         SuppressAndShrink
-        MergeByValue
     End Enum
 
     ''' <summary>Children of a control (controls, bands, rows or cells): adding one makes the owner its parent.</summary>
@@ -134,12 +124,10 @@ Namespace DevExpress.XtraReports.UI
         Public Sub New(running As SummaryRunning, func As SummaryFunc, formatString As String)
             Me.Running = running
             Me.Func = func
-            Me.FormatString = formatString
         End Sub
 
         Public Property Running As SummaryRunning
         Public Property Func As SummaryFunc
-        Public Property FormatString As String = ""
     End Class
 
     Public Class BindingEventArgs
@@ -157,11 +145,9 @@ Namespace DevExpress.XtraReports.UI
     Public Class TextFormatEventArgs
         Inherits EventArgs
 
-        Public Sub New(format As String, value As Object)
-            Me.Format = format
+        Public Sub New(value As Object)
             Me.Value = value
         End Sub
-        Public ReadOnly Property Format As String
         Public ReadOnly Property Value As Object
         Public Property Text As String
     End Class
@@ -191,12 +177,10 @@ Namespace DevExpress.XtraReports.UI
     Public Class DataSourceRowEventArgs
         Inherits EventArgs
 
-        Public Sub New(currentRow As Integer, rowCount As Integer)
+        Public Sub New(currentRow As Integer)
             Me.CurrentRow = currentRow
-            Me.RowCount = rowCount
         End Sub
         Public ReadOnly Property CurrentRow As Integer
-        Public ReadOnly Property RowCount As Integer
     End Class
 
     Public Class PreviewMouseEventArgs
@@ -215,7 +199,6 @@ Namespace DevExpress.XtraReports.UI
 
         Public Property Name As String = ""
         Public Property DataMember As String = ""
-        Public Property Condition As String = ""
     End Class
 
     ''' <summary>
@@ -288,9 +271,6 @@ Namespace DevExpress.XtraReports.UI
 
         <XtraSerializableProperty, DefaultValue("")>
         Public Property XlsxFormatString As String = ""
-
-        <XtraSerializableProperty>
-        Public Property LocationF As PointF
 
         <XtraSerializableProperty>
         Public Property SizeF As SizeF
@@ -480,7 +460,7 @@ Namespace DevExpress.XtraReports.UI
 
         ''' <summary>Lets the label format a summary's result before it goes into its brick.</summary>
         Protected Overridable Sub RaiseSummaryCalculated(brick As VisualBrick, text As String, format As String, value As Object)
-            Dim e As New TextFormatEventArgs(format, value) With {.Text = text}
+            Dim e As New TextFormatEventArgs(value) With {.Text = text}
             OnSummaryCalculated(e)
             brick.Text = e.Text
         End Sub

@@ -21,9 +21,7 @@ Namespace DevExpress.XtraReports
         Inherits Attribute
 
         Public Sub New(name As String)
-            Me.Name = name
         End Sub
-        Public ReadOnly Property Name As String
     End Class
 
     ''' <summary>The designer class (by name) of a report control.</summary>
@@ -32,9 +30,7 @@ Namespace DevExpress.XtraReports
         Inherits Attribute
 
         Public Sub New(designerTypeName As String)
-            Me.DesignerTypeName = designerTypeName
         End Sub
-        Public ReadOnly Property DesignerTypeName As String
     End Class
 
     ''' <summary>Keeps a control's class name out of the names the designer shows.</summary>
@@ -162,9 +158,7 @@ Namespace DevExpress.XtraReports.Design
         Inherits System.Windows.Forms.Form
 
         Public Sub New(panel As UserDesigner.XRDesignPanel, controls As XRControl())
-            Me.Controles = controls
         End Sub
-        Public ReadOnly Property Controles As XRControl()
     End Class
 
     ''' <summary>Editor of a report's sheet of formatting rules.</summary>
@@ -172,9 +166,7 @@ Namespace DevExpress.XtraReports.Design
         Inherits System.Windows.Forms.Form
 
         Public Sub New(report As XtraReport, panel As UserDesigner.XRDesignPanel)
-            Me.Report = report
         End Sub
-        Public ReadOnly Property Report As XtraReport
     End Class
 End Namespace
 

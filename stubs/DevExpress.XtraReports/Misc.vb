@@ -2,15 +2,9 @@
 Namespace DevExpress.XtraPrinting.BarCode
     Public Enum BarCodeOrientation
         Normal
-        UpsideDown
-        RotateLeft
-        RotateRight
     End Enum
 
     Public Enum Code128Charset
-        CharsetA
-        CharsetB
-        CharsetC
         CharsetAuto
     End Enum
 
@@ -64,7 +58,6 @@ End Namespace
 Namespace DevExpress.Utils
     Public Enum HorzAlignment
         [Default]
-        Near
         Center
         Far
     End Enum
@@ -90,12 +83,10 @@ Namespace DevExpress.XtraBars
         Inherits System.ComponentModel.Component
 
         Protected Sub New(manager As BarManager, caption As String)
-            Me.Caption = caption
             manager.Items.Add(Me)
         End Sub
 
         Public Property Name As String = ""
-        Public Property Caption As String
         Public Event ItemClick As ItemClickEventHandler
     End Class
 

@@ -17,11 +17,9 @@ End Namespace
 Namespace DevExpress.XtraReports.UI
     Public Enum BandKind
         TopMargin
-        ReportHeader
         PageHeader
         GroupHeader
         Detail
-        GroupFooter
         ReportFooter
         PageFooter
         BottomMargin
@@ -30,20 +28,16 @@ Namespace DevExpress.XtraReports.UI
     Public Enum GroupUnion
         None
         WholePage
-        WithFirstDetail
     End Enum
 
     Public Enum SnappingMode
         None
         SnapLines
-        SnapToGrid
-        SnapToGridAndSnapLines
     End Enum
 
     Public Enum ReportUnit
         HundredthsOfAnInch
         TenthsOfAMillimeter
-        Pixels
     End Enum
 
     ''' <summary>A horizontal strip of a report (header, detail, footer…) holding controls.</summary>
@@ -310,8 +304,6 @@ Namespace DevExpress.XtraReports.UI
 
     ''' <summary>Writes a control tree to XML and back: type, saved properties, bindings and children.</summary>
     Friend Module LayoutXml
-        Private ReadOnly Invariante As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
-
         Private Function Guardables(t As Type) As IEnumerable(Of Reflection.PropertyInfo)
             Return t.GetProperties(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).
                 Where(Function(p) p.CanRead AndAlso p.CanWrite AndAlso p.GetIndexParameters.Length = 0 AndAlso
@@ -370,18 +362,10 @@ Namespace DevExpress.XtraReports.UI
         End Function
 
         Private Function ATexto(v As Object, t As Type) As String
-            If t Is GetType(PointF) Then
-                Dim p = DirectCast(v, PointF)
-                Return p.X.ToString(Invariante) & ";" & p.Y.ToString(Invariante)
-            End If
             Return TypeDescriptor.GetConverter(t).ConvertToInvariantString(v)
         End Function
 
         Private Function DeTexto(s As String, t As Type) As Object
-            If t Is GetType(PointF) Then
-                Dim a = s.Split(";"c)
-                Return New PointF(Single.Parse(a(0), Invariante), Single.Parse(a(1), Invariante))
-            End If
             Return TypeDescriptor.GetConverter(t).ConvertFromInvariantString(s)
         End Function
     End Module
@@ -446,7 +430,6 @@ Namespace DevExpress.XtraReports.Localization
         CatLayout = 156
         CatAppearance = 157
         CatData = 158
-        CatNavigation = 159
         CatBehavior = 160
     End Enum
 End Namespace

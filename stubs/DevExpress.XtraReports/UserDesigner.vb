@@ -4,9 +4,6 @@ Imports DevExpress.XtraReports.UI
 
 Namespace DevExpress.XtraReports.UserDesigner
     Public Enum ReportCommand
-        None
-        NewReport
-        OpenFile
         SaveFile
         SaveFileAs
         Closing
@@ -14,7 +11,6 @@ Namespace DevExpress.XtraReports.UserDesigner
 
     Public Enum ReportState
         None
-        Opening
         Opened
         Changed
         Saved
@@ -147,13 +143,11 @@ Namespace DevExpress.XtraReports.Configuration
     Public Enum DataBindingMode
         Bindings
         Expressions
-        ExpressionsAdvanced
     End Enum
 
     Public Enum PromptBoolean
         Prompt
         [True]
-        [False]
     End Enum
 
     Public Class UserDesignerOptions
