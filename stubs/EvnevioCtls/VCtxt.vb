@@ -214,9 +214,13 @@ Namespace EvnevioCtls
             End Get
         End Property
 
-        ''' <summary>Empties the field: the value an empty text reads as under the mask.</summary>
+        ''' <summary>
+        ''' Empties the field: no text, and the value an empty text reads as under the mask (0, the empty date...), as
+        ''' when the user clears it; the empty text is the original one too, unless AutoResetOriginalText is off.
+        ''' </summary>
         Public Overridable Sub BorrarValor() Implements IEvnevioValorCtls.BorrarValor
-            Valor = MaskInfo.Parse("")
+            Text = ""
+            If AutoResetOriginalText Then ResetOriginalText()
         End Sub
 
         Public Property PreviousValue As Object Implements IEvnevioValorCtls.PreviousValue

@@ -96,7 +96,7 @@ Namespace EvnevioCtls
             TestEmpty(oControl, "Debe indicar un nombre.")
         End Sub
 
-        ''' <summary>Registers a question (asked once per key: an answer already given stands).</summary>
+        ''' <summary>Registers a question (asked once per key in a pass: an answer already given in it stands).</summary>
         Public Sub Preguntar(oControl As FrameworkElement, cClave As String, cTexto As String, nBotones As VC_Mensaje.eBotones)
             If dicRespuestas.ContainsKey(cClave) OrElse lstPreguntas.Any(Function(p) p.Clave = cClave) Then Return
             lstPreguntas.Add(New Pregunta With {.Control = oControl, .Clave = cClave, .Texto = cTexto, .Botones = nBotones})
@@ -129,16 +129,21 @@ Namespace EvnevioCtls
             Call New VC_Mensaje With {.Texto = cTexto, .Titulo = "Validación", .Icono = VC_Mensaje.eIconos.Error, .Owner = oWindow}.Run()
         End Sub
 
-        ''' <summary>Ends the checks of one pass: the first control with an error takes the focus, and errors and pending questions are cleared.</summary>
+        ''' <summary>
+        ''' Ends the checks of one pass: the first control with an error takes the focus, and errors, questions,
+        ''' answers and Cancelar are cleared, so that the next save asks again.
+        ''' </summary>
         Public Sub _InternalUse_EndValidations()
             Errors.FirstOrDefault(Function(e) e.Control IsNot Nothing)?.Control.Focus()
             Errors.Clear()
             lstPreguntas.Clear()
+            dicRespuestas.Clear()
+            Cancelar = False
         End Sub
 
-        ''' <summary>The control holds no value: no text, or (a look-up field) no code either.</summary>
+        ''' <summary>The control holds no value: no text, and (a look-up field) no code either (a filter's -1 is none).</summary>
         Private Shared Function ControlVacio(oControl As FrameworkElement) As Boolean
-            If TypeOf oControl Is VCget Then Return DirectCast(oControl, VCget).Codigo = 0 AndAlso String.IsNullOrWhiteSpace(DirectCast(oControl, VCget).Text)
+            If TypeOf oControl Is VCget Then Return DirectCast(oControl, VCget).Codigo <= 0 AndAlso String.IsNullOrWhiteSpace(DirectCast(oControl, VCget).Text)
             If TypeOf oControl Is Controls.TextBox Then Return String.IsNullOrWhiteSpace(DirectCast(oControl, Controls.TextBox).Text)
             If TypeOf oControl Is Controls.Primitives.ToggleButton Then Return Not DirectCast(oControl, Controls.Primitives.ToggleButton).IsChecked.HasValue
             If TypeOf oControl Is Controls.ItemsControl Then Return DirectCast(oControl, Controls.ItemsControl).Items.Count = 0
