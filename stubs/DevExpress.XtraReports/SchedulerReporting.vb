@@ -15,9 +15,6 @@ Namespace DevExpress.XtraScheduler.Reporting
     Public Class SchedulerStoragePrintAdapter
         Inherits SchedulerPrintAdapter
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(storage As SchedulerStorage)
             SchedulerStorage = storage
         End Sub
