@@ -92,7 +92,7 @@ Namespace EvnevioCtls
                 Trace.WriteLine(cLinea)
                 SyncLock oBloqueo
                     Try
-                        File.AppendAllText(Path(eAppPaths.AppData) & "Log.txt", cLinea & Environment.NewLine)
+                        System.IO.File.AppendAllText(Path(eAppPaths.AppData) & "Log.txt", cLinea & Environment.NewLine)
                     Catch ex As IOException
                         Trace.WriteLine("No se pudo escribir en el log: " & ex.Message)
                     End Try

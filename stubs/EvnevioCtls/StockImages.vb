@@ -5,10 +5,8 @@ Imports System.Windows.Media
 Imports System.Windows.Media.Imaging
 
 Namespace EvnevioCtls
-    Public NotInheritable Class StockImages
-        Private Sub New()
-        End Sub
-
+    ''' <summary>A module: its image sets (Misc, Ficha...) are also named without StockImages where EvnevioCtls is imported.</summary>
+    Public Module StockImages
         Public Enum Misc
             ArbolBlu
             Cogwheels_G
@@ -20,6 +18,7 @@ Namespace EvnevioCtls
             Lock
             Mail
             MapaLupa128
+            Search
             Unlock
         End Enum
 
@@ -37,6 +36,7 @@ Namespace EvnevioCtls
             Ficha_Table_G
             Informacion
             Roja
+            Borrar
             Tb_Coment_G
             Windows_G
         End Enum
@@ -51,9 +51,9 @@ Namespace EvnevioCtls
             Printer_G
         End Enum
 
-        Private Shared ReadOnly oBlanco As ImageSource = CrearBlanco()
+        Private ReadOnly oBlanco As ImageSource = CrearBlanco()
 
-        Private Shared Function CrearBlanco() As ImageSource
+        Private Function CrearBlanco() As ImageSource
             Const nLado As Integer = 16
             Dim oImagen = BitmapSource.Create(nLado, nLado, 96, 96, PixelFormats.Bgra32, Nothing, New Byte(nLado * nLado * 4 - 1) {}, nLado * 4)
             oImagen.Freeze()
@@ -61,15 +61,15 @@ Namespace EvnevioCtls
         End Function
 
         ''' <summary>The stock image named by the value (the image files are absent: every one is the same blank 16x16 placeholder).</summary>
-        Public Shared Function GetImageSource(nImagen As [Enum]) As ImageSource
+        Public Function GetImageSource(nImagen As [Enum]) As ImageSource
             Return oBlanco
         End Function
 
         ''' <summary>The stock image of that name (as above, the blank placeholder).</summary>
-        Public Shared Function GetImageSource(cNombre As String) As ImageSource
+        Public Function GetImageSource(cNombre As String) As ImageSource
             Return oBlanco
         End Function
-    End Class
+    End Module
 
     ''' <summary>The maker's image; the Img* properties show a stock image, SourceFullPath an image file.</summary>
     Public Class VCimage

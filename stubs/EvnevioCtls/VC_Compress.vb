@@ -31,12 +31,12 @@ Namespace EvnevioCtls
 
         ''' <summary>Adds the file cFichero to the archive cArchivo (created when missing) under its own name, replacing an entry of that name.</summary>
         Public Function Add(cArchivo As String, cFichero As String) As eResultCodes
-            If Not File.Exists(cFichero) Then Return Resultado(eResultCodes.FileNotFound, "No existe el fichero " & cFichero)
+            If Not System.IO.File.Exists(cFichero) Then Return Resultado(eResultCodes.FileNotFound, "No existe el fichero " & cFichero)
             Try
                 Using oZip = ZipFile_Abrir(cArchivo, ZipArchiveMode.Update)
                     Dim cNombre As String = Path.GetFileName(cFichero)
                     oZip.GetEntry(cNombre)?.Delete()
-                    Using oOrigen = File.OpenRead(cFichero), oDestino = oZip.CreateEntry(cNombre, CompressionLevel.Optimal).Open
+                    Using oOrigen = System.IO.File.OpenRead(cFichero), oDestino = oZip.CreateEntry(cNombre, CompressionLevel.Optimal).Open
                         oOrigen.CopyTo(oDestino)
                     End Using
                 End Using
@@ -48,13 +48,13 @@ Namespace EvnevioCtls
 
         ''' <summary>Extracts the entry cEntrada of the archive cArchivo into the folder cCarpeta, replacing a file of that name.</summary>
         Public Function Extract(cArchivo As String, cEntrada As String, cCarpeta As String) As eResultCodes
-            If Not File.Exists(cArchivo) Then Return Resultado(eResultCodes.FileNotFound, "No existe el archivo " & cArchivo)
+            If Not System.IO.File.Exists(cArchivo) Then Return Resultado(eResultCodes.FileNotFound, "No existe el archivo " & cArchivo)
             Try
                 Using oZip = ZipFile_Abrir(cArchivo, ZipArchiveMode.Read)
                     Dim oEntrada = oZip.GetEntry(cEntrada)
                     If oEntrada Is Nothing Then Return Resultado(eResultCodes.EntryNotFound, "El archivo no contiene " & cEntrada)
                     Directory.CreateDirectory(cCarpeta)
-                    Using oOrigen = oEntrada.Open, oDestino = File.Create(Path.Combine(cCarpeta, cEntrada))
+                    Using oOrigen = oEntrada.Open, oDestino = System.IO.File.Create(Path.Combine(cCarpeta, cEntrada))
                         oOrigen.CopyTo(oDestino)
                     End Using
                 End Using

@@ -150,6 +150,19 @@ Namespace EvnevioCtls
         Public Property NumRow As Integer
         ''' <summary>Its column in the keyboard.</summary>
         Public Property NumCol As Integer
+
+        Public Shared ReadOnly VCtextoProperty As DependencyProperty = DependencyProperty.Register("VCtexto", GetType(String), GetType(VCbtnKey),
+            New FrameworkPropertyMetadata(Nothing, Sub(o, e) DirectCast(o, VCbtnKey).Content = e.NewValue))
+
+        ''' <summary>The text the key shows.</summary>
+        Public Property VCtexto As String
+            Get
+                Return CStr(GetValue(VCtextoProperty))
+            End Get
+            Set(value As String)
+                SetValue(VCtextoProperty, value)
+            End Set
+        End Property
     End Class
 
     ''' <summary>A calculator pad; Multiline shows the operations on several lines.</summary>

@@ -28,6 +28,13 @@ Namespace EvnevioCtls
             Next
         End Sub
 
+        ''' <summary>As Add with a delegate, for a handler given as AddressOf (its parameters taken as the event's).</summary>
+        Public Sub Add(tipo As Type, cEvento As String, oHandler As EventHandler(Of EventArgs), ParamArray oObjetos() As Object)
+            Dim oEvento As EventInfo = tipo.GetEvent(cEvento)
+            If oEvento Is Nothing Then Throw New ArgumentException(String.Format("{0} no tiene el evento {1}", tipo.Name, cEvento), NameOf(cEvento))
+            Add(tipo, cEvento, [Delegate].CreateDelegate(oEvento.EventHandlerType, oHandler.Target, oHandler.Method), oObjetos)
+        End Sub
+
         ''' <summary>Attaches oHandler to the routed event on each element.</summary>
         Public Sub Add(oEvento As RoutedEvent, oHandler As [Delegate], ParamArray oElementos() As UIElement)
             For Each oElemento In oElementos
@@ -35,6 +42,11 @@ Namespace EvnevioCtls
                 oEl.AddHandler(oEvento, oHandler)
                 lstQuitar.Add(Sub() oEl.RemoveHandler(oEvento, oHandler))
             Next
+        End Sub
+
+        ''' <summary>As Add with a delegate, for a handler given as AddressOf (WPF takes a RoutedEventHandler for any routed event).</summary>
+        Public Sub Add(oEvento As RoutedEvent, oHandler As RoutedEventHandler, ParamArray oElementos() As UIElement)
+            Add(oEvento, DirectCast(oHandler, [Delegate]), oElementos)
         End Sub
 
         ''' <summary>Detaches every handler attached so far.</summary>

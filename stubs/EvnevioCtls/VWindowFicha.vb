@@ -1,8 +1,11 @@
 ' Stand-in for EvnevioCtls' VWindowFicha: the window of a record form, with its record area (VCficha) and the checks run before a save.
 Imports System.Windows
+Imports System.Collections.ObjectModel
 Imports System.Windows.Controls
+Imports System.Windows.Markup
 
 Namespace EvnevioCtls
+    <ContentProperty("Paneles")>
     Partial Public Class VWindowFicha
         Inherits VWindow
 
@@ -46,6 +49,26 @@ Namespace EvnevioCtls
         Public Sub New()
             Ctls = New FichaControls(Me)
             Validations = New VWindowValidations(Me)
+            AddHandler Paneles.CollectionChanged, AddressOf PonerPaneles
+        End Sub
+
+        ''' <summary>The window's panels as its XAML lists them (its record panel, its grid panel...).</summary>
+        Public ReadOnly Property Paneles As New ObservableCollection(Of UIElement)
+
+        ''' <summary>One panel is the window's content; several share a DockPanel, the last filling what is left.</summary>
+        Private Sub PonerPaneles(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs)
+            Dim oAnterior = TryCast(Content, DockPanel)
+            Content = Nothing
+            If oAnterior IsNot Nothing Then oAnterior.Children.Clear()
+            If Paneles.Count = 1 Then
+                Content = Paneles(0)
+            ElseIf Paneles.Count > 1 Then
+                Dim oDock As New DockPanel
+                For Each oPanel In Paneles
+                    oDock.Children.Add(oPanel)
+                Next
+                Content = oDock
+            End If
         End Sub
 
         Public ReadOnly Property Ctls As FichaControls

@@ -13,7 +13,7 @@ Namespace EvnevioCtls
         ''' </summary>
         Public Shared Function OpenFolder(cRuta As String, Optional lSeleccionar As Boolean = False, Optional lCrear As Boolean = False, Optional lAvisar As Boolean = False) As Boolean
             If String.IsNullOrWhiteSpace(cRuta) Then Return False
-            Dim lEsFichero As Boolean = File.Exists(cRuta)
+            Dim lEsFichero As Boolean = System.IO.File.Exists(cRuta)
             If Not lEsFichero AndAlso Not Directory.Exists(cRuta) Then
                 If lCrear Then
                     Directory.CreateDirectory(cRuta)

@@ -33,10 +33,10 @@ Namespace EvnevioCtls
 
         ''' <summary>Reads the file, replacing what was held; 0, INI_FILE_NOT_FOUND or INI_IO_ERROR.</summary>
         Public Function ReadDataFile(cFichero As String) As Integer
-            If String.IsNullOrEmpty(cFichero) OrElse Not File.Exists(cFichero) Then Return INI_FILE_NOT_FOUND
+            If String.IsNullOrEmpty(cFichero) OrElse Not System.IO.File.Exists(cFichero) Then Return INI_FILE_NOT_FOUND
             Dim aBytes As Byte()
             Try
-                aBytes = File.ReadAllBytes(cFichero)
+                aBytes = System.IO.File.ReadAllBytes(cFichero)
             Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
                 Return INI_IO_ERROR
             End Try
@@ -70,7 +70,7 @@ Namespace EvnevioCtls
                 sb.Append(If(o.Tipo = IniDataType.Data, o.Clave & "=" & o.Valor, o.Valor)).Append(vbCrLf)
             Next
             Try
-                File.WriteAllText(cFichero, sb.ToString, oCodificacion)
+                System.IO.File.WriteAllText(cFichero, sb.ToString, oCodificacion)
                 Return INI_OK
             Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is ArgumentException
                 Return INI_IO_ERROR
