@@ -50,4 +50,18 @@ Namespace EvnevioGlobalResources
         Private Sub New()
         End Sub
     End Class
+
+    ''' <summary>The library's grid items (the code imports the class; no member of it is called).</summary>
+    Public NotInheritable Class ItemsGrid
+        Private Sub New()
+        End Sub
+    End Class
+End Namespace
+
+Namespace EvnevioGlobalResources.My.Resources
+    ''' <summary>The library's shared texts (the code imports the class; no member of it is called).</summary>
+    Public NotInheritable Class TextosGlobales
+        Private Sub New()
+        End Sub
+    End Class
 End Namespace
