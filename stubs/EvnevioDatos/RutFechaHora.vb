@@ -87,5 +87,10 @@ Namespace EvnevioDatos
             Return (dHasta.Date - dDesde.Date).Days
         End Function
 
+        ''' <summary>The later of the two dates (the first when they are equal).</summary>
+        Public Function FechaMax(dFecha1 As Date, dFecha2 As Date) As Date
+            Return If(dFecha2 > dFecha1, dFecha2, dFecha1)
+        End Function
+
     End Module
 End Namespace

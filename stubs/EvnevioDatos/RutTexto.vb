@@ -58,6 +58,12 @@ Namespace EvnevioDatos
             Return Decimal.TryParse(CStr(xValor).Trim, NumberStyles.Number, CultureInfo.CurrentCulture, nNumero)
         End Function
 
+        ''' <summary>cTexto repeated nVeces times ("0", 3 gives "000"); none or fewer give "".</summary>
+        Public Function Replicate(cTexto As String, nVeces As Integer) As String
+            If nVeces <= 0 OrElse String.IsNullOrEmpty(cTexto) Then Return ""
+            Return String.Concat(Enumerable.Repeat(cTexto, nVeces))
+        End Function
+
         ''' <summary>One address with a name, an "@" and a domain with a dot: "ana@empresa.es".</summary>
         Public Function FormatoEmail(cTexto As String) As Boolean
             If cTexto Is Nothing Then Return False
