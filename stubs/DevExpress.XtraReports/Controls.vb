@@ -342,24 +342,25 @@ Namespace DevExpress.XtraReports.UI
         ''' <summary>The band this control lies in.</summary>
         Public ReadOnly Property Band As Band
             Get
-                Dim oPadre = Parent
-                Do While oPadre IsNot Nothing AndAlso Not TypeOf oPadre Is Band
-                    oPadre = oPadre.Parent
-                Loop
-                Return DirectCast(oPadre, Band)
+                Return Ancestro(Of Band)()
             End Get
         End Property
 
         ''' <summary>The report (or subreport) this control belongs to.</summary>
         Public ReadOnly Property Report As XtraReportBase
             Get
-                Dim oPadre = Parent
-                Do While oPadre IsNot Nothing AndAlso Not TypeOf oPadre Is XtraReportBase
-                    oPadre = oPadre.Parent
-                Loop
-                Return DirectCast(oPadre, XtraReportBase)
+                Return Ancestro(Of XtraReportBase)()
             End Get
         End Property
+
+        ''' <summary>The nearest container of type T above this control (Nothing if none).</summary>
+        Private Function Ancestro(Of T As XRControl)() As T
+            Dim oPadre = Parent
+            Do While oPadre IsNot Nothing AndAlso Not TypeOf oPadre Is T
+                oPadre = oPadre.Parent
+            Loop
+            Return DirectCast(oPadre, T)
+        End Function
 
         ''' <summary>The outermost report this control belongs to (itself for a report with no parent).</summary>
         Public ReadOnly Property RootReport As XtraReport

@@ -1,21 +1,9 @@
-' Stand-in for EvnevioCtls' HelperIEvnevioCtls: searches up and down the element tree.
-Imports System.Runtime.CompilerServices
+' Stand-in for EvnevioCtls' HelperIEvnevioCtls: searches down the element tree (ExtensionMethods.TryFindParent searches up).
 Imports System.Windows
 Imports System.Windows.Media
 
 Namespace EvnevioCtls
     Public Module HelperIEvnevioCtls
-        ''' <summary>The nearest ancestor of type T (through the visual tree, else the logical one), or Nothing.</summary>
-        <Extension>
-        Public Function TryFindParent(Of T As DependencyObject)(oHijo As DependencyObject) As T
-            Dim o = PadreDe(oHijo)
-            Do While o IsNot Nothing
-                If TypeOf o Is T Then Return DirectCast(o, T)
-                o = PadreDe(o)
-            Loop
-            Return Nothing
-        End Function
-
         ''' <summary>The first descendant of type T (named cNombre when given, and passing oFiltro when given), or Nothing.</summary>
         Public Function TryFindChild(Of T As DependencyObject)(oPadre As DependencyObject, Optional cNombre As String = Nothing, Optional oFiltro As Func(Of T, Boolean) = Nothing) As T
             If oPadre Is Nothing Then Return Nothing
@@ -26,14 +14,6 @@ Namespace EvnevioCtls
                 If oEncontrado IsNot Nothing Then Return oEncontrado
             Next
             Return Nothing
-        End Function
-
-        Private Function PadreDe(o As DependencyObject) As DependencyObject
-            If TypeOf o Is Visual OrElse TypeOf o Is Media3D.Visual3D Then
-                Dim oPadre = VisualTreeHelper.GetParent(o)
-                If oPadre IsNot Nothing Then Return oPadre
-            End If
-            Return LogicalTreeHelper.GetParent(o)
         End Function
 
         ''' <summary>The visual children, or the logical ones where there are none (a window not yet shown has no visual tree).</summary>
