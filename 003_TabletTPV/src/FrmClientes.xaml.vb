@@ -4,9 +4,9 @@ Imports DevExpress.Data.Extensions
 Imports DevExpress.Xpf.Bars
 Imports DevExpress.Xpf.Editors
 Imports DevExpress.Xpf.Grid
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
-Imports VerialGlobalResources
+Imports EvnevioGlobalResources
 
 ''' <summary>
 ''' Customer window with four states: browsing, editing, choosing a customer for the caller, and
@@ -24,7 +24,7 @@ Public Class FrmClientes
     ''' </summary>
     Private nID_ClienteBeforeNew As Integer
     Private oFrmPadre As ThemedWindow
-    Private oVWFrmPadre As VerialCtls.VWindowBase
+    Private oVWFrmPadre As EvnevioCtls.VWindowBase
 
 
     Dim tvClientes As New ClientesList
@@ -63,7 +63,7 @@ Public Class FrmClientes
         Me.oFrmPadre = FrmPadre
         Run()
     End Sub
-    Public Sub Run(ByVal FrmPadre As VerialCtls.VWindowBase)
+    Public Sub Run(ByVal FrmPadre As EvnevioCtls.VWindowBase)
         Me.oVWFrmPadre = FrmPadre
         Run()
     End Sub

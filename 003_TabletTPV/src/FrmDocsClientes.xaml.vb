@@ -6,7 +6,7 @@ Imports System.Windows.Media
 Imports ClasesBase
 Imports DevExpress.Xpf.Editors
 Imports DevExpress.Xpf.Grid
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 Partial Public Class FrmDocsClientes

@@ -1,7 +1,7 @@
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Media
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 Imports ClasesBase
 
@@ -189,8 +189,8 @@ Public Module VarsGloblales
         End With
         oApoyo = New cApoyo
         oBtnProcesos = New cProcesosBotones
-        VerialAppBase.oBtnProcesos = oBtnProcesos
-        VerialAppBase.xTablas.AppBlobs = xAppTablas.AppBlobs
+        EvnevioAppBase.oBtnProcesos = oBtnProcesos
+        EvnevioAppBase.xTablas.AppBlobs = xAppTablas.AppBlobs
         ' This overwrites the value chosen by computer name above, so nID_Puesto is always 1 from
         ' here on. Only nID_User keeps the per-computer value, and that is the one copied into
         ' xVarsLocks.

@@ -1,7 +1,7 @@
 Public Class FrmGauge
 	
 	Private nValorMax As Decimal
-	Private oError As VerialCtls.VC_Debug.DisabledBindingError
+	Private oError As EvnevioCtls.VC_Debug.DisabledBindingError
 	Private lCancelRequest As Boolean
 
 #Region "Constructores"
@@ -22,7 +22,7 @@ Public Class FrmGauge
 		' Esta bestialidad restaura binding errors de la ventana. EL tema es que cuando los bindings fallan
 		' En un progress barr, las DependencyProperty de la ventana tratan de resolver el valor por herencia, pero no pueden accedr a la propiedad
 		' DataContext
-		oError = VerialCtls.VC_Debug.DisableBindingError(TraceEventType.Error, 2, Nothing, True)
+		oError = EvnevioCtls.VC_Debug.DisableBindingError(TraceEventType.Error, 2, Nothing, True)
 	End Sub
 
 	''' <summary>
@@ -31,7 +31,7 @@ Public Class FrmGauge
 	Protected Overrides Sub OnClosed(e As EventArgs)
 		MyBase.OnClosed(e)
 		If oError IsNot Nothing Then
-			VerialCtls.VC_Debug.RestoreBindingError(oError)
+			EvnevioCtls.VC_Debug.RestoreBindingError(oError)
 		End If
 	End Sub
 #End Region
@@ -50,7 +50,7 @@ Public Class FrmGauge
 		Set(value As String)
 			Me.sayExtraInfo.Text = value
 			' DoEvents lets the window repaint while the caller keeps the UI thread busy.
-			VerialCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
+			EvnevioCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
 		End Set
 		Get
 			InformacionExtra = Me.sayExtraInfo.Text
@@ -60,7 +60,7 @@ Public Class FrmGauge
 	Public Property InformacionDetallada As String
 		Set(value As String)
 			Me.sayDetailedInfo.Text = value
-			VerialCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
+			EvnevioCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
 		End Set
 		Get
 			InformacionDetallada = Me.sayDetailedInfo.Text
@@ -70,7 +70,7 @@ Public Class FrmGauge
 	Public WriteOnly Property Valor As Decimal
 		Set(value As Decimal)
 			Me.barGauge.Value = value / nValorMax
-			VerialCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
+			EvnevioCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
 		End Set
 	End Property
 

@@ -7,7 +7,7 @@ Imports System.Windows.Media.Effects
 Imports System.ComponentModel
 Imports DevExpress.Xpf.Core
 Imports EvnevioDatos
-Imports VerialCtls
+Imports EvnevioCtls
 Imports System.Windows.Threading
 
 
@@ -447,7 +447,7 @@ Private Sub get_LostFocus(sender As Object, e As RoutedEventArgs)
 		End If
 	End If
 End Sub
-Public Sub GetVarsForDAVs(ByRef oControl As VerialCtls.IVerialValorCtls, ByVal eValidar As VerialCtls.ValidarEventArgs, ByVal eClick As VerialCtls.VCget.ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
+Public Sub GetVarsForDAVs(ByRef oControl As EvnevioCtls.IEvnevioValorCtls, ByVal eValidar As EvnevioCtls.ValidarEventArgs, ByVal eClick As EvnevioCtls.VCget.ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
 End Sub
 Public Sub PostValidacionControles(ByRef e As ClasesBase.cDAV.sPostValidacion) Implements IClaseDialog.PostValidacionControles
 End Sub
@@ -593,7 +593,7 @@ End Sub
 #End Region 'Botones
 
 ' Validamos los controles según el evento
-Public Sub ValidarControles(ByVal oControl As VerialCtls.IVerialValorCtls, ByRef lCancel As Boolean, ByVal lForzar As Boolean, ByVal eValidar As VerialCtls.ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IClaseDialog.ValidarControles
+Public Sub ValidarControles(ByVal oControl As EvnevioCtls.IEvnevioValorCtls, ByRef lCancel As Boolean, ByVal lForzar As Boolean, ByVal eValidar As EvnevioCtls.ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IClaseDialog.ValidarControles
 End Sub
 
 #End Region 'IClaseDIalog

@@ -2,7 +2,7 @@ Imports System.Windows
 Imports ClasesBase
 Imports DevExpress.Xpf.Editors
 Imports DevExpress.Xpf.Editors.Settings
-Imports VerialCtls
+Imports EvnevioCtls
 Imports EvnevioDatos
 
 Public Class cDlgSeleccionarStock
@@ -215,7 +215,7 @@ Public Class cDlgSeleccionarStock
 
 #Region " Controles "
 
-    Public Sub GetVarsForDAVs(ByRef oControl As IVerialValorCtls, eValidar As ValidarEventArgs, eClick As VCget.ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
+    Public Sub GetVarsForDAVs(ByRef oControl As IEvnevioValorCtls, eValidar As ValidarEventArgs, eClick As VCget.ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
         '  DAVs para variables especiales
     End Sub
 
@@ -223,7 +223,7 @@ Public Class cDlgSeleccionarStock
         '  DAVS Postvalidación
     End Sub
 
-    Public Sub ValidarControles(oControl As IVerialValorCtls, ByRef lCancel As Boolean, lForzar As Boolean, eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IClaseDialog.ValidarControles
+    Public Sub ValidarControles(oControl As IEvnevioValorCtls, ByRef lCancel As Boolean, lForzar As Boolean, eValidar As ValidarEventArgs, ByRef cMsgNoValidado As String) Implements IClaseDialog.ValidarControles
         '  Validar Controles
     End Sub
 

@@ -1,7 +1,7 @@
 Imports DevExpress.XtraReports.UI
 Imports DevExpress.XtraReports.UserDesigner
 Imports ClasesBase
-Imports VerialCtls
+Imports EvnevioCtls
 Imports System.Reflection.Emit
 Imports System.Reflection
 
@@ -28,7 +28,7 @@ Public Class cReport
 		If Not Me.lDisposed Then
 			If lDisposing Then
 				If Not Me.lNoHacerDispose Then
-					VerialCtls.Sistema.DisposeAllMembersOfClass(Me)
+					EvnevioCtls.Sistema.DisposeAllMembersOfClass(Me)
 				End If
 			End If
 		End If
@@ -112,9 +112,9 @@ Public Class cReport
 	''' </summary>
 	Private Sub DesignMdiController_DesignPanelLoaded(sender As Object, e As DevExpress.XtraReports.UserDesigner.DesignerLoadedEventArgs)
 		Dim tbx = CType(e.DesignerHost.GetService(GetType(System.Drawing.Design.IToolboxService)), System.Drawing.Design.IToolboxService)
-		tbx.AddToolboxItem(New System.Drawing.Design.ToolboxItem(GetType(ClasesBase.ReportForm.XRVerialLabel)) With {.DisplayName = "Etiqueta verial", .Description = "Etiqueta con máscara"})
-		tbx.AddToolboxItem(New System.Drawing.Design.ToolboxItem(GetType(ClasesBase.ReportForm.XRVerialLabelMascara)) With {.DisplayName = "Etiqueta máscara", .Description = "Etiqueta solo con máscara"})
-		tbx.AddToolboxItem(New System.Drawing.Design.ToolboxItem(GetType(ClasesBase.ReportForm.XRVerialTable)) With {.DisplayName = "Tabla verial", .Description = "Tabla"})
+		tbx.AddToolboxItem(New System.Drawing.Design.ToolboxItem(GetType(ClasesBase.ReportForm.XREvnevioLabel)) With {.DisplayName = "Etiqueta verial", .Description = "Etiqueta con máscara"})
+		tbx.AddToolboxItem(New System.Drawing.Design.ToolboxItem(GetType(ClasesBase.ReportForm.XREvnevioLabelMascara)) With {.DisplayName = "Etiqueta máscara", .Description = "Etiqueta solo con máscara"})
+		tbx.AddToolboxItem(New System.Drawing.Design.ToolboxItem(GetType(ClasesBase.ReportForm.XREvnevioTable)) With {.DisplayName = "Tabla verial", .Description = "Tabla"})
 	End Sub
 
 	''' <summary>
@@ -200,15 +200,15 @@ Public Class cReport
 			If command = ReportCommand.Closing Then
 				' The prompt appears only when there are unsaved changes.
 				If (oPanel.ReportState = ReportState.Changed) Then
-					Using oMsg As New VerialCtls.VC_Mensaje
+					Using oMsg As New EvnevioCtls.VC_Mensaje
 						With oMsg
 							.Titulo = "Guardar los cambios"
 							.Texto = "¿Qué desea hacer con los cambios realizados?"
-							.Botones = VerialCtls.VC_Mensaje.eBotones.Cancelar
-							.AddButton("Guardarlos", VerialGlobalResources.GlobalResources.GetImageSource(VerialGlobalResources.eGlobalImages.oImgGuardar), False, True)
+							.Botones = EvnevioCtls.VC_Mensaje.eBotones.Cancelar
+							.AddButton("Guardarlos", EvnevioGlobalResources.GlobalResources.GetImageSource(EvnevioGlobalResources.eGlobalImages.oImgGuardar), False, True)
 							.AddButton("Descartar los cambios", Nothing, False, False)
-							.AddButton("Cancelar", VerialGlobalResources.GlobalResources.GetImageSource(VerialGlobalResources.eGlobalImages.oImgCancel), True, False)
-							.Icono = VerialCtls.VC_Mensaje.eIconos.Alerta
+							.AddButton("Cancelar", EvnevioGlobalResources.GlobalResources.GetImageSource(EvnevioGlobalResources.eGlobalImages.oImgCancel), True, False)
+							.Icono = EvnevioCtls.VC_Mensaje.eIconos.Alerta
 							.Run()
 
 							' Result follows button order: 1 saves, 2 closes without saving, 3
