@@ -14,5 +14,10 @@ Namespace DevExpress.Xpf.Core.Native
             Next
             Return Nothing
         End Function
+
+        ''' <summary>The first element named cNombre, oRaiz itself or below it in the visual tree; Nothing if none.</summary>
+        Public Shared Function FindElementByName(oRaiz As FrameworkElement, cNombre As String) As FrameworkElement
+            Return FindElement(oRaiz, Function(e) e.Name = cNombre)
+        End Function
     End Class
 End Namespace

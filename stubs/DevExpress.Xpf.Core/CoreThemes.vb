@@ -1,5 +1,8 @@
 ' Stand-in for DevExpress 19.1's themes: the application's theme name and the ThemeName attached property, no styling.
 Imports System.Windows
+Imports System.Windows.Markup
+
+<Assembly: XmlnsDefinition("http://schemas.devexpress.com/winfx/2008/xaml/presentation/themes", "DevExpress.Xpf.Core")>
 
 Namespace DevExpress.Xpf.Core
     ''' <summary>Theme names that mean something of their own.</summary>
@@ -24,6 +27,18 @@ Namespace DevExpress.Xpf.Core
 
         Public Shared Sub SetThemeName(oElemento As DependencyObject, cValor As String)
             oElemento.SetValue(ThemeNameProperty, cValor)
+        End Sub
+
+        ''' <summary>The theme asked for an element (applied as its ThemeName once set).</summary>
+        Public Shared ReadOnly RequestedThemeNameProperty As DependencyProperty = DependencyProperty.RegisterAttached("RequestedThemeName", GetType(String), GetType(ThemeManager),
+            New PropertyMetadata(Nothing, Sub(d, e) SetThemeName(d, CStr(e.NewValue))))
+
+        Public Shared Function GetRequestedThemeName(oElemento As DependencyObject) As String
+            Return CStr(oElemento.GetValue(RequestedThemeNameProperty))
+        End Function
+
+        Public Shared Sub SetRequestedThemeName(oElemento As DependencyObject, cValor As String)
+            oElemento.SetValue(RequestedThemeNameProperty, cValor)
         End Sub
     End Class
 End Namespace

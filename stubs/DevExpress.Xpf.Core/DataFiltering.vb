@@ -194,6 +194,9 @@ Namespace DevExpress.Data.Filtering
             OperatorType = nType
             Operands.AddRange(oOperands)
         End Sub
+        Public Sub New(nType As FunctionOperatorType, oOperands As IEnumerable(Of CriteriaOperator))
+            Me.New(nType, oOperands.ToArray)
+        End Sub
         Public Property OperatorType As FunctionOperatorType
         Public ReadOnly Property Operands As New CriteriaOperatorCollection
 

@@ -18,14 +18,53 @@ Namespace DevExpress.Xpf.Editors
         Public ReadOnly Property NewValue As Object
     End Class
 
-    ''' <summary>An editor: a control whose value is EditValue.</summary>
+    Public Delegate Sub ValidationEventHandler(sender As Object, e As ValidationEventArgs)
+    ''' <summary>An editor's value being validated: a handler sets IsValid False (with ErrorContent) to refuse it.</summary>
+    Public Class ValidationEventArgs
+        Inherits RoutedEventArgs
+        Public Sub New(oValue As Object)
+            Value = oValue
+        End Sub
+        Public ReadOnly Property Value As Object
+        Public Property IsValid As Boolean = True
+        Public Property ErrorContent As Object
+    End Class
+
+    Public Enum MaskType
+        None
+        Simple
+        Regular
+        RegEx
+        Numeric
+        DateTime
+        DateTimeAdvancingCaret
+        TimeSpan
+    End Enum
+
+    ''' <summary>An editor: a control whose value is EditValue. A change of the value raises the routed EditValueChanged.</summary>
     Public Class BaseEdit
         Inherits Control
 
         Public Shared ReadOnly EditValueProperty As DependencyProperty = DependencyProperty.Register("EditValue", GetType(Object), GetType(BaseEdit),
             New FrameworkPropertyMetadata(Nothing, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, Sub(d, e) CType(d, BaseEdit).OnEditValueChanged(e.OldValue, e.NewValue)))
+        Public Shared ReadOnly IsReadOnlyProperty As DependencyProperty = DependencyProperty.Register("IsReadOnly", GetType(Boolean), GetType(BaseEdit), New PropertyMetadata(False))
+        Public Shared ReadOnly NullTextProperty As DependencyProperty = DependencyProperty.Register("NullText", GetType(String), GetType(BaseEdit), New PropertyMetadata(""))
+        Public Shared ReadOnly EditValueChangedEvent As RoutedEvent = EventManager.RegisterRoutedEvent("EditValueChanged", RoutingStrategy.Bubble, GetType(EditValueChangedEventHandler), GetType(BaseEdit))
 
-        Public Event EditValueChanged As EditValueChangedEventHandler
+        Public Custom Event EditValueChanged As EditValueChangedEventHandler
+            AddHandler(value As EditValueChangedEventHandler)
+                [AddHandler](EditValueChangedEvent, value)
+            End AddHandler
+            RemoveHandler(value As EditValueChangedEventHandler)
+                [RemoveHandler](EditValueChangedEvent, value)
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As EditValueChangedEventArgs)
+                [RaiseEvent](e)
+            End RaiseEvent
+        End Event
+
+        ''' <summary>Raised as the editor's value is posted (it loses the keyboard focus, or DoValidate is called).</summary>
+        Public Event Validate As ValidationEventHandler
 
         Public Property EditValue As Object
             Get
@@ -36,8 +75,47 @@ Namespace DevExpress.Xpf.Editors
             End Set
         End Property
 
+        Public Property IsReadOnly As Boolean
+            Get
+                Return CBool(GetValue(IsReadOnlyProperty))
+            End Get
+            Set(value As Boolean)
+                SetValue(IsReadOnlyProperty, value)
+            End Set
+        End Property
+
+        ''' <summary>The text shown while the value is empty.</summary>
+        Public Property NullText As String
+            Get
+                Return CStr(GetValue(NullTextProperty))
+            End Get
+            Set(value As String)
+                SetValue(NullTextProperty, value)
+            End Set
+        End Property
+
+        Public Property AllowNullInput As Boolean = True
+        Public Property IsPrintingMode As Boolean
+
         Protected Overridable Sub OnEditValueChanged(oldValue As Object, newValue As Object)
-            RaiseEvent EditValueChanged(Me, New EditValueChangedEventArgs(oldValue, newValue))
+            [RaiseEvent](New EditValueChangedEventArgs(oldValue, newValue) With {.RoutedEvent = EditValueChangedEvent, .Source = Me})
+        End Sub
+
+        ''' <summary>Raises Validate with the current value; False when a handler refused it.</summary>
+        Public Function DoValidate() As Boolean
+            Dim e As New ValidationEventArgs(EditValue)
+            RaiseEvent Validate(Me, e)
+            Return e.IsValid
+        End Function
+
+        ''' <summary>Empties the value.</summary>
+        Public Overridable Sub Clear()
+            EditValue = Nothing
+        End Sub
+
+        Protected Overrides Sub OnLostKeyboardFocus(e As System.Windows.Input.KeyboardFocusChangedEventArgs)
+            MyBase.OnLostKeyboardFocus(e)
+            If Not IsKeyboardFocusWithin Then DoValidate()
         End Sub
     End Class
 
@@ -59,19 +137,43 @@ Namespace DevExpress.Xpf.Editors
             End Set
         End Property
 
+        Public Property Mask As String = ""
+        Public Property MaskType As MaskType = MaskType.None
+        Public Property MaskUseAsDisplayFormat As Boolean
+        Public Property MaxLength As Integer
+        Public Property TextWrapping As TextWrapping = TextWrapping.NoWrap
+        Public Property AcceptsReturn As Boolean
+
+        ''' <summary>Selects the whole text (nothing is shown here).</summary>
+        Public Sub SelectAll()
+        End Sub
+
+        ''' <summary>The value that a text typed in the editor stands for.</summary>
+        Protected Overridable Function ValorDeTexto(cTexto As String) As Object
+            Return cTexto
+        End Function
+
+        ''' <summary>The text the editor shows for a value.</summary>
+        Protected Overridable Function TextoDeValor(oValor As Object) As String
+            Return If(oValor Is Nothing OrElse TypeOf oValor Is DBNull, "", Convert.ToString(oValor))
+        End Function
+
         Private Sub CambioTexto()
             If lSincronizando Then Return
             lSincronizando = True
-            EditValue = Text
+            EditValue = ValorDeTexto(Text)
+            lSincronizando = False
+        End Sub
+
+        ''' <summary>Shows the value's text again (after what the text stands for changed).</summary>
+        Protected Sub RefrescarTexto()
+            lSincronizando = True
+            Text = TextoDeValor(EditValue)
             lSincronizando = False
         End Sub
 
         Protected Overrides Sub OnEditValueChanged(oldValue As Object, newValue As Object)
-            If Not lSincronizando Then
-                lSincronizando = True
-                Text = If(newValue Is Nothing OrElse TypeOf newValue Is DBNull, "", Convert.ToString(newValue))
-                lSincronizando = False
-            End If
+            If Not lSincronizando Then RefrescarTexto()
             MyBase.OnEditValueChanged(oldValue, newValue)
         End Sub
     End Class
@@ -80,8 +182,23 @@ Namespace DevExpress.Xpf.Editors
         Inherits TextEditBase
     End Class
 
+    ''' <summary>The buttons part of a button editor (a click inside it is not a click on the text).</summary>
+    Public Class ButtonsControl
+        Inherits ItemsControl
+    End Class
+
     Public Class ButtonEdit
         Inherits TextEdit
+    End Class
+
+    ''' <summary>A password editor: its Text is the password, never shown.</summary>
+    Public Class PasswordBoxEdit
+        Inherits TextEditBase
+    End Class
+
+    ''' <summary>The look settings of an editor (StyleSettings).</summary>
+    Public Class BaseEditStyleSettings
+        Inherits DependencyObject
     End Class
 End Namespace
 
@@ -89,10 +206,17 @@ Namespace DevExpress.Xpf.Editors.Settings
     ''' <summary>How a grid column edits and shows its values.</summary>
     Public Class BaseEditSettings
         Inherits DependencyObject
+
+        Public Property DisplayFormat As String = ""
+        Public Property NullValue As Object
     End Class
 
     Public Class TextEditSettings
         Inherits BaseEditSettings
+
+        Public Property Mask As String = ""
+        Public Property MaskType As MaskType = MaskType.None
+        Public Property MaskUseAsDisplayFormat As Boolean
     End Class
 
     Public Class ButtonEditSettings

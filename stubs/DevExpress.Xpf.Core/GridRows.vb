@@ -28,7 +28,7 @@ Namespace DevExpress.Xpf.Grid
         End Sub
 
         Friend Function PasaFiltro(nIndice As Integer, oRow As Object) As Boolean
-            Dim lVisible = CriteriaOperator.Fit(FilterCriteria, Function(c) GridValores.Leer(oRow, c))
+            Dim lVisible = CriteriaOperator.Fit(FilterCriteria, Function(c) GridValores.Leer(oRow, c)) AndAlso Columns.All(Function(c) c.PasaAutoFiltro(oRow))
             Dim e As New RowFilterEventArgs(nIndice, lVisible)
             RaiseEvent CustomRowFilter(Me, e)
             Return If(e.Handled, e.Visible, lVisible)

@@ -2,6 +2,7 @@
 Imports System.Collections.Specialized
 Imports System.Windows
 Imports System.Windows.Controls
+Imports System.Windows.Documents
 Imports System.Windows.Markup
 
 <Assembly: XmlnsDefinition("http://schemas.devexpress.com/winfx/2008/xaml/layoutcontrol", "DevExpress.Xpf.LayoutControl")>
@@ -42,8 +43,49 @@ Namespace DevExpress.Xpf.LayoutControl
             Orientation = Orientation.Horizontal
         End Sub
 
+        Public Shared ReadOnly HeaderProperty As DependencyProperty = DependencyProperty.Register("Header", GetType(Object), GetType(LayoutGroup))
+        Public Shared ReadOnly FontSizeProperty As DependencyProperty = TextElement.FontSizeProperty.AddOwner(GetType(LayoutGroup))
+        Public Shared ReadOnly FontWeightProperty As DependencyProperty = TextElement.FontWeightProperty.AddOwner(GetType(LayoutGroup))
+        Public Shared ReadOnly ForegroundProperty As DependencyProperty = TextElement.ForegroundProperty.AddOwner(GetType(LayoutGroup))
+
         Public Property View As LayoutGroupView = LayoutGroupView.Group
+
         Public Property Header As Object
+            Get
+                Return GetValue(HeaderProperty)
+            End Get
+            Set(value As Object)
+                SetValue(HeaderProperty, value)
+            End Set
+        End Property
+
+        ''' <summary>The text's size, weight and brush of everything in the group (inherited down the tree).</summary>
+        Public Property FontSize As Double
+            Get
+                Return CDbl(GetValue(FontSizeProperty))
+            End Get
+            Set(value As Double)
+                SetValue(FontSizeProperty, value)
+            End Set
+        End Property
+
+        Public Property FontWeight As FontWeight
+            Get
+                Return CType(GetValue(FontWeightProperty), FontWeight)
+            End Get
+            Set(value As FontWeight)
+                SetValue(FontWeightProperty, value)
+            End Set
+        End Property
+
+        Public Property Foreground As Media.Brush
+            Get
+                Return CType(GetValue(ForegroundProperty), Media.Brush)
+            End Get
+            Set(value As Media.Brush)
+                SetValue(ForegroundProperty, value)
+            End Set
+        End Property
         Public Property ItemLabelsAlignMode As ItemLabelsAlignMode = ItemLabelsAlignMode.Default
         Public Property Padding As Thickness
     End Class
@@ -63,7 +105,17 @@ Namespace DevExpress.Xpf.LayoutControl
     Public Class LayoutItem
         Inherits ContentControl
 
+        Public Shared ReadOnly LabelProperty As DependencyProperty = DependencyProperty.Register("Label", GetType(Object), GetType(LayoutItem))
+
         Public Property Label As Object
+            Get
+                Return GetValue(LabelProperty)
+            End Get
+            Set(value As Object)
+                SetValue(LabelProperty, value)
+            End Set
+        End Property
+
         Public Property LabelPosition As LayoutItemLabelPosition = LayoutItemLabelPosition.Left
     End Class
 
