@@ -63,8 +63,8 @@ Public Class VencimientosSQL
                 _ClientesQuien = New ClientesSQL
                 _ClientesQuien.AliasOriginal = "ClientesQuien"
                 ' ID_Quien is matched against the customer's ID_Origen, not its evnevioID. Tipo =
-                ' VENCIMIENTO_COBRO is passed as an extra join condition.
-                _ClientesQuien.JoinTabla(Me, ID_Quien.IGUAL(_ClientesQuien.ID_Origen), Tipo.IGUAL(cEnums.eVencimientos_Tipo.VENCIMIENTO_COBRO))
+                ' Clientes (the collection's TipoQuien) is passed as an extra join condition.
+                _ClientesQuien.JoinTabla(Me, ID_Quien.IGUAL(_ClientesQuien.ID_Origen), Tipo.IGUAL(cEnums.eEfectos_TipoQuien.Clientes))
             End If
             Return _ClientesQuien
         End Get

@@ -105,10 +105,11 @@ Public Class cEnums
         Articulo
         Libro
         Cargo
+        Serie
     End Enum
 
     ''' <summary>
-    ''' Bits 0 to 23 are in use, which leaves 1 &lt;&lt; 24 to 1 &lt;&lt; 30 for new options in this
+    ''' Bits 0 to 24 are in use, which leaves 1 &lt;&lt; 25 to 1 &lt;&lt; 30 for new options in this
     ''' Integer enum.
     ''' </summary>
     <Flags> Public Enum eArticulos_Opciones
@@ -137,6 +138,7 @@ Public Class cEnums
         DescontarAnticipo = 1 << 21
         NoExportarTablets = 1 << 22
         CalcularUdsAuxDesdeUds = 1 << 23
+        EscandoSoloPrimeraUd = 1 << 24
     End Enum
     ''' <summary>
     ''' No member is 0, so an empty combination has no name and its ToString gives "0".
@@ -231,6 +233,7 @@ Public Class cEnums
         Varios = 2
         Empresa = 3
         Agencia = 4
+        ProveedorAcreedor = 5
     End Enum
 
     Public Enum eCobrosPendientes_TipoMostrar
@@ -432,6 +435,8 @@ Public Class cEnums
         Pedido
         Presupuesto
         Devolucion
+        PreVenta
+        TR_TPV
     End Enum
     <Flags> Public Enum eDocCliX_Flags
         Oferta = 1 << 0
@@ -587,9 +592,13 @@ Public Class cEnums
         Oferta = 1 << 0
         Envase = 1 << 1
         Exportado = 1 << 2
+        Regalo = 1 << 3
+        SinGastosEnVentas = 1 << 4
+        EsClon = 1 << 5
     End Enum
     <Flags> Public Enum eDocs_Flags
         Exportado = 1 << 0
+        EsClon = 1 << 1
     End Enum
 
     Public Enum eEfectos_Estado
@@ -626,6 +635,7 @@ Public Class cEnums
         NoCargarEnNomina = 1 << 15
         LiquidoNomina = 1 << 16
         ExportadoTablet = 1 << 17
+        NoFacturarComisiones = 1 << 18
     End Enum
     Public Enum eEfectos_TipoEfecto
         Ninguno
@@ -683,6 +693,8 @@ Public Class cEnums
         EAN_Alternativos = 16
         CobrosPendientes = 32
         NoReducirImagenesArticulos = 64
+        ArticulosAlternativosProv = 128
+        HistoricoCobros = 256
     End Enum
 
     ''' <summary>
@@ -712,6 +724,7 @@ Public Class cEnums
         AlbaranCliente = 64
         ConsultarArticulos = 128
         FacturaCliente = 256
+        GaleriaPrecios = 512
     End Enum
 
 
@@ -856,6 +869,7 @@ Public Class cEnums
 
     <Flags> Public Enum eVencimientos_Flags
         Exportado = 1 << 0
+        Inmutable = 1 << 1
     End Enum
 
 #End Region
@@ -1165,11 +1179,12 @@ Public Class cEnums
         SuplidosPagados
         Otros
         Vale
+        Devolucion = 13
     End Enum
     ''' <summary>
     ''' Codes 1 to 4 and 6 to 12 name the same methods as in eMetodos_Como, but code 5 is Talon
-    ''' there and PorBanco here. This enum also has None = 0 and Puntos = 13, which eMetodos_Como
-    ''' does not name.
+    ''' there and PorBanco here. This enum also has None = 0, which eMetodos_Como does not name, and
+    ''' code 13 is Puntos here and Devolucion there.
     ''' </summary>
     Public Enum eMetodosComo
         None = 0
@@ -1407,6 +1422,34 @@ Public Class cEnums
         TarifaAuxiliar = 2
     End Enum
 
+    ''' <summary>How the price gallery shows the articles: image tiles, detail cards or a list of names.</summary>
+    Public Enum Galery
+        Images
+        Details
+        Names
+    End Enum
+
+    ''' <summary>What a Data_ImpX row carries; the document lines leave the column at its default.</summary>
+    Public Enum eData_Imp_X_TipoContenido
+        Pago = 1
+    End Enum
+
+    ''' <summary>Who issues a document sent through Data_Imp (its TipoEmisor column).</summary>
+    Public Enum eData_Imp_TipoEmisor
+        Cliente = 1
+        Proveedor = 2
+        ''' <summary>A client created on the tablet, whose ERP id comes from the same export.</summary>
+        ClienteEnExportacion = 3
+    End Enum
+
+    ''' <summary>
+    ''' Ids of the ERP's fixed settings (XSettings.ID_Setting) that the import reads: the company's fiscal
+    ''' regime and the tablet's public IP.
+    ''' </summary>
+    Public Enum eOpcionesConfigFija
+        kRegimenFiscalEmp = 1
+        kCrPDA_IP = 2
+    End Enum
 
 #End Region
 
