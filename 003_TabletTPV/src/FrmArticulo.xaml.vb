@@ -5,6 +5,6 @@ Imports EvnevioCtls
 ''' <summary>
 ''' Name must stay equal to x:Class in FrmArticulo.xaml, which supplies this window's controls.
 ''' </summary>
-Public Class f
+Public Class FrmArticulo
 
 End Class

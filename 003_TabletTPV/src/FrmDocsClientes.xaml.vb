@@ -151,7 +151,7 @@ Partial Public Class FrmDocsClientes
     Public Sub RefreshData(lSoloDocs As Boolean)
         ' The current document's ID is kept so the same row can be reselected after the lists are
         ' reloaded. A value of 0 means no row is selected afterwards.
-        Dim nIDActualDoc As Integer = If(rvDocActual IsNot Nothing, rvDocActual.verialID, 0)
+        Dim nIDActualDoc As Integer = If(rvDocActual IsNot Nothing, rvDocActual.evnevioID, 0)
 
         Dim oData As New cDataList()
 
@@ -160,18 +160,18 @@ Partial Public Class FrmDocsClientes
         Dim lInsertarTodasLasZonas As Boolean = lGestionZonas AndAlso tvZonas.Count = 0
         Dim cSQL_Docs = tvDocs.SQL
         cSQL_Docs.SELEC(cSelecs.GetAllCamposSelectDocs(tvDocs.SQL))
-        cSQL_Docs.SELEC(cSQL_Docs.Clientes.NombreApellidos, cSQL_Docs.Clientes.verialID, cSQL_Docs.Clientes.DtoLinea, cSQL_Docs.Clientes.RegFiscal, cSQL_Docs.Grupos_Tarifa.verialID, cSQL_Docs.Grupos_Tarifa.Valor)
+        cSQL_Docs.SELEC(cSQL_Docs.Clientes.NombreApellidos, cSQL_Docs.Clientes.evnevioID, cSQL_Docs.Clientes.DtoLinea, cSQL_Docs.Clientes.RegFiscal, cSQL_Docs.Grupos_Tarifa.evnevioID, cSQL_Docs.Grupos_Tarifa.Valor)
         If lGestionZonas Then cSQL_Docs.SELEC(cSQL_Docs.Clientes.ID_Zona)
 
         ' ID_Cliente > 0 leaves out documents blanked by EliminarDocumentoActual, whose client ID
         ' has been negated.
         cSQL_Docs.WHERE(cSQL_Docs.ID_Cliente.MAYOR(CInt(0)), cSQL_Docs.Tipo.IGUAL(CInt(xVars.nTipoDoc)), cSQL_Docs.Flags.BIT_INACTIVO(1))
-        cSQL_Docs.ORDER_BY(cSQL_Docs.Fecha.DESC, cSQL_Docs.Clientes.NombreApellidos, cSQL_Docs.verialID)
+        cSQL_Docs.ORDER_BY(cSQL_Docs.Fecha.DESC, cSQL_Docs.Clientes.NombreApellidos, cSQL_Docs.evnevioID)
         oData.AddSelect(tvDocs)
 
         If Not lSoloDocs Then
             Dim cSQL_Tarifas = tvTarifas.SQL
-            cSQL_Tarifas.SELEC(cSQL_Tarifas.verialID, cSQL_Tarifas.Valor)
+            cSQL_Tarifas.SELEC(cSQL_Tarifas.evnevioID, cSQL_Tarifas.Valor)
             cSelecs.AddFiltroTarifasClientes(tvTarifas.SQL)
             cSQL_Tarifas.WHERE(cSQL_Tarifas.Clave.IGUAL("TARIFAS"))
 
@@ -196,7 +196,7 @@ Partial Public Class FrmDocsClientes
 
             If lGestionRutas OrElse lGestionZonas Then
                 Dim cSQL_ClientesRuta = tvClientesRuta.SQL
-                cSQL_ClientesRuta.SELEC(cSQL_ClientesRuta.verialID, cSQL_ClientesRuta.NombreApellidos, cSQL_ClientesRuta.ID_Provincia, cSQL_ClientesRuta.Provincias.Nombre, cSQL_ClientesRuta.Paises.Nombre, cSQL_ClientesRuta.DiasSemana, cSQL_ClientesRuta.NIF, cSQL_ClientesRuta.Direccion, cSQL_ClientesRuta.Telefono1, cSQL_ClientesRuta.Telefono2, cSQL_ClientesRuta.Localidad, cSQL_ClientesRuta.ID_Tarifa, cSQL_ClientesRuta.ID_ComoPago, cSQL_ClientesRuta.ID_Origen, cSQL_ClientesRuta.ComentarioVisita, cSQL_ClientesRuta.FechaUltimaVisita, cSQL_ClientesRuta.DtoLinea)
+                cSQL_ClientesRuta.SELEC(cSQL_ClientesRuta.evnevioID, cSQL_ClientesRuta.NombreApellidos, cSQL_ClientesRuta.ID_Provincia, cSQL_ClientesRuta.Provincias.Nombre, cSQL_ClientesRuta.Paises.Nombre, cSQL_ClientesRuta.DiasSemana, cSQL_ClientesRuta.NIF, cSQL_ClientesRuta.Direccion, cSQL_ClientesRuta.Telefono1, cSQL_ClientesRuta.Telefono2, cSQL_ClientesRuta.Localidad, cSQL_ClientesRuta.ID_Tarifa, cSQL_ClientesRuta.ID_ComoPago, cSQL_ClientesRuta.ID_Origen, cSQL_ClientesRuta.ComentarioVisita, cSQL_ClientesRuta.FechaUltimaVisita, cSQL_ClientesRuta.DtoLinea)
                 If xAppVars.IsVersionNet Then cSQL_ClientesRuta.SELEC(cSQL_ClientesRuta.Riesgo, cSQL_ClientesRuta.NumDocsRiesgo, cSQL_ClientesRuta.Ubicaciones.Nombre, cSQL_ClientesRuta.Ubicaciones.ID_Provincia, cSQL_ClientesRuta.Ubicaciones.Provincias.Nombre)
                 If lGestionZonas Then cSQL_ClientesRuta.SELEC(cSQL_ClientesRuta.ID_Zona)
 
@@ -220,7 +220,7 @@ Partial Public Class FrmDocsClientes
 
                 If lGestionZonas AndAlso lInsertarTodasLasZonas Then
                     Dim cSQL_Zonas = tvZonas.SQL
-                    cSQL_Zonas.SELEC(cSQL_Zonas.verialID, cSQL_Zonas.Nombre)
+                    cSQL_Zonas.SELEC(cSQL_Zonas.evnevioID, cSQL_Zonas.Nombre)
                     oData.AddSelect(tvZonas)
                 End If
             End If
@@ -242,12 +242,12 @@ Partial Public Class FrmDocsClientes
 
             If lGestionZonas AndAlso lInsertarTodasLasZonas Then
                 Dim rvZona = tvZonas.AddNew()
-                rvZona.verialID = 0
+                rvZona.evnevioID = 0
                 rvZona.Nombre = "----Todas las zonas----"
 
                 ' The added "all zones" row has ID 0. Sorting by ID puts it first, so
                 ' SelectedIndex 0 selects it and the zone filters treat ID 0 as no zone.
-                tvZonas.SortRealAsc(Function(rv0) rv0.verialID)
+                tvZonas.SortRealAsc(Function(rv0) rv0.evnevioID)
 
                 getZona.ItemsSource = Nothing
                 getZona.ItemsSource = tvZonas.VistaDEV
@@ -290,7 +290,7 @@ Partial Public Class FrmDocsClientes
         If nIDActualDoc > 0 Then
             ' If the previous document no longer exists, SelectRow returns Nothing and the grid is
             ' left with no current row.
-            grdDocsClientes.CurrentItem = tvDocs.SelectRow(Function(rv) rv.verialID = nIDActualDoc, Nothing)
+            grdDocsClientes.CurrentItem = tvDocs.SelectRow(Function(rv) rv.evnevioID = nIDActualDoc, Nothing)
         Else
             grdDocsClientes.CurrentItem = Nothing
         End If
@@ -305,29 +305,29 @@ Partial Public Class FrmDocsClientes
             Dim f As New FrmClientes
             f.xVars.lModoSeleccionar = sender Is btnSearchCliente
             ' The client screen is limited to the selected zone. Zone 0 means all zones.
-            f.xVars.nID_Zona = If(lGestionZonas, CType(getZona.SelectedItem, ZonasRow).verialID, 0)
+            f.xVars.nID_Zona = If(lGestionZonas, CType(getZona.SelectedItem, ZonasRow).evnevioID, 0)
 
             If sender Is btnFichaCliente Then
                 If rvClienteActual IsNot Nothing Then
-                    f.xVars.nID_ClienteActual = rvClienteActual.verialID
+                    f.xVars.nID_ClienteActual = rvClienteActual.evnevioID
                 ElseIf grdDocsClientesPendientes.SelectedItem IsNot Nothing Then
-                    f.xVars.nID_ClienteActual = CType(grdDocsClientesPendientes.SelectedItem, ClientesRow).verialID
+                    f.xVars.nID_ClienteActual = CType(grdDocsClientesPendientes.SelectedItem, ClientesRow).evnevioID
                 End If
             End If
 
             f.Run(Me)
             Wait(f)
             If f.xVars.lModoSeleccionar AndAlso f.xVars.lOk Then
-                rvClienteActual = tvClientes.SelectRow(Function(rv) rv.verialID = f.xVars.rvCliente.verialID, Nothing)
+                rvClienteActual = tvClientes.SelectRow(Function(rv) rv.evnevioID = f.xVars.rvCliente.evnevioID, Nothing)
                 ActualizarDatosCliente()
                 MostrarCobrosPendientesCliente()
             Else
                 Dim nID As Integer
                 Dim rvCliente = CType(grdDocsClientesPendientes.SelectedItem, ClientesRow)
-                If rvCliente IsNot Nothing Then nID = rvCliente.verialID
+                If rvCliente IsNot Nothing Then nID = rvCliente.evnevioID
                 RefreshData(False)
                 If nID > 0 Then
-                    grdDocsClientesPendientes.CurrentItem = tvClientesRuta.SelectRow(Function(rv) rv.verialID = nID, Nothing)
+                    grdDocsClientesPendientes.CurrentItem = tvClientesRuta.SelectRow(Function(rv) rv.evnevioID = nID, Nothing)
                 End If
             End If
         End If
@@ -342,7 +342,7 @@ Partial Public Class FrmDocsClientes
     End Sub
     Private Sub ActualizarDatosCliente()
         If rvClienteActual IsNot Nothing Then
-            getCliente.SelectedItem = tvClientes.SelectRow(Function(rv) rv.verialID = rvClienteActual.verialID, Nothing)
+            getCliente.SelectedItem = tvClientes.SelectRow(Function(rv) rv.evnevioID = rvClienteActual.evnevioID, Nothing)
             ' If the client is not among the rows loaded into tvClientes, the lookup has no
             ' selection. The whole form is then reset to view mode with no document.
             If getCliente.SelectedIndex = -1 Then
@@ -352,8 +352,8 @@ Partial Public Class FrmDocsClientes
                 CambiarEstadoControles()
                 AsignarValores()
             Else
-                getTarifa.SelectedItem = tvTarifas.SelectRow(Function(rv) rv.verialID = rvClienteActual.ID_Tarifa, Nothing)
-                getComoPago.SelectedItem = tvMetodosPago.SelectRow(Function(rv) rv.verialID = rvClienteActual.ID_ComoPago, Nothing)
+                getTarifa.SelectedItem = tvTarifas.SelectRow(Function(rv) rv.evnevioID = rvClienteActual.ID_Tarifa, Nothing)
+                getComoPago.SelectedItem = tvMetodosPago.SelectRow(Function(rv) rv.evnevioID = rvClienteActual.ID_ComoPago, Nothing)
             End If
         End If
     End Sub
@@ -418,7 +418,7 @@ Partial Public Class FrmDocsClientes
 
                     ' The duplicate check applies only to new documents and compares the exact
                     ' date and client. Declining clears the client and stops the save.
-                    If rvDocActual Is Nothing AndAlso tvDocs.SelectRows(Function(rv) rv.Fecha = getFecha.DateTime AndAlso rv.ID_Cliente = rvClienteActual.verialID).Any Then
+                    If rvDocActual Is Nothing AndAlso tvDocs.SelectRows(Function(rv) rv.Fecha = getFecha.DateTime AndAlso rv.ID_Cliente = rvClienteActual.evnevioID).Any Then
                         Dim sTipoDoc As String = oStringsEnums.GetString(1, CInt(xVars.nTipoDoc)).ToLower
                         If Not oApoyo.YN_Message("Ya existe un " & sTipoDoc & " con fecha " & getFecha.DateTime & " para '" & rvClienteActual.NombreApellidos & "'. ¿Desea continuar creando el nuevo " & sTipoDoc & "?") Then
                             getCliente.Clear()
@@ -436,49 +436,49 @@ Partial Public Class FrmDocsClientes
                         Dim cSQL = New DocsSQL
                         With rvDocActual
                             .Clientes = rvClienteActual
-                            .ID_Cliente = rvClienteActual.verialID
+                            .ID_Cliente = rvClienteActual.evnevioID
 
                             ' SelectedIndex is used as a position in tvTarifas and tvMetodosPago.
                             ' The lookups must therefore list rows in the same order as these
                             ' lists, with no sorting or filtering of their own.
-                            .ID_TarifaOrigen = tvTarifas(getTarifa.SelectedIndex).verialID
+                            .ID_TarifaOrigen = tvTarifas(getTarifa.SelectedIndex).evnevioID
 
                             If xAppVars.IsVersionNet Then
                                 .ID_TarifaExcepciones = rvClienteActual.ID_TarifaExcepciones
                             End If
 
-                            .ID_ComoPago = tvMetodosPago(getComoPago.SelectedIndex).verialID
+                            .ID_ComoPago = tvMetodosPago(getComoPago.SelectedIndex).evnevioID
                             .Tipo = xVars.nTipoDoc
                             .Fecha = getFecha.DateTime
                             If TieneFechaEntrega() Then .FechaEntrega = getFechaEntrega.DateTime
                         End With
-                        cSQL.UPDATE(cSQL.Tipo.SET_VALUE(CInt(xVars.nTipoDoc), False), cSQL.Fecha.SET_VALUE(getFecha.DateTime, False), cSQL.ID_Cliente.SET_VALUE(rvClienteActual.verialID, False), cSQL.ID_TarifaOrigen.SET_VALUE(rvDocActual.ID_TarifaOrigen, False), cSQL.ID_ComoPago.SET_VALUE(rvDocActual.ID_ComoPago, False))
+                        cSQL.UPDATE(cSQL.Tipo.SET_VALUE(CInt(xVars.nTipoDoc), False), cSQL.Fecha.SET_VALUE(getFecha.DateTime, False), cSQL.ID_Cliente.SET_VALUE(rvClienteActual.evnevioID, False), cSQL.ID_TarifaOrigen.SET_VALUE(rvDocActual.ID_TarifaOrigen, False), cSQL.ID_ComoPago.SET_VALUE(rvDocActual.ID_ComoPago, False))
                         If TieneFechaEntrega() Then cSQL.UPDATE(cSQL.FechaEntrega.SET_VALUE(getFechaEntrega.DateTime, False))
 
                         If xAppVars.IsVersionNet Then
                             cSQL.UPDATE(cSQL.ID_TarifaExcepciones.SET_VALUE(rvClienteActual.ID_TarifaExcepciones, False))
                         End If
 
-                        cSQL.WHERE(cSQL.verialID.IGUAL(rvDocActual.verialID))
+                        cSQL.WHERE(cSQL.evnevioID.IGUAL(rvDocActual.evnevioID))
                         oData.AddUpdate(cSQL.ReturnMe)
                         ' The edit branch selects the existing ID under the same "ID" name as the
                         ' insert branch. This lets GetInt32("ID") read the document ID after
                         ' either path.
-                        oData.AddSelectObject("ID", "SELECT " & rvDocActual.verialID)
+                        oData.AddSelectObject("ID", "SELECT " & rvDocActual.evnevioID)
 
                     Else
 
                         rvDocActual = tvDocs.AddNew
                         With rvDocActual
                             .Clientes = rvClienteActual
-                            .ID_Cliente = rvClienteActual.verialID
-                            .ID_TarifaOrigen = tvTarifas(getTarifa.SelectedIndex).verialID
+                            .ID_Cliente = rvClienteActual.evnevioID
+                            .ID_TarifaOrigen = tvTarifas(getTarifa.SelectedIndex).evnevioID
 
                             If xAppVars.IsVersionNet Then
                                 .ID_TarifaExcepciones = rvClienteActual.ID_TarifaExcepciones
                             End If
 
-                            .ID_ComoPago = tvMetodosPago(getComoPago.SelectedIndex).verialID
+                            .ID_ComoPago = tvMetodosPago(getComoPago.SelectedIndex).evnevioID
                             .Tipo = xVars.nTipoDoc
                             .Fecha = getFecha.DateTime
                             If TieneFechaEntrega() Then .FechaEntrega = getFechaEntrega.DateTime
@@ -516,7 +516,7 @@ Partial Public Class FrmDocsClientes
                         End If
                         ' The insert stores the generated ID in @ID_Verial, and the following
                         ' SELECT returns it as "ID".
-                        cSQL.INSERT("@ID_Verial", cSQL.Tipo.SET_VALUE(CInt(xVars.nTipoDoc), False), cSQL.Fecha.SET_VALUE(getFecha.DateTime, False), cSQL.ID_Cliente.SET_VALUE(rvClienteActual.verialID, False), cSQL.ID_TarifaOrigen.SET_VALUE(rvDocActual.ID_TarifaOrigen, False), cSQL.ID_ComoPago.SET_VALUE(rvDocActual.ID_ComoPago, False))
+                        cSQL.INSERT("@ID_Verial", cSQL.Tipo.SET_VALUE(CInt(xVars.nTipoDoc), False), cSQL.Fecha.SET_VALUE(getFecha.DateTime, False), cSQL.ID_Cliente.SET_VALUE(rvClienteActual.evnevioID, False), cSQL.ID_TarifaOrigen.SET_VALUE(rvDocActual.ID_TarifaOrigen, False), cSQL.ID_ComoPago.SET_VALUE(rvDocActual.ID_ComoPago, False))
                         If TieneFechaEntrega() Then cSQL.INSERT(cSQL.FechaEntrega.SET_VALUE(getFechaEntrega.DateTime, False))
 
                         If xAppVars.IsVersionNet Then
@@ -528,11 +528,11 @@ Partial Public Class FrmDocsClientes
 
                     End If
                     oData.Execute()
-                    rvDocActual.verialID = oData.GetInt32("ID")
+                    rvDocActual.evnevioID = oData.GetInt32("ID")
 
                     ' An ID of 0 means the insert or update did not return a document. Nothing is
                     ' shown for the articles in that case.
-                    If rvDocActual.verialID > 0 Then
+                    If rvDocActual.evnevioID > 0 Then
                         ' MostrarArticulos sets grdDocsClientes.CurrentItem. The flag stops that
                         ' selection change from reloading the form while the save is still in
                         ' progress.
@@ -650,7 +650,7 @@ Partial Public Class FrmDocsClientes
                             Next
                             Dim cSQL = New ClientesSQL
                             cSQL.UPDATE(cSQL.InfoUdsDepositarias.SET_VALUE(sInfoUds, False))
-                            cSQL.WHERE(cSQL.verialID.IGUAL(rvClienteActual.verialID))
+                            cSQL.WHERE(cSQL.evnevioID.IGUAL(rvClienteActual.evnevioID))
                             cSQL.ExecuteUpdate()
                             rvClienteActual.InfoUdsDepositarias = sInfoUds
 
@@ -665,7 +665,7 @@ Partial Public Class FrmDocsClientes
         Dim cSQLDocs = tvDocs.SQL
         If Not lSalvarDocList Then
             cSQLDocs.DELETE()
-            cSQLDocs.WHERE(cSQLDocs.verialID.IGUAL(rvDocActual.verialID))
+            cSQLDocs.WHERE(cSQLDocs.evnevioID.IGUAL(rvDocActual.evnevioID))
         Else
             ' A document whose number is not the last one issued is not deleted, because that
             ' would leave a gap in the numbering. The row stays and its client ID is negated
@@ -676,20 +676,20 @@ Partial Public Class FrmDocsClientes
             If xAppVars.IsVersionNet Then
                 cSQLDocs.UPDATE(cSQLDocs.ID_TarifaExcepciones.SET_NULL())
             End If
-            cSQLDocs.WHERE(cSQLDocs.verialID.IGUAL(rvDocActual.verialID))
+            cSQLDocs.WHERE(cSQLDocs.evnevioID.IGUAL(rvDocActual.evnevioID))
         End If
         oData.AddUpdate(cSQLDocs.ReturnMe)
 
         Dim cSQLVto = tvVencimientos.SQL
         cSQLVto.DELETE()
-        cSQLVto.WHERE(cSQLVto.ID_Docs.IGUAL(rvDocActual.verialID))
+        cSQLVto.WHERE(cSQLVto.ID_Docs.IGUAL(rvDocActual.evnevioID))
         oData.AddUpdate(cSQLVto.ReturnMe)
 
         ' Lines and due dates are removed in both branches, so a blanked document keeps its number
         ' but has no content.
         Dim cSQLDocsX = tvDocsX.SQL
         cSQLDocsX.DELETE()
-        cSQLDocsX.WHERE(cSQLDocsX.ID_Docs.IGUAL(rvDocActual.verialID))
+        cSQLDocsX.WHERE(cSQLDocsX.ID_Docs.IGUAL(rvDocActual.evnevioID))
         oData.AddUpdate(cSQLDocsX.ReturnMe)
 
         ' Stock rows are deleted per line using tvDocsX. tvDocsX must therefore hold the lines of
@@ -698,7 +698,7 @@ Partial Public Class FrmDocsClientes
             Dim cSQLDocsXStock = New DocsXStockSQL
             For Each rvDocX In tvDocsX
                 cSQLDocsXStock.DELETE()
-                cSQLDocsXStock.WHERE(cSQLDocsXStock.ID_DocsX.IGUAL(rvDocX.verialID))
+                cSQLDocsXStock.WHERE(cSQLDocsXStock.ID_DocsX.IGUAL(rvDocX.evnevioID))
                 oData.AddUpdate(cSQLDocsXStock.ReturnMe)
             Next
         End If
@@ -740,7 +740,7 @@ Partial Public Class FrmDocsClientes
             rvClienteActual = Nothing
             ClearControls()
         Else
-            rvClienteActual = tvClientes.SelectRow(Function(rv) rv.verialID = rvDocActual.ID_Cliente, Nothing)
+            rvClienteActual = tvClientes.SelectRow(Function(rv) rv.evnevioID = rvDocActual.ID_Cliente, Nothing)
 
             sayImporte.Text = rvDocActual.Total.ToString("N" & xAppVars.nDecimalesDivisa)
 
@@ -767,9 +767,9 @@ Partial Public Class FrmDocsClientes
 
             sayTipo.Text = xVars.nTipoDoc.ToString
 
-            getTarifa.SelectedItem = tvTarifas.SelectRow(Function(rv) rv.verialID = rvDocActual.ID_TarifaOrigen, Nothing)
-            getComoPago.SelectedItem = tvMetodosPago.SelectRow(Function(rv) rv.verialID = rvDocActual.ID_ComoPago, Nothing)
-            CargarVencimientosDesglose(rvDocActual.verialID)
+            getTarifa.SelectedItem = tvTarifas.SelectRow(Function(rv) rv.evnevioID = rvDocActual.ID_TarifaOrigen, Nothing)
+            getComoPago.SelectedItem = tvMetodosPago.SelectRow(Function(rv) rv.evnevioID = rvDocActual.ID_ComoPago, Nothing)
+            CargarVencimientosDesglose(rvDocActual.evnevioID)
         End If
 
     End Sub
@@ -777,7 +777,7 @@ Partial Public Class FrmDocsClientes
         Dim oData As New cDataList
 
         Dim cSQL_Vencimientos = tvVencimientos.SQL
-        cSQL_Vencimientos.SELEC(cSQL_Vencimientos.verialID, cSQL_Vencimientos.Tipo, cSQL_Vencimientos.ID_Docs, cSQL_Vencimientos.ID_ComoPago, cSQL_Vencimientos.Importe, cSQL_Vencimientos.MetodosPago.NombreDoc, cSQL_Vencimientos.MetodosPago.verialID)
+        cSQL_Vencimientos.SELEC(cSQL_Vencimientos.evnevioID, cSQL_Vencimientos.Tipo, cSQL_Vencimientos.ID_Docs, cSQL_Vencimientos.ID_ComoPago, cSQL_Vencimientos.Importe, cSQL_Vencimientos.MetodosPago.NombreDoc, cSQL_Vencimientos.MetodosPago.evnevioID)
         cSQL_Vencimientos.WHERE(cSQL_Vencimientos.ID_Docs.IGUAL(idDoc))
 
         oData.AddSelect(tvVencimientos)
@@ -838,7 +838,7 @@ Partial Public Class FrmDocsClientes
         IsEnabled = True
 
         ActualizarBotonCobrosPendientes()
-        CargarVencimientosDesglose(rvDocActual.verialID)
+        CargarVencimientosDesglose(rvDocActual.evnevioID)
 
         ' After the articles screen, the total shown is the document row's Total, replacing the
         ' value computed from the lines.
@@ -913,13 +913,13 @@ Partial Public Class FrmDocsClientes
 
         Dim oData As New cDataList()
 
-        Dim rvVisita = tvVisitas.SelectRow(Function(rv) rv.ID_Cliente = rvCliente.verialID, Nothing)
+        Dim rvVisita = tvVisitas.SelectRow(Function(rv) rv.ID_Cliente = rvCliente.evnevioID, Nothing)
         If rvVisita Is Nothing Then
             ' A client with no active visit gets a new visit row. It is inserted below because its
             ' ID is still 0.
             rvVisita = tvVisitas.AddNew
             With rvVisita
-                .ID_Cliente = rvCliente.verialID
+                .ID_Cliente = rvCliente.evnevioID
                 .Clientes.ID_Origen = rvCliente.ID_Origen
                 .Activo = .Activo.SetBits(1)
                 ' A new visit without a comment is stored with this placeholder in Observaciones.
@@ -941,7 +941,7 @@ Partial Public Class FrmDocsClientes
             cSQLCli.UPDATE(cSQLCli.ComentarioVisita.SET_VALUE(cComentarioVisita, False))
         End If
 
-        cSQLCli.WHERE(cSQLCli.verialID.IGUAL(rvCliente.verialID))
+        cSQLCli.WHERE(cSQLCli.evnevioID.IGUAL(rvCliente.evnevioID))
 
         oData.AddUpdate(cSQLCli.ReturnMe)
 
@@ -954,12 +954,12 @@ Partial Public Class FrmDocsClientes
 
         cSQLVis.UPDATE(cSQLVis.Observaciones.SET_VALUE(rvVisita.Observaciones, False))
 
-        If rvVisita.verialID = 0 Then
+        If rvVisita.evnevioID = 0 Then
             cSQLVis.INSERT("@ID_Verial")
             oData.AddUpdate(cSQLVis.ReturnMe)
             oData.AddSelectObject("ID", "SELECT @ID_Verial")
         Else
-            cSQLVis.WHERE(cSQLVis.verialID.IGUAL(rvVisita.verialID))
+            cSQLVis.WHERE(cSQLVis.evnevioID.IGUAL(rvVisita.evnevioID))
             oData.AddUpdate(cSQLVis.ReturnMe)
         End If
 
@@ -967,7 +967,7 @@ Partial Public Class FrmDocsClientes
 
         ' The new visit keeps its generated ID, so the next call updates it instead of inserting
         ' again.
-        If rvVisita.verialID = 0 Then rvVisita.verialID = oData.GetInt32("ID")
+        If rvVisita.evnevioID = 0 Then rvVisita.evnevioID = oData.GetInt32("ID")
 
         Return True
 
@@ -1049,7 +1049,7 @@ Partial Public Class FrmDocsClientes
 
         ' CInt(Nothing) is 0 and no client has ID 0, so clearing the editor leaves rvCliente as
         ' Nothing.
-        Dim rvCliente = tvClientes.SelectRow(Function(rv) rv.verialID = CInt(e.NewValue), Nothing)
+        Dim rvCliente = tvClientes.SelectRow(Function(rv) rv.evnevioID = CInt(e.NewValue), Nothing)
 
         ' The client is only checked while editing. Setting EditValue in AsignarValores happens in
         ' view mode and skips these checks.
@@ -1071,7 +1071,7 @@ Partial Public Class FrmDocsClientes
                         ' active due dates. With Riesgo 500 and debt 620, the limit is exceeded.
                         tvVtos.SELEC(tvVtos.Importe.SUM.MENOS(tvVtos.Pagado.SUM))
                         tvVtos.WHERE(tvVtos.ID_Quien.IGUAL(.ID_Origen), tvVtos.Flags.BIT_INACTIVO(1))
-                        Dim nDeuda = PublicGlobalInstances.oADO.ReturnSQLValue(Of Decimal)(tvVtos.GetSQL)
+                        Dim nDeuda = PublicGlobalInstances.DatabaseAccess.ReturnSQLValue(Of Decimal)(tvVtos.GetSQL)
                         If nDeuda > .Riesgo Then
                             ' With AvisoRiesgoNoPermitirCerrarDoc the warning becomes a block.
                             ' Otherwise the user may go on.
@@ -1095,7 +1095,7 @@ Partial Public Class FrmDocsClientes
                         tvVtos.WHERE(tvVtos.ID_Quien.IGUAL(.ID_Origen), tvVtos.Flags.BIT_INACTIVO(1))
                         tvVtos.WHERE(tvVtos.TipoDocOrigen.EN(cCobrosPendientes.ObtenerTiposCobrosMostrar().ToArray))
                         tvVtos.WHERE(tvVtos.Importe.MAYOR(CInt(0)), tvVtos.Importe.DISTINTO(tvVtos.Pagado))
-                        Dim lstDocs = PublicGlobalInstances.oADO.ReturnLstInt(tvVtos.GetSQL)
+                        Dim lstDocs = PublicGlobalInstances.DatabaseAccess.ReturnLstInt(tvVtos.GetSQL)
                         If lstDocs.Count >= .NumDocsRiesgo Then
                             If oConfig.rvConfig.Opciones_Perfil.TestBit(cEnums.eOpciones_Perfil.AvisoRiesgoNoPermitirCerrarDoc) Then
                                 oApoyo.ShowMessage(String.Format("El cliente seleccionado tiene {0} documento(s) pendiente(s) de pago.", lstDocs.Count), FrmMessage.eTipoMensaje.Error)
@@ -1113,7 +1113,7 @@ Partial Public Class FrmDocsClientes
             End With
         End If
 
-        Dim nID_ClienteAnterior = If(rvClienteActual Is Nothing, 0, rvClienteActual.verialID)
+        Dim nID_ClienteAnterior = If(rvClienteActual Is Nothing, 0, rvClienteActual.evnevioID)
 
         rvClienteActual = rvCliente
         btnCobrosPendientesCliente.IsEnabled = rvClienteActual IsNot Nothing
@@ -1124,7 +1124,7 @@ Partial Public Class FrmDocsClientes
         If rvClienteActual IsNot Nothing AndAlso xAppVars.IsVersionNet Then
             ' Pending collections are only shown when the client actually changes, not when the
             ' same client is selected again.
-            If rvClienteActual.verialID = nID_ClienteAnterior Then Exit Sub
+            If rvClienteActual.evnevioID = nID_ClienteAnterior Then Exit Sub
             MostrarCobrosPendientesCliente()
         End If
 
@@ -1158,7 +1158,7 @@ Partial Public Class FrmDocsClientes
             oTv.SELEC(oTv.Importe.SUM.MENOS(oTv.Pagado.SUM))
             oTv.WHERE(oTv.ID_Quien.IGUAL(rvClienteActual.ID_Origen), oTv.Flags.BIT_INACTIVO(1))
             oTv.WHERE(oTv.TipoDocOrigen.EN(cCobrosPendientes.ObtenerTiposCobrosMostrar().ToArray))
-            Dim nDeuda = PublicGlobalInstances.oADO.ReturnSQLValue(Of Decimal)(oTv.GetSQL)
+            Dim nDeuda = PublicGlobalInstances.DatabaseAccess.ReturnSQLValue(Of Decimal)(oTv.GetSQL)
             ' Money on account (ImportePendiente) is added to the debt. The colour is yellow when
             ' the client is over either limit, light coral when it owes money within the limits,
             ' and transparent when it owes nothing.
@@ -1173,7 +1173,7 @@ Partial Public Class FrmDocsClientes
                     tvVtos.WHERE(tvVtos.ID_Quien.IGUAL(rvClienteActual.ID_Origen), tvVtos.Flags.BIT_INACTIVO(1))
                     tvVtos.WHERE(tvVtos.TipoDocOrigen.EN(cCobrosPendientes.ObtenerTiposCobrosMostrar().ToArray))
                     tvVtos.WHERE(tvVtos.Importe.MAYOR(CInt(0)), tvVtos.Importe.DISTINTO(tvVtos.Pagado))
-                    Dim lstDocs = PublicGlobalInstances.oADO.ReturnLstInt(tvVtos.GetSQL)
+                    Dim lstDocs = PublicGlobalInstances.DatabaseAccess.ReturnLstInt(tvVtos.GetSQL)
                     If lstDocs.Count >= rvClienteActual.NumDocsRiesgo Then
                         viewCobrosPendientesCliente.Background = Brushes.Yellow
                     Else
@@ -1455,7 +1455,7 @@ Partial Public Class FrmDocsClientes
             .AddAllColumns()
             Dim rvFactura = .AddNew
             With rvFactura
-                .verialID = rvDocActual.verialID
+                .evnevioID = rvDocActual.evnevioID
                 .Total = rvDocActual.Total
                 .ID_Cliente = rvDocActual.ID_Cliente
                 .ID_DocDestino = rvDocActual.ID_DocDestino
@@ -1476,7 +1476,7 @@ Partial Public Class FrmDocsClientes
                 .TipoAlbaran = rvDocActual.TipoAlbaran
             End With
 
-            .SetRelation(tvClientes, Function(rvDoc As DocsFacturaRow, rvCliente As ClientesRow) rvDoc.ID_Cliente = rvCliente.verialID, tvFactura.SQL.Clientes, True)
+            .SetRelation(tvClientes, Function(rvDoc As DocsFacturaRow, rvCliente As ClientesRow) rvDoc.ID_Cliente = rvCliente.evnevioID, tvFactura.SQL.Clientes, True)
 
             For Each rvLinea In tvDocsX
                 ' Documents of type 5 with a supplier print the supplier's article code when one
@@ -1493,8 +1493,8 @@ Partial Public Class FrmDocsClientes
             ' The column is added so the report can bind to CodigoProveedor.
             tvDocsX.AddColumn("CodigoProveedor")
 
-            .SetRelation(tvDocsX, Function(rvDoc As DocsFacturaRow, rvDocx As DocsXConTotalRow) rvDoc.verialID = rvDocx.ID_Docs, "DocX", True)
-            .SetRelation(tvVencimientos, Function(rvDoc As DocsFacturaRow, rvVencimientos As VencimientosRow) rvDoc.verialID = rvVencimientos.ID_Docs, tvDocs.SQL.Vencimientos, True)
+            .SetRelation(tvDocsX, Function(rvDoc As DocsFacturaRow, rvDocx As DocsXConTotalRow) rvDoc.evnevioID = rvDocx.ID_Docs, "DocX", True)
+            .SetRelation(tvVencimientos, Function(rvDoc As DocsFacturaRow, rvVencimientos As VencimientosRow) rvDoc.evnevioID = rvVencimientos.ID_Docs, tvDocs.SQL.Vencimientos, True)
             ' The predicate always returns True, so every tax base is attached to the single
             ' invoice row.
             .SetRelation(oApoyo.ValorarDoc(tvDocsX, False), Function(rvDoc As DocsFacturaRow, rvBase As BasesRow) True, "Bases", True)
@@ -1593,7 +1593,7 @@ Partial Public Class FrmDocsClientes
     End Function
     Private Sub ChangeFiltrosPendientes(nDia As DayOfWeek)
 
-        Dim nID_Zona = If(lGestionZonas, CType(getZona.SelectedItem, ZonasRow).verialID, 0)
+        Dim nID_Zona = If(lGestionZonas, CType(getZona.SelectedItem, ZonasRow).evnevioID, 0)
 
         Dim f1 As Predicate(Of DocsRow) = Nothing
         Dim f2 As Predicate(Of DocsRow) = Nothing
@@ -1643,25 +1643,25 @@ Partial Public Class FrmDocsClientes
             ' dated on that weekday. Any loaded date counts: a document from any earlier Monday
             ' removes the client from the Monday list.
             fnoVisitados = Function(rv0) rv0.DiasSemana.TestBit(GetDiaSemanaBitMask(nDia)) AndAlso
-                               rv0.verialID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
+                               rv0.evnevioID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
                                rv0.ID_Origen.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha.IsNotEmpty AndAlso rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
-                               rv0.verialID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
+                               rv0.evnevioID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
         End If
         If lGestionZonas Then
 
             If nID_Zona = 0 Then
                 ' With "all zones" selected, a client is pending unless it already has a document,
                 ' visit or other document dated today.
-                fzona = Function(rv0) rv0.verialID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
+                fzona = Function(rv0) rv0.evnevioID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
                                 rv0.ID_Origen.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
-                                rv0.verialID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
+                                rv0.evnevioID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
             Else
                 ' With a zone selected, only clients of that zone are listed, and only today's
                 ' records of the same zone remove them.
                 fzona = Function(rv0) rv0.ID_Zona = nID_Zona AndAlso
-                                rv0.verialID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
+                                rv0.evnevioID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
                                 rv0.ID_Origen.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
-                                rv0.verialID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
+                                rv0.evnevioID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
             End If
         End If
         ' Clients whose last visit date is today are always left out of the pending list, whatever

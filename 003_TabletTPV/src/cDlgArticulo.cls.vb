@@ -44,7 +44,7 @@ End Class
 
 #Region "IClaseDialog"
 
-Dim oFrmDlg As f
+Dim oFrmDlg As FrmArticulo
 Dim oFrmPadre As ThemedWindow
 Dim lNoPermitirBajarVentas As Boolean
 Dim lGestionEnvases As Boolean
@@ -63,10 +63,10 @@ Private Function CanExecute() As Boolean Implements IClaseDialog.CanExecute
 	Return True
 End Function
 
-Public Overloads Sub Run(Optional FrmPadre As ThemedWindow = Nothing) Implements IClaseDialog.Run
+Public Overloads Sub Run(Optional FrmPadre As ThemedWindow = Nothing)
 	VarsGloblales.oApoyo.HideTeclado()
 
-	oFrmDlg = New f
+	oFrmDlg = New FrmArticulo
 	oFrmPadre = FrmPadre
 	MyBase.Init(Me, oFrmDlg, Nothing, True, True, True, False, "Abriendo la pantalla...", False, True) 'Le pasamos a la base el formulario y el puntero a esta clase
 End Sub
@@ -104,7 +104,7 @@ Private Sub InitVars() Implements IClaseDialog.InitVars
 			' The family decimals are selected explicitly because masks and rounding read them
 			' from rvArticulo.Familias.
 			.SELEC({.Familias.DecPrecioVentas, .Familias.DecUdsVentas})
-			.WHERE(.verialID.IGUAL(xVars.rvHstVentas.Articulos_Local.verialID))
+			.WHERE(.evnevioID.IGUAL(xVars.rvHstVentas.Articulos_Local.evnevioID))
 			xVars.rvArticulo = New ArticulosRow
 			xVars.rvArticulo.InitSQL(.GetSQL)
 			xVars.rvArticulo.Recursos = xVars.rvHstVentas.Articulos_Local.Recursos
@@ -112,7 +112,7 @@ Private Sub InitVars() Implements IClaseDialog.InitVars
 		Dim oDocX As New DocsXSQL
 		With oDocX
 			.SELEC(cSelecs.GetAllCamposSelectDocsX(oDocX))
-			.WHERE(.verialID.IGUAL(xVars.rvHstVentas.ID_Documento))
+			.WHERE(.evnevioID.IGUAL(xVars.rvHstVentas.ID_Documento))
 			xVars.rvDocX = New DocsXRow
 			xVars.rvDocX.InitSQL(.GetSQL)
 		End With
@@ -138,7 +138,7 @@ End Sub
 ''' recalculation. The line amount is computed once at the end instead. It must be reset before
 ''' leaving.
 ''' </summary>
-Public Sub ReConfigureControls()
+Public Sub ReConfigureControls() Implements IClaseDialog.ReConfigureControls
 	Dim rvFamily As FamiliasRow = xVars.rvArticulo.Familias
 	lValidating = True
 	' With 2 decimals the mask is "###,###,##0.00". With 0 decimals the trailing dot is trimmed to
@@ -272,10 +272,10 @@ Private Sub UpdateStock()
 		'Cálculo número de uds de artículo sin documento
 		Dim oDocX1 As New DocsXSQL
 		oDocX1.SELEC({oDocX1.Uds.SUM})
-		oDocX1.WHERE(oDocX1.ID_Articulo.IGUAL(xVars.rvArticulo.verialID),
+		oDocX1.WHERE(oDocX1.ID_Articulo.IGUAL(xVars.rvArticulo.evnevioID),
 					 oDocX1.Docs.Tipo.DISTINTO(cEnums.eTipoDoc.TR_TPV),
 					 oDocX1.Flags.BIT_INACTIVO(cEnums.eFlags_DOCSX.TR_tpv_SinGastosEnVentas))
-		nUdsStockSinDoc = PublicGlobalInstances.oADO.ReturnSQLValue(Of Decimal)(oDocX1.GetSQL, 0)
+		nUdsStockSinDoc = PublicGlobalInstances.DatabaseAccess.ReturnSQLValue(Of Decimal)(oDocX1.GetSQL, 0)
 	End If
 	Dim rvFamily As FamiliasRow = xVars.rvArticulo.Familias
 	oFrmDlg.sayStock.Text = String.Format("{0} ({1})", (xVars.rvArticulo.StockAlmacen - nUdsStockSinDoc).ToString("N" & rvFamily.DecUdsVentas.ToString), (xVars.rvArticulo.StockTotal - nUdsStockSinDoc).ToString("N" & rvFamily.DecUdsVentas.ToString))
@@ -449,7 +449,7 @@ Private Sub get_LostFocus(sender As Object, e As RoutedEventArgs)
 End Sub
 Public Sub GetVarsForDAVs(ByRef oControl As EvnevioCtls.IEvnevioValorCtls, ByVal eValidar As EvnevioCtls.ValidarEventArgs, ByVal eClick As EvnevioCtls.VCget.ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
 End Sub
-Public Sub PostValidacionControles(ByRef e As ClasesBase.cDAV.sPostValidacion) Implements IClaseDialog.PostValidacionControles
+Public Sub PostValidacionControles(ByRef e As ClasesBase.ValidationHandler.sPostValidacion) Implements IClaseDialog.PostValidacionControles
 End Sub
 #Region "Botones"
 Private Sub Botones_Click(ByVal sender As Object, e As RoutedEventArgs)
@@ -466,15 +466,15 @@ Private Sub Botones_Click(ByVal sender As Object, e As RoutedEventArgs)
 		Dim oDL As New cDataList
 		Dim oDocX As New DocsXSQL
 		If lGestionEnvases AndAlso xVars.rvDocX.Articulos.ID_ArticuloEnvase.IsNotEmpty Then
-			oDocX.DELETE(oDocX.O(oDocX.Y(oDocX.Flags.BIT_ACTIVO(cEnums.eFlags_DOCSX.TR_tpv_EsEnvase), oDocX.ID_DocsX.IGUAL(xVars.rvDocX.verialID)), oDocX.verialID.IGUAL(xVars.rvDocX.verialID)))
+			oDocX.DELETE(oDocX.O(oDocX.Y(oDocX.Flags.BIT_ACTIVO(cEnums.eFlags_DOCSX.TR_tpv_EsEnvase), oDocX.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID)), oDocX.evnevioID.IGUAL(xVars.rvDocX.evnevioID)))
 		Else
-			oDocX.DELETE(oDocX.verialID.IGUAL(xVars.rvDocX.verialID))
+			oDocX.DELETE(oDocX.evnevioID.IGUAL(xVars.rvDocX.evnevioID))
 		End If
 		oDL.AddUpdate(oDocX.ReturnMe)
 
 		If xVars.lStockEspecial Then
 			Dim oDocXS As New DocsXStockSQL
-			oDocXS.DELETE(oDocXS.ID_DocsX.IGUAL(xVars.rvDocX.verialID))
+			oDocXS.DELETE(oDocXS.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID))
 			oDL.AddUpdate(oDocXS.ReturnMe)
 		End If
 
@@ -524,32 +524,32 @@ Private Sub Botones_Click(ByVal sender As Object, e As RoutedEventArgs)
 					udDoc.UPDATE(udDoc.Precio.SET_VALUE(xVars.rvDocX.Precio), udDoc.Uds.SET_VALUE(xVars.rvDocX.Uds), udDoc.UdsRegalo.SET_VALUE(xVars.rvDocX.UdsRegalo), udDoc.DtoLinea.SET_VALUE(xVars.rvDocX.DtoLinea), udDoc.Comentario.SET_VALUE(xVars.rvDocX.Comentario))
 					If lGestionUdsAux Then udDoc.UPDATE(udDoc.UdsAuxiliares.SET_VALUE(xVars.rvDocX.UdsAuxiliares))
 					If lGestionDtoXUnidad Then udDoc.UPDATE(udDoc.DtoEurosXUd.SET_VALUE(xVars.rvDocX.DtoEurosXUd))
-					' verialID 0 means the line is not stored yet. It is inserted, and the new ID
+					' evnevioID 0 means the line is not stored yet. It is inserted, and the new ID
 					' is kept so the lot rows below can reference it. Cost is taken from the
 					' article at insert time.
-					If xVars.rvDocX.verialID = 0 Then
-						xVars.rvDocX.verialID = udDoc.INSERT_EXECUTE(udDoc.ID_Docs.SET_VALUE(xVars.rvDocX.ID_Docs), udDoc.ID_Articulo.SET_VALUE(xVars.rvDocX.ID_Articulo), udDoc.Coste.SET_VALUE(xVars.rvArticulo.Coste), udDoc.PorcentajeIVA.SET_VALUE(xVars.rvDocX.PorcentajeIVA), udDoc.PorcentajeRE.SET_VALUE(xVars.rvDocX.PorcentajeRE))
+					If xVars.rvDocX.evnevioID = 0 Then
+						xVars.rvDocX.evnevioID = udDoc.INSERT_EXECUTE(udDoc.ID_Docs.SET_VALUE(xVars.rvDocX.ID_Docs), udDoc.ID_Articulo.SET_VALUE(xVars.rvDocX.ID_Articulo), udDoc.Coste.SET_VALUE(xVars.rvArticulo.Coste), udDoc.PorcentajeIVA.SET_VALUE(xVars.rvDocX.PorcentajeIVA), udDoc.PorcentajeRE.SET_VALUE(xVars.rvDocX.PorcentajeRE))
 					Else
-						udDoc.WHERE(udDoc.verialID.IGUAL(xVars.rvDocX.verialID))
+						udDoc.WHERE(udDoc.evnevioID.IGUAL(xVars.rvDocX.evnevioID))
 						udDoc.ExecuteUpdate()
 						' Container lines tied to this line get the same units and gift units.
 						If lGestionEnvases AndAlso xVars.rvDocX.Articulos.ID_ArticuloEnvase.IsNotEmpty Then
 							udDoc.UPDATE(udDoc.Uds.SET_VALUE(xVars.rvDocX.Uds), udDoc.UdsRegalo.SET_VALUE(xVars.rvDocX.UdsRegalo))
-							udDoc.WHERE(udDoc.Flags.BITS_ACTIVOS(cEnums.eFlags_DOCSX.TR_tpv_EsEnvase), udDoc.ID_DocsX.IGUAL(xVars.rvDocX.verialID))
+							udDoc.WHERE(udDoc.Flags.BITS_ACTIVOS(cEnums.eFlags_DOCSX.TR_tpv_EsEnvase), udDoc.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID))
 							udDoc.ExecuteUpdate()
 						End If
 					End If
 					' Lot rows are replaced as a whole: delete, then reinsert from
-					' rvDocX.DocsXStock in one Execute. This must follow the insert so verialID is
+					' rvDocX.DocsXStock in one Execute. This must follow the insert so evnevioID is
 					' set.
 					If xVars.lStockEspecial Then
 						Dim oDL As New cDataList
 						Dim oDocXS As New DocsXStockSQL
-						oDocXS.DELETE(oDocXS.ID_DocsX.IGUAL(xVars.rvDocX.verialID))
+						oDocXS.DELETE(oDocXS.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID))
 						oDL.AddUpdate(oDocXS.ReturnMe)
 
 						For Each rvDocXS As DocsXStockRow In xVars.rvDocX.DocsXStock
-							oDocXS.INSERT(oDocXS.ID_DocsX.SET_VALUE(xVars.rvDocX.verialID), oDocXS.Lote.SET_VALUE(rvDocXS.Lote), oDocXS.Caducidad.SET_VALUE(rvDocXS.Caducidad), oDocXS.Uds.SET_VALUE(rvDocXS.Uds), oDocXS.UdsRegalo.SET_VALUE(rvDocXS.UdsRegalo))
+							oDocXS.INSERT(oDocXS.ID_DocsX.SET_VALUE(xVars.rvDocX.evnevioID), oDocXS.Lote.SET_VALUE(rvDocXS.Lote), oDocXS.Caducidad.SET_VALUE(rvDocXS.Caducidad), oDocXS.Uds.SET_VALUE(rvDocXS.Uds), oDocXS.UdsRegalo.SET_VALUE(rvDocXS.UdsRegalo))
 							oDL.AddUpdate(oDocXS.ReturnMe)
 						Next
 						oDL.Execute()

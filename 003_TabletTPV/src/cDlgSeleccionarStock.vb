@@ -219,7 +219,7 @@ Public Class cDlgSeleccionarStock
         '  DAVs para variables especiales
     End Sub
 
-    Public Sub PostValidacionControles(ByRef e As cDAV.sPostValidacion) Implements IClaseDialog.PostValidacionControles
+    Public Sub PostValidacionControles(ByRef e As ValidationHandler.sPostValidacion) Implements IClaseDialog.PostValidacionControles
         '  DAVS Postvalidación
     End Sub
 
@@ -262,8 +262,8 @@ Public Class cDlgSeleccionarStock
             .SELEC(.Lote, .Caducidad, .Uds)
             ' Only rows of other documents are read here; this document's own stock lines come
             ' from rvDocX.DocsXStock below.
-            .WHERE(.ID_DocsX.DISTINTO(xVars.rvDocX.verialID),
-            .DocsX.ID_Articulo.IGUAL(xVars.rvArticulo.verialID),
+            .WHERE(.ID_DocsX.DISTINTO(xVars.rvDocX.evnevioID),
+            .DocsX.ID_Articulo.IGUAL(xVars.rvArticulo.evnevioID),
             .DocsX.Flags.BIT_INACTIVO(DocsXSQL.eFlagsDocsX.SinStock))
             oDL.AddSelect(tvLineas)
 
@@ -436,7 +436,7 @@ Public Class cDlgSeleccionarStock
                 uSum += rv.Uds
                 uSumRegalo += rv.UdsRegalo
 
-                rvLinea.ID_DocsX = xVars.rvDocX.verialID
+                rvLinea.ID_DocsX = xVars.rvDocX.evnevioID
 
             Next
 

@@ -547,7 +547,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
             rvSQL.Flags.BIT_INACTIVO(1)
         )
         rvSQL.WHERE(rvSQL.TipoDocOrigen.EN(cCobrosPendientes.ObtenerTiposCobrosMostrar().ToArray(), 1))
-        nTotalCobrosPendientes = oADO.ReturnSQLValue(rvSQL.GetSQL(), 0D)
+        nTotalCobrosPendientes = DatabaseAccess.ReturnSQLValue(rvSQL.GetSQL(), 0D)
         ' ImportePendiente is added on top, the same way MostrarCobrosPendientesCliente does, so
         ' the button colour and the warning agree.
         nTotalCobrosPendientes += Me.rvCliente.ImportePendiente
@@ -571,7 +571,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
                     rvSQLDocsPendientesCobro.Importe.MAYOR(0),
                     rvSQLDocsPendientesCobro.Importe.DISTINTO(rvSQLDocsPendientesCobro.Pagado)
                 )
-                Dim tvNumDocsPendientesCobro As List(Of Integer) = oADO.ReturnLstInt(rvSQLDocsPendientesCobro.GetSQL())
+                Dim tvNumDocsPendientesCobro As List(Of Integer) = DatabaseAccess.ReturnLstInt(rvSQLDocsPendientesCobro.GetSQL())
                 If tvNumDocsPendientesCobro.Count >= Me.rvCliente.NumDocsRiesgo Then
                     Me.viewCobrosPendientes.Background = Brushes.Yellow
                 Else
