@@ -722,13 +722,13 @@ Public Class cExportacion
         Dim lstEmpresa As New NombresList
         With lstEmpresa.SQL
             .SELEC(.Nombre, .Apellidos, .Direccion, .Movil, .Telefono1, .Telefono2, .Email1, .Email2, .Fax, .CPostal, .Localidad, .LocalidadAux, .NIF, .NombreApellidos, .Web, .Paises.Nombre, .Provincias.Nombre)
-            .WHERE(.TipoFicha.IGUAL(cEnums.eTipoFicha.Empresa))
+            .WHERE(.TipoFicha.IGUAL(cEnums.eNombres_TipoFicha.NuestraEmpresa))
             dlDatos.AddSelect(lstEmpresa, "", False, False, Nothing)
         End With
         Dim lstLogos As New AppBlobsList
         With lstLogos.SQL
             .SELEC(cSelecs.GetAllCamposSelectAppBlobs(lstLogos.SQL))
-            .WHERE(.TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen.Logotipo))
+            .WHERE(.TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen_O.LogoEmpresa))
             dlDatos.AddSelect(lstLogos, "", False, False, Nothing)
         End With
         dlDatos.Execute(True, False, False, True, Nothing, "", "")
@@ -810,8 +810,8 @@ Public Class cExportacion
             With sqlBlobs
                 sqlBlobs.ADOActual = oADOorigen
                 Dim nID As Integer = .INSERT_EXECUTE(.FechaModificacion.SET_VALUE(Date.Now, False), .Nombre.SET_VALUE("Visita a " & rvLv.Clientes.NombreApellidos & " día " & rvLv.Fecha.ToShortDateString, False),
-                                          .ID_Origen.SET_VALUE(nID_Cliente, False), .TipoOrigen.SET_VALUE(cEnums.eAppBlobs_TipoOrigen.DocumentoCliente, False),
-                                          .TipoRecurso.SET_VALUE(cEnums.eAppBlobs_TipoRecurso.Extension, False))
+                                          .ID_Origen.SET_VALUE(nID_Cliente, False), .TipoOrigen.SET_VALUE(cEnums.eAppBlobs_TipoOrigen_O.DocCli_DocumentoPDF, False),
+                                          .TipoRecurso.SET_VALUE(cEnums.eAppBlobs_TipoRecurso.RutaFichero, False))
                 ' The blob holds the PDF path, not the PDF itself. It is encoded with the system
                 ' ANSI code page. The insert runs at once on the server connection, inside the
                 ' open transaction.

@@ -380,7 +380,7 @@ Public Class cImportacion
 
 			'ID disponibles
 			'Ejecutar .SELEC antes de cada AddSelector
-			.SELEC(.evnevioID)
+			.SELEC(.verialID)
 			.WHERE(.Activo.ISEMPTY,
 				   .tipocompuesto.DISTINTO(1),
 				   .TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
@@ -390,7 +390,7 @@ Public Class cImportacion
 			' update at the end reaches all of them.
 			oDL.AddSelectList("ID", .GetSQL)
 
-			.SELEC(.evnevioID)
+			.SELEC(.verialID)
 			.WHERE(.Activo.ISEMPTY,
 				   .tipocompuesto.DISTINTO(1),
 				   .TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
@@ -423,7 +423,7 @@ Public Class cImportacion
 			.DELETE(.evnevioID.NO_EN_SQL(cSQLIDs))
 
 			With oArtOp.SQL
-				.SELEC(.evnevioID)
+				.SELEC(.verialID)
 				.WHERE(.Activo.ISEMPTY,
 					   .tipocompuesto.DISTINTO(1),
 					   .TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
@@ -1125,7 +1125,7 @@ Public Class cImportacion
 
 		Dim oTarifasList As New Tarifas_O_List
 		With oTarifasList.SQL
-			.SELEC(.evnevioID,
+			.SELEC(.verialID,
 				   .ID_Categoria,
 				   .ID_CriterioTarifa,
 			 .ID_GrupoClientes,
@@ -1213,7 +1213,7 @@ Public Class cImportacion
 
 			With New ProveedoresSQL
 				.UPDATE(.Activo.SET_VALUE(oProvOp.Activo),
-						.ID_Origen.SET_VALUE(oProvOp.evnevioID),
+						.ID_Origen.SET_VALUE(oProvOp.verialID),
 						.RegFiscal.SET_VALUE(oProvOp.RegFiscal),
 						.ID_ComoPago.SET_VALUE(oProvOp.ID_ComoPago),
 						.FechaAlta.SET_VALUE(oProvOp.FechaAlta),
@@ -1236,7 +1236,7 @@ Public Class cImportacion
 				If Empty.IsEmpty(oProvOp.ProveedoresLocal.evnevioID) Then
 					.INSERT()
 				Else
-					.WHERE(.ID_Origen.IGUAL(oProvOp.evnevioID))
+					.WHERE(.ID_Origen.IGUAL(oProvOp.verialID))
 				End If
 
 				oDL.AddUpdate(.ReturnMe)
@@ -1497,7 +1497,7 @@ Public Class cImportacion
 
 		oGruposOPs = New Grupos_O_List
 		With oGruposOPs.SQL
-			.SELEC(.evnevioID,
+			.SELEC(.verialID,
 				   .Activo,
 				   .FechaAlta,
 				   .FechaModificacion,
@@ -1533,7 +1533,7 @@ Public Class cImportacion
 		oUsuariosOPs = New Usuarios_O_List
 
 		With oUsuariosOPs.SQL
-			.SELEC(.evnevioID,
+			.SELEC(.verialID,
 				   .Nombre,
 				   .Clave)
 
@@ -1558,7 +1558,7 @@ Public Class cImportacion
 		oFamiliasOPs = New Familias_O_List
 
 		With oFamiliasOPs.SQL
-			.SELEC(.evnevioID,
+			.SELEC(.verialID,
 				   .Activo,
 				   .Nombre,
 				   .DecPrecioCompras,
@@ -1620,7 +1620,7 @@ Public Class cImportacion
 		'Get docs
 		Dim oDocCli As New DocCli_O_SQL
 		With oDocCli
-			.SELEC(.evnevioID)
+			.SELEC(.verialID)
 			' Documents of clients of supplier/creditor type are excluded.
 			.WHERE(.Clientes.Tipo.DISTINTO(eClienteTipo.ProveedorAcreedor))
 			cSQL = .GetSQL
