@@ -9,10 +9,10 @@ Namespace EvnevioCtls
     Partial Public Module ExtensionMethods
         ''' <summary>The nearest ancestor of type T (named cNombre where given) in the visual tree, or the logical one where the visual ends; Nothing if none.</summary>
         <Extension>
-        Public Function TryFindParent(Of T As DependencyObject)(oElemento As Object, Optional cNombre As String = Nothing) As T
+        Public Function TryFindParent(Of T As Class)(oElemento As Object, Optional cNombre As String = Nothing) As T
             Dim o As DependencyObject = Padre(TryCast(oElemento, DependencyObject))
             While o IsNot Nothing
-                If TypeOf o Is T AndAlso (cNombre Is Nothing OrElse TryCast(o, FrameworkElement)?.Name = cNombre) Then Return DirectCast(o, T)
+                If TypeOf o Is T AndAlso (cNombre Is Nothing OrElse TryCast(o, FrameworkElement)?.Name = cNombre) Then Return TryCast(CObj(o), T)
                 o = Padre(o)
             End While
             Return Nothing
@@ -20,11 +20,11 @@ Namespace EvnevioCtls
 
         ''' <summary>The farthest ancestor of type T (the window that holds the element); Nothing if none.</summary>
         <Extension>
-        Public Function TryFindRoot(Of T As DependencyObject)(oElemento As DependencyObject) As T
+        Public Function TryFindRoot(Of T As Class)(oElemento As DependencyObject) As T
             Dim oRaiz As T = Nothing
             Dim o As DependencyObject = oElemento
             While o IsNot Nothing
-                If TypeOf o Is T Then oRaiz = DirectCast(o, T)
+                If TypeOf o Is T Then oRaiz = TryCast(CObj(o), T)
                 o = Padre(o)
             End While
             Return oRaiz
