@@ -1,0 +1,68 @@
+' ClasesBase's rules that run without WPF: the compression of AppBlobs (images, files and texts of J16/J17) and of
+' the report designs that the models form and the designer store (J8/J9).
+Imports System.IO
+Imports System.Text
+Imports ClasesBase
+Imports EvnevioCtls
+Imports Xunit
+
+Public Class AppBlobsCompresionTests
+    Public Sub New()
+        ' .NET gives code page 1252 (ZIP_Text1252, the default) only through this provider; .NET Framework has it built in.
+        Encoding.RegisterProvider(CodePagesEncodingProvider.Instance)
+        Aplicacion.IsInteractive = False
+    End Sub
+
+    <Fact>
+    Public Sub UnTextoComprimidoVuelveIgualEnSuCodificacion()
+        Const cTexto As String = "Año: 12,50 € — ñandú"
+        Dim aUtf8 = AppBlobs.CompressString(cTexto, AppBlobs.eAppBlobs_TipoRecurso.ZIP_TextUTF8)
+        Assert.Equal(cTexto, AppBlobs.UncompressString(aUtf8, AppBlobs.eAppBlobs_TipoRecurso.ZIP_TextUTF8))
+        Dim a1252 = AppBlobs.CompressString(cTexto.Replace("—", "-"))
+        Assert.Equal(cTexto.Replace("—", "-"), AppBlobs.UncompressString(a1252, AppBlobs.eAppBlobs_TipoRecurso.ZIP_Text1252))
+        ' The encoding is not stored: read with the other one, the accented letters come out wrong.
+        Assert.NotEqual(cTexto.Replace("—", "-"), AppBlobs.UncompressString(a1252, AppBlobs.eAppBlobs_TipoRecurso.ZIP_TextUTF8))
+    End Sub
+
+    <Fact>
+    Public Sub UnBlobEsUnZipDeUnaEntradaQueVuelveByteAByte()
+        Dim aOriginal = Enumerable.Range(0, 5000).Select(Function(i) CByte(i Mod 7)).ToArray
+        Dim aZip = AppBlobs.Compress(aOriginal, "foto.png")
+        Assert.True(aZip.Length < aOriginal.Length)
+        Using oZip As New Compression.ZipArchive(New MemoryStream(aZip))
+            Assert.Equal("foto.png", oZip.Entries.Single.FullName)
+        End Using
+        Dim cMsg As String = Nothing
+        Assert.Equal(aOriginal, AppBlobs.Uncompress(aZip, cMsg))
+    End Sub
+
+    <Fact>
+    Public Sub NadaQueComprimirODescomprimirDaNothingConSuMotivo()
+        Assert.Null(AppBlobs.CompressString("   "))
+        Assert.Null(AppBlobs.Compress(New Byte() {}))
+        Dim cMsg As String = Nothing
+        Assert.Null(AppBlobs.Uncompress(New Byte() {}, cMsg))
+        Assert.Equal("El recurso está vacío", cMsg)
+        Assert.Null(AppBlobs.Uncompress(Encoding.ASCII.GetBytes("no es un zip"), cMsg))
+        Assert.False(String.IsNullOrEmpty(cMsg))
+        ' A text type that is not zipped text is refused, with the reason.
+        Assert.Null(AppBlobs.UncompressString(AppBlobs.Compress(New Byte() {65}), cMsg, AppBlobs.eAppBlobs_TipoRecurso.JPEG))
+        Assert.Contains("no soportado", cMsg)
+    End Sub
+End Class
+
+Public Class ModelosInformeCompresionTests
+    <Fact>
+    Public Sub UnDisenoGuardadoComprimidoSeLeeIgualYUnoSinComprimirPasaTalCual()
+        Dim aLayout = Encoding.UTF8.GetBytes("<XtraReportsLayoutSerializer Name=""Ticket""><Bands/></XtraReportsLayoutSerializer>")
+        Dim oGuardado = cReportFormBase.Comprimir(New MemoryStream(aLayout))
+        Dim aGuardado = oGuardado.ToArray
+        Assert.Equal(&H1F, CInt(aGuardado(0)))
+        Assert.Equal(&H8B, CInt(aGuardado(1)))
+        Dim oLeido = cReportFormBase.Descomprimir(New MemoryStream(aGuardado) With {.Position = 5})
+        Assert.Equal(0L, oLeido.Position)
+        Assert.Equal(aLayout, oLeido.ToArray)
+        ' Designs stored before compression (plain XML) are read as they are.
+        Assert.Equal(aLayout, cReportFormBase.Descomprimir(New MemoryStream(aLayout)).ToArray)
+    End Sub
+End Class
