@@ -190,7 +190,7 @@ Public Sub ReConfigureControls() Implements IClaseDialog.ReConfigureControls
 			Dim nDocUdsAux As Decimal = xVars.rvDocX.UdsAuxiliares
 			' A new line with this option starts at 1 unit, so its auxiliary units start at 1 /
 			' RelacionUdsAux. With a ratio of 4, that is 0.25.
-			If xVars.rvDocX.Uds = 0 AndAlso xVars.rvArticulo.RelacionUdsAux <> 0 AndAlso (xVars.rvArticulo.Opciones And cEnums.eOpcionesArticulo.EscandoSoloPrimeraUd) > 0 Then
+			If xVars.rvDocX.Uds = 0 AndAlso xVars.rvArticulo.RelacionUdsAux <> 0 AndAlso (xVars.rvArticulo.Opciones And cEnums.eArticulos_Opciones.EscandoSoloPrimeraUd) > 0 Then
 				Dim nDecimales As Integer = If(xVars.lCompra, xVars.rvArticulo.Familias.DecPrecioCompras, xVars.rvArticulo.Familias.DecPrecioVentas)
 				nDocUdsAux = Redondear(1 / xVars.rvArticulo.RelacionUdsAux, nDecimales)
 			End If
@@ -262,7 +262,7 @@ End Sub
 
 ''' <summary>
 ''' Stock shown is warehouse and total stock, each minus the units on document lines of this article
-''' that are in documents not of type TR_TPV and have TR_tpv_SinGastosEnVentas off. It is shown as
+''' that are in documents not of type TR_TPV and have SinGastosEnVentas off. It is shown as
 ''' "warehouse (total)" with the family's unit decimals.
 ''' </summary>
 Private Sub UpdateStock()
@@ -273,8 +273,8 @@ Private Sub UpdateStock()
 		Dim oDocX1 As New DocsXSQL
 		oDocX1.SELEC({oDocX1.Uds.SUM})
 		oDocX1.WHERE(oDocX1.ID_Articulo.IGUAL(xVars.rvArticulo.evnevioID),
-					 oDocX1.Docs.Tipo.DISTINTO(cEnums.eTipoDoc.TR_TPV),
-					 oDocX1.Flags.BIT_INACTIVO(cEnums.eFlags_DOCSX.TR_tpv_SinGastosEnVentas))
+					 oDocX1.Docs.Tipo.DISTINTO(cEnums.eDocCli_Tipo.TR_TPV),
+					 oDocX1.Flags.BIT_INACTIVO(cEnums.eDocsX_Flags.SinGastosEnVentas))
 		nUdsStockSinDoc = PublicGlobalInstances.DatabaseAccess.ReturnSQLValue(Of Decimal)(oDocX1.GetSQL, 0)
 	End If
 	Dim rvFamily As FamiliasRow = xVars.rvArticulo.Familias
@@ -466,7 +466,7 @@ Private Sub Botones_Click(ByVal sender As Object, e As RoutedEventArgs)
 		Dim oDL As New cDataList
 		Dim oDocX As New DocsXSQL
 		If lGestionEnvases AndAlso xVars.rvDocX.Articulos.ID_ArticuloEnvase.IsNotEmpty Then
-			oDocX.DELETE(oDocX.O(oDocX.Y(oDocX.Flags.BIT_ACTIVO(cEnums.eFlags_DOCSX.TR_tpv_EsEnvase), oDocX.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID)), oDocX.evnevioID.IGUAL(xVars.rvDocX.evnevioID)))
+			oDocX.DELETE(oDocX.O(oDocX.Y(oDocX.Flags.BIT_ACTIVO(cEnums.eDocsX_Flags.Envase), oDocX.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID)), oDocX.evnevioID.IGUAL(xVars.rvDocX.evnevioID)))
 		Else
 			oDocX.DELETE(oDocX.evnevioID.IGUAL(xVars.rvDocX.evnevioID))
 		End If
@@ -535,7 +535,7 @@ Private Sub Botones_Click(ByVal sender As Object, e As RoutedEventArgs)
 						' Container lines tied to this line get the same units and gift units.
 						If lGestionEnvases AndAlso xVars.rvDocX.Articulos.ID_ArticuloEnvase.IsNotEmpty Then
 							udDoc.UPDATE(udDoc.Uds.SET_VALUE(xVars.rvDocX.Uds), udDoc.UdsRegalo.SET_VALUE(xVars.rvDocX.UdsRegalo))
-							udDoc.WHERE(udDoc.Flags.BITS_ACTIVOS(cEnums.eFlags_DOCSX.TR_tpv_EsEnvase), udDoc.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID))
+							udDoc.WHERE(udDoc.Flags.BITS_ACTIVOS(cEnums.eDocsX_Flags.Envase), udDoc.ID_DocsX.IGUAL(xVars.rvDocX.evnevioID))
 							udDoc.ExecuteUpdate()
 						End If
 					End If
@@ -671,7 +671,7 @@ Private Sub gets_EditValueChanged(sender As Object, e As EditValueChangedEventAr
 				CalcularImporteLinea()
 			Case "GETUDS"
 				' The reverse conversion runs only with this option: 36 / 12 = 3.
-				If lGestionUdsAux AndAlso xVars.rvArticulo.RelacionUdsAux <> 0 AndAlso (xVars.rvArticulo.Opciones And cEnums.eOpcionesArticulo.EscandoSoloPrimeraUd) > 0 Then
+				If lGestionUdsAux AndAlso xVars.rvArticulo.RelacionUdsAux <> 0 AndAlso (xVars.rvArticulo.Opciones And cEnums.eArticulos_Opciones.EscandoSoloPrimeraUd) > 0 Then
 					Dim nDecimales As Integer = If(xVars.lCompra, xVars.rvArticulo.Familias.DecPrecioCompras, xVars.rvArticulo.Familias.DecPrecioVentas)
 					.getUdsAuxiliares.EditValue = Redondear(CDec(.getUds.EditValue) / xVars.rvArticulo.RelacionUdsAux, nDecimales)
 				End If

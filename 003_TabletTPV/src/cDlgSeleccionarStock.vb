@@ -264,7 +264,7 @@ Public Class cDlgSeleccionarStock
             ' from rvDocX.DocsXStock below.
             .WHERE(.ID_DocsX.DISTINTO(xVars.rvDocX.evnevioID),
             .DocsX.ID_Articulo.IGUAL(xVars.rvArticulo.evnevioID),
-            .DocsX.Flags.BIT_INACTIVO(DocsXSQL.eFlagsDocsX.SinStock))
+            .DocsX.Flags.BIT_INACTIVO(cEnums.eDocsX_Flags.SinGastosEnVentas))
             oDL.AddSelect(tvLineas)
 
         End With
@@ -272,7 +272,7 @@ Public Class cDlgSeleccionarStock
         oDL.Execute()
 
         For Each rvLinea In tvLineas
-            ' Units already taken by other lines of this item (not flagged SinStock) are
+            ' Units already taken by other lines of this item (not flagged SinGastosEnVentas) are
             ' subtracted from the batch with the same lot and expiry. For example, a stock of 10
             ' with 4 taken leaves 6 free. This line's own units are never subtracted, because the
             ' query excludes its own document.

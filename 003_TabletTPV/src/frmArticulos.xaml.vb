@@ -371,7 +371,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
     End Sub
 
     Private Sub btnGaleria_Click(sender As Object, e As RoutedEventArgs) Handles btnGaleria.Click
-        If Not Application.Current.Windows.OfType(Of FrmGaleria).Any() Then
+        If Not Application.Current.Windows.OfType(Of FrmGaleriaDetallada).Any() Then
 
             ' At most 500 rows are sent, taken in grdGaleria's current filtered and sorted order.
             Const nMaxPorTanda As Integer = 500
@@ -385,7 +385,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
                 tvArt.Add(grdGaleria.GetRow(grdGaleria.GetRowHandleByVisibleIndex(i)))
             Next
 
-            Dim FrmGaleria As New FrmGaleria
+            Dim FrmGaleria As New FrmGaleriaDetallada
             FrmGaleria.xvars.lMostrarPrecios = False
             FrmGaleria.xvars.lstArticulos = tvArt
             FrmGaleria.xvars.AllowSelect = True
@@ -705,7 +705,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
     End Sub
 
     Private Sub CalcularPrecioTarifaArticulo(rvArticulo As ArticulosTarifasRow)
-        Dim nPrecioTarifaDecimales As Decimal = oApoyo.GetPrecioTarifa(rvArticulo, 1.0, rvDoc.ID_TarifaOrigen, 0, Date.Today, 0)
+        Dim nPrecioTarifaDecimales As Decimal = oApoyo.GetPrecioTarifa(rvArticulo, 1.0, rvDoc.ID_TarifaOrigen, 0, Date.Today, 0, False)
         ' Rounding happens before the -1 check. Rounding -1 still gives -1, so "no tariff price"
         ' is still detected and falls back to the article's own Precio.
         nPrecioTarifaDecimales = nPrecioTarifaDecimales.Redondear(rvArticulo.Familias.DecPrecioVentas)
@@ -932,7 +932,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
                                                              rvDoc.ID_TarifaOrigen,
                                                              If(xAppVars.IsVersionNet AndAlso xVars.rvCliente IsNot Nothing, rvDoc.ID_TarifaExcepciones, 0),
                                                              rvDoc.Fecha,
-                                                             0.0)
+                                                             0.0, False)
 
         End If
 

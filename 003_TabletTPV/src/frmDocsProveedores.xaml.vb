@@ -468,7 +468,7 @@ Public Class FrmDocsProveedores
 
         ' The total shown is the sum of the lines after ValorarDoc values them. It replaces the
         ' Total set from the document row.
-        Me.sayImporte.Text = VarsGloblales.oApoyo.ValorarDoc(Me.tvDocsX).Fn.Sum(Function(rv) rv.Total).ToString("N" & StructsEvnevio.xAppVars.nDecimalesDivisa)
+        Me.sayImporte.Text = VarsGloblales.oApoyo.ValorarDoc(Me.tvDocsX, True).Fn.Sum(Function(rv) rv.Total).ToString("N" & StructsEvnevio.xAppVars.nDecimalesDivisa)
 
         For Each rv In Me.tvDocsX
 
