@@ -393,7 +393,7 @@ Public Class FrmGaleria
 
     Private Sub btnGaleriaDetallada_Click(sender As Object, e As RoutedEventArgs) Handles btnGaleriaDetallada.Click
         ' Only one detailed gallery window may be open at a time.
-        If Application.Current.Windows.OfType(Of FrmDetalleGaleria).Any() Then Exit Sub
+        If Application.Current.Windows.OfType(Of FrmGaleriaDetallada).Any() Then Exit Sub
 
         ' The count and rows always come from grdGaleria in visible order, so its filter and sort
         ' carry over. The list is capped at 500 only if the user accepts.
@@ -423,7 +423,7 @@ Public Class FrmGaleria
         End If
 
         'Mostrar el formulario detallado 
-        Dim oFrmDetalle As New FrmDetalleGaleria
+        Dim oFrmDetalle As New FrmGaleriaDetallada
         oFrmDetalle.xvars.lMostrarPrecios = xVars.nID_Tarifa <> 0
         oFrmDetalle.xvars.lstArticulos = tvRowsAux
         oFrmDetalle.Run(Me)

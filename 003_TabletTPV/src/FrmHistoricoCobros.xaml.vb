@@ -178,14 +178,14 @@ Partial Public Class FrmHistoricoCobros
 
                 With empData.SQL
                     .SELEC(.Nombre, .Apellidos, .Direccion, .Movil, .Telefono1, .Telefono2, .Email1, .Email2, .Fax, .CPostal, .Localidad, .LocalidadAux, .NIF, .NombreApellidos, .Web, .Paises.Nombre, .Provincias.Nombre)
-                    .WHERE(.TipoFicha.IGUAL(eTipoFicha.Empresa))
+                    .WHERE(.TipoFicha.IGUAL(cEnums.eNombres_TipoFicha.NuestraEmpresa))
                 End With
                 cData.AddSelect(empData)
                 'Recupera el logo
                 Dim txData As New AppBlobsList
                 With txData.SQL
                     .SELEC(GetAllCamposSelectAppBlobs(txData.SQL))
-                    .WHERE(.TipoOrigen.IGUAL(EvnevioDatos.TipoOrigen.Logo))
+                    .WHERE(.TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen_O.LogoEmpresa))
                 End With
                 cData.AddSelect(txData)
 

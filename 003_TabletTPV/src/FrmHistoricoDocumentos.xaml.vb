@@ -368,9 +368,9 @@ Public Class FrmHistoricoDocumentos
                 Dim nTipo As Integer = e.GetListSourceFieldValue("Tipo")
 
                 If lClientes Then
-                    e.Value = oStringsEnums.GetString(eDocumentoTipo.Facturas, nTipo)
+                    e.Value = oStringsEnums.GetString(cStringsEnums.eTipoStrings.DocCli_TipoDoc, nTipo)
                 Else
-                    e.Value = oStringsEnums.GetString(eCompraTipo.Facturas, nTipo)
+                    e.Value = oStringsEnums.GetString(cStringsEnums.eTipoStrings.DocPro_TipoDoc, nTipo)
                 End If
 
             Case "NUMDOC"
@@ -425,14 +425,14 @@ Public Class FrmHistoricoDocumentos
                        .Web,
                        .Paises.Nombre,
                        .Provincias.Nombre)
-                .WHERE(.TipoFicha = eTipoFicha.Empresa)
+                .WHERE(.TipoFicha = cEnums.eNombres_TipoFicha.NuestraEmpresa)
                 oDL.AddSelect(tvEmpresa, "", False, False, Nothing)
             End With
 
             Dim tvLogo As New AppBlobsList
             With tvLogo.SQL
                 .SELEC(GetAllCamposSelectAppBlobs(tvLogo.SQL))
-                .WHERE(.TipoOrigen = cAppBlob.eTipoOrigen.Logo)
+                .WHERE(.TipoOrigen = cEnums.eAppBlobs_TipoOrigen_O.LogoEmpresa)
                 oDL.AddSelect(tvLogo, "", False, False, Nothing)
             End With
             oDL.Execute(True, False, False, True, Nothing, "", "")
@@ -517,12 +517,12 @@ Public Class FrmHistoricoDocumentos
 
                 With htReturn.AddNew
                     If xVars.lClientes Then
-                        .Tipo = oStringsEnums.GetString(eDocumentoTipo.Facturas, rvDoc.Tipo)
+                        .Tipo = oStringsEnums.GetString(cStringsEnums.eTipoStrings.DocCli_TipoDoc, rvDoc.Tipo)
                         .Numero = rvDoc.Numero
 
                         .Nombre = rvDoc.Clientes.NombreApellidos
                     Else
-                        .Tipo = oStringsEnums.GetString(eCompraTipo.Facturas, rvDoc.Tipo)
+                        .Tipo = oStringsEnums.GetString(cStringsEnums.eTipoStrings.DocPro_TipoDoc, rvDoc.Tipo)
                         .Numero = rvDoc.NumeroOrigen
 
                         .Nombre = rvDoc.Proveedores.NombreApellidos

@@ -368,7 +368,7 @@ Public Class FrmVisitasClientes
                    .Localidad, .LocalidadAux, .NIF, .NombreApellidos, .Web,
                    .Paises.Nombre, .Provincias.Nombre)
             ' The company data is the record whose TipoFicha is Empresa.
-            .WHERE(.TipoFicha.IGUAL(TiposFichas_enum.Empresa))
+            .WHERE(.TipoFicha.IGUAL(cEnums.eNombres_TipoFicha.NuestraEmpresa))
             oData.AddSelect(tvCliente)
         End With
 
@@ -376,7 +376,7 @@ Public Class FrmVisitasClientes
         Dim tvLogo As New AppBlobsList
         With tvLogo.SQL
             .SELEC(cSelecs.GetAllCamposSelectAppBlobs(tvLogo.SQL))
-            .WHERE(.TipoOrigen.IGUAL(TipoOrigenBlob_enum.OrigenLogoEmpresa))
+            .WHERE(.TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen_O.LogoEmpresa))
             oData.AddSelect(tvLogo)
         End With
 

@@ -16,7 +16,7 @@ Public Class cDlgGaleriaPrecios
         Public Property nRegFiscal As eRegFiscal
     End Class
 
-    Private oFrmDlg As g
+    Private oFrmDlg As FrmGaleriaPrecios
     Private oFrmPadre As ThemedWindow
 
     Private tvTarifas As GruposList
@@ -44,7 +44,7 @@ Public Class cDlgGaleriaPrecios
         s.SetApartmentState(System.Threading.ApartmentState.STA)
         s.Start()
         oApoyo.HideTeclado()
-        oFrmDlg = New g
+        oFrmDlg = New FrmGaleriaPrecios
         Init(Me, oFrmDlg, Nothing, True, True, True, False, "Abriendo la pantalla...", False, True)
     End Sub
 
@@ -60,7 +60,7 @@ Public Class cDlgGaleriaPrecios
     ''' </summary>
     Private Sub CerrarAbriendo()
         If Not lCerradoAbriendo Then
-            oFrmAbriendo.Dispatcher.BeginInvoke(New beginInvoke(Sub()
+            oFrmAbriendo.Dispatcher.BeginInvoke(New Action(Sub()
                                                                     oFrmAbriendo.Close()
                                                                     oFrmAbriendo = Nothing
                                                                 End Sub))
@@ -100,7 +100,7 @@ Public Class cDlgGaleriaPrecios
         lNoPermitirBajarVentas = xAppVars.IsVersionNet AndAlso oConfig.rvConfig.Opciones_Perfil.TestBit(eOpciones_Perfil.NoPermitirBajarVentas)
     End Sub
 
-    Public Sub PostValidacionControles(ByRef e As cDAV.sPostValidacion) Implements IClaseDialog.PostValidacionControles
+    Public Sub PostValidacionControles(ByRef e As ValidationHandler.sPostValidacion) Implements IClaseDialog.PostValidacionControles
 
     End Sub
 
@@ -118,13 +118,13 @@ Public Class cDlgGaleriaPrecios
 
     End Sub
 
-    Public Sub RefreshData() Implements IClaseDialog.RefreshData
+    Public Sub RefreshData()
         Dim rvDLClientes = New cDataList
         With tvClientes.SQL
             .SELEC(GetAllCamposSelectClientes(tvClientes.SQL))
-            .SELEC(FN.NombreApellidos, .Paises.Nombre, .Provincias.Nombre)
+            .SELEC(.NombreApellidos, .Paises.Nombre, .Provincias.Nombre)
             AddFiltroNETClientes(tvClientes.SQL)
-            .ORDER_BY(FN.NombreApellidos)
+            .ORDER_BY(.NombreApellidos)
             rvDLClientes.AddSelect(tvClientes)
         End With
 
@@ -142,7 +142,7 @@ Public Class cDlgGaleriaPrecios
             .ItemsSource = tvTarifas.VistaDEV
             ' A default is preselected only when one is configured and matches a row's Valor.
             ' Otherwise nothing is selected.
-            Dim rvTarifaDefecto = If(Empty(xAppVars.tarifaGaleriaDefecto), Nothing, tvTarifas.SelectRow(Function(rv) rv.Valor = xAppVars.tarifaGaleriaDefecto))
+            Dim rvTarifaDefecto = If(Empty.IsEmpty(xAppVars.tarifaGaleriaDefecto), Nothing, tvTarifas.SelectRow(Function(rv) rv.Valor = xAppVars.tarifaGaleriaDefecto))
             If rvTarifaDefecto IsNot Nothing Then
                 .SelectedItem = rvTarifaDefecto
             End If
