@@ -10,12 +10,12 @@ Public Class cImportacion
 	''' 1/1/1753 is the lowest value a SQL Server datetime accepts. Until it is replaced, every
 	''' "greater than" comparison against it matches all rows.
 	''' </summary>
-	Private dFechaActualizacion As Date = #1/1/1753#
-	Private oGauge As FrmGauge
+	Protected dFechaActualizacion As Date = #1/1/1753#
+	Protected oGauge As FrmGauge
 	Private nTimeout As Integer
 	Private lDisposed As Boolean
 
-	Public Function Importar() As Boolean
+	Public Overridable Function Importar() As Boolean
 
 		' The import queries read the server through a linked server. Both the success path and
 		' SalirConError drop it.
@@ -147,7 +147,7 @@ Public Class cImportacion
 		Return False
 	End Function
 
-	Private Function ImportarConfig() As Boolean
+	Protected Overridable Function ImportarConfig() As Boolean
 
 		Dim nNum As Integer = 1
 		Dim nNumAlb As Integer = 1
@@ -346,7 +346,7 @@ Public Class cImportacion
 
 	End Function
 
-	Private Function ImportarArticulos() As Boolean
+	Protected Overridable Function ImportarArticulos() As Boolean
 
 		Dim oDL As New cDataList
 		Dim oArtSQL As New ArticulosSQL
@@ -522,7 +522,7 @@ Public Class cImportacion
 
 	End Function
 
-	Private Function ImportarArtEANAlternativos() As Boolean
+	Protected Overridable Function ImportarArtEANAlternativos() As Boolean
 
 		' Nothing is done unless alternative codes or supplier codes are enabled for import.
 		If (oConfig.rvConfig.Flags_Importacion And (eConfigImportacion.kArticulosAlternativosProv + eConfigImportacion.kArticulosCodAlternativos)) = 0 Then Return True
@@ -602,7 +602,7 @@ Public Class cImportacion
 
 	End Function
 
-	Private Sub ImportarAutores()
+	Protected Overridable Sub ImportarAutores()
 
 		Dim oDL As New cDataList
 
@@ -658,7 +658,7 @@ Public Class cImportacion
 
 	End Sub
 
-	Private Sub ImportarImagenes()
+	Protected Overridable Sub ImportarImagenes()
 
 		oGauge.InformacionDetallada = "Cargando imágenes"
 		Dim oDL As New cDataList
@@ -809,7 +809,7 @@ Public Class cImportacion
 
 							End If
 
-							oStream = New System.IO.MemoryStream(oAB3.Recurso)
+							oStream = New System.IO.MemoryStream(CType(oAB3.Recurso, Byte()))
 							myBitmapFrame = System.Windows.Media.Imaging.BitmapFrame.Create(oStream)
 
 							' Images larger than 300 px on either side are scaled by their longer
@@ -872,7 +872,7 @@ Public Class cImportacion
 		Return oABList.GetSQL
 	End Function
 
-	Private Function ImportarClientes() As Boolean
+	Protected Overridable Function ImportarClientes() As Boolean
 		' ***** CLIENTES *****
 
 		If (oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kClientes) = 0 Then Return True
@@ -1166,7 +1166,7 @@ Public Class cImportacion
 
 	End Function
 
-	Private Function ImportarProveedores() As Boolean
+	Protected Overridable Function ImportarProveedores() As Boolean
 
 		If (oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kProveedores) = 0 Then Return True
 
@@ -1249,7 +1249,7 @@ Public Class cImportacion
 
 	End Function
 
-	Private Sub ImportarFabricantes()
+	Protected Overridable Sub ImportarFabricantes()
 
 		oGauge.InformacionDetallada = "Cargando fabricantes"
 
@@ -1295,7 +1295,7 @@ Public Class cImportacion
 
 	End Sub
 
-	Private Sub ImportarTablasEnteras()
+	Protected Overridable Sub ImportarTablasEnteras()
 
 		Dim cSQL As String
 		Dim oDL As New cDataList
@@ -1607,7 +1607,7 @@ Public Class cImportacion
 
 	End Sub
 
-	Private Function ImportarHstVentas() As Boolean
+	Protected Overridable Function ImportarHstVentas() As Boolean
 
 		If (oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kHistVentas) = 0 Then Return True
 
@@ -1732,7 +1732,7 @@ Public Class cImportacion
 
 	End Function
 
-	Private Function ImportarDatosEmpresa() As Boolean
+	Protected Overridable Function ImportarDatosEmpresa() As Boolean
 
 		oGauge.InformacionDetallada = "Cargando datos de la empresa"
 
@@ -1879,7 +1879,7 @@ Public Class cImportacion
 		If oLogos.Count > 0 Then
 
 			Dim imgLogo As New System.Windows.Media.Imaging.BitmapImage
-			Dim oMemStr As New System.IO.MemoryStream(oLogos(0).Recurso)
+			Dim oMemStr As New System.IO.MemoryStream(CType(oLogos(0).Recurso, Byte()))
 
 			imgLogo.BeginInit()
 			imgLogo.StreamSource = oMemStr
