@@ -219,7 +219,7 @@ Public Class cDlgSeleccionarStock
         '  DAVs para variables especiales
     End Sub
 
-    Public Sub PostValidacionControles(ByRef e As cDAV.sPostValidacion) Implements IClaseDialog.PostValidacionControles
+    Public Sub PostValidacionControles(ByRef e As ValidationHandler.sPostValidacion) Implements IClaseDialog.PostValidacionControles
         '  DAVS Postvalidación
     End Sub
 
@@ -262,9 +262,9 @@ Public Class cDlgSeleccionarStock
             .SELEC(.Lote, .Caducidad, .Uds)
             ' Only rows of other documents are read here; this document's own stock lines come
             ' from rvDocX.DocsXStock below.
-            .WHERE(.ID_DocsX.DISTINTO(xVars.rvDocX.verialID),
-            .DocsX.ID_Articulo.IGUAL(xVars.rvArticulo.verialID),
-            .DocsX.Flags.BIT_INACTIVO(DocsXSQL.eFlagsDocsX.SinStock))
+            .WHERE(.ID_DocsX.DISTINTO(xVars.rvDocX.evnevioID),
+            .DocsX.ID_Articulo.IGUAL(xVars.rvArticulo.evnevioID),
+            .DocsX.Flags.BIT_INACTIVO(cEnums.eDocsX_Flags.SinGastosEnVentas))
             oDL.AddSelect(tvLineas)
 
         End With
@@ -272,7 +272,7 @@ Public Class cDlgSeleccionarStock
         oDL.Execute()
 
         For Each rvLinea In tvLineas
-            ' Units already taken by other lines of this item (not flagged SinStock) are
+            ' Units already taken by other lines of this item (not flagged SinGastosEnVentas) are
             ' subtracted from the batch with the same lot and expiry. For example, a stock of 10
             ' with 4 taken leaves 6 free. This line's own units are never subtracted, because the
             ' query excludes its own document.
@@ -436,7 +436,7 @@ Public Class cDlgSeleccionarStock
                 uSum += rv.Uds
                 uSumRegalo += rv.UdsRegalo
 
-                rvLinea.ID_DocsX = xVars.rvDocX.verialID
+                rvLinea.ID_DocsX = xVars.rvDocX.evnevioID
 
             Next
 
