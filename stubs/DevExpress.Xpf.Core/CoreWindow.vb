@@ -1,4 +1,4 @@
-' Stand-in for DevExpress 19.1's DXWindow (a WPF window with a themed caption) and the splash screen interface.
+' Stand-in for DevExpress 19.1's DXWindow (a WPF window with a themed caption), the splash screen interface and FocusHelper2.
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Documents
@@ -36,6 +36,13 @@ Namespace DevExpress.Xpf.Core
             oBorde.AppendChild(oPanel)
             Return New ControlTemplate(GetType(DXWindow)) With {.VisualTree = oBorde}
         End Function
+    End Class
+
+    Public NotInheritable Class FocusHelper2
+        ''' <summary>Whether the element can take the focus.</summary>
+        Public Shared Sub SetFocusable(oElemento As DependencyObject, lValor As Boolean)
+            oElemento.SetValue(UIElement.FocusableProperty, lValor)
+        End Sub
     End Class
 
     ''' <summary>A splash screen window shown while the program starts.</summary>

@@ -45,6 +45,15 @@ Namespace DevExpress.Data.Filtering
         Contains
     End Enum
 
+    ''' <summary>How a typed text matches a value.</summary>
+    Public Enum FilterCondition
+        [Default]
+        StartsWith
+        Contains
+        [Like]
+        Equals
+    End Enum
+
     ''' <summary>A filter expression. Evaluate gives its value for one row, reading fields through the getter.</summary>
     Public MustInherit Class CriteriaOperator
         Friend MustOverride Function Evaluate(oCampo As Func(Of String, Object)) As Object

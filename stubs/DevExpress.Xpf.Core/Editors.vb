@@ -95,6 +95,8 @@ Namespace DevExpress.Xpf.Editors
         End Property
 
         Public Property AllowNullInput As Boolean = True
+        ''' <summary>Validate is raised as the text is typed, not only as the value is posted.</summary>
+        Public Property ValidateOnTextInput As Boolean
         Public Property IsPrintingMode As Boolean
 
         Protected Overridable Sub OnEditValueChanged(oldValue As Object, newValue As Object)
@@ -163,6 +165,7 @@ Namespace DevExpress.Xpf.Editors
             lSincronizando = True
             EditValue = ValorDeTexto(Text)
             lSincronizando = False
+            If ValidateOnTextInput Then DoValidate()
         End Sub
 
         ''' <summary>Shows the value's text again (after what the text stands for changed).</summary>

@@ -119,6 +119,8 @@ Namespace DevExpress.Xpf.Editors
         Public Property ValueMember As String = ""
         Public Property IsTextEditable As Boolean = True
         Public Property ImmediatePopup As Boolean
+        ''' <summary>How a typed search text matches the items' display text (Default: StartsWith).</summary>
+        Public Property FilterCondition As DevExpress.Data.Filtering.FilterCondition = DevExpress.Data.Filtering.FilterCondition.Default
 
         ''' <summary>The items of ItemsSource, in order.</summary>
         Protected ReadOnly Property Items As IList
@@ -195,6 +197,14 @@ Namespace DevExpress.Xpf.Editors
             Next
             Return -1
         End Function
+
+        ''' <summary>Starts a change of the items; EndDataUpdate chooses again the item of the value.</summary>
+        Public Sub BeginDataUpdate()
+        End Sub
+
+        Public Sub EndDataUpdate()
+            Reelegir()
+        End Sub
 
         ''' <summary>Chooses again the item of the current EditValue (after the items changed).</summary>
         Private Sub Reelegir()

@@ -79,9 +79,18 @@ Namespace DevExpress.Xpf.Grid
         ''' <summary>The column of a field, or Nothing.</summary>
         Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
             Get
-                Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
+                Return GetColumnByFieldName(fieldName)
             End Get
         End Property
+
+        Public Function GetColumnByFieldName(fieldName As String) As GridColumn
+            Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
+        End Function
+
+        ''' <summary>The column of that Name (x:Name), or Nothing.</summary>
+        Public Function GetColumnByName(name As String) As GridColumn
+            Return Me.FirstOrDefault(Function(c) c.Name = name)
+        End Function
     End Class
 
     <ContentProperty("Columns")>
@@ -152,11 +161,29 @@ Namespace DevExpress.Xpf.Grid
     ''' <summary>A data control over a tree: a grid whose view is a TreeListView.</summary>
     Public Class TreeListControl
         Inherits GridControl
+
+        Public Shadows Property View As TreeListView
+            Get
+                Return TryCast(MyBase.View, TreeListView)
+            End Get
+            Set(value As TreeListView)
+                MyBase.View = value
+            End Set
+        End Property
+    End Class
+
+    Public Class TreeListColumn
+        Inherits GridColumn
+    End Class
+
+    Partial Public Class TreeListView
+        Public Property ShowAutoFilterRow As Boolean
     End Class
 
     Partial Public Class DataViewBase
         ''' <summary>The visible index of the topmost row shown.</summary>
         Public Property TopRowIndex As Integer
+        Public Property ScrollingMode As ScrollingMode = ScrollingMode.Smart
     End Class
 
     Partial Public Class TableView

@@ -41,7 +41,7 @@ Namespace DevExpress.Xpf.Grid.LookUp
         End Sub
     End Class
 
-    ''' <summary>A lookup's edit strategy: UpdateDisplayFilter filters the items by the search text (items whose display text contains it).</summary>
+    ''' <summary>A lookup's edit strategy: UpdateDisplayFilter filters the items by the search text, as the editor's FilterCondition says.</summary>
     Public Class LookUpEditStrategy
         Inherits EditStrategyBase
 
@@ -57,7 +57,15 @@ Namespace DevExpress.Xpf.Grid.LookUp
             Dim oEditor = DirectCast(Editor, LookUpEdit)
             Dim oFiltro As CriteriaOperator = Nothing
             If AutoSearchText <> "" Then
-                oFiltro = New FunctionOperator(FunctionOperatorType.Contains, New OperandProperty(oEditor.DisplayMember), New OperandValue(AutoSearchText))
+                Dim oCampo As New OperandProperty(oEditor.DisplayMember)
+                Select Case oEditor.FilterCondition
+                    Case FilterCondition.Contains
+                        oFiltro = New FunctionOperator(FunctionOperatorType.Contains, oCampo, New OperandValue(AutoSearchText))
+                    Case FilterCondition.Equals
+                        oFiltro = New BinaryOperator(oCampo, New OperandValue(AutoSearchText), BinaryOperatorType.Equal)
+                    Case Else
+                        oFiltro = New FunctionOperator(FunctionOperatorType.StartsWith, oCampo, New OperandValue(AutoSearchText))
+                End Select
             End If
             ItemsProvider.SetDisplayFilterCriteria(oFiltro, CurrentDataViewHandle)
         End Sub

@@ -27,8 +27,13 @@ Namespace DevExpress.Xpf.Grid
             TryCast(View, TreeListView)?.DatosCambiados()
         End Sub
 
+        ''' <summary>Whether a row fits the filter criteria and the columns' auto filter values.</summary>
+        Friend Function FilaPasaFiltros(oRow As Object) As Boolean
+            Return CriteriaOperator.Fit(FilterCriteria, Function(c) GridValores.Leer(oRow, c)) AndAlso Columns.All(Function(c) c.PasaAutoFiltro(oRow))
+        End Function
+
         Friend Function PasaFiltro(nIndice As Integer, oRow As Object) As Boolean
-            Dim lVisible = CriteriaOperator.Fit(FilterCriteria, Function(c) GridValores.Leer(oRow, c)) AndAlso Columns.All(Function(c) c.PasaAutoFiltro(oRow))
+            Dim lVisible = FilaPasaFiltros(oRow)
             Dim e As New RowFilterEventArgs(nIndice, lVisible)
             RaiseEvent CustomRowFilter(Me, e)
             Return If(e.Handled, e.Visible, lVisible)

@@ -127,17 +127,23 @@ Namespace DevExpress.Xpf.Grid
             Return aRet
         End Function
         ''' <summary>The nodes shown: depth first, the children of expanded nodes only.</summary>
+        ''' <summary>The nodes shown: those under expanded parents that fit the grid's filters, or hold a node that fits.</summary>
         Friend Function NodosVisibles() As List(Of TreeListNode)
             Dim aRet As New List(Of TreeListNode)
-            Recorrer(Nodes, aRet, True)
+            Dim oGrid = TryCast(DataControl, GridControl)
+            Recorrer(Nodes, aRet, True, If(oGrid Is Nothing, Nothing, New Func(Of TreeListNode, Boolean)(Function(n) RamaPasaFiltro(oGrid, n))))
             Return aRet
         End Function
-        Private Shared Sub Recorrer(oColeccion As TreeListNodeCollection, aRet As List(Of TreeListNode), lSoloVisibles As Boolean)
+        Private Shared Sub Recorrer(oColeccion As TreeListNodeCollection, aRet As List(Of TreeListNode), lSoloVisibles As Boolean, Optional bMostrar As Func(Of TreeListNode, Boolean) = Nothing)
             For Each n In oColeccion
+                If bMostrar IsNot Nothing AndAlso Not bMostrar(n) Then Continue For
                 aRet.Add(n)
-                If Not lSoloVisibles OrElse n.IsExpanded Then Recorrer(n.Nodes, aRet, lSoloVisibles)
+                If Not lSoloVisibles OrElse n.IsExpanded Then Recorrer(n.Nodes, aRet, lSoloVisibles, bMostrar)
             Next
         End Sub
+        Private Shared Function RamaPasaFiltro(oGrid As GridControl, n As TreeListNode) As Boolean
+            Return oGrid.FilaPasaFiltros(n.Content) OrElse n.Nodes.Any(Function(h) RamaPasaFiltro(oGrid, h))
+        End Function
 
         Public Function GetNodeByRowHandle(rowHandle As Integer) As TreeListNode
             AlDia()

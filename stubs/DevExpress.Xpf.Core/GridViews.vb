@@ -130,8 +130,6 @@ Namespace DevExpress.Xpf.Grid
     Public Class CardView
         Inherits GridViewBase
 
-        Public Property ScrollingMode As ScrollingMode = ScrollingMode.Smart
-
         Public Function CalcHitInfo(d As DependencyObject) As CardViewHitInfo
             Dim x = BuscarFila(d)
             Return New CardViewHitInfo(x.Fila, x.Columna)
