@@ -14,14 +14,14 @@ Public Class cReportResumenEstado
 		With oEmpresa.SQL
 			.SELEC(.Nombre, .Apellidos, .Direccion, .Movil, .Telefono1, .Telefono2, .Email1, .Email2, .Fax, .CPostal, .Localidad, .LocalidadAux, .NIF, .NombreApellidos, .Web, _
 				   .Paises.Nombre, .Provincias.Nombre)
-			.WHERE(.TipoFicha.IGUAL(eTipoNombre.Empresa))
+			.WHERE(.TipoFicha.IGUAL(cEnums.eNombres_TipoFicha.NuestraEmpresa))
 			oDL.AddSelect(oEmpresa)
 		End With
 
 		Dim oLogo As New AppBlobsList
 		With oLogo.SQL
 			.SELEC(cSelecs.GetAllCamposSelectAppBlobs(oLogo.SQL))
-			.WHERE(.TipoOrigen.IGUAL(AppBlobs.eTipoOrigen.Otros))
+			.WHERE(.TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen_O.LogoEmpresa))
 			oDL.AddSelect(oLogo)
 		End With
 

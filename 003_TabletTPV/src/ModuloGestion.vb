@@ -74,7 +74,7 @@ Public Module VarsGloblales
 
     ''' <summary>
     ''' Requires oAppGlobal to be constructed (which also creates oConfig) and
-    ''' PublicGlobalInstances.oADO to be open. Returns False only when switching to the tablet
+    ''' PublicGlobalInstances.DatabaseAccess to be open. Returns False only when switching to the tablet
     ''' database fails or the updater fails.
     ''' </summary>
     Public Function InitSesionEmpresa() As Boolean
@@ -135,13 +135,13 @@ Public Module VarsGloblales
 
             ' These read the connection's database before ChangeDataBase below runs. They
             ' therefore hold the database that was current on entry, not the tablet database.
-            .cGrupoEmpresa = PublicGlobalInstances.oADO.cDatabase
-            .cDBLog = PublicGlobalInstances.oADO.cDatabase
-            .cDBImg = PublicGlobalInstances.oADO.cDatabase
+            .cGrupoEmpresa = PublicGlobalInstances.DatabaseAccess.cDatabase
+            .cDBLog = PublicGlobalInstances.DatabaseAccess.cDatabase
+            .cDBImg = PublicGlobalInstances.DatabaseAccess.cDatabase
             .cDBConfig = ""
             .ComputerName = My.Computer.Name
             .UserNameWindows = Environment.UserName
-            .PID = Diagnostics.Process.GetCurrentProcess.Id
+            .PID = Process.GetCurrentProcess.Id
             .cDocVistaClienteFile = "DocVisita"
             .cHistoricoDocumentos = "HistoricoDocumentos"
             .cHistoricoCobros = "HistoricoCobros"
@@ -158,10 +158,10 @@ Public Module VarsGloblales
 
         ' A missing tablet database is not an error here. The state is marked NoDB and the updater
         ' below handles it.
-        If Not PublicGlobalInstances.oADO.ExisteDatabase(xAppVars.cDB_NAME_TABLET) Then
+        If Not PublicGlobalInstances.DatabaseAccess.ExisteDatabase(xAppVars.cDB_NAME_TABLET) Then
             oAppGlobal.EstadoAplicacion = cEnums.eEstadoAplicacion.NoDB
         Else
-            If Not PublicGlobalInstances.oADO.ChangeDataBase(xAppVars.cDB_NAME_TABLET) Then
+            If Not PublicGlobalInstances.DatabaseAccess.ChangeDataBase(xAppVars.cDB_NAME_TABLET) Then
                 RutTexto.OK_Message("No se ha podido conectar a la base de datos local.")
                 Return False
             End If
@@ -177,9 +177,9 @@ Public Module VarsGloblales
                 oDLLoc.AddSelectObject("Clientes", .ReturnMe)
             End With
             oDLLoc.Execute()
-            ' The data counts as empty when any one of the three checks fails: no verialID in the
+            ' The data counts as empty when any one of the three checks fails: no evnevioID in the
             ' config row, no articles, or no clients. Both counts run in a single batch.
-            If oConfig.rvConfig.verialID = 0 OrElse oDLLoc.GetInt32("Articulos") = 0 OrElse oDLLoc.GetInt32("Clientes") = 0 Then
+            If oConfig.rvConfig.evnevioID = 0 OrElse oDLLoc.GetInt32("Articulos") = 0 OrElse oDLLoc.GetInt32("Clientes") = 0 Then
                 oAppGlobal.EstadoAplicacion = cEnums.eEstadoAplicacion.DBVacia
             Else
                 oAppGlobal.EstadoAplicacion = cEnums.eEstadoAplicacion.Completo
@@ -203,7 +203,7 @@ Public Module VarsGloblales
         End With
         ' Copies the session identity into the connection's lock variables. This must come after
         ' nID_User and the other values above are assigned.
-        With PublicGlobalInstances.oADO.xVarsLocks
+        With PublicGlobalInstances.DatabaseAccess.xVarsLocks
             .cComputerName = xAppVars.ComputerName
             .cGrupoEmpresa = xAppVars.cGrupoEmpresa
             .cUserNameWindows = xAppVars.UserNameWindows
@@ -281,9 +281,9 @@ Public Class cAppGlobal
         cServer = AppTabletTPV.CurrentConfig.SQLServer
         cUser = AppTabletTPV.CurrentConfig.SQLUser
         cPWD = AppTabletTPV.CurrentConfig.SQLPassword
-        ' Each call replaces the shared oADO with a new instance.
-        PublicGlobalInstances.oADO = New cADO(True)
-        Return PublicGlobalInstances.oADO.OpenConexionServer(cServer, cDB, cUser, cPWD)
+        ' Each call replaces the shared DatabaseAccess with a new instance.
+        PublicGlobalInstances.DatabaseAccess = New cADO(True)
+        Return PublicGlobalInstances.DatabaseAccess.OpenConexionServer(cServer, cDB, cUser, cPWD)
     End Function
 
     Public Sub ConfigureTablasRemotas()
@@ -297,7 +297,7 @@ Public Class cAppGlobal
     Private Sub ConfigureTablasRemotasVB6()
         Dim cTablaEqu, cTablaSrv As String
         With xAppVars
-            Dim cServer As String = If(PublicGlobalInstances.oADO.GetLastNameLinkedServer <> "", PublicGlobalInstances.oADO.GetLastNameLinkedServer, xAppVars.NombreServidorActual)
+            Dim cServer As String = If(PublicGlobalInstances.DatabaseAccess.GetLastNameLinkedServer <> "", PublicGlobalInstances.DatabaseAccess.GetLastNameLinkedServer, xAppVars.NombreServidorActual)
             ' Group tables go through cTablaEqu (the group database) and company tables through
             ' cTablaSrv. For example, SRV1 and database Emp give "[SRV1].Emp.dbo.Articulos".
             cTablaEqu = "[" & cServer & "]." & .cSERVER_ORIGEN_DB_GRUPO & ".dbo."
@@ -355,7 +355,7 @@ Public Class cAppGlobal
             ' Uses the last linked-server name when there is one, otherwise the current server
             ' name. Only the server is bracketed; the database names from the settings file are
             ' inserted without brackets.
-            Dim cServer As String = If(PublicGlobalInstances.oADO.GetLastNameLinkedServer <> "", PublicGlobalInstances.oADO.GetLastNameLinkedServer, xAppVars.NombreServidorActual)
+            Dim cServer As String = If(PublicGlobalInstances.DatabaseAccess.GetLastNameLinkedServer <> "", PublicGlobalInstances.DatabaseAccess.GetLastNameLinkedServer, xAppVars.NombreServidorActual)
             cTablaEqu = "[" & cServer & "]." & .cSERVER_ORIGEN_DB_GRUPO & ".dbo."
             cTablaEmpresa = "[" & cServer & "]." & .cSERVER_ORIGEN_DB_EMPRESA
         End With
@@ -434,7 +434,7 @@ Public Class cConfig
     Public Sub Releer(lVersionNet As Boolean)
         Dim oCfs As New ConfigList
         With oCfs.SQL
-            .SELEC(.verialID, .ID_Puesto, .ID_Usuario, .ID_Almacen, .ID_Serie, .ClaveSerie,
+            .SELEC(.evnevioID, .ID_Puesto, .ID_Usuario, .ID_Almacen, .ID_Serie, .ClaveSerie,
                    .NumFacturaSiguiente, .NumAlbaranSiguiente, .RegFiscalEmpresa, .Flags_Opciones, .Flags_Procesos, .Flags_Importacion, .YearNumber,
                    .Servidor, .IP_Publica, .BaseDatos, .RutaDocVisitas)
             ' The extra columns depend on the version, and Save writes the same split.
@@ -496,7 +496,7 @@ Public Class cConfig
             ' The truncate and the insert are sent together as one command, truncate first.
             cSQL &= .GetSQL
         End With
-        PublicGlobalInstances.oADO.ExecuteCommand(cSQL)
+        PublicGlobalInstances.DatabaseAccess.ExecuteCommand(cSQL)
     End Sub
 
 End Class

@@ -21,13 +21,13 @@ Public Class cApoyo
 
     Public Shared Function CrearBaseDatos() As Boolean
 
-        Dim oDB As New cDataBase(oADO, xAppVars.cDB_NAME_TABLET)
+        Dim oDB As New cDataBase(DatabaseAccess, xAppVars.cDB_NAME_TABLET)
         oDB.CreateDataBase(True)
-        If oADO.nLastError <> cError.SCP_NoError Then Return False
+        If DatabaseAccess.nLastError <> cError.SCP_NoError Then Return False
 
         ' USE switches this connection so that the DDL that follows lands in the new database.
-        oADO.ExecuteCommand("USE " & xAppVars.cDB_NAME_TABLET, False, False)
-        If oADO.nLastError <> cError.SCP_NoError Then Return False
+        DatabaseAccess.ExecuteCommand("USE " & xAppVars.cDB_NAME_TABLET, False, False)
+        If DatabaseAccess.nLastError <> cError.SCP_NoError Then Return False
 
         Dim cTbl As String = ""
         Dim cOld As String = ""
@@ -47,7 +47,7 @@ Public Class cApoyo
                 If cOld <> cTbl Then
                     ' Each table goes out as one batch with its indexes appended after its
                     ' columns, so each index references a column already created.
-                    If cCrear <> "" Then oADO.ExecuteCommand(cCrear & cIndices, False, False)
+                    If cCrear <> "" Then DatabaseAccess.ExecuteCommand(cCrear & cIndices, False, False)
                     cOld = cTbl
                     cCrear = oDB.CreateTableStr(cTbl, True) & " ; "
                     cIndices = ""
@@ -71,7 +71,7 @@ Public Class cApoyo
         Next
         EvnevioCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
         ' The loop only flushes a batch on a table change, so the last table is sent here.
-        If cCrear <> "" Then oADO.ExecuteCommand(cCrear & cIndices, False, False)
+        If cCrear <> "" Then DatabaseAccess.ExecuteCommand(cCrear & cIndices, False, False)
 
         Dim oFS As System.IO.StreamReader
         ' The NET version installs the CLR assembly from the working directory. Otherwise
@@ -86,7 +86,7 @@ Public Class cApoyo
             oFS = New System.IO.StreamReader("ProcTarifa.sql")
             cCrear = oFS.ReadToEnd
 
-            oADO.ExecuteCommand(cCrear, False, False)
+            DatabaseAccess.ExecuteCommand(cCrear, False, False)
         End If
 
         'INSERT VersionesSQL
@@ -94,9 +94,9 @@ Public Class cApoyo
         ' The last update date is stored as the schema version of the new database.
         oSQL.INSERT(oSQL.Fecha.SET_VALUE(cUpdatingBase.dFechaUltimaActualizacion, False))
 
-        oADO.ExecuteCommand(oSQL.GetSQL(True, False, False, True), True, False)
+        DatabaseAccess.ExecuteCommand(oSQL.GetSQL(True, False, False, True), True, False)
 
-        If oADO.nLastError <> cError.SCP_NoError Then Return False
+        If DatabaseAccess.nLastError <> cError.SCP_NoError Then Return False
         oSQL = Nothing
         oDB.Dispose()
         Return True
@@ -106,9 +106,9 @@ Public Class cApoyo
     Public Shared Function CrearProcedimientosAlmacenados(ByVal cRutaDLL As String, Optional ByVal lHideError As Boolean = False) As Boolean
         Try
             If Aplicacion.IsDebug Then
-                If CurrentConfig.SQLServer.Trim = "DEVHOST.EXAMPLE,1434" Then
+                If AppTabletTPV.CurrentConfig.SQLServer.Trim = "DEVHOST.EXAMPLE,1434" Then
                     cRutaDLL = "\\devhost.example\Recursos Evnevio SQL2014\SERVIDOR EVNEVIO NET\GESTION EVNEVIO NET\files\SqlServerProject.dll"
-                ElseIf CurrentConfig.SQLServer.ToUpper.Trim.InList({"CENTRAL1,1435", "CENTRAL4,1433", "CENTRAL2"}) Then
+                ElseIf AppTabletTPV.CurrentConfig.SQLServer.ToUpper.Trim.InList({"CENTRAL1,1435", "CENTRAL4,1433", "CENTRAL2"}) Then
                     cRutaDLL = "c:\Program Files (x86)\Aplicaciones Evnevio\Tablet\SqlServerProject.dll"
                 End If
             End If
@@ -126,19 +126,19 @@ Public Class cApoyo
                                     "DROP ASSEMBLY SqlServerProject ; " &
                                  "ALTER DATABASE " & cDB & " SET trustworthy ON ; " &
                                  "ALTER AUTHORIZATION ON Database::" & cDB & " TO [sa] ; "
-            oADO.ExecuteCommand(cSQL, lHideError, False)
-            If oADO.nLastError <> cError.SCP_NoError Then Throw New Exception(oADO.cLastMsgError)
+            DatabaseAccess.ExecuteCommand(cSQL, lHideError, False)
+            If DatabaseAccess.nLastError <> cError.SCP_NoError Then Throw New Exception(DatabaseAccess.cLastMsgError)
 
             'CREAR ASSEMBLY
             cSQL = "CREATE ASSEMBLY SqlServerProject AUTHORIZATION [dbo] " &
                     "FROM '" & cRutaDLL.Replace("'", "''") & "' " &
                     "WITH PERMISSION_SET = UNSAFE ; "
-            oADO.ExecuteCommand(cSQL, lHideError, False)
-            If oADO.nLastError <> cError.SCP_NoError Then Throw New Exception(oADO.cLastMsgError)
+            DatabaseAccess.ExecuteCommand(cSQL, lHideError, False)
+            If DatabaseAccess.nLastError <> cError.SCP_NoError Then Throw New Exception(DatabaseAccess.cLastMsgError)
 
             '(PROCEDIMIENTO ALMACENADO)
             CreateSQLProcedure("SP", "GetTarifaTablet", "@nID_Articulo INT, @nID_CriterioTarifa INT, @nID_Fabricante INT, @nID_Categoria INT, @nUds MONEY, @nID_Tarifa INT, @nID_TarifaEx INT, @dFecha DATETIME, @nMostrarTodo INT")
-            If oADO.nLastError <> cError.SCP_NoError Then Throw New Exception(oADO.cLastMsgError)
+            If DatabaseAccess.nLastError <> cError.SCP_NoError Then Throw New Exception(DatabaseAccess.cLastMsgError)
 
             Return True
         Catch ex As Exception
@@ -151,14 +151,14 @@ Public Class cApoyo
     End Function
 
     ''' <summary>
-    ''' Errors are not checked here. The caller reads oADO.nLastError afterwards.
+    ''' Errors are not checked here. The caller reads DatabaseAccess.nLastError afterwards.
     ''' </summary>
     Private Shared Sub CreateSQLProcedure(ByVal Clase As String, ByVal ProcName As String, ByVal Params As String)
         Dim cSQL As String
 
         cSQL = "CREATE PROCEDURE [dbo].[" & ProcName & "] " & Params & " " &
                     "AS EXTERNAL NAME [SqlServerProject].[SqlServerProject." & Clase & "].[" & ProcName & "]"
-        oADO.ExecuteCommand(cSQL, False, False)
+        DatabaseAccess.ExecuteCommand(cSQL, False, False)
 
     End Sub
 
@@ -249,7 +249,7 @@ Public Class cApoyo
             Case cEnums.eDevThemes.Office2016Colorful
             Case Else
         End Select
-        Application.Current.Resources("ColorTheme") = NuevoColorLetraEditores
+        System.Windows.Application.Current.Resources("ColorTheme") = NuevoColorLetraEditores
 
     End Sub
 
@@ -325,7 +325,7 @@ Public Class cApoyo
                 ' Text the editor considers empty is stored as an empty string.
                 If EvnevioDialogs.TextEditor.IsEmpty(cComentario) Then cComentario = ""
                 Dim cSQL As String = "UPDATE " & cTabla & " SET " & cCampo & "=" & cComentario.ToSQLString & " WHERE EvnevioID=" & nID
-                oADO.ExecuteCommand(cSQL, False, False)
+                DatabaseAccess.ExecuteCommand(cSQL, False, False)
             End If
             If oFrmPadre IsNot Nothing Then oFrmPadre.EnabledWindow(True)
             Return cComentario
@@ -448,7 +448,7 @@ Public Class cApoyo
         ' False without any message.
         If nRegFiscal = cEnums.eRegFiscal.Nulo Then Return False
 
-        Dim oFila = tvImpuestos.SelectRow(Function(rv As ImpuestosRow) rv.ID_GrupoImpuesto = nID_GrupoImpuesto AndAlso rv.Activo = ItemActivo AndAlso Not rv.FechaInicial > dFecha, Nothing, Function(rv As ImpuestosRow) rv.FechaInicial)
+        Dim oFila = tvImpuestos.SelectRow(Function(rv As ImpuestosRow) rv.ID_GrupoImpuesto = nID_GrupoImpuesto AndAlso rv.Activo = cEnums.eCampoActivo.Normal AndAlso Not rv.FechaInicial > dFecha, Nothing, Function(rv As ImpuestosRow) rv.FechaInicial)
         If oFila IsNot Nothing Then
             If lCompras Then
                 ' The column name is built from the regime's numeric value, so the row must expose
@@ -523,7 +523,7 @@ Public Class cApoyo
                         With New NombresSQL
                             .SELEC(.Opciones)
                             .WHERE(.evnevioID.IGUAL(oConfig.rvConfig.ID_Empresa))
-                            nOpciones = oADO.ReturnSQLInt(.GetSQL)
+                            nOpciones = DatabaseAccess.ReturnSQLInt(.GetSQL)
                         End With
                         ' For a company with taxes included, the IGIC rate becomes 0 unless
                         ' lObtenerIGIC_Minorista is set. BuscaImpuesto never passes that flag.
@@ -566,7 +566,7 @@ Public Class cApoyo
     Public Function GetPrecioTarifa(ByVal rvArticulo As ArticulosRow, ByVal nUds As Decimal,
                                     ByVal nID_Tarifa As Integer, ByVal nID_TarifaExcepciones As Integer,
                                     ByVal dFecha As Date,
-                                    ByRef nDto As Decimal, ByRef lBorrarDto As Boolean,
+                                    Optional ByRef nDto As Decimal = 0, Optional ByRef lBorrarDto As Boolean = False,
                                     Optional ByRef nUdsRegalo As Decimal = 0, Optional ByRef nDtoEurosXUd As Decimal = 0) As Decimal
         If xAppVars.IsVersionNet Then
             Return GetPrecioTarifaNET(rvArticulo, nUds, nID_Tarifa, nID_TarifaExcepciones, dFecha, nDto, lBorrarDto, nUdsRegalo, nDtoEurosXUd)
@@ -583,7 +583,7 @@ Public Class cApoyo
         Dim oDS As DataSet
         Dim nPrecio As Decimal
 
-        oDS = oADO.ReturnDataSet(GetTarifaSQL(rvArticulo.ID_Origen, rvArticulo.ID_CriterioTarifa, rvArticulo.ID_FabricanteOrigen, rvArticulo.ID_Categoria1, nUds, nID_Tarifa, nID_TarifaExcepciones, dFecha).GetSQL, "", False, True, Nothing)
+        oDS = DatabaseAccess.ReturnDataSet(GetTarifaSQL(rvArticulo.ID_Origen, rvArticulo.ID_CriterioTarifa, rvArticulo.ID_FabricanteOrigen, rvArticulo.ID_Categoria1, nUds, nID_Tarifa, nID_TarifaExcepciones, dFecha).GetSQL, "", False, True, Nothing)
         ' Result sets are scanned from last to first, and the first row of the last non-empty one
         ' is used. With no rows at all, the article price is returned and nDto is untouched.
         For n As Integer = oDS.Tables.Count - 1 To 0 Step -1
@@ -964,11 +964,11 @@ Public Class cApoyo
     Public Function checkConexion() As Boolean
         With New EvnevioDatos.cADO(False, Nothing)
             ' The return value is whether master could be opened with the origin credentials. The
-            ' SQL returned by KillConnections, if any, runs on the shared oADO rather than on this
+            ' SQL returned by KillConnections, if any, runs on the shared DatabaseAccess rather than on this
             ' connection.
             checkConexion = .OpenConexionServer(xAppVars.NombreServidorActual, "master", xAppVars.cSERVER_ORIGEN_USER, xAppVars.cSERVER_ORIGEN_PASSWORD, False, False, True, IsolationLevel.ReadUncommitted, Nothing)
             Dim cOut As String = .KillConnections(False)
-            If cOut <> "" Then oADO.ExecuteCommand(cOut, True, False)
+            If cOut <> "" Then DatabaseAccess.ExecuteCommand(cOut, True, False)
         End With
     End Function
 

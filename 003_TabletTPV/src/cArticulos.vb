@@ -25,14 +25,14 @@ Public Class cArticulos
         Dim oDataList = New cDataList
 
         Dim oDataListTrats = New AppBlobsList
-        With New AppBlobsSQL(oDataListTrats)
+        With oDataListTrats.SQL
             .SELEC(GetAllCamposSelectAppBlobs(oDataListTrats.SQL))
-            .WHERE(.TipoRecurso.IGUAL(cEnums.eTipoRecurso.fotoPeq_Articulo), .TipoOrigen.IGUAL(cEnums.eTipoBlob.Articulo))
+            .WHERE(.TipoRecurso.IGUAL(cEnums.eAppBlobs_TipoRecurso.JPEG), .TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen_O.Articulos))
         End With
         oDataList.AddSelect(oDataListTrats)
 
 
-        With New GruposSQL(tvNombresTarifas)
+        With tvNombresTarifas.SQL
             ' Seleccionada starts False for every tariff. CalcularTarifa sets it to True once that
             ' tariff's prices are cached.
             .SELEC(.evnevioID, .ADD_INT("Seleccionada", False))
@@ -49,8 +49,8 @@ Public Class cArticulos
             .ORDER_BY(.evnevioID)
             tvNombresTarifas.Init(.GetSQL(True))
         End With
-        With New ArticulosSQL(tvArticulosTarifas)
-            .SELEC(GetAllCamposSelectArticulos(tvArticulosTarifas.SQL))
+        With New ArticulosSQL
+            .SELEC(GetAllCamposSelectArticulos(.ReturnMe))
             .SELEC(.ADD_INT("Seleccionada", 0), _
                 .Arboles.RutaPadre, .Arboles.Nombre, .Arboles.Clave, _
                     .Familias.DecPrecioCompras, .Familias.DecPrecioVentas, .Familias.DecUdsCompras, .Familias.DecUdsVentas, _
@@ -58,7 +58,7 @@ Public Class cArticulos
             .ORDER_BY(.Nombre)
             tvArticulosTarifas.Init(.GetSQL(True))
         End With
-        With New ArtEANAlternativosSQL(tvEanAlternativos)
+        With tvEanAlternativos.SQL
             ' The code is exposed upper-cased as CodigoProveedor for matching. The text as entered
             ' is kept as CodigoFisico.
             .SELEC(.ID_ArticuloOrigen, .CodigoProveedor.UPPER.AS_ALIAS("CodigoProveedor"), .ID_ProveedorOrigen, .CodigoProveedor.AS_ALIAS("CodigoFisico"))
@@ -155,7 +155,7 @@ Public Class cArticulos
                     .ID_CriterioTarifa.EN_SQL(SQL_IDS_GRUPOS_CRITERIO), _
                         .ID_FabricanteOrigen.EN_SQL(SQL_IDS_FABRICANTES), _
                             .ID_Categoria1.EN_SQL(SQL_IDS_CATEGORIAS))
-                lstIDS_Articulos = PublicGlobalInstances.oADO.ReturnLstInt(.GetSQL(True), False)
+                lstIDS_Articulos = PublicGlobalInstances.DatabaseAccess.ReturnLstInt(.GetSQL(True), False)
             End With
 
             If lstIDS_Articulos.Count > 0 Then

@@ -27,12 +27,12 @@ Public Class cCobrosPendientes
             .MetodosPago.cTabla = "MetodosPago"
             .SELEC(.evnevioID, .Concepto, .Importe, .ID_Quien, .ID_Origen, .ID_ComoPago, .Estado, .ID_Padre, .DocCli_Origen.FechaOrigen, .DocCli_Origen.Tipo)
 
-            .WHERE(.TipoQuien.IGUAL(eTipoIDVto.Cliente))
+            .WHERE(.TipoQuien.IGUAL(eEfectos_TipoQuien.Clientes))
             .WHERE(.EstadoReal.IGUAL(1))
             .WHERE(.ID_Remesa.IGUAL(0))
-            .WHERE(.TipoOperacion.IGUAL(eVtoTipo.Normal))
+            .WHERE(.TipoOperacion.IGUAL(eEfectos_TipoOperacion.Vencimiento))
             .WHERE(.evnevioID.NO_EN_SQL(sSQLEfectosExistentes))
-            .WHERE(.MetodosPago.Opciones.BIT_ACTIVO(MetodoPagoBit.SaleEnCobrosPendientes))
+            .WHERE(.MetodosPago.Opciones.BIT_ACTIVO(eMetodosOpciones.CobrosPendientesPDA))
             .WHERE(.DocCli_Origen.Tipo.EN({cEnums.eDocCli_Tipo.Ticket, cEnums.eDocCli_Tipo.Factura, cEnums.eDocCli_Tipo.Albaran}))
             .WHERE(.MetodosPago.ID_Empresa.EN({0, oConfig.rvConfig.ID_Empresa}))
             'que no esté facturado
@@ -43,7 +43,7 @@ Public Class cCobrosPendientes
                 With oClientesSQL
                     .SELECT_DISTINCT(.ID_Origen)
                     cSelecs.AddFiltroNETClientes(oClientesSQL)
-                    lstClientesFiltro = PublicGlobalInstances.oADO.ReturnLstInt(.GetSQL)
+                    lstClientesFiltro = PublicGlobalInstances.DatabaseAccess.ReturnLstInt(.GetSQL)
                 End With
                 ' An empty client filter adds no condition, so every client is included.
                 If lstClientesFiltro.Count > 0 Then .WHERE(.ID_Quien.EN(lstClientesFiltro))
@@ -73,15 +73,15 @@ Public Class cCobrosPendientes
                     .MetodosPago.cTabla = "MetodosPago"
                     .SELEC(.ID_Quien, .Importe.SUM)
 
-                    .WHERE(.TipoQuien.IGUAL(eTipoIDVto.Cliente))
+                    .WHERE(.TipoQuien.IGUAL(eEfectos_TipoQuien.Clientes))
                     .WHERE(.EstadoReal.IGUAL(1))
                     .WHERE(.ID_Remesa.IGUAL(0))
-                    .WHERE(.TipoOperacion.IGUAL(eVtoTipo.Normal))
+                    .WHERE(.TipoOperacion.IGUAL(eEfectos_TipoOperacion.Vencimiento))
                     .WHERE(.evnevioID.NO_EN_SQL(sSQLEfectosExistentes))
                     ' This is the complement of the first query: payment methods whose bit for
                     ' pending collections is off. Their items are summed per client instead of
                     ' being listed.
-                    .WHERE(.MetodosPago.Opciones.BIT_INACTIVO(MetodoPagoBit.SaleEnCobrosPendientes))
+                    .WHERE(.MetodosPago.Opciones.BIT_INACTIVO(eMetodosOpciones.CobrosPendientesPDA))
                     .WHERE(.DocCli_Origen.Tipo.EN({cEnums.eDocCli_Tipo.Ticket, cEnums.eDocCli_Tipo.Factura, cEnums.eDocCli_Tipo.Albaran}))
                     .WHERE(.MetodosPago.ID_Empresa.EN({0, oConfig.rvConfig.ID_Empresa}))
                     'que no esté facturado
@@ -122,35 +122,35 @@ Public Class cCobrosPendientes
             'en las tablas locales
             With New VencimientosSQL
                 .SELEC(.ID_Origen)
-                .WHERE(.Flags.BIT_INACTIVO(eVtoBit.Inmutable))
+                .WHERE(.Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
                 ' This holds local rows without the Inmutable bit. The loop updates these instead
                 ' of inserting them.
-                Dim lstVtosInmutables As List(Of Integer) = PublicGlobalInstances.oADO.ReturnLstInt(.GetSQL)
+                Dim lstVtosInmutables As List(Of Integer) = PublicGlobalInstances.DatabaseAccess.ReturnLstInt(.GetSQL)
 
-                .DELETE(.ID_DocOrigen.ISNOTEMPTY, .Pagado.IGUAL(eBoolean.No), .Flags.BIT_INACTIVO(eVtoBit.Inmutable))
+                .DELETE(.ID_DocOrigen.ISNOTEMPTY, .Pagado.IGUAL(eFiltroComboTriState_T10.No), .Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
 
                 If oEfectos.Count > 0 Then
-                    .DELETE(.ID_Origen.NO_EN(oEfectos.Fn.DistinctValues(Function(rv) rv.evnevioID).ToList), .Flags.BIT_INACTIVO(eVtoBit.Inmutable))
+                    .DELETE(.ID_Origen.NO_EN(oEfectos.Fn.DistinctValues(Function(rv) rv.verialID).ToList), .Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
                 End If
 
                 If nID_Cliente > 0 Then
-                    .DELETE(.ID_Quien.IGUAL(nID_Cliente), .Flags.BIT_INACTIVO(eVtoBit.Inmutable))
+                    .DELETE(.ID_Quien.IGUAL(nID_Cliente), .Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
                 End If
                 oDL.AddUpdate(.ReturnMe)
 
                 For Each oEfecto In oEfectos
                     .UPDATE(.Concepto.SET_VALUE(oEfecto.Concepto),
                         .Importe.SET_VALUE(oEfecto.Importe),
-                        .ID_Origen.SET_VALUE(oEfecto.evnevioID),
+                        .ID_Origen.SET_VALUE(oEfecto.verialID),
                         .ID_DocOrigen.SET_VALUE(oEfecto.ID_Origen),
-                        .Tipo.SET_VALUE(eTipoIDVto.Cliente),
+                        .Tipo.SET_VALUE(eEfectos_TipoQuien.Clientes),
                         .ID_Quien.SET_VALUE(oEfecto.ID_Quien),
                         .FechaDocOrigen.SET_VALUE(oEfecto.DocCli_Origen.FechaOrigen),
                         .TipoDocOrigen.SET_VALUE(oEfecto.DocCli_Origen.Tipo)
                         )
-                    If lstVtosInmutables.Contains(oEfecto.evnevioID) Then
+                    If lstVtosInmutables.Contains(oEfecto.verialID) Then
                         'Update
-                        .WHERE(.ID_Origen.IGUAL(oEfecto.evnevioID))
+                        .WHERE(.ID_Origen.IGUAL(oEfecto.verialID))
                     Else
                         ' The payment method is set only on insert, so an existing row keeps its
                         ' local payment method.
@@ -159,7 +159,7 @@ Public Class cCobrosPendientes
                         .INSERT()
                         ' Only inserted ids are reported. The caller flags exactly these on the
                         ' server.
-                        lstNuevos.Add(oEfecto.evnevioID)
+                        lstNuevos.Add(oEfecto.verialID)
                     End If
 
                     oDL.AddUpdate(.ReturnMe)
@@ -214,12 +214,12 @@ Public Class cCobrosPendientes
             End If
         Else
             'Comprobamos los efectos en tiempo real y actualizamos
-            PublicGlobalInstances.oADO.AddLinkedServerOld(xAppVars.NombreServidorActual, "SQL Server", xAppVars.cSERVER_ORIGEN_USER, xAppVars.cSERVER_ORIGEN_PASSWORD)
+            PublicGlobalInstances.DatabaseAccess.AddLinkedServerOld(xAppVars.NombreServidorActual, "SQL Server", xAppVars.cSERVER_ORIGEN_USER, xAppVars.cSERVER_ORIGEN_PASSWORD)
             oAppGlobal.ConfigureTablasRemotas()
 
             ' The local transaction is committed only if both the local copy and the remote
             ' flagging succeed.
-            PublicGlobalInstances.oADO.BeginTrans("ActualizarCobros")
+            PublicGlobalInstances.DatabaseAccess.BeginTrans("ActualizarCobros")
 
             Dim lstNuevos As New List(Of Integer)
             Dim bExito As Boolean
@@ -239,7 +239,7 @@ Public Class cCobrosPendientes
                 If bExito AndAlso lstNuevos.Count > 0 Then
                     'Para que no se asuman
                     With New Efectos_NET_SQL
-                        .UPDATE(.Opciones.SET_BITS({EfectosSQL.eVtoOpcionNET.NoFacturarComisiones}))
+                        .UPDATE(.Opciones.SET_BITS({eEfectos_Opciones.NoFacturarComisiones}))
                         .WHERE(.evnevioID.EN(lstNuevos))
                         oADORemoto.ExecuteCommand(.GetSQL, True, False)
                     End With
@@ -250,14 +250,14 @@ Public Class cCobrosPendientes
             End If
 
             If bExito Then
-                PublicGlobalInstances.oADO.CommitTrans("ActualizarCobros")
+                PublicGlobalInstances.DatabaseAccess.CommitTrans("ActualizarCobros")
             Else
-                PublicGlobalInstances.oADO.RollBackTrans("ActualizarCobros")
+                PublicGlobalInstances.DatabaseAccess.RollBackTrans("ActualizarCobros")
             End If
             If oADORemoto IsNot Nothing Then oADORemoto.Dispose()
             ' The linked server is dropped whatever the outcome, including when the remote
             ' connection failed.
-            PublicGlobalInstances.oADO.DropLinkedServer(sServerToCheck, True)
+            PublicGlobalInstances.DatabaseAccess.DropLinkedServer(sServerToCheck, True)
             If Not bExito Then
                 oApoyo.ShowMessage("Se produjo un error al actualizar los cobros pendientes", FrmMessage.eTipoMensaje.Error)
                 Return Nothing
@@ -269,7 +269,7 @@ Public Class cCobrosPendientes
 
                 .WHERE(.ID_Quien.IGUAL(nID_Cliente))
                 ' Only rows without the Inmutable bit are listed, oldest document first.
-                .WHERE(.Flags.BIT_INACTIVO(eVtoBit.Inmutable))
+                .WHERE(.Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
                 .ORDER_BY(.FechaDocOrigen)
 
                 tvCobrosPendientes.Execute()
@@ -286,23 +286,31 @@ Public Class cCobrosPendientes
     End Function
 
     ''' <summary>
-    ''' This maps the display setting to document types. For example, Facturado gives Factura and
+    ''' This maps the display setting to document types. For example, SoloFacturas gives Factura and
     ''' Ticket. An unknown setting gives an empty list.
     ''' </summary>
     Public Shared Function ObtenerTiposCobrosMostrar() As List(Of cEnums.eDocCli_Tipo)
         Dim lstTipos As New List(Of cEnums.eDocCli_Tipo)
         Select Case xAppVars.nCobrosPendientesTipoMostrar
-            Case xAppVars.eCobrosPendientesTipoMostrar.Todos
+            Case cEnums.eCobrosPendientes_TipoMostrar.Todos
                 lstTipos.Add(cEnums.eDocCli_Tipo.Albaran)
                 lstTipos.Add(cEnums.eDocCli_Tipo.Factura)
                 lstTipos.Add(cEnums.eDocCli_Tipo.Ticket)
-            Case xAppVars.eCobrosPendientesTipoMostrar.Ventas
+            Case cEnums.eCobrosPendientes_TipoMostrar.SoloAlbaranes
                 lstTipos.Add(cEnums.eDocCli_Tipo.Albaran)
-            Case xAppVars.eCobrosPendientesTipoMostrar.Facturado
+            Case cEnums.eCobrosPendientes_TipoMostrar.SoloFacturas
                 lstTipos.Add(cEnums.eDocCli_Tipo.Factura)
                 lstTipos.Add(cEnums.eDocCli_Tipo.Ticket)
         End Select
         Return lstTipos
+    End Function
+
+    ''' <summary>
+    ''' True for a pending collection whose origin document type is one of those the display
+    ''' setting shows (ObtenerTiposCobrosMostrar); the same test as the pending collections grid.
+    ''' </summary>
+    Public Shared Function FiltroCobrosPendientes(rv As VencimientosRow) As Boolean
+        Return ObtenerTiposCobrosMostrar().Contains(CType(rv.TipoDocOrigen, cEnums.eDocCli_Tipo))
     End Function
 
 End Class

@@ -11,8 +11,8 @@ Public Class cStock
         lIpPublica = lUsarIPPublica AndAlso Not IsEmpty(oConfig.rvConfig.IP_Publica)
         ' Inside an open transaction no linked server is added, and the object counts as
         ' connected.
-        If oADO.TransaccionActual Is Nothing Then
-            lIsConnected = oADO.AddLinkedServerOld(If(IsPublicIP, oConfig.rvConfig.IP_Publica, StructsEvnevio.xAppVars.NombreServidorActual), "SQL Server", StructsEvnevio.xAppVars.cSERVER_ORIGEN_USER, StructsEvnevio.xAppVars.cSERVER_ORIGEN_PASSWORD)
+        If DatabaseAccess.TransaccionActual Is Nothing Then
+            lIsConnected = DatabaseAccess.AddLinkedServerOld(If(IsPublicIP, oConfig.rvConfig.IP_Publica, StructsEvnevio.xAppVars.NombreServidorActual), "SQL Server", StructsEvnevio.xAppVars.cSERVER_ORIGEN_USER, StructsEvnevio.xAppVars.cSERVER_ORIGEN_PASSWORD)
             oAppGlobal.ConfigureTablasRemotas()
         Else
             lIsConnected = True
@@ -110,7 +110,7 @@ Public Class cStock
             With tListDocuCliX.SQL
                 .cTabla = .cTabla.Replace("@E", "@X")
                 .SELEC(.Uds, .Lote, .Caducidad, .ID_Origen, .ID_Almacen)
-                .WHERE(.ID_Almacen.IGUAL(oConfig.rvConfig.ID_Almacen), .ID_AreaVenta.IGUAL(oConfig.rvConfig.ID_AreaVenta), .TipoOrigen.IGUAL(DocuCliX_InterfaceSQL.eTipoOrigen.ArticuloVenta))
+                .WHERE(.ID_Almacen.IGUAL(oConfig.rvConfig.ID_Almacen), .ID_AreaVenta.IGUAL(oConfig.rvConfig.ID_AreaVenta), .TipoOrigen.IGUAL(eDocX_TipoOrigen.Articulo))
             End With
             tListDocuCliX.Execute()
 
@@ -208,7 +208,7 @@ Public Class cStock
             End If
         Next
         lOk = tDataList.Execute
-        If Not lOk Then oApoyo.ShowMessage("Se ha producido un error actualizando el stock de los artículos locales.<BR><BR>" + oADO.cLastMsgError, FrmMessage.eTipoMensaje.Error)
+        If Not lOk Then oApoyo.ShowMessage("Se ha producido un error actualizando el stock de los artículos locales.<BR><BR>" + DatabaseAccess.cLastMsgError, FrmMessage.eTipoMensaje.Error)
 
         If lOk Then
             ' The in-memory articles are refreshed only after the local write succeeded.

@@ -143,8 +143,8 @@ Public Class cUpdatingNET
 
         ' The procedure is dropped only after the flipped ids have been written. A drop error
         ' makes the whole step fail.
-        Call oApp.oADO.ExecuteCommand("USE [" & xAppVars.cDB_NAME_TABLET & "] ;DROP PROCEDURE [dbo].[GetTarifa];", True)
-        If oApp.oADO.nLastError <> EvnevioDatos.cADO.eSQLError.None Then
+        Call oApp.DatabaseAccess.ExecuteCommand("USE [" & xAppVars.cDB_NAME_TABLET & "] ;DROP PROCEDURE [dbo].[GetTarifa];", True)
+        If oApp.DatabaseAccess.nLastError <> EvnevioDatos.cADO.eSQLError.None Then
             Return False
         End If
 
@@ -262,7 +262,7 @@ Public Class cUpdatingNET
 
         ' The remote tables are read through a linked server. Every exit path below drops it
         ' again, including the failure path.
-        Call oApp.oADO.AddLinkedServerOld(xAppVars.NombreServidorActual,
+        Call oApp.DatabaseAccess.AddLinkedServerOld(xAppVars.NombreServidorActual,
                                           "SQL Server",
                                           xAppVars.cSERVER_ORIGEN_USER,
                                           xAppVars.cSERVER_ORIGEN_PASSWORD)
@@ -275,7 +275,7 @@ Public Class cUpdatingNET
         oCliesNET = New Clientes_NET_List
 
         With oArtsNET.SQL
-            .SELEC(.evnevioID, .ID_ArticuloEnvase)
+            .SELEC(.verialID, .ID_ArticuloEnvase)
             ' Only articles with a container article set are fetched, so the others keep their
             ' local value.
             .WHERE(.ID_ArticuloEnvase.ISNOTEMPTY)
@@ -292,10 +292,10 @@ Public Class cUpdatingNET
         oData.AddSelect(oCliesNET)
 
         If oData.Execute(True, macroTexto:=sErrors) = False Then
-            Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+            Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
             Return False
         End If
-        Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+        Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
 
         'ya tenemos los datos, los insertamos
         oArtSQL = New ArticulosSQL
@@ -317,7 +317,7 @@ Public Class cUpdatingNET
             With oCliSQL
                 .UPDATE(.DtoEnvases.SET_VALUE(oCliNETRow.ClientesX.DtoEnvases),
                         .Riesgo.SET_VALUE(oCliNETRow.Riesgo))
-                .WHERE(.ID_Origen.IGUAL(oCliNETRow.evnevioID))
+                .WHERE(.ID_Origen.IGUAL(oCliNETRow.verialID))
                 Call oData.AddUpdate(.ReturnMe)
             End With
         Next
@@ -381,8 +381,8 @@ Public Class cUpdatingNET
 
         ' This commits the fields added above and opens a new transaction under the same name.
         ' Because of this, the new fields stay even if the remote copy below fails.
-        oApp.oADO.CommitTrans(Me.GetTransName)
-        oApp.oADO.BeginTrans(Me.GetTransName, 30)
+        oApp.DatabaseAccess.CommitTrans(Me.GetTransName)
+        oApp.DatabaseAccess.BeginTrans(Me.GetTransName, 30)
 
         'ahora no pueden ejecutar la app porque esta cerrandose
 
@@ -390,7 +390,7 @@ Public Class cUpdatingNET
             Return False
         End If
 
-        Call oApp.oADO.AddLinkedServerOld(xAppVars.NombreServidorActual,
+        Call oApp.DatabaseAccess.AddLinkedServerOld(xAppVars.NombreServidorActual,
                                               "SQL Server",
                                               xAppVars.cSERVER_ORIGEN_USER,
                                               xAppVars.cSERVER_ORIGEN_PASSWORD)
@@ -402,7 +402,7 @@ Public Class cUpdatingNET
         oArtsNET = New Articulos_NET_List
 
         With oArtsNET.SQL
-            .SELEC(.evnevioID, .VenderUdsAux, .RelacionUdsAux)
+            .SELEC(.verialID, .VenderUdsAux, .RelacionUdsAux)
             .WHERE_OR(.VenderUdsAux.ISNOTEMPTY, .RelacionUdsAux.ISNOTEMPTY)
         End With
         oData.AddSelect(oArtsNET)
@@ -416,13 +416,13 @@ Public Class cUpdatingNET
         oData.AddSelectObject("NombreUdsAux", oXSetsNETSQL.ReturnMe)
 
         If oData.Execute(True, macroTexto:=sErrors) = False Then
-            Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+            Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
             Return False
         End If
         sNombreUdsAux = oData.GetStr("NombreUdsAux")
         ' An empty or missing remote setting falls back to "Uds. Aux.".
         sNombreUdsAux = If(sNombreUdsAux.IsEmpty, "Uds. Aux.", sNombreUdsAux)
-        Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+        Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
 
         oData.Clear()
 
@@ -508,8 +508,8 @@ Public Class cUpdatingNET
             Return False
         End If
 
-        oApp.oADO.CommitTrans(Me.GetTransName)
-        oApp.oADO.BeginTrans(Me.GetTransName, 30)
+        oApp.DatabaseAccess.CommitTrans(Me.GetTransName)
+        oApp.DatabaseAccess.BeginTrans(Me.GetTransName, 30)
 
         'ahora no pueden ejecutar la app porque esta cerrandose
 
@@ -517,7 +517,7 @@ Public Class cUpdatingNET
             Return False
         End If
 
-        Call oApp.oADO.AddLinkedServerOld(xAppVars.NombreServidorActual,
+        Call oApp.DatabaseAccess.AddLinkedServerOld(xAppVars.NombreServidorActual,
                                               "SQL Server",
                                               xAppVars.cSERVER_ORIGEN_USER,
                                               xAppVars.cSERVER_ORIGEN_PASSWORD)
@@ -533,14 +533,14 @@ Public Class cUpdatingNET
         End With
 
         If oCliesNET.Execute() = False Then
-            Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+            Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
             Return False
         End If
 
         oCliNETSQL = Nothing
 
 
-        Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+        Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
 
 
         oData = New EvnevioDatos.cDataList
@@ -551,7 +551,7 @@ Public Class cUpdatingNET
                 ' Only the first 50 characters of the remote fiscal name are kept. A later step
                 ' changes the type of this field.
                 .UPDATE(.NombreFiscal.SET_VALUE(oCliNETRow.NombreFiscalReal.Left(50)))
-                .WHERE(.ID_Origen.IGUAL(oCliNETRow.evnevioID))
+                .WHERE(.ID_Origen.IGUAL(oCliNETRow.verialID))
                 oData.AddUpdate(.ReturnMe)
             End With
         Next
@@ -656,7 +656,7 @@ Public Class cUpdatingNET
             .WHERE(.ID_DocOrigen.ISNOTEMPTY, .Flags.BIT_INACTIVO(1))
         End With
 
-        osList = oApp.oADO.ReturnLstInt(oVencSQL.GetSQL(True))
+        osList = oApp.DatabaseAccess.ReturnLstInt(oVencSQL.GetSQL(True))
         oVencSQL = Nothing
 
         If osList.Count > 0 Then
@@ -689,7 +689,7 @@ Public Class cUpdatingNET
                     .cTabla = "Efectos"
                     ' Here the bit is set on the central server, not locally, for every effect
                     ' whose id is in the list.
-                    .UPDATE(.Opciones.SET_BITS(CInt(Efectos_NET_Row.eOpciones.PagadoPorTarjeta)))
+                    .UPDATE(.Opciones.SET_BITS(CInt(cEnums.eEfectos_Opciones.NoFacturarComisiones)))
                     .WHERE(.evnevioID.EN(osList, 1))
                 End With
                 Call .ExecuteCommand(oEfecSQL.GetSQL(True), True)
@@ -739,8 +739,8 @@ Public Class cUpdatingNET
 
         ' This commits the new ID_Empresa field before the remote read, so the field stays if the
         ' read fails.
-        oApp.oADO.CommitTrans(Me.GetTransName)
-        oApp.oADO.BeginTrans(Me.GetTransName, 30)
+        oApp.DatabaseAccess.CommitTrans(Me.GetTransName)
+        oApp.DatabaseAccess.BeginTrans(Me.GetTransName, 30)
 
         'ahora no pueden ejecutar la app porque esta cerrandose
 
@@ -748,7 +748,7 @@ Public Class cUpdatingNET
             Return False
         End If
 
-        Call oApp.oADO.AddLinkedServerOld(xAppVars.NombreServidorActual,
+        Call oApp.DatabaseAccess.AddLinkedServerOld(xAppVars.NombreServidorActual,
                                               "SQL Server",
                                               xAppVars.cSERVER_ORIGEN_USER,
                                               xAppVars.cSERVER_ORIGEN_PASSWORD)
@@ -763,11 +763,11 @@ Public Class cUpdatingNET
         End With
 
         If oCli_X_NET_List.Execute() = False Then
-            Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+            Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
             Return False
         End If
 
-        Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+        Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
 
 
         oData = New EvnevioDatos.cDataList
@@ -803,8 +803,8 @@ Public Class cUpdatingNET
 
         ' This commits the new table and field before the remote read, so they stay if the read
         ' fails.
-        oApp.oADO.CommitTrans(Me.GetTransName)
-        oApp.oADO.BeginTrans(Me.GetTransName, 30)
+        oApp.DatabaseAccess.CommitTrans(Me.GetTransName)
+        oApp.DatabaseAccess.BeginTrans(Me.GetTransName, 30)
 
         'ahora no pueden ejecutar la app porque esta cerrandose
 
@@ -812,7 +812,7 @@ Public Class cUpdatingNET
             Return False
         End If
 
-        Call oApp.oADO.AddLinkedServerOld(xAppVars.NombreServidorActual,
+        Call oApp.DatabaseAccess.AddLinkedServerOld(xAppVars.NombreServidorActual,
                                               "SQL Server",
                                               xAppVars.cSERVER_ORIGEN_USER,
                                               xAppVars.cSERVER_ORIGEN_PASSWORD)
@@ -842,7 +842,7 @@ Public Class cUpdatingNET
         End With
 
         If oCliesNET.Execute() = False Then
-            Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+            Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
             Return False
         End If
 
@@ -863,7 +863,7 @@ Public Class cUpdatingNET
         For Each oCliNETRow In oCliesNET
             With oCliSQL
                 .UPDATE(.ID_Zona.SET_VALUE(oCliNETRow.ID_Zona))
-                .WHERE(.ID_Origen.IGUAL(oCliNETRow.evnevioID))
+                .WHERE(.ID_Origen.IGUAL(oCliNETRow.verialID))
                 Call oData.AddUpdate(.ReturnMe)
             End With
         Next
@@ -872,7 +872,7 @@ Public Class cUpdatingNET
 
         ' The linked server is dropped only after Execute, because the zone INSERT reads through
         ' it.
-        Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+        Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
 
         Return bOK
 
@@ -892,8 +892,8 @@ Public Class cUpdatingNET
         End If
 
         ' This commits the new field before the remote read, so the field stays if the read fails.
-        oApp.oADO.CommitTrans(Me.GetTransName)
-        oApp.oADO.BeginTrans(Me.GetTransName, 30)
+        oApp.DatabaseAccess.CommitTrans(Me.GetTransName)
+        oApp.DatabaseAccess.BeginTrans(Me.GetTransName, 30)
 
         oVenSQL = New VencimientosSQL
         With oVenSQL
@@ -902,7 +902,7 @@ Public Class cUpdatingNET
             .WHERE(.ID_DocOrigen.ISNOTEMPTY, .Flags.BIT_INACTIVO(1))
         End With
 
-        osTipos = oApp.oADO.ReturnLstInt(oVenSQL.GetSQL(True))
+        osTipos = oApp.DatabaseAccess.ReturnLstInt(oVenSQL.GetSQL(True))
         oVenSQL = Nothing
 
         If Me.VarsGloblales.oApoyo.checkConexion = False Then
@@ -910,7 +910,7 @@ Public Class cUpdatingNET
         End If
 
         'conectamos y leemos
-        Call oApp.oADO.AddLinkedServerOld(xAppVars.NombreServidorActual,
+        Call oApp.DatabaseAccess.AddLinkedServerOld(xAppVars.NombreServidorActual,
                                           "SQL Server",
                                           xAppVars.cSERVER_ORIGEN_USER,
                                           xAppVars.cSERVER_ORIGEN_PASSWORD)
@@ -938,11 +938,11 @@ Public Class cUpdatingNET
         End With
 
         If oData.Execute(True, macroTexto:=sErrors) = False Then
-            Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+            Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
             Return False
         End If
 
-        Call oApp.oADO.DropLinkedServer(xAppVars.NombreServidorActual)
+        Call oApp.DatabaseAccess.DropLinkedServer(xAppVars.NombreServidorActual)
 
         oPDARow = oData.GetRow("Tablet")
 
@@ -962,7 +962,7 @@ Public Class cUpdatingNET
             For Each oEfecNETRow In oEfecsNET
                 With oVenSQL
                     .UPDATE(.TipoDocOrigen.SET_VALUE(CInt(oEfecNETRow.DocCli_Origen.Tipo)))
-                    .WHERE(.ID_Origen.IGUAL(oEfecNETRow.evnevioID))
+                    .WHERE(.ID_Origen.IGUAL(oEfecNETRow.verialID))
                     oData.AddUpdate(.ReturnMe)
                 End With
             Next
@@ -971,7 +971,7 @@ Public Class cUpdatingNET
         If oPDARow.AreasVenta.ColumnasExtra.TestBit(cEnums.eAreasVenta_ColumnasExtra.DtoEurosXUd) = True Then
             bOK = True
             With New ConfigSQL
-                .UPDATE(.Opciones_Perfil.SET_BITS(CInt(Row.Config_Row.eOpciones_Perfil.EmpresaGestionaDtoEurosUd)))
+                .UPDATE(.Opciones_Perfil.SET_BITS(CInt(cEnums.eOpciones_Perfil.VerColumnaDtoEurosXUd)))
                 .WHERE(.evnevioID.MAYOR(0))
                 oData.AddUpdate(.ReturnMe)
             End With
@@ -1015,8 +1015,8 @@ Public Class cUpdatingNET
 
         ' This commits the new tables and fields before stock is read from the central server, so
         ' they stay if that read fails.
-        oApp.oADO.CommitTrans(Me.GetTransName)
-        oApp.oADO.BeginTrans(Me.GetTransName, 30)
+        oApp.DatabaseAccess.CommitTrans(Me.GetTransName)
+        oApp.DatabaseAccess.BeginTrans(Me.GetTransName, 30)
 
         'ahora no pueden ejecutar la app porque esta cerrandose
 
@@ -1086,7 +1086,7 @@ Public Class cUpdatingNET
             ' The registration date is cleared for every client that came from the central server.
             .UPDATE(.FechaAlta.SET_NULL)
             .WHERE(.ID_Origen.ISNOTEMPTY)
-            Call oApp.oADO.ExecuteCommand(.GetSQL(True), False)
+            Call oApp.DatabaseAccess.ExecuteCommand(.GetSQL(True), False)
         End With
 
         'actualizamos la ID_Cliente de las visitas relacionadas
@@ -1104,7 +1104,7 @@ Public Class cUpdatingNET
             ' this, visits hold local ids, so the statement must only run once.
             .UPDATE(.ID_Cliente.SET_VALUE(.ADD_SQL(osSQL)))
             .WHERE(.ID_Cliente.ISNOTEMPTY)
-            Call oApp.oADO.ExecuteCommand(.GetSQL(True), False)
+            Call oApp.DatabaseAccess.ExecuteCommand(.GetSQL(True), False)
         End With
 
         Return True
@@ -1122,7 +1122,7 @@ Public Class cUpdatingNET
             ' server.
             .UPDATE(.FechaAlta.SET_NULL)
             .WHERE(.ID_Origen.ISNOTEMPTY)
-            Call oApp.oADO.ExecuteCommand(.GetSQL(True), False)
+            Call oApp.DatabaseAccess.ExecuteCommand(.GetSQL(True), False)
         End With
 
         Return True

@@ -239,6 +239,8 @@ Namespace EvnevioDatos
                             lSigue = (cPrimera = "UPDATE" AndAlso Not lSetVisto) OrElse cPrimera = "ALTER"
                         Case "DELETE", "UPDATE"
                             lSigue = tPrevio.Es("ON")
+                        Case "ALTER"
+                            lSigue = cPrimera = "ALTER" AndAlso actual.Count = 3   ' ALTER TABLE t ALTER COLUMN ...
                         Case "ELSE"
                             lSigue = nCase > 0
                         Case Else
@@ -392,7 +394,11 @@ Namespace EvnevioDatos
         Private Shared Sub TraducirTiposDDL(nodos As List(Of cToken))
             Dim nAdd = nodos.FindIndex(Function(x) x.Es("ADD"))
             If nodos.Count > 1 AndAlso nodos(1).Es("TABLE") Then
-                If nAdd >= 0 Then
+                If nodos.Count > 4 AndAlso nodos(3).Es("ALTER") AndAlso nodos(4).Es("COLUMN") Then
+                    ' ALTER TABLE t ALTER COLUMN c type -> ALTER TABLE t MODIFY COLUMN c type
+                    nodos(3).Texto = "MODIFY"
+                    TraducirDefinicionColumna(nodos, 4)
+                ElseIf nAdd >= 0 Then
                     TraducirDefinicionColumna(nodos, nAdd + 1)
                 Else
                     Dim g = nodos.Find(Function(x) x.EsGrupo)
