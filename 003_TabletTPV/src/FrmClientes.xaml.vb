@@ -83,7 +83,7 @@ Public Class FrmClientes
         ' In selection mode AsignarValores returns at once, so only the grid focus shows the
         ' preselected customer there.
         If xVars.nID_ClienteActual > 0 Then
-            rvCliente = tvClientes.SelectRow(Function(rv) rv.verialID = xVars.nID_ClienteActual)
+            rvCliente = tvClientes.SelectRow(Function(rv) rv.evnevioID = xVars.nID_ClienteActual)
             AsignarValores()
             grdClientes.CurrentItem = rvCliente
         End If
@@ -121,9 +121,9 @@ Public Class FrmClientes
                 End If
                 ' FechaDocOrigen comes last so each customer's pending collections arrive in date
                 ' order.
-                .ORDER_BY(.NombreApellidos, .verialID, .CobrosPendientes.FechaDocOrigen)
+                .ORDER_BY(.NombreApellidos, .evnevioID, .CobrosPendientes.FechaDocOrigen)
             Else
-                .ORDER_BY(.NombreApellidos, .verialID)
+                .ORDER_BY(.NombreApellidos, .evnevioID)
             End If
 
             oDL.AddSelect(tvClientes)
@@ -145,7 +145,7 @@ Public Class FrmClientes
 
             With tvMetodosPago.SQL
                 .SELEC(cSelecs.GetAllCamposSelectMetodosPago(tvMetodosPago.SQL))
-                .WHERE(.Como <> General.eComoPago.Devolucion)
+                .WHERE(.Como <> eMetodos_Como.Devolucion)
                 oDL.AddSelect(tvMetodosPago)
             End With
 
@@ -190,8 +190,8 @@ Public Class FrmClientes
         If getPais.SelectedItem IsNot Nothing Then
             Dim rv As PaisesRow = getPais.SelectedItem
             With tvProvincias.SQL
-                .SELEC(.Nombre, .verialID)
-                .WHERE(.ID_Pais = rv.verialID)
+                .SELEC(.Nombre, .evnevioID)
+                .WHERE(.ID_Pais = rv.evnevioID)
                 .ORDER_BY(.Nombre)
             End With
             tvProvincias.Execute()
@@ -206,8 +206,8 @@ Public Class FrmClientes
         If getProvincia.SelectedItem IsNot Nothing Then
             Dim rv As ProvinciasRow = getProvincia.SelectedItem
             With tvUbicaciones.SQL
-                .SELEC(.Nombre, .verialID)
-                .WHERE(.ID_Provincia = rv.verialID)
+                .SELEC(.Nombre, .evnevioID)
+                .WHERE(.ID_Provincia = rv.evnevioID)
                 .ORDER_BY(.Nombre)
             End With
             tvUbicaciones.Execute()
@@ -255,21 +255,21 @@ Public Class FrmClientes
     Private Sub btnNuevo_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btnNuevo.Click
         ' The current customer is saved so Cancelar can reselect it after an abandoned insert.
         nID_ClienteBeforeNew = 0
-        If rvCliente IsNot Nothing Then nID_ClienteBeforeNew = rvCliente.verialID
+        If rvCliente IsNot Nothing Then nID_ClienteBeforeNew = rvCliente.evnevioID
 
         Dim nID_Zona As Integer
         Dim nOrden_Zona As Integer
         ' The zone and route order on screen carry over into the new record, so several customers
         ' of one route can be entered in a row.
         If xAppVars.IsVersionNet Then
-            If getZona.SelectedIndex >= 0 Then nID_Zona = DirectCast(getZona.SelectedItem, ZonasRow).verialID
+            If getZona.SelectedIndex >= 0 Then nID_Zona = DirectCast(getZona.SelectedItem, ZonasRow).evnevioID
             nOrden_Zona = getOrdenZona.Text
         End If
 
         ClearControls()
         If xAppVars.IsVersionNet Then
             If nID_Zona > 0 Then
-                getZona.SelectedItem = tvZonas.SelectRow(Function(rv) rv.verialID = nID_Zona)
+                getZona.SelectedItem = tvZonas.SelectRow(Function(rv) rv.evnevioID = nID_Zona)
             End If
             getOrdenZona.EditValue = nOrden_Zona
         End If
@@ -333,11 +333,11 @@ Public Class FrmClientes
             ' The NIF must be unique. When editing, the customer's own row is excluded so it does
             ' not collide with itself.
             With New ClientesSQL
-                .SELECT_TOP(1, .verialID)
+                .SELECT_TOP(1, .evnevioID)
                 .WHERE(.NIF = getNIF.Text)
                 If rvCliente IsNot Nothing Then
                     ' Validación de casos al modificar un cliente
-                    .WHERE(.verialID <> rvCliente.verialID)
+                    .WHERE(.evnevioID <> rvCliente.evnevioID)
                 End If
                 Dim nID_Cliente As Integer = oADO.ReturnSQLInt(.GetSQL(True))
                 ' nLastError is checked before the result, so a failed query does not pass as "no
@@ -403,11 +403,11 @@ Public Class FrmClientes
                     .NIF.SET_VALUE(getNIF.Text), _
                     .Telefono1.SET_VALUE(getTelefono.Text), _
                     .Movil.SET_VALUE(getMovil.Text), _
-                    .ID_Pais.SET_VALUE(rvPaisCliente.verialID), _
+                    .ID_Pais.SET_VALUE(rvPaisCliente.evnevioID), _
                     .Direccion.SET_VALUE(getDireccion.Text), _
                     .CPostal.SET_VALUE(getCPostal.Text), _
-                    .ID_Tarifa.SET_VALUE(rvTarifaCliente.verialID), _
-                    .ID_ComoPago.SET_VALUE(rvComoPagoCliente.verialID), _
+                    .ID_Tarifa.SET_VALUE(rvTarifaCliente.evnevioID), _
+                    .ID_ComoPago.SET_VALUE(rvComoPagoCliente.evnevioID), _
                     .RegFiscal.SET_VALUE(If(InList(oConfig.rvConfig.RegFiscalEmpresa, 3, 8),
                                             oConfig.rvConfig.RegFiscalEmpresa,
                                             If(optRegFiscalGeneral.IsChecked, cEnums.eRegFiscal.IVA, cEnums.eRegFiscal.RE))))
@@ -422,14 +422,14 @@ Public Class FrmClientes
                 ' OrdenZona is only written for a real zone. With no zone selected the zone is
                 ' stored as NULL.
                 If rvZonaCliente IsNot Nothing Then
-                    .UPDATE(.ID_Zona.SET_VALUE(rvZonaCliente.verialID))
-                    If rvZonaCliente.verialID > 0 Then .UPDATE(.OrdenZona.SET_VALUE(CInt(getOrdenZona.Text)))
+                    .UPDATE(.ID_Zona.SET_VALUE(rvZonaCliente.evnevioID))
+                    If rvZonaCliente.evnevioID > 0 Then .UPDATE(.OrdenZona.SET_VALUE(CInt(getOrdenZona.Text)))
                 Else
                     .UPDATE(.ID_Zona.SET_NULL)
                 End If
 
                 If rvUbicacionCliente IsNot Nothing Then
-                    .UPDATE(.ID_Ubicacion.SET_VALUE(rvUbicacionCliente.verialID))
+                    .UPDATE(.ID_Ubicacion.SET_VALUE(rvUbicacionCliente.evnevioID))
                 Else
                     .UPDATE(.ID_Ubicacion.SET_NULL)
                 End If
@@ -451,31 +451,31 @@ Public Class FrmClientes
 
             ' With no province selected, the column is left out, so an update keeps the stored
             ' value.
-            If rvProvinciaCliente IsNot Nothing Then .UPDATE(.ID_Provincia.SET_VALUE(rvProvinciaCliente.verialID))
+            If rvProvinciaCliente IsNot Nothing Then .UPDATE(.ID_Provincia.SET_VALUE(rvProvinciaCliente.evnevioID))
 
             If rvCliente IsNot Nothing Then
                 ' El cliente ya existía. Actualización
-                nID_ClienteModificado = rvCliente.verialID
+                nID_ClienteModificado = rvCliente.evnevioID
                 .UPDATE(.FechaModificacion.SET_VALUE(Now))
-                .WHERE(.verialID = rvCliente.verialID)
+                .WHERE(.evnevioID = rvCliente.evnevioID)
                 .ExecuteUpdate()
             Else
                 ' El cliente es nuevo. Inserción
                 If xAppVars.IsVersionNet Then
                     .UPDATE(.ID_Empresa.SET_VALUE(oConfig.rvConfig.ID_Empresa))
                 End If
-                ' INSERT_EXECUTE returns the new verialID. It is used to exclude the new row from
+                ' INSERT_EXECUTE returns the new evnevioID. It is used to exclude the new row from
                 ' the shift and to refocus it afterwards.
                 nID_ClienteModificado = .INSERT_EXECUTE(.FechaAlta.SET_VALUE(Now))
                 ' The shift only runs on insert, never when an existing customer's order is
                 ' edited. Example: orders 1, 2, 3 and a new customer at 2 leave the old 2 at 3 and
                 ' the old 3 at 4.
-                If xAppVars.IsVersionNet AndAlso rvZonaCliente IsNot Nothing AndAlso rvZonaCliente.verialID > 0 AndAlso CInt(getOrdenZona.Text) > 0 Then
+                If xAppVars.IsVersionNet AndAlso rvZonaCliente IsNot Nothing AndAlso rvZonaCliente.evnevioID > 0 AndAlso CInt(getOrdenZona.Text) > 0 Then
                     ' Si el cliente está en una zona con conflicto de ordenación, se realiza desplazamiento del resto de clientes de esa ZONA y ORDEN hacia abajo (ORDEN+1)
                     Dim nOrdenZona As Integer = CInt(getOrdenZona.Text)
-                    Dim nID_Zona As Integer = rvZonaCliente.verialID
+                    Dim nID_Zona As Integer = rvZonaCliente.evnevioID
                     .UPDATE(.OrdenZona.SET_VALUE(.OrdenZona + 1))
-                    .WHERE(.ID_Zona = nID_Zona, .OrdenZona >= nOrdenZona, .verialID <> nID_ClienteModificado)
+                    .WHERE(.ID_Zona = nID_Zona, .OrdenZona >= nOrdenZona, .evnevioID <> nID_ClienteModificado)
                     oADO.ExecuteCommand(.GetSQL(True))
                 End If
             End If
@@ -486,7 +486,7 @@ Public Class FrmClientes
         RefreshData(True)
         nEstado = eMostrarBotones.Viendo
         MostrarBotones()
-        grdClientes.CurrentItem = tvClientes.SelectRow(Function(rv) rv.verialID = nID_ClienteModificado)
+        grdClientes.CurrentItem = tvClientes.SelectRow(Function(rv) rv.evnevioID = nID_ClienteModificado)
     End Sub
 
     ''' <summary>
@@ -601,7 +601,7 @@ Public Class FrmClientes
             ' blocks it.
             Dim DimeDocumentos As New DocsSQL
             DimeDocumentos.SELEC(DimeDocumentos.COUNT)
-            DimeDocumentos.WHERE(DimeDocumentos.ID_Cliente = rvCliente.verialID)
+            DimeDocumentos.WHERE(DimeDocumentos.ID_Cliente = rvCliente.evnevioID)
             Dim nDocumentos As Integer = oADO.ReturnSQLInt(DimeDocumentos.GetSQL(True))
             If oADO.nLastError <> 0 Then
                 oApoyo.ShowMessage("Hubo un problema al acceder a la base de datos de clientes para comprobar si existen documentos asociados a este cliente.", FrmMessage.eTipoMensaje.Error)
@@ -614,7 +614,7 @@ Public Class FrmClientes
             If oApoyo.YN_Message("Desea realmente eliminar este cliente?") Then
                 With tvClientes.SQL
                     .DELETE()
-                    .WHERE(.verialID = rvCliente.verialID)
+                    .WHERE(.evnevioID = rvCliente.evnevioID)
                     tvClientes.Execute()
                 End With
 
@@ -675,7 +675,7 @@ Public Class FrmClientes
 
         ' After an abandoned Nuevo, the customer focused before it is reselected.
         If nID_ClienteBeforeNew > 0 Then
-            rvCliente = tvClientes.SelectRow(Function(rv) rv.verialID = nID_ClienteBeforeNew)
+            rvCliente = tvClientes.SelectRow(Function(rv) rv.evnevioID = nID_ClienteBeforeNew)
             grdClientes.SelectedItem = rvCliente
             AsignarValores()
         End If
@@ -709,7 +709,7 @@ Public Class FrmClientes
             getNombre.Text = rvCliente.Nombre
             If xAppVars.IsVersionNet Then
                 getNombreFiscal.Text = rvCliente.NombreFiscal
-                getZona.SelectedItem = tvZonas.SelectRow(Function(rv) rv.verialID = rvCliente.ID_Zona)
+                getZona.SelectedItem = tvZonas.SelectRow(Function(rv) rv.evnevioID = rvCliente.ID_Zona)
                 getOrdenZona.EditValue = rvCliente.OrdenZona
                 chkLunes.IsChecked = rvCliente.DiasSemana.TestBit(eDiasSemanaBitMask.Lunes)
                 chkMartes.IsChecked = rvCliente.DiasSemana.TestBit(eDiasSemanaBitMask.Martes)
@@ -725,17 +725,17 @@ Public Class FrmClientes
             getMovil.EditValue = rvCliente.Movil
             ' The country is set first so its change handler reloads tvProvincias before the
             ' province lookup, and the province is set before the location for the same reason.
-            getPais.SelectedItem = tvPaises.SelectRow(Function(rv) rv.verialID = rvCliente.ID_Pais)
-            getProvincia.SelectedItem = tvProvincias.SelectRow(Function(rv) rv.verialID = rvCliente.ID_Provincia)
+            getPais.SelectedItem = tvPaises.SelectRow(Function(rv) rv.evnevioID = rvCliente.ID_Pais)
+            getProvincia.SelectedItem = tvProvincias.SelectRow(Function(rv) rv.evnevioID = rvCliente.ID_Provincia)
             If xAppVars.IsVersionNet Then
-                getUbicacion.SelectedItem = tvUbicaciones.SelectRow(Function(rv) rv.verialID = rvCliente.ID_Ubicacion)
+                getUbicacion.SelectedItem = tvUbicaciones.SelectRow(Function(rv) rv.evnevioID = rvCliente.ID_Ubicacion)
             Else
                 getLocalidad.EditValue = rvCliente.Localidad
             End If
             getDireccion.EditValue = rvCliente.Direccion
             getCPostal.EditValue = rvCliente.CPostal
-            getTarifa.SelectedItem = tvTarifas.SelectRow(Function(tv) tv.verialID = rvCliente.ID_Tarifa)
-            getComoPago.SelectedItem = tvMetodosPago.SelectRow(Function(tv) tv.verialID = rvCliente.ID_ComoPago)
+            getTarifa.SelectedItem = tvTarifas.SelectRow(Function(tv) tv.evnevioID = rvCliente.ID_Tarifa)
+            getComoPago.SelectedItem = tvMetodosPago.SelectRow(Function(tv) tv.evnevioID = rvCliente.ID_ComoPago)
             ' Both radios are driven from RegFiscal. Any other value leaves neither checked.
             optRegFiscalGeneral.IsChecked = rvCliente.RegFiscal = cEnums.eRegFiscal.IVA
             optRegFiscalEquivalencia.IsChecked = rvCliente.RegFiscal = cEnums.eRegFiscal.RE
@@ -914,9 +914,9 @@ Public Class FrmClientes
 
             Dim listClientes As New List(Of Integer)
             For lp As Integer = 0 To grdClientes.VisibleRowCount - 1
-                listClientes.Add(DirectCast(grdClientes.GetRow(lp), ClientesRow).verialID)
+                listClientes.Add(DirectCast(grdClientes.GetRow(lp), ClientesRow).evnevioID)
             Next
-            tvClientes.FilterGrid = Function(rv) rv.verialID.InList(listClientes.ToArray)
+            tvClientes.FilterGrid = Function(rv) rv.evnevioID.InList(listClientes.ToArray)
 
             ' This is set before AsignarValores. The editor changes fired while it fills the
             ' fields then reach ChangeFilters, which returns early and leaves the snapshot in

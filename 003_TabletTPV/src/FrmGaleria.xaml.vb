@@ -81,11 +81,11 @@ Public Class FrmGaleria
 
         ' These are bit flags; each option pre-checks its "Incluido en" boxes, which switches
         ' their columns from Like to Contains.
-        If (VarsGloblales.oConfig.rvConfig.Flags_Opciones And eConfig_Opciones.BusquedasConsideraIncluido) > 0 Then
+        If (VarsGloblales.oConfig.rvConfig.Flags_Opciones And eFlags_Opciones.BuscarIncluidoEn_Barras) > 0 Then
             chkBarrasIncluidoEn.IsChecked = True
         End If
 
-        If (VarsGloblales.oConfig.rvConfig.Flags_Opciones And eConfig_Opciones.BusquedasConsideraIncluidoEnArticuloId) > 0 Then
+        If (VarsGloblales.oConfig.rvConfig.Flags_Opciones And eFlags_Opciones.BuscarIncluidoEn_Nombre) > 0 Then
             chkArticuloIncluidoEn.IsChecked = True
             chkAuxArticuloIncluidoEn.IsChecked = True
         End If
@@ -172,13 +172,13 @@ Public Class FrmGaleria
         For Each rvArticulo In tvArticulos
             'Si hay imagen se muestra en la galería
             If rvArticulo.V_Recurso IsNot Nothing Then
-                rvArticulo.Activo = eActivoInactivo.Activo
+                rvArticulo.Activo = eCampoActivo.Normal
             Else
-                rvArticulo.Activo = eActivoInactivo.Inactivo
+                rvArticulo.Activo = eCampoActivo.Inactivo
             End If
         Next
 
-        If (VarsGloblales.oConfig.rvConfig.Flags_Importacion Or eConfig_Importacion.BuscaPor_CodArticuloProveedor) > 0 Then
+        If (VarsGloblales.oConfig.rvConfig.Flags_Importacion And eFlags_Importacion.ArticulosAlternativosProv) > 0 Then
             tvCodAlternativos = VarsGloblales.oArticulos.GetListEanAlternativos()
         Else
             lblCodProveedor.Visibility = Windows.Visibility.Collapsed

@@ -218,7 +218,7 @@ Public Class FrmHistoricoDocumentos
 
 
             ' Only documents with the Docs_VisibleEnApp flag are listed.
-            .WHERE(.Flags.BIT_ACTIVO(eFlags.Docs_VisibleEnApp))
+            .WHERE(.Flags.BIT_ACTIVO(eDocs_Flags.Exportado))
             If xVars.lClientes Then
                 .WHERE(.ID_Cliente > 0)
             Else
@@ -258,7 +258,7 @@ Public Class FrmHistoricoDocumentos
             ' Comment lines are loaded only when the configuration asks for them. At 330 they keep
             ' their own Descripcion.
             If Not xAppVars.lContenidoHistoricoDocsComentarios Then
-                .WHERE(.EsComentario = eBoolean.No)
+                .WHERE(.EsComentario = eFiltroComboTriState_T10.No)
             End If
 
             ' Only lines of the documents already loaded are read. DistinctValues keeps each
@@ -271,7 +271,7 @@ Public Class FrmHistoricoDocumentos
         'Calculamos el total
         For Each rvDocx In tvDocsX
             With rvDocx
-                If .EsComentario = eBoolean.No Then
+                If .EsComentario = eFiltroComboTriState_T10.No Then
                     .Descripcion = .Articulos.Nombre
                 End If
 

@@ -3,6 +3,6 @@ Imports EvnevioCtls
 ''' <summary>
 ''' Layout and controls come from Frmgrupos.xaml; this class adds no code.
 ''' </summary>
-Public Class FrmGruposWindow
+Public Class FrmGrupos
 
 End Class

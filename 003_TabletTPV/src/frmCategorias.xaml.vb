@@ -38,7 +38,7 @@ Partial Public Class FrmCategorias
 
         With tvArboles.SQL
             .SELEC(.evnevioID, .Tipo, .Nombre, .ID_Padre, .RutaPadre)
-            .WHERE(.Tipo.IGUAL(ArbolElementos.Categoria))
+            .WHERE(.Tipo.IGUAL(eArboles_Tipo.Articulos))
             .ORDER_BY(.ID_Padre, .Nombre)
 
             tvArboles.Execute(false)

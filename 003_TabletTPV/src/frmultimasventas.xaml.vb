@@ -105,7 +105,7 @@ Public Class FrmUltimasVentas
     Private Sub Run()
         lGestionEnvases = xAppVars.IsVersionNet
         ' Consignment units apply only to pre-sale documents in the Net version.
-        lGestionUdsDepositarias = xAppVars.IsVersionNet AndAlso xVars.rvDoc.Tipo = eDocs_Tipo.PreVenta
+        lGestionUdsDepositarias = xAppVars.IsVersionNet AndAlso xVars.rvDoc.Tipo = eDocCli_Tipo.PreVenta
 
         Dim oDS As New EvnevioDatos.cDataList
         Dim tvBlobs As AppBlobsList
@@ -178,7 +178,7 @@ Public Class FrmUltimasVentas
         tvBlobs = New AppBlobsList
         With tvBlobs.SQL
             .SELEC(GetAllCamposSelectAppBlobs(tvBlobs.SQL))
-            .WHERE(.TipoRecurso.IGUAL(eAppBlobs_TipoRecurso.ImagenArticulo), .TipoOrigen.IGUAL(eAppBlobs_TipoOrigen.Articulos))
+            .WHERE(.TipoRecurso.IGUAL(eAppBlobs_TipoRecurso.JPEG), .TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.Articulos))
         End With
         oDS.AddSelect(tvBlobs)
 
@@ -573,8 +573,8 @@ Public Class FrmUltimasVentas
                     If nAviso = 1 Then
                         ' Lot or expiry families cannot be copied outside pre-sales, because the
                         ' batch or expiry of the old sale is not known here.
-                        If xVars.rvDoc.Tipo <> eDocs_Tipo.PreVenta Then
-                            If rvArticuloLocal.Familias.GestionCaducidad = eBit.Uno OrElse rvArticuloLocal.Familias.GestionLotes = eBit.Uno Then
+                        If xVars.rvDoc.Tipo <> eDocCli_Tipo.PreVenta Then
+                            If rvArticuloLocal.Familias.GestionCaducidad = eFiltroComboTriState_T10.Si OrElse rvArticuloLocal.Familias.GestionLotes = eFiltroComboTriState_T10.Si Then
                                 'Familia con gestion de lotes, no lo añadimos al docX, que lo hagan manualmente al documento
                                 oApoyo.ShowMessage("El artículo tiene stock especial" & If(xAppVars.IsVersionNet, ", deberá añadirlo manualmente desde el documento", ""), FrmMessage.eTipoMensaje.Error)
                                 grdDocumentos.EndDataUpdate()
@@ -619,8 +619,8 @@ Public Class FrmUltimasVentas
         Dim nAviso As Integer = AvisoArticuloSeleccionado(nEvnevioID)
         Aplicacion.Log.WriteLine("FrmUltimasVentas: ButtonInfo_Click nAviso " & nAviso)
         If nAviso = 1 Then
-            If xVars.rvDoc.Tipo <> eDocs_Tipo.PreVenta Then
-                If rv.Articulos_Local.Familias.GestionCaducidad = eBit.Uno OrElse rv.Articulos_Local.Familias.GestionLotes = eBit.Uno Then
+            If xVars.rvDoc.Tipo <> eDocCli_Tipo.PreVenta Then
+                If rv.Articulos_Local.Familias.GestionCaducidad = eFiltroComboTriState_T10.Si OrElse rv.Articulos_Local.Familias.GestionLotes = eFiltroComboTriState_T10.Si Then
                     'Familia con gestion de lotes, no lo añadimos al docX, que lo hagan manualmente al documento
                     oApoyo.ShowMessage("El artículo tiene stock especial" & If(xAppVars.IsVersionNet, ", deberá añadirlo manualmente desde el documento", ""), FrmMessage.eTipoMensaje.Error)
                     ' When the row was already selected, nIndexAdded is -1 and nothing is removed.
