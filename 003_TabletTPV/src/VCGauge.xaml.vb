@@ -9,7 +9,7 @@ Public Class FrmGauge
 	''' ValorMax must not be zero because Valor divides by it. For example, with ValorMax 200 and
 	''' Valor 50, the bar gets 0.25.
 	''' </summary>
-	Public Sub New(ValorMax As Decimal, cMensaje As String, nValorInicial As Decimal, Optional lIsCancelable As Boolean = False)
+	Public Sub New(ValorMax As Decimal, cMensaje As String, Optional nValorInicial As Decimal = 0, Optional lIsCancelable As Boolean = False)
 		' Esta llamada es exigida por el diseñador.
 		InitializeComponent()
 		nValorMax = ValorMax

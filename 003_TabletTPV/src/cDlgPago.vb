@@ -164,7 +164,7 @@ Public Class cDlgPago
     Public Sub GetVarsForDAVs(ByRef oControl As IEvnevioValorCtls, eValidar As ValidarEventArgs, eClick As VCget.ClickEventArgs) Implements ClasesBase.IClaseDialog.GetVarsForDAVs
     End Sub
 
-    Public Sub PostValidacionControles(ByRef e As cDAV.sPostValidacion) Implements ClasesBase.IClaseDialog.PostValidacionControles
+    Public Sub PostValidacionControles(ByRef e As ValidationHandler.sPostValidacion) Implements ClasesBase.IClaseDialog.PostValidacionControles
     End Sub
 
     Private Sub Botones_Click(sender As Object, e As RoutedEventArgs)

@@ -38,7 +38,7 @@ Public Class cDlgPagoCobroPendiente
 	Private nImportePagado As Decimal
 
 	'El formulario puede ser un VWindowBase
-	Public ReadOnly Property Formulario As VWindowBase
+	Public ReadOnly Property Formulario As VWindowBase Implements IClaseDialog.Formulario
 		Get
 			Return oFrmDlg
 		End Get
@@ -89,7 +89,7 @@ Public Class cDlgPagoCobroPendiente
     End Sub
 
     ''' <summary>Ajuste de controles de formulario (remasterizados)</summary>
-    Public Sub ReConfigureControls()
+    Public Sub ReConfigureControls() Implements IClaseDialog.ReConfigureControls
         'Máscaras de los importes
         Dim dc As String = "N" & xAppVars.nDecimalesDivisa
 
@@ -114,7 +114,7 @@ Public Class cDlgPagoCobroPendiente
         End With
     End Sub
 
-    Public Sub CreateHandlers()
+    Public Sub CreateHandlers() Implements IClaseDialog.CreateHandlers
         'Manejadores de los controles que no usan DAVs
         With oFrmDlg
 			.AutoHandlers.Button.Click(AddressOf Botones_Click, .btnOk, .btnCancel, .btnAjusPago1, .btnTeclado)
@@ -146,7 +146,7 @@ Public Class cDlgPagoCobroPendiente
 
     End Sub
 
-    Public Sub PostValidacionControles(ByRef e As cDAV.sPostValidacion) Implements IClaseDialog.PostValidacionControles
+    Public Sub PostValidacionControles(ByRef e As ValidationHandler.sPostValidacion) Implements IClaseDialog.PostValidacionControles
         'Nada
     End Sub
 

@@ -1,8 +1,8 @@
 Imports EvnevioCtls
 
 ''' <summary>
-''' Payment window. Its layout and named controls are declared in XAML.
+''' Payment window of one pending collection (cDlgPagoCobroPendiente). Its layout and named controls are declared in XAML.
 ''' </summary>
-Public Class FrmPago
+Public Class FrmPagoCobroPendiente
     Inherits VWindowBase
 End Class

@@ -70,8 +70,7 @@ Namespace My
         ''' <summary>
         ''' Represents the collection of WPF windows defined in this project or added to this project.
         ''' </summary>
-        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never), _
-         Global.Microsoft.VisualBasic.MyGroupCollection("System.Windows.Window", "Create__Instance__", "Dispose__Instance__", "My.MyWpfExtenstionModule.Windows")> _
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
         Friend NotInheritable Class MyWindows
             ''' <summary>
             ''' ThreadStatic gives each thread its own table, and it starts as Nothing on every
