@@ -42,7 +42,7 @@ Public Class Autores_NET_SQL
             If _Articulos Is Nothing Then
                 _Articulos = New Articulos_NET_SQL
                 ' Matches each author's ID_Articulo against the article key.
-                _Articulos.JoinTabla(Me, Me.ID_Articulo.IGUAL(_Articulos.evnevioID))
+                _Articulos.JoinTabla(Me, Me.ID_Articulo.IGUAL(_Articulos.verialID))
             End If
             Return _Articulos
         End Get
@@ -322,7 +322,7 @@ Public Class AppBlobs_NET_SQL
                 ' Two join conditions. ID_Origen must equal the article key, and TipoOrigen must
                 ' be 1. Blobs with any other TipoOrigen never match an article through this join,
                 ' even when the ids coincide.
-                _Articulos.JoinTabla(Me, Me.ID_Origen.IGUAL(_Articulos.evnevioID), Me.TipoOrigen.IGUAL(1))
+                _Articulos.JoinTabla(Me, Me.ID_Origen.IGUAL(_Articulos.verialID), Me.TipoOrigen.IGUAL(1))
             End If
             Return _Articulos
         End Get

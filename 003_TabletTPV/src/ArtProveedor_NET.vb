@@ -37,7 +37,7 @@ Public Class ArtProveedor_NET_SQL
     Get
       If _Articulos Is Nothing Then
         _Articulos = New Articulos_NET_SQL()
-        _Articulos.JoinTabla(Me, EvnevioDatos.cSentencia.IGUAL(ID_Articulo, _Articulos.evnevioID))
+        _Articulos.JoinTabla(Me, EvnevioDatos.cSentencia.IGUAL(ID_Articulo, _Articulos.verialID))
       End If
 
       Return _Articulos

@@ -193,7 +193,7 @@ Public Class Articulos_NET_SQL
         Get
             If _Perfiles Is Nothing Then
                 _Perfiles = New Perfiles_NET_SQL()
-                _Perfiles.JoinTabla(Me, ID_Perfil.IGUAL(_Perfiles.verialID))
+                _Perfiles.JoinTabla(Me, ID_Perfil.IGUAL(_Perfiles.evnevioID))
             End If
             Return _Perfiles
         End Get
@@ -232,7 +232,7 @@ Public Class Articulos_NET_SQL
             ' Coste is above -1; otherwise the base Coste is used. For example, branch Coste 12.50
             ' gives 12.50, and branch Coste -1 gives the base value. A branch Coste of 0 is kept,
             ' because 0 > -1. Reading this property adds the ArtDelegaciones join.
-            If _CosteDelegacion Is Nothing Then _CosteDelegacion = New cAliasSQL(Me.IIF(Me.Y(ArtDelegaciones.verialID.MAYOR(0), ArtDelegaciones.Coste.MAYOR(-1)), ArtDelegaciones.Coste, Coste), "CosteDelegacion", Me, False)
+            If _CosteDelegacion Is Nothing Then _CosteDelegacion = New cAliasSQL(Me.IIF(Me.Y(ArtDelegaciones.evnevioID.MAYOR(0), ArtDelegaciones.Coste.MAYOR(-1)), ArtDelegaciones.Coste, Coste), "CosteDelegacion", Me, False)
             Return _CosteDelegacion
         End Get
     End Property
@@ -241,7 +241,7 @@ Public Class Articulos_NET_SQL
         Get
             ' Same rule as CosteDelegacion: a branch Precio of -1, or no matching branch row,
             ' falls back to the base Precio.
-            If _PrecioDelegacion Is Nothing Then _PrecioDelegacion = New cAliasSQL(Me.IIF(Me.Y(ArtDelegaciones.verialID.MAYOR(0), ArtDelegaciones.Precio.MAYOR(-1)), ArtDelegaciones.Precio, Precio), "PrecioDelegacion", Me, False)
+            If _PrecioDelegacion Is Nothing Then _PrecioDelegacion = New cAliasSQL(Me.IIF(Me.Y(ArtDelegaciones.evnevioID.MAYOR(0), ArtDelegaciones.Precio.MAYOR(-1)), ArtDelegaciones.Precio, Precio), "PrecioDelegacion", Me, False)
             Return _PrecioDelegacion
         End Get
     End Property
@@ -250,7 +250,7 @@ Public Class Articulos_NET_SQL
         Get
             ' Same rule for the supplier: a branch ID_Proveedor of -1, or no matching branch row,
             ' falls back to the base ID_Proveedor.
-            If _ID_ProveedorDelegacion Is Nothing Then _ID_ProveedorDelegacion = New cAliasSQL(Me.IIF(Me.Y(ArtDelegaciones.verialID.MAYOR(0), ArtDelegaciones.ID_Proveedor.MAYOR(-1)), ArtDelegaciones.ID_Proveedor, ID_Proveedor), "ID_ProveedorDelegacion", Me, False)
+            If _ID_ProveedorDelegacion Is Nothing Then _ID_ProveedorDelegacion = New cAliasSQL(Me.IIF(Me.Y(ArtDelegaciones.evnevioID.MAYOR(0), ArtDelegaciones.ID_Proveedor.MAYOR(-1)), ArtDelegaciones.ID_Proveedor, ID_Proveedor), "ID_ProveedorDelegacion", Me, False)
             Return _ID_ProveedorDelegacion
         End Get
     End Property

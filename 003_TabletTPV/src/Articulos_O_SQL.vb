@@ -197,7 +197,7 @@ Public Class Articulos_O_SQL
                 ' The alias is assigned before JoinTabla, so the join is registered under the new
                 ' name and not the default one.
                 _Comentarios_Descripcion.AliasOriginal = "Comentarios_Descripcion"
-                _Comentarios_Descripcion.JoinTabla(Me, id_descripcion.IGUAL(_Comentarios_Descripcion.verialID))
+                _Comentarios_Descripcion.JoinTabla(Me, id_descripcion.IGUAL(_Comentarios_Descripcion.evnevioID))
             End If
             Return _Comentarios_Descripcion
         End Get

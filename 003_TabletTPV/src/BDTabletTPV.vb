@@ -803,7 +803,7 @@ Public Class ArtEANAlternativosSQL
             If _ArticulosOrigen Is Nothing Then
                 _ArticulosOrigen = New Articulos_O_SQL
                 _ArticulosOrigen.AliasOriginal = "ArticulosOrigen"
-                _ArticulosOrigen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_ArticulosOrigen.evnevioID))
+                _ArticulosOrigen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_ArticulosOrigen.verialID))
 
             End If
             Return _ArticulosOrigen

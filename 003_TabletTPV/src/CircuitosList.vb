@@ -1358,7 +1358,7 @@ Public Class HstVentasSQL
             If _Articulos_Origen Is Nothing Then
                 _Articulos_Origen = New Articulos_O_SQL
                 _Articulos_Origen.AliasOriginal = "Articulos_Origen"
-                _Articulos_Origen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_Articulos_Origen.evnevioID))
+                _Articulos_Origen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_Articulos_Origen.verialID))
             End If
             Return _Articulos_Origen
         End Get

@@ -96,11 +96,11 @@ Public Class Clientes_NET_SQL
     Private _ClientesLocal As ClientesSQL
 
     ''' <summary>
-    ''' verialID is the key that joins and row identity are based on.
+    ''' evnevioID (declared in DatosPersonales_NET_SQL) is the key that joins and row identity are based on.
     ''' </summary>
     Protected Overrides ReadOnly Property IdentificadorTabla As cAliasSQL
         Get
-            Return verialID
+            Return evnevioID
         End Get
     End Property
 
@@ -166,7 +166,7 @@ Public Class Clientes_NET_SQL
                 _ClientesLocal = New ClientesSQL
                 _ClientesLocal.AliasOriginal = "ClientesLocal"
                 ' Local customers are matched on ID_Origen = this customer's verialID.
-                _ClientesLocal.JoinTabla(Me, Me.verialID.IGUAL(_ClientesLocal.ID_Origen))
+                _ClientesLocal.JoinTabla(Me, Me.evnevioID.IGUAL(_ClientesLocal.ID_Origen))
             End If
             Return _ClientesLocal
         End Get
@@ -181,7 +181,7 @@ Public Class Clientes_NET_SQL
                 Me._Clientes_FichaFiscal = New Clientes_NET_SQL
                 Me._Clientes_FichaFiscal.AliasOriginal = "Clientes_FichaFiscal"
                 ' Joins the customer whose verialID equals this row's ID_FichaFiscal.
-                Me._Clientes_FichaFiscal.JoinTabla(Me, Me.ID_FichaFiscal.IGUAL(Me._Clientes_FichaFiscal.verialID))
+                Me._Clientes_FichaFiscal.JoinTabla(Me, Me.ID_FichaFiscal.IGUAL(Me._Clientes_FichaFiscal.evnevioID))
             End If
             Return Me._Clientes_FichaFiscal
         End Get
@@ -195,7 +195,7 @@ Public Class Clientes_NET_SQL
                 ' ClientesX joins on customer and on one company. With a company field set,
                 ' the condition compares against that field's expression instead of the
                 ' constant.
-                _ClientesX.JoinTabla(Me, _ClientesX.ID_Cliente.IGUAL(verialID), _ClientesX.ID_Empresa.IGUAL(If(Me.FieldEmpresaClientesX Is Nothing, SENTENCIA(ID_EmpresaActualClientesX), FieldEmpresaClientesX.Sentencia)))
+                _ClientesX.JoinTabla(Me, _ClientesX.ID_Cliente.IGUAL(evnevioID), _ClientesX.ID_Empresa.IGUAL(If(Me.FieldEmpresaClientesX Is Nothing, SENTENCIA(ID_EmpresaActualClientesX), FieldEmpresaClientesX.Sentencia)))
             End If
             Return _ClientesX
         End Get
@@ -209,7 +209,7 @@ Public Class Clientes_NET_SQL
                 _ClientesXList.AliasOriginal = "ClientesXList"
                 ' There is no company condition here, so a customer with records for several
                 ' companies yields one row per company.
-                _ClientesXList.JoinTabla(Me, _ClientesXList.ID_Cliente.IGUAL(verialID))
+                _ClientesXList.JoinTabla(Me, _ClientesXList.ID_Cliente.IGUAL(evnevioID))
             End If
             Return _ClientesXList
         End Get

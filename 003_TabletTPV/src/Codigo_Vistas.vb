@@ -39,7 +39,7 @@ Public Class ArtStocks_O_SQL
 		Get
 			If (Me._Articulos Is Nothing) Then
 				Me._Articulos = New Articulos_O_SQL()
-				Me._Articulos.JoinTabla(Me, Me.ID_Articulo.IGUAL(Me._Articulos.evnevioID))
+				Me._Articulos.JoinTabla(Me, Me.ID_Articulo.IGUAL(Me._Articulos.verialID))
 			End If
 			Return Me._Articulos
 		End Get

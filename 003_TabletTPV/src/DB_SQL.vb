@@ -2,7 +2,7 @@ Imports EvnevioDatos
 Public Class ClientesSQL
 	Inherits EvnevioDatos.cDatosSQL
 
-	Public verialID As cFieldSQL(Of Int32)
+	Public evnevioID As cFieldSQL(Of Int32)
 	Public Activo As cFieldSQL(Of Int32)
 	Public ID_Pais As cFieldSQL(Of Int32)
 	Public ID_Provincia As cFieldSQL(Of Int32)
@@ -53,11 +53,11 @@ Public Class ClientesSQL
 	Public Opciones As cFieldSQL(Of cEnums.eClientes_Opciones)
 
 	''' <summary>
-	''' verialID is the column that identifies a customer row for the base class.
+	''' evnevioID is the column that identifies a customer row for the base class.
 	''' </summary>
 	Protected Overrides ReadOnly Property IdentificadorTabla As EvnevioDatos.cAliasSQL
 		Get
-			Return verialID
+			Return evnevioID
 		End Get
 	End Property
 	Protected Overrides Sub Init()
@@ -73,7 +73,7 @@ Public Class ClientesSQL
 			' same instance, so the join is never added to the query twice.
 			If _Paises Is Nothing Then
 				_Paises = New PaisesSQL()
-				_Paises.JoinTabla(Me, False, ID_Pais.IGUAL(_Paises.verialID))
+				_Paises.JoinTabla(Me, False, ID_Pais.IGUAL(_Paises.evnevioID))
 			End If
 			Return _Paises
 		End Get
@@ -83,7 +83,7 @@ Public Class ClientesSQL
 		Get
 			If _Provincias Is Nothing Then
 				_Provincias = New ProvinciasSQL()
-				_Provincias.JoinTabla(Me, False, ID_Provincia.IGUAL(_Provincias.verialID))
+				_Provincias.JoinTabla(Me, False, ID_Provincia.IGUAL(_Provincias.evnevioID))
 			End If
 			Return _Provincias
 		End Get
@@ -93,7 +93,7 @@ Public Class ClientesSQL
 		Get
 			If _Ubicaciones Is Nothing Then
 				_Ubicaciones = New UbicacionesSQL()
-				_Ubicaciones.JoinTabla(Me, False, ID_Ubicacion.IGUAL(_Ubicaciones.verialID))
+				_Ubicaciones.JoinTabla(Me, False, ID_Ubicacion.IGUAL(_Ubicaciones.evnevioID))
 			End If
 			Return _Ubicaciones
 		End Get
@@ -105,7 +105,7 @@ Public Class ClientesSQL
 			If _Grupos_Tarifa Is Nothing Then
 				_Grupos_Tarifa = New GruposSQL
 				_Grupos_Tarifa.AliasOriginal = "Grupos_Tarifa"
-				_Grupos_Tarifa.JoinTabla(Me, False, ID_Tarifa.IGUAL(_Grupos_Tarifa.verialID))
+				_Grupos_Tarifa.JoinTabla(Me, False, ID_Tarifa.IGUAL(_Grupos_Tarifa.evnevioID))
 			End If
 			Return _Grupos_Tarifa
 		End Get
@@ -115,7 +115,7 @@ Public Class ClientesSQL
 		Get
 			If _MetodosPago Is Nothing Then
 				_MetodosPago = New MetodosPagoSQL()
-				_MetodosPago.JoinTabla(Me, False, ID_ComoPago.IGUAL(_MetodosPago.verialID))
+				_MetodosPago.JoinTabla(Me, False, ID_ComoPago.IGUAL(_MetodosPago.evnevioID))
 			End If
 			Return _MetodosPago
 		End Get
@@ -128,7 +128,7 @@ Public Class ClientesSQL
 			If _Clientes_Origen Is Nothing Then
 				_Clientes_Origen = New Clientes_O_SQL
 				_Clientes_Origen.AliasOriginal = "Clientes_Origen"
-				_Clientes_Origen.JoinTabla(Me, False, ID_Origen.IGUAL(_Clientes_Origen.verialID))
+				_Clientes_Origen.JoinTabla(Me, False, ID_Origen.IGUAL(_Clientes_Origen.evnevioID))
 			End If
 			Return _Clientes_Origen
 		End Get
@@ -142,7 +142,7 @@ Public Class ClientesSQL
 			If _Clientes_OrigenNET Is Nothing Then
 				_Clientes_OrigenNET = New Clientes_NET_SQL
 				_Clientes_OrigenNET.AliasOriginal = "Clientes_OrigenNET"
-				_Clientes_OrigenNET.JoinTabla(Me, False, ID_Origen.IGUAL(_Clientes_OrigenNET.verialID))
+				_Clientes_OrigenNET.JoinTabla(Me, False, ID_Origen.IGUAL(_Clientes_OrigenNET.evnevioID))
 			End If
 			Return _Clientes_OrigenNET
 		End Get
@@ -177,7 +177,7 @@ Public Class ClientesSQL
 		Get
 			If _Zonas Is Nothing Then
 				_Zonas = New ZonasSQL()
-				_Zonas.JoinTabla(Me, False, ID_Zona.IGUAL(_Zonas.verialID))
+				_Zonas.JoinTabla(Me, False, ID_Zona.IGUAL(_Zonas.evnevioID))
 			End If
 			Return _Zonas
 		End Get

@@ -912,7 +912,7 @@ Public Class DatosPersonales_NET_SQL
             If _Ubicaciones Is Nothing Then
                 _Ubicaciones = New Ubicaciones_NET_SQL
                 _Ubicaciones.AliasOriginal = "Ubicaciones"
-                _Ubicaciones.JoinTabla(Me, ID_Ubicacion.IGUAL(_Ubicaciones.evnevioID))
+                _Ubicaciones.JoinTabla(Me, ID_Ubicacion.IGUAL(_Ubicaciones.verialID))
             End If
             Return _Ubicaciones
         End Get

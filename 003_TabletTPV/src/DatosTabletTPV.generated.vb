@@ -138,7 +138,7 @@ Public ReadOnly Property Articulos_Origen() As Articulos_O_SQL
 If _Articulos_Origen is nothing Then
   _Articulos_Origen = new Articulos_O_SQL()
   _Articulos_Origen.AliasOriginal = "Articulos_Origen"
-  _Articulos_Origen.JoinTabla(Me, ID_Origen.IGUAL(_Articulos_Origen.evnevioID))
+  _Articulos_Origen.JoinTabla(Me, ID_Origen.IGUAL(_Articulos_Origen.verialID))
 End If
 Return _Articulos_Origen
   End Get
@@ -691,7 +691,7 @@ If _ArticulosOrigen is nothing Then
   ' Distinct alias from ArticulosLocal, which joins articles from the same author key through a
   ' different column.
   _ArticulosOrigen.AliasOriginal = "ArticulosOrigen"
-  _ArticulosOrigen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_ArticulosOrigen.evnevioID))
+  _ArticulosOrigen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_ArticulosOrigen.verialID))
 End If
 Return _ArticulosOrigen
   End Get

@@ -121,7 +121,7 @@ Public Class DocCli_NET_SQL
             If _Clientes Is Nothing Then
                 _Clientes = New Clientes_NET_SQL
                 ' Links the document's ID_Cliente to the customer's verialID.
-                _Clientes.JoinTabla(Me,{ID_Cliente.IGUAL(_Clientes.verialID)})
+                _Clientes.JoinTabla(Me,{ID_Cliente.IGUAL(_Clientes.evnevioID)})
             End If
             Return _Clientes
         End Get
@@ -161,7 +161,7 @@ Public Class DocCli_NET_SQL
             If _GruposSeries Is Nothing Then
                 _GruposSeries = New GruposSeries_NET_SQL
                 ' Links the document's ID_GrupoSeries to the series group's verialID.
-                _GruposSeries.JoinTabla(Me,{ID_GrupoSeries.IGUAL(_GruposSeries.verialID)})
+                _GruposSeries.JoinTabla(Me,{ID_GrupoSeries.IGUAL(_GruposSeries.evnevioID)})
             End If
             Return _GruposSeries
         End Get

@@ -124,7 +124,7 @@ Public Class DocCliX_NET_SQL
 				' The join to the header is registered only the first time DocCli is read. Reading
 				' this property therefore adds the header table to this query. The join matches
 				' this line's ID_Documento to the header's evnevioID.
-				Me._DocCli.JoinTabla(Me, Me.ID_Documento.IGUAL(Me._DocCli.evnevioID))
+				Me._DocCli.JoinTabla(Me, Me.ID_Documento.IGUAL(Me._DocCli.verialID))
 			End If
 			Return Me._DocCli
 		End Get

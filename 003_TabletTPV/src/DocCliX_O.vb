@@ -105,7 +105,7 @@ Public Class DocCliX_O_SQL
                 ' Runs only on first access, so the join to the parent document is added once per
                 ' query object. The condition matches this line's ID_Documento against the
                 ' parent's evnevioID.
-                _DocCli.JoinTabla(Of Int32)(Me, ID_Documento.IGUAL(_DocCli.evnevioID))
+                _DocCli.JoinTabla(Of Int32)(Me, ID_Documento.IGUAL(_DocCli.verialID))
             End If
             Return _DocCli
         End Get

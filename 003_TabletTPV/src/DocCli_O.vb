@@ -133,7 +133,7 @@ Public Class DocCli_O_SQL
 				' here before joining.
 				_Clientes = New Clientes_O_SQL
 				' Join condition: DocCli.ID_Cliente = Clientes.verialID.
-				_Clientes.JoinTabla(Me, Me.ID_Cliente.IGUAL(_Clientes.verialID))
+				_Clientes.JoinTabla(Me, Me.ID_Cliente.IGUAL(_Clientes.evnevioID))
 			End If
 
 			Return Me._Clientes

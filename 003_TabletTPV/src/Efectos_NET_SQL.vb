@@ -176,7 +176,7 @@ Public Class Efectos_NET_SQL
                 _DocCli_Origen.AliasOriginal = "DocCli_Origen"
                 ' The customer document is joined only when TipoQuien and TipoOperacion are both
                 ' 1. Any other combination leaves every DocCli_Origen column without a match.
-                _DocCli_Origen.JoinTabla(Me, ID_Origen.IGUAL(_DocCli_Origen.evnevioID), Me.TipoQuien.IGUAL(1), Me.TipoOperacion.IGUAL(1))
+                _DocCli_Origen.JoinTabla(Me, ID_Origen.IGUAL(_DocCli_Origen.verialID), Me.TipoQuien.IGUAL(1), Me.TipoOperacion.IGUAL(1))
             End If
             Return _DocCli_Origen
         End Get

@@ -42,7 +42,7 @@ Public Class ArtCodigos_NET_SQL : Inherits cDatosSQL
                 ' The join ID_Articulo = Articulos.evnevioID is built once per ArtCodigos_NET_SQL
                 ' instance. Repeated reads of Articulos return the same object, so the join is
                 ' never added twice.
-                _Articulos.JoinTabla(Me, ID_Articulo.IGUAL(_Articulos.evnevioID))
+                _Articulos.JoinTabla(Me, ID_Articulo.IGUAL(_Articulos.verialID))
             End If
             Return _Articulos
         End Get
@@ -794,7 +794,7 @@ End Class
 ''' </summary>
 Public Class Arboles_NET_SQL : Inherits cDatosSQL
 
-    Public evnevioID As New cFieldSQL(Of Integer)(Arboles_NET_Row.Props.evnevioID)
+    Public evnevioID As New cFieldSQL(Of Integer)(Arboles_NET_Row.Props.verialID)
     Public ID_Padre As New cFieldSQL(Of Integer)(Arboles_NET_Row.Props.ID_Padre)
     Public Activo As New cFieldSQL(Of ClasesBase.cFichaDBBase.eDBStatus)(Arboles_NET_Row.Props.Activo)
     Public FechaAlta As New cFieldSQL(Of Date)(Arboles_NET_Row.Props.FechaAlta)

@@ -154,7 +154,7 @@ Public Class Familias_O_SQL
 				_Proveedores = New Proveedores_O_SQL
 				' Joins ID_Proveedor to Proveedores.verialID on first access, under whatever alias
 				' Proveedores_O_SQL gives itself. Later reads reuse the same join.
-				_Proveedores.JoinTabla(Me, ID_Proveedor.IGUAL(_Proveedores.verialID))
+				_Proveedores.JoinTabla(Me, ID_Proveedor.IGUAL(_Proveedores.evnevioID))
 			End If
 			Return _Proveedores
 		End Get

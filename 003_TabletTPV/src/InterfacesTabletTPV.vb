@@ -571,7 +571,7 @@ Public Class AppBlobs_O_SQL
 				' ID_Origen is matched only together with TipoOrigen = Articulos. Blobs of any
 				' other origin type therefore never join to an article, even when the IDs
 				' coincide.
-				_Articulos.JoinTabla(Me, {ID_Origen.IGUAL(_Articulos.evnevioID), TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen_O.Articulos)})
+				_Articulos.JoinTabla(Me, {ID_Origen.IGUAL(_Articulos.verialID), TipoOrigen.IGUAL(cEnums.eAppBlobs_TipoOrigen_O.Articulos)})
 			End If
 			Return _Articulos
 		End Get
@@ -877,7 +877,7 @@ Public Class ArtProveedor_O_SQL
 				_Articulos = New Articulos_O_SQL
 				' Joins on ID_Articulo only, so each supplier term matches at most the article
 				' with that evnevioID.
-				_Articulos.JoinTabla(Me, {ID_Articulo.IGUAL(_Articulos.evnevioID)})
+				_Articulos.JoinTabla(Me, {ID_Articulo.IGUAL(_Articulos.verialID)})
 			End If
 			Return _Articulos
 		End Get

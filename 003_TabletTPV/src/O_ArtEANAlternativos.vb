@@ -31,7 +31,7 @@ Public Class ArtEANAlternativos_O_SQL
 		Get
 			If _Articulos Is Nothing Then
 				_Articulos = New Articulos_O_SQL
-				_Articulos.JoinTabla(Me, ID_Articulo.IGUAL(_Articulos.evnevioID))
+				_Articulos.JoinTabla(Me, ID_Articulo.IGUAL(_Articulos.verialID))
 			End If
 			Return _Articulos
 		End Get

@@ -97,7 +97,7 @@ Public Class TarifasSQL
                 _Articulos_ArticuloOrigen.AliasOriginal = "Articulos_ArticuloOrigen"
                 ' The join compares the article's evnevioID with ID_ArticuloOrigen; the maker
                 ' join below works the same way with ID_FabricanteOrigen.
-                _Articulos_ArticuloOrigen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_Articulos_ArticuloOrigen.evnevioID))
+                _Articulos_ArticuloOrigen.JoinTabla(Me, ID_ArticuloOrigen.IGUAL(_Articulos_ArticuloOrigen.verialID))
             End If
             Return _Articulos_ArticuloOrigen
         End Get

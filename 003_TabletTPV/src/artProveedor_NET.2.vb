@@ -277,7 +277,7 @@ Public Class ArtStocks_NET_SQL
             If _Articulos Is Nothing Then
                 _Articulos = New Articulos_NET_SQL()
                 ' Each stock row joins the article whose evnevioID equals its ID_Articulo.
-                _Articulos.JoinTabla(Me, ID_Articulo.IGUAL(_Articulos.evnevioID))
+                _Articulos.JoinTabla(Me, ID_Articulo.IGUAL(_Articulos.verialID))
             End If
             Return _Articulos
         End Get
