@@ -433,12 +433,12 @@ Public Class cExportacion
                 Dim nDovPro_TipoDoc As Integer = Nothing
                 Dim nFlagsImp As Integer = Nothing
 
-                If rvDoc.Tipo = eTipoDocsOrigen.Presupuesto Then
-                    nDovPro_TipoDoc = eDataImxPro_TipoDoc.Presupuesto
-                ElseIf rvDoc.Tipo = eTipoDocsOrigen.Pedido Then
-                    nDovPro_TipoDoc = eDataImxPro_TipoDoc.Pedido
-                ElseIf rvDoc.Tipo = eTipoDocsOrigen.Factura Then
-                    nDovPro_TipoDoc = eDataImxPro_TipoDoc.Factura
+                If rvDoc.Tipo = eDocCli_Tipo.Presupuesto Then
+                    nDovPro_TipoDoc = eDocCli_Tipo.Presupuesto
+                ElseIf rvDoc.Tipo = eDocCli_Tipo.Pedido Then
+                    nDovPro_TipoDoc = eDocCli_Tipo.Pedido
+                ElseIf rvDoc.Tipo = eDocCli_Tipo.Factura Then
+                    nDovPro_TipoDoc = eDocCli_Tipo.Factura
                 End If
 
                 .INSERT(.TipoDocumento.SET_VALUE(nTipoDoc, False),
@@ -457,7 +457,7 @@ Public Class cExportacion
                 'Cliente
                 If rvDoc.ID_Cliente > 0 Then
                     If rvDoc.Clientes.ID_Origen > 0 Then
-                        .UPDATE(.TipoEmisor.SET_VALUE(eTipoOrigen.Cliente, False), .ID_Emisor.SET_VALUE(rvDoc.Clientes.ID_Origen, False))
+                        .UPDATE(.TipoEmisor.SET_VALUE(eData_Imp_TipoEmisor.Cliente, False), .ID_Emisor.SET_VALUE(rvDoc.Clientes.ID_Origen, False))
                         If rvDoc.Clientes.Clientes_Origen.ID_CuandoPago > 0 Then
                             .UPDATE(.ID_CuandoPago.SET_VALUE(rvDoc.Clientes.Clientes_Origen.ID_CuandoPago, False))
                         End If
@@ -465,24 +465,24 @@ Public Class cExportacion
                         ' Clients created on the tablet have no ID_Origen. Their server id comes
                         ' from ExportarClientes, which records every such client that has pending
                         ' documents.
-                        .UPDATE(.TipoEmisor.SET_VALUE(eTipoOrigen.ClienteEnExportacion, False), .ID_Emisor.SET_VALUE(dicNuevosClientes(rvDoc.ID_Cliente), False))
+                        .UPDATE(.TipoEmisor.SET_VALUE(eData_Imp_TipoEmisor.ClienteEnExportacion, False), .ID_Emisor.SET_VALUE(dicNuevosClientes(rvDoc.ID_Cliente), False))
                     End If
                 Else
-                    .UPDATE(.TipoEmisor.SET_VALUE(eTipoOrigen.Cliente, False))
+                    .UPDATE(.TipoEmisor.SET_VALUE(eData_Imp_TipoEmisor.Cliente, False))
                 End If
 
                 sbSQL.AppendLine(.GetSQL(True, False, False, True))
 
             ElseIf rvDoc.ID_Proveedor > 0 Then
                 Dim nTipoDoc As cEnums.eData_Imp_TipoDoc = eData_Imp_TipoDoc.DocumentoProveedor
-                Dim nID_EmisorDoc As Integer = eTipoOrigen.Proveedor
+                Dim nID_EmisorDoc As Integer = eData_Imp_TipoEmisor.Proveedor
                 Dim nDovPro_TipoDoc As Integer = Nothing
                 Dim nFlagsImp As Integer = Nothing
 
-                If rvDoc.Tipo = eTipoDocsOrigen.Pedido Then
-                    nDovPro_TipoDoc = eDataImxPro_TipoDoc.Pedido
-                ElseIf rvDoc.Tipo = eTipoDocsOrigen.Albaran Then
-                    nDovPro_TipoDoc = eDataImxPro_TipoDoc.Albaran
+                If rvDoc.Tipo = eDocPro_Tipo.Pedido Then
+                    nDovPro_TipoDoc = eDocPro_Tipo.Pedido
+                ElseIf rvDoc.Tipo = eDocPro_Tipo.Albaran Then
+                    nDovPro_TipoDoc = eDocPro_Tipo.Albaran
                     ' Delivery notes with a TipoAlbaran are valid for 90 days from the export day.
                     If rvDoc.TipoAlbaran <> Nothing Then
                         dFechaFinValidez = Date.Today.AddDays(90)
@@ -536,10 +536,10 @@ Public Class cExportacion
             ' Comment lines are sent as NoExportar rows with the description cut to 100
             ' characters.
             If rvDocX.EsComentario = 1 Then
-                .INSERT(.TipoOrigen.SET_VALUE(cEnums.eTipoOrigen.NoExportar, False),
+                .INSERT(.TipoOrigen.SET_VALUE(cEnums.eDocX_TipoOrigen.Comentario, False),
                         .Nombre.SET_VALUE(rvDocX.Descripcion.Left(100, False), False))
             Else
-                .INSERT(.TipoOrigen.SET_VALUE(cEnums.eTipoOrigen.Articulo, False),
+                .INSERT(.TipoOrigen.SET_VALUE(cEnums.eDocX_TipoOrigen.Articulo, False),
                         .ID_Origen.SET_VALUE(rvDocX.Articulos.ID_Origen, False),
                         .Barras.SET_VALUE(rvDocX.Articulos.Barras, False),
                         .Comentario.SET_VALUE(rvDocX.Comentario, False))
@@ -670,10 +670,10 @@ Public Class cExportacion
                 dlDatos.AddUpdate(.ReturnMe)
 
                 If StructsEvnevio.xAppVars.lContenidoHistoricoDocs Then
-                    .UPDATE(.Flags.SET_BITS(cEnums.eFlags.eBorrado))
+                    .UPDATE(.Flags.SET_BITS(cEnums.eDocsX_Flags.Exportado))
                     .WHERE(.ID_Docs.EN_SQL(cSQLDocsHistoricoModificar))
                 Else
-                    .DELETE(.Flags.BIT_INACTIVO(cEnums.eFlags.eBorrado))
+                    .DELETE(.Flags.BIT_INACTIVO(cEnums.eDocsX_Flags.Exportado))
                 End If
             End If
             dlDatos.AddUpdate(.ReturnMe)
@@ -686,7 +686,7 @@ Public Class cExportacion
                 .DELETE(.evnevioID.EN_SQL(cSQLDocsNoHistoricoBorrar))
                 dlDatos.AddUpdate(.ReturnMe)
 
-                .UPDATE(.Flags.SET_BITS(cEnums.eFlags.eExportado))
+                .UPDATE(.Flags.SET_BITS(cEnums.eDocs_Flags.Exportado))
                 .WHERE(.evnevioID.EN_SQL(cSQLDocsHistoricoModificar))
             End If
 

@@ -204,7 +204,7 @@ Public Class cImportacion
 			Dim oNumDocCli As New DocCli_O_SQL
 			With oNumDocCli
 				.SELEC(.Numero.MAX)
-				.WHERE(.Tipo.IGUAL(eTipoDocCliDef.FacturaCliente),
+				.WHERE(.Tipo.IGUAL(eDocCli_Tipo.Factura),
 					   .FechaOrigen.YEAR.IGUAL(Today.Year),
 					   .ID_Serie.IGUAL(oPDAOp.ID_Serie),
 					   .ID_SubSerie.IGUAL(oPDAOp.ID_SubSerie))
@@ -214,8 +214,8 @@ Public Class cImportacion
 			Dim oNumDocCliDI As New Data_Imp_O_SQL
 			With oNumDocCliDI
 				.SELEC(.NumeroOrigen.CAST(eTipoDatoSQL.KTipoNumerico).MAX)
-				.WHERE(.TipoDocumento.IGUAL(eTipoDocImport.Pedido),
-					   .DocPro_Tipo.IGUAL(eTipoDocCliDef.FacturaCliente),
+				.WHERE(.TipoDocumento.IGUAL(eData_Imp_TipoDoc.DocumentoCliente),
+					   .DocPro_Tipo.IGUAL(eDocCli_Tipo.Factura),
 					   .FechaOrigen.YEAR.IGUAL(Today.Year),
 					   .ID_Serie.IGUAL(oPDAOp.ID_Serie),
 					   .ID_SubSerie.IGUAL(oPDAOp.ID_SubSerie))
@@ -226,9 +226,9 @@ Public Class cImportacion
 			Dim oNumDocVta As New DocsSQL
 			With oNumDocVta
 				.SELEC(.Numero.MAX)
-				.WHERE(.Tipo.IGUAL(eTipoDoc.Factura),
+				.WHERE(.Tipo.IGUAL(eDocCli_Tipo.Factura),
 					   .Fecha.YEAR.IGUAL(Today.Year),
-					   .Flags.BIT_INACTIVO(eFlags.kEsClon))
+					   .Flags.BIT_INACTIVO(eDocs_Flags.EsClon))
 			End With
 			oDL.AddSelectObject("NumMaxFacturasLocal", oNumDocVta.GetSQL)
 
@@ -236,7 +236,7 @@ Public Class cImportacion
 			Dim oNumAlbCli As New DocCli_O_SQL
 			With oNumAlbCli
 				.SELEC(.Numero.MAX)
-				.WHERE(.Tipo.IGUAL(eTipoDocCliDef.AlbaranCliente),
+				.WHERE(.Tipo.IGUAL(eDocCli_Tipo.Albaran),
 					   .FechaOrigen.YEAR.IGUAL(Today.Year),
 					   .ID_Serie.IGUAL(oPDAOp.ID_Serie),
 					   .ID_SubSerie.IGUAL(oPDAOp.ID_SubSerie))
@@ -246,8 +246,8 @@ Public Class cImportacion
 			Dim oNumAlbCliDI As New Data_Imp_O_SQL
 			With oNumAlbCliDI
 				.SELEC(.NumeroOrigen.CAST(eTipoDatoSQL.KTipoNumerico).MAX)
-				.WHERE(.TipoDocumento.IGUAL(eTipoDocImport.Pedido),
-					   .DocPro_Tipo.IGUAL(eTipoDocCliDef.AlbaranCliente),
+				.WHERE(.TipoDocumento.IGUAL(eData_Imp_TipoDoc.DocumentoCliente),
+					   .DocPro_Tipo.IGUAL(eDocCli_Tipo.Albaran),
 					   .FechaOrigen.YEAR.IGUAL(Today.Year),
 					   .ID_Serie.IGUAL(oPDAOp.ID_Serie),
 					   .ID_SubSerie.IGUAL(oPDAOp.ID_SubSerie))
@@ -258,9 +258,9 @@ Public Class cImportacion
 			Dim oNumAlbVta As New DocsSQL
 			With oNumAlbVta
 				.SELEC(.Numero.MAX)
-				.WHERE(.Tipo.IGUAL(eTipoDoc.Albaran),
+				.WHERE(.Tipo.IGUAL(eDocCli_Tipo.Albaran),
 					   .Fecha.YEAR.IGUAL(Today.Year),
-					   .Flags.BIT_INACTIVO(eFlags.kEsClon))
+					   .Flags.BIT_INACTIVO(eDocs_Flags.EsClon))
 			End With
 			oDL.AddSelectObject("NumMaxAlbaranesLocal", oNumAlbVta.GetSQL)
 
@@ -316,7 +316,7 @@ Public Class cImportacion
 			.ClaveSubSerie = oPDAOp.SubSeries.Clave
 			.ID_Almacen = oPDAOp.ID_Almacen
 			' When the alternative-post option bit is set, that post replaces the usual one.
-			.ID_Puesto = If((oPDAOp.Flags_Opciones And eCrearPDAOpciones.kUsarPuestoAlternativo) <> 0,
+			.ID_Puesto = If((oPDAOp.Flags_Opciones And eFlags_Opciones.UsarPuestoAlternativo) <> 0,
 							oPDAOp.ID_PuestoAlternativo,
 							oPDAOp.ID_Puesto)
 			.ID_Usuario = oPDAOp.ID_Usuario
@@ -326,7 +326,7 @@ Public Class cImportacion
 			.YearNumber = Date.Today.Year
 			' A fiscal regime of 0 (unset) falls back to the general regime.
 			.RegFiscalEmpresa = If(oDL.GetInt32("RegFiscal") = 0,
-								   eRegFiscal.KRegimenGeneral,
+								   eRegFiscal.IVA,
 								   oDL.GetInt32("RegFiscal")
 								   )
 			.Flags_Importacion = oPDAOp.Flags_Importacion
@@ -367,14 +367,14 @@ Public Class cImportacion
 			' ends.
 			.WHERE(.Activo.ISEMPTY,
 				   .tipocompuesto.DISTINTO(1),
-				   .TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
-				   .Familias.GestionSerie.IGUAL(eNo),
+				   .TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
+				   .Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No),
 				   .Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"))
 
 			' Only articles changed on the server since their local copy, or not yet present
 			' locally, are loaded for rewriting.
 			.WHERE_OR(.FechaModificacion.MAYOR(.ArticulosLocal.FechaModificacion),
-				 .ArticulosLocal.evnevioID.ISNULL(0).IGUAL(eNo))
+				 .ArticulosLocal.evnevioID.ISNULL(0).IGUAL(eFiltroComboTriState_T10.No))
 
 			oDL.AddSelect(oArtOp)
 
@@ -383,8 +383,8 @@ Public Class cImportacion
 			.SELEC(.verialID)
 			.WHERE(.Activo.ISEMPTY,
 				   .tipocompuesto.DISTINTO(1),
-				   .TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
-				   .Familias.GestionSerie.IGUAL(eNo),
+				   .TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
+				   .Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No),
 				   .Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"))
 			' These IDs cover every eligible article, not just the changed ones, so the stock
 			' update at the end reaches all of them.
@@ -393,11 +393,11 @@ Public Class cImportacion
 			.SELEC(.verialID)
 			.WHERE(.Activo.ISEMPTY,
 				   .tipocompuesto.DISTINTO(1),
-				   .TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
-				   .Familias.GestionSerie.IGUAL(eNo),
+				   .TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
+				   .Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No),
 				   .Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"))
-			.WHERE_OR(.Familias.GestionLotes.IGUAL(eSiNo.kSi),
-					  .Familias.GestionCaducidad.IGUAL(eSiNo.kSi))
+			.WHERE_OR(.Familias.GestionLotes.IGUAL(eFiltroComboTriState_T10.Si),
+					  .Familias.GestionCaducidad.IGUAL(eFiltroComboTriState_T10.Si))
 			' This subset holds the articles whose family manages lots or expiry dates. The stock
 			' update receives it separately.
 			oDL.AddSelectList("IDLoteCaducidad", .GetSQL)
@@ -415,7 +415,7 @@ Public Class cImportacion
 		Dim oDocsXOps As New DocsXSQL
 		With oDocsXOps
 			.SELECT_DISTINCT(.ID_Articulo)
-			.WHERE(.Flags.BIT_INACTIVO(eFlags.kEsClon))
+			.WHERE(.Flags.BIT_INACTIVO(eDocsX_Flags.EsClon))
 			cSQLIDs = .GetSQL
 		End With
 
@@ -426,8 +426,8 @@ Public Class cImportacion
 				.SELEC(.verialID)
 				.WHERE(.Activo.ISEMPTY,
 					   .tipocompuesto.DISTINTO(1),
-					   .TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
-					   .Familias.GestionSerie.IGUAL(eNo),
+					   .TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
+					   .Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No),
 					   .Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"))
 				cSQLIDs = .GetSQL
 			End With
@@ -525,13 +525,13 @@ Public Class cImportacion
 	Protected Overridable Function ImportarArtEANAlternativos() As Boolean
 
 		' Nothing is done unless alternative codes or supplier codes are enabled for import.
-		If (oConfig.rvConfig.Flags_Importacion And (eConfigImportacion.kArticulosAlternativosProv + eConfigImportacion.kArticulosCodAlternativos)) = 0 Then Return True
+		If (oConfig.rvConfig.Flags_Importacion And (eFlags_Importacion.ArticulosAlternativosProv + eFlags_Importacion.EAN_Alternativos)) = 0 Then Return True
 
 		Dim oArticuloEANOp As New ArtEANAlternativos_O_List
 		Dim oDL As New cDataList
 
 		' A nonzero And result converts to True here.
-		If oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kArticulosCodAlternativos Then
+		If oConfig.rvConfig.Flags_Importacion And eFlags_Importacion.EAN_Alternativos Then
 			With oArticuloEANOp.SQL
 				.SELEC(.evnevioID,
 					   .ID_Articulo,
@@ -542,9 +542,9 @@ Public Class cImportacion
 					   .Articulos.ArticulosLocal.evnevioID)
 				.WHERE(.Articulos.Activo.ISEMPTY,
 					   .Articulos.tipocompuesto.DISTINTO(1),
-				   .Articulos.TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
+				   .Articulos.TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
 					   .Articulos.Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"),
-					   .Articulos.Familias.GestionSerie.IGUAL(eNo))
+					   .Articulos.Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No))
 			End With
 			oDL.AddSelect(oArticuloEANOp)
 		End If
@@ -559,9 +559,9 @@ Public Class cImportacion
 				   .BarrasProveedor)
 			.WHERE(.Articulos.Activo.ISEMPTY,
 				   .Articulos.tipocompuesto.DISTINTO(1),
-				   .Articulos.TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
+				   .Articulos.TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
 				   .Articulos.Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"),
-				   .Articulos.Familias.GestionSerie.IGUAL(eNo))
+				   .Articulos.Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No))
 		End With
 		oDL.AddSelect(oArtProvedorOP)
 		oDL.Execute()
@@ -571,7 +571,7 @@ Public Class cImportacion
 		oArtEANOp.TRUNCATE()
 		oDL.AddUpdate(oArtEANOp.ReturnMe)
 
-		If oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kArticulosCodAlternativos Then
+		If oConfig.rvConfig.Flags_Importacion And eFlags_Importacion.EAN_Alternativos Then
 			For Each oArtEANRow As ArtEANAlternativos_O_Row In oArticuloEANOp
 
 				With oArtEANOp
@@ -588,7 +588,7 @@ Public Class cImportacion
 
 		For Each oArtProvRow As ArtProveedor_O_Row In oArtProvedorOP
 			With oArtEANOp
-				.INSERT(.Tipo.SET_VALUE(eTipoArtEANAltern.Proveedor),
+				.INSERT(.Tipo.SET_VALUE(eArtCodigos_Tipo.Proveedor),
 					   .ID_ProveedorOrigen.SET_VALUE(oArtProvRow.ID_Proveedor),
 					   .ID_ArticuloOrigen.SET_VALUE(oArtProvRow.ID_Articulo),
 					   .CodigoProveedor.SET_VALUE(oArtProvRow.BarrasProveedor))
@@ -616,9 +616,9 @@ Public Class cImportacion
 				   .Apellidos)
 			.WHERE(.Articulos.Activo.ISEMPTY,
 				   .Articulos.tipocompuesto.DISTINTO(1),
-				   .Articulos.TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
+				   .Articulos.TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
 				   .Articulos.Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"),
-				   .Articulos.Familias.GestionSerie.IGUAL(eNo))
+				   .Articulos.Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No))
 			' Authors are refreshed only for articles created or modified after the watermark.
 			.WHERE_OR(.Articulos.FechaModificacion.MAYOR(dFechaActualizacion),
 					  .Articulos.FechaAlta.MAYOR(dFechaActualizacion))
@@ -668,7 +668,7 @@ Public Class cImportacion
 		oBlobsSQL = New AppBlobsSQL
 		With oBlobsSQL
 			.SELEC(.COUNT)
-			.WHERE(.TipoOrigen.IGUAL(eBlobsType.KBlob_Articulo))
+			.WHERE(.TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.Articulos))
 			.WHERE(.ID_BlobOrigen.IGUAL_NULL)
 			' This is true when some local article image has no server blob ID. In that case
 			' images are fetched without the date filter, and every one is inserted as new because
@@ -695,7 +695,7 @@ Public Class cImportacion
 			With oBlobsSQLOrigen
 				.SELEC(.ID_BlobOrigen,
 					   .evnevioID)
-				.WHERE(.TipoOrigen.IGUAL(eBlobsType.KBlob_Articulo))
+				.WHERE(.TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.Articulos))
 			End With
 			oDL.AddSelectDic("Dic_BlobsOrigen", oBlobsSQLOrigen.GetSQL)
 		End If
@@ -705,7 +705,7 @@ Public Class cImportacion
 		Dim oAB As New AppBlobs_O_List
 		With oAB.SQL
 			.SELECT_DISTINCT(.evnevioID)
-			.WHERE(.TipoOrigen.IGUAL(eBlobsType.KBlob_Articulo))
+			.WHERE(.TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.Articulos))
 		End With
 		oDL.AddSelect(oAB)
 		If Not oDL.Execute() Then Throw New Exception
@@ -727,7 +727,7 @@ Public Class cImportacion
 			' are written.
 			.DELETE(.ID_BlobOrigen.NO_EN(oAB.Fn.DistinctValues(Function(rb) rb.evnevioID)))
 
-			.WHERE(.TipoOrigen.IGUAL(eBlobsType.KBlob_Articulo))
+			.WHERE(.TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.Articulos))
 			.ExecuteUpdate()
 		End With
 
@@ -789,16 +789,16 @@ Public Class cImportacion
 								Dim cSQLOrden As New AppBlobsSQL
 								With cSQLOrden
 									.SELEC(.Orden.MAX)
-									.WHERE(.TipoOrigen.IGUAL(eBlobsType.KBlob_Articulo),
-											   .TipoRecurso.IGUAL(eBlobsType.KTpRcrs_Imagen),
+									.WHERE(.TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.Articulos),
+											   .TipoRecurso.IGUAL(eAppBlobs_TipoRecurso.JPEG),
 											   .ID_Origen.IGUAL(nID_Articulo))
 								End With
 								Dim cSQL As String = cSQLOrden.GetSQL(False)
 
 								' ***** SI NO EXISTE, HAY QUE INSERTARLO *****
 								With oBlob
-									nID_Blob = .INSERT_EXECUTE(.TipoOrigen.SET_VALUE(eBlobsType.KBlob_Articulo),
-															   .TipoRecurso.SET_VALUE(eBlobsType.KTpRcrs_Imagen),
+									nID_Blob = .INSERT_EXECUTE(.TipoOrigen.SET_VALUE(eAppBlobs_TipoOrigen_O.Articulos),
+															   .TipoRecurso.SET_VALUE(eAppBlobs_TipoRecurso.JPEG),
 															   .ID_Origen.SET_VALUE(nID_Articulo),
 															   .FechaModificacion.SET_VALUE(oAB3.FechaModificacion),
 															   .Orden.SET_VALUE(.ADD_SQL(cSQL, True).ISNULL(0).MAS(1)),
@@ -857,9 +857,9 @@ Public Class cImportacion
 
 		oABList.WHERE(oABList.Articulos.Activo.ISEMPTY,
 					  oABList.Articulos.tipocompuesto.DISTINTO(1),
-				   oABList.Articulos.TipoFicha.DISTINTO(eTipoFicha.KFichaArticulo_Serie),
+				   oABList.Articulos.TipoFicha.DISTINTO(eArticulos_TipoFicha.Serie),
 					  oABList.Articulos.Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"),
-					  oABList.Articulos.Familias.GestionSerie.IGUAL(eNo))
+					  oABList.Articulos.Familias.GestionSerie.IGUAL(eFiltroComboTriState_T10.No))
 
 		If Not xAppVars.lForzarImportAllImages AndAlso Not lIgnoreFechaModificacion Then oABList.WHERE_OR(
 					oABList.Articulos.FechaModificacion.MAYOR(dFechaActualizacion),
@@ -875,7 +875,7 @@ Public Class cImportacion
 	Protected Overridable Function ImportarClientes() As Boolean
 		' ***** CLIENTES *****
 
-		If (oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kClientes) = 0 Then Return True
+		If (oConfig.rvConfig.Flags_Importacion And eFlags_Importacion.Clientes) = 0 Then Return True
 
 		Dim oDL As New cDataList
 		Dim cSQL As String
@@ -915,7 +915,7 @@ Public Class cImportacion
 			.WHERE(.Activo.ISEMPTY,
 				   .Lista_PDAs.COMO("%," & xAppVars.nID_Tablet & ",%"))
 			.WHERE_OR(.FechaModificacion.MAYOR(.ClientesLocal.FechaModificacion),
-					  .ClientesLocal.evnevioID.ISNULL(0).IGUAL(eNo))
+					  .ClientesLocal.evnevioID.ISNULL(0).IGUAL(eFiltroComboTriState_T10.No))
 			oDL.AddSelect(oClientes)
 		End With
 
@@ -940,7 +940,7 @@ Public Class cImportacion
 		cSQL = ""
 		With oDocsSQL
 			.SELECT_DISTINCT(.ID_Cliente)
-			.WHERE(.Flags.BIT_INACTIVO(eFlags.kEsClon))
+			.WHERE(.Flags.BIT_INACTIVO(eDocs_Flags.EsClon))
 			cSQL = .GetSQL
 		End With
 
@@ -1168,7 +1168,7 @@ Public Class cImportacion
 
 	Protected Overridable Function ImportarProveedores() As Boolean
 
-		If (oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kProveedores) = 0 Then Return True
+		If (oConfig.rvConfig.Flags_Importacion And eFlags_Importacion.Proveedores) = 0 Then Return True
 
 		oGauge.InformacionDetallada = "Cargando proveedores"
 
@@ -1200,7 +1200,7 @@ Public Class cImportacion
 				   .ProveedoresLocal.evnevioID)
 			.WHERE(.Activo.ISEMPTY)
 			.WHERE_OR(.FechaModificacion.MAYOR(.ProveedoresLocal.FechaModificacion),
-					  .ProveedoresLocal.evnevioID.ISNULL(0).IGUAL(eNo))
+					  .ProveedoresLocal.evnevioID.ISNULL(0).IGUAL(eFiltroComboTriState_T10.No))
 		End With
 		oDL.AddSelect(oProvsOp)
 		oDL.Execute()
@@ -1263,7 +1263,7 @@ Public Class cImportacion
 				   .FabricantesLocal.evnevioID)
 			.WHERE(.Activo.ISEMPTY)
 			.WHERE_OR(.FechaModificacion.MAYOR(.FabricantesLocal.FechaModificacion),
-					  .FabricantesLocal.evnevioID.ISNULL(0).IGUAL(eNo))
+					  .FabricantesLocal.evnevioID.ISNULL(0).IGUAL(eFiltroComboTriState_T10.No))
 		End With
 		oFabrs.Execute
 
@@ -1609,7 +1609,7 @@ Public Class cImportacion
 
 	Protected Overridable Function ImportarHstVentas() As Boolean
 
-		If (oConfig.rvConfig.Flags_Importacion And eConfigImportacion.kHistVentas) = 0 Then Return True
+		If (oConfig.rvConfig.Flags_Importacion And eFlags_Importacion.UltimasVentas) = 0 Then Return True
 
 		oGauge.InformacionDetallada = "Cargando documentos"
 
@@ -1622,7 +1622,7 @@ Public Class cImportacion
 		With oDocCli
 			.SELEC(.verialID)
 			' Documents of clients of supplier/creditor type are excluded.
-			.WHERE(.Clientes.Tipo.DISTINTO(eClienteTipo.ProveedorAcreedor))
+			.WHERE(.Clientes.Tipo.DISTINTO(eClientes_Tipo.ProveedorAcreedor))
 			cSQL = .GetSQL
 		End With
 
@@ -1651,10 +1651,10 @@ Public Class cImportacion
 			' locally, have units above 0, and have no procedencia.
 			.WHERE(.ID_Origen.EN_SQL(cSQLArticulos),
 				   .DocCli.Fecha.MAYOR(Date.Today.AddYears(-1)),
-				   .DocCli.Tipo.EN(eTipoDoc.Albaran, eTipoDoc.Factura, eTipoDoc.Ticket),
-				   .TipoOrigen.EN(eTipoBlob.KBlob_Articulo),
-				   .Uds.MAYOR(eNo),
-				   .ID_Procedencia.IGUAL(eNo),
+				   .DocCli.Tipo.EN(eDocCli_Tipo.Albaran, eDocCli_Tipo.Factura, eDocCli_Tipo.Ticket),
+				   .TipoOrigen.EN(eAppBlobs_TipoOrigen_O.Articulos),
+				   .Uds.MAYOR(eFiltroComboTriState_T10.No),
+				   .ID_Procedencia.IGUAL(eFiltroComboTriState_T10.No),
 				   .ID_Documento.EN_SQL(cSQL))
 
 			' This ordering is needed for the five-line limit below. Lines of one client and
@@ -1783,8 +1783,8 @@ Public Class cImportacion
 						.id_comentario,
 						.Ubicaciones.Nombre)
 
-			.WHERE(.TipoFicha.IGUAL(eTipoFicha.KFichaEmpresa),
-				   .IIF(.SENTENCIA("@ID_Nombre").MAYOR(eNo),
+			.WHERE(.TipoFicha.IGUAL(eNombres_TipoFicha.NuestraEmpresa),
+				   .IIF(.SENTENCIA("@ID_Nombre").MAYOR(eFiltroComboTriState_T10.No),
 						.evnevioID,
 						"@ID_Nombre").IGUAL("@ID_Nombre"))
 
@@ -1798,7 +1798,7 @@ Public Class cImportacion
 
 			.SELEC(.ALL)
 
-			.WHERE(.TipoOrigen.IGUAL(eBlobsType.KBlob_Empresa))
+			.WHERE(.TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.LogoEmpresa))
 
 			.ORDER_BY(.evnevioID)
 		End With
@@ -1819,7 +1819,7 @@ Public Class cImportacion
 		With New NombresSQL
 			' All local Nombres rows with an ID are removed, so afterwards the table holds only
 			' the company record inserted next.
-			.DELETE(.evnevioID.MAYOR(eNo))
+			.DELETE(.evnevioID.MAYOR(eFiltroComboTriState_T10.No))
 			oDL.AddUpdate(.ReturnMe)
 
 			.INSERT(.Activo.SET_VALUE(oQerEmp.Activo),
@@ -1854,7 +1854,7 @@ Public Class cImportacion
 		If oLogos.Count > 0 Then
 
 			With New AppBlobsSQL
-				.DELETE(.TipoOrigen.IGUAL(eBlobsType.KBlob_Empresa))
+				.DELETE(.TipoOrigen.IGUAL(eAppBlobs_TipoOrigen_O.LogoEmpresa))
 				oDL.AddUpdate(.ReturnMe)
 
 				Dim oLogoOP As AppBlobs_O_Row = oLogos(0)

@@ -23,13 +23,13 @@ Public Class cImportacionNET
 	End Function
 
 	''' <summary>
-	''' The articles of the tablet: active, not a charge, of a profile without serial numbers, of
+	''' The articles of the tablet: active, not a serial record, of a profile without serial numbers, of
 	''' every company (ID_Empresa 0) or of the tablet's. oSQL is the query, oArt its articles
 	''' (itself or a joined table).
 	''' </summary>
 	Private Shared Sub FiltrarArticulos(oSQL As cDatosSQL, oArt As Articulos_NET_SQL)
 		oSQL.WHERE(oArt.Activo.ISEMPTY,
-				   oArt.TipoFicha.DISTINTO(cEnums.eArticulos_TipoFicha.Cargo),
+				   oArt.TipoFicha.DISTINTO(cEnums.eArticulos_TipoFicha.Serie),
 				   oArt.Perfiles.GestionSerie.ISEMPTY)
 		oSQL.WHERE_OR(oArt.ID_Empresa.ISEMPTY, oArt.ID_Empresa.IGUAL(oConfig.rvConfig.ID_Empresa))
 	End Sub
@@ -315,7 +315,10 @@ Public Class cImportacionNET
 
 	Protected Overrides Function ImportarArtEANAlternativos() As Boolean
 
-		If (oConfig.rvConfig.Flags_Importacion And cEnums.eFlags_Importacion.EAN_Alternativos) = 0 Then Return True
+		' As in the VB6 version: nothing unless alternative or supplier codes are imported; the
+		' supplier codes come whenever this runs, the article codes only with their own flag.
+		Dim lCodigosArticulo As Boolean = (oConfig.rvConfig.Flags_Importacion And cEnums.eFlags_Importacion.EAN_Alternativos) <> 0
+		If Not lCodigosArticulo AndAlso (oConfig.rvConfig.Flags_Importacion And cEnums.eFlags_Importacion.ArticulosAlternativosProv) = 0 Then Return True
 
 		oGauge.InformacionDetallada = "Cargando códigos alternativos"
 
@@ -333,14 +336,16 @@ Public Class cImportacionNET
 		End With
 		' Article codes are the physical codes; supplier codes go with their supplier.
 		Dim cSQL As String
-		With New ArtCodigos_NET_SQL
-			.SELEC(.ID_Articulo, .Tipo, .Codigo)
-			.WHERE(.ID_Articulo.EN_SQL(cSQLArticulos), .Tipo.IGUAL(cEnums.eArtCodigos_Tipo.Articulo))
-			cSQL = .GetSQL
-		End With
-		With New ArtEANAlternativosSQL
-			oDL.AddUpdate(.INSERT_SELECT(cSQL, .ID_ArticuloOrigen, .Tipo, .CodigoFisico))
-		End With
+		If lCodigosArticulo Then
+			With New ArtCodigos_NET_SQL
+				.SELEC(.ID_Articulo, .Tipo, .Codigo)
+				.WHERE(.ID_Articulo.EN_SQL(cSQLArticulos), .Tipo.IGUAL(cEnums.eArtCodigos_Tipo.Articulo))
+				cSQL = .GetSQL
+			End With
+			With New ArtEANAlternativosSQL
+				oDL.AddUpdate(.INSERT_SELECT(cSQL, .ID_ArticuloOrigen, .Tipo, .CodigoFisico))
+			End With
+		End If
 		With New ArtCodigos_NET_SQL
 			.SELEC(.ID_Articulo, .Tipo, .ID_Proveedor, .Codigo)
 			.WHERE(.ID_Articulo.EN_SQL(cSQLArticulos), .Tipo.IGUAL(cEnums.eArtCodigos_Tipo.Proveedor))
