@@ -89,6 +89,8 @@ Partial Public Class DVGrid
         ' LostFocus bubbles, so this catches the group-row text boxes edited in
         ' OnCabeceraLostFocus.
         MyBase.AddHandler(UIElement.LostFocusEvent, New RoutedEventHandler(AddressOf OnCabeceraLostFocus))
+        ' A row dropped on the grid (AllowDrop) is raised as DoDrop.
+        MyBase.AddHandler(UIElement.DropEvent, New DragEventHandler(AddressOf grdOcupantes_Drop))
         EndInit()
     End Sub
     Protected Overrides Sub OnLoaded(sender As Object, e As RoutedEventArgs)
@@ -308,6 +310,18 @@ Partial Public Class DVGrid
             MyBase.RaiseEvent(oArgs)
         End If
     End Sub
+    Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        ' On a grid that takes drops (and has no drag-drop manager of the views active, which drags by itself), moving
+        ' with the left button held on a pressed row raises StartDrag and, unless cancelled, drags that row's handle
+        ' (the Integer that the Drop handler reads as RowDrag); no ClickRow follows.
+        If Not AllowDrop OrElse nRowSelected < 0 OrElse e.LeftButton <> MouseButtonState.Pressed Then Return
+        If DevExpress.Mvvm.UI.Interactivity.Interaction.GetBehaviors(Me).OfType(Of DevExpress.Xpf.Grid.DragDrop.DragDropManagerBase).Any Then Return
+        Dim oArgs As New StartDragEventArgs With {.Source = Me, .Row = nRowSelected, .MouseButton = nMouseButton}
+        nRowSelected = -1
+        MyBase.RaiseEvent(oArgs)
+        If Not oArgs.Cancel Then System.Windows.DragDrop.DoDragDrop(Me, oArgs.Row, DragDropEffects.Move)
+    End Sub
 
     Private Sub grdOcupantes_Drop(ByVal sender As Object, ByVal e As DragEventArgs)
         Dim dro As New DoDropEventArgs
@@ -333,6 +347,7 @@ Partial Public Class DVGrid
                     End If
             End Select
         End With
+        MyBase.RaiseEvent(dro)
         e.Handled = True
     End Sub
 
@@ -712,7 +727,7 @@ Partial Public Class DVGrid
         Public Property MouseButton As MouseButton
         Public Property VCgetParameters As EvnevioCtls.VCget.ClickEventArgs
     End Class
-    Public Delegate Sub StartDragEventHandler(ByVal sender As Object, ByVal e As ClickCeldaEventArgs)
+    Public Delegate Sub StartDragEventHandler(ByVal sender As Object, ByVal e As StartDragEventArgs)
     Public Class StartDragEventArgs : Inherits RoutedEventArgs
         Public Sub New()
             MyBase.New
@@ -722,7 +737,7 @@ Partial Public Class DVGrid
         Public Property MouseButton As MouseButton
         Public Property Cancel As Boolean
     End Class
-    Public Delegate Sub DoDropEventHandler(ByVal sender As Object, ByVal e As ClickCeldaEventArgs)
+    Public Delegate Sub DoDropEventHandler(ByVal sender As Object, ByVal e As DoDropEventArgs)
     Public Class DoDropEventArgs : Inherits RoutedEventArgs
         Public Sub New()
             MyBase.New

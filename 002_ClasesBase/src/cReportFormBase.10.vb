@@ -44,11 +44,11 @@ Partial Public Class cReportFormBase
 		DirectCast(oClaseReport, IClaseReportForm).OtrasConsultas()
 
 		If oClaseReport.CargarFormularioInformes Then
-			' Decrement first, then mark. For this report and process, Defecto of every layout
-			' (Tipo 2) and order (Tipo 3) drops by 1, and 1 becomes NULL. Then 1 is ORed into the
-			' chosen ones, so NULL becomes 1 and 2 becomes 3. Swapping the steps would clear the
-			' new mark.
-			Dim cSQL As String = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & 1 & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & 1 & " END) WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo IN(" & 2 & "," & 3 & ") ; " & vbCrLf
+			' Decrement first, then mark. For this report and process, every layout (Tipo 2) and
+			' order (Tipo 3) that holds the last-used bit (1) drops by 1, and 1 becomes NULL; the
+			' user's mark (2) stays. Then 1 is ORed into the chosen ones, so NULL becomes 1 and 2
+			' becomes 3. Swapping the steps would clear the new mark.
+			Dim cSQL As String = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & 1 & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & 1 & " END) WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo IN(" & 2 & "," & 3 & ") AND (ISNULL(Defecto,0) & " & 1 & ")<>0 ; " & vbCrLf
 			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 2 & " AND Nombre=" & rptControl.getModelo.GetStr.Comillas & " ; " & vbCrLf
 			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 3 & " AND Nombre=" & rptControl.getOrden.GetStr.Comillas & " ; " & vbCrLf
 
