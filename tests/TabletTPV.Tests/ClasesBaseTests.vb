@@ -66,3 +66,40 @@ Public Class ModelosInformeCompresionTests
         Assert.Equal(aLayout, cReportFormBase.Descomprimir(New MemoryStream(aLayout)).ToArray)
     End Sub
 End Class
+
+Public Class InformesAgendaTests
+    ''' <summary>
+    ''' A scheduler report keeps the column mappings of its storage in InformesCfg.AdapterConfig (SaveCommandHandler
+    ''' writes StorageConfiguration.Save, the report form reads it back with Load): every mapping makes the round trip.
+    ''' </summary>
+    <Fact>
+    Public Sub LasColumnasDeLaAgendaSeGuardanYSeRecuperan()
+        Dim oOrigen As New DevExpress.XtraScheduler.SchedulerStorage
+        With oOrigen.Appointments.Mappings
+            .AllDay = "TodoElDia" : .AppointmentId = "evnevioID" : .Description = "Notas" : .End = "Hasta"
+            .Label = "Color" : .Location = "Sala" : .PercentComplete = "Hecho" : .RecurrenceInfo = "Repeticion"
+            .ReminderInfo = "Aviso" : .ResourceId = "ID_Mesa" : .Start = "Desde" : .Status = "Estado"
+            .Subject = "Asunto" : .Type = "Tipo"
+        End With
+        oOrigen.Appointments.DataMember = "Reservas"
+        With oOrigen.Resources.Mappings
+            .Caption = "Nombre" : .Color = "ColorMesa" : .Id = "evnevioID" : .Image = "Foto" : .ParentId = "ID_Salon"
+        End With
+        oOrigen.Resources.DataMember = "Mesas"
+
+        Dim cGuardado = StorageConfiguration.Save(New DevExpress.XtraScheduler.Reporting.SchedulerStoragePrintAdapter(oOrigen))
+        Dim oDestino As New DevExpress.XtraScheduler.SchedulerStorage
+        StorageConfiguration.Load(cGuardado, New DevExpress.XtraScheduler.Reporting.SchedulerStoragePrintAdapter(oDestino))
+
+        For Each oPar In {(oOrigen.Appointments.Mappings, oDestino.Appointments.Mappings), (CObj(oOrigen.Resources.Mappings), CObj(oDestino.Resources.Mappings))}
+            For Each p In oPar.Item1.GetType.GetProperties.Where(Function(x) x.PropertyType Is GetType(String))
+                Assert.Equal(p.GetValue(oPar.Item1), p.GetValue(oPar.Item2))
+            Next
+        Next
+        Assert.Equal("Reservas", oDestino.Appointments.DataMember)
+        Assert.Equal("Mesas", oDestino.Resources.DataMember)
+        ' Nothing stored leaves the storage's mappings as they are.
+        StorageConfiguration.Load("", New DevExpress.XtraScheduler.Reporting.SchedulerStoragePrintAdapter(oDestino))
+        Assert.Equal("Sala", oDestino.Appointments.Mappings.Location)
+    End Sub
+End Class
