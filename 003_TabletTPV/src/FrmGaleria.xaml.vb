@@ -677,7 +677,7 @@ Public Class FrmGaleria
     Private Sub CalcularPrecioTarifaArticulo(ByVal rvArticulo As ArticulosTarifasRow)
 
         'Obtenemos el precio del artículo para la tarifa seleccionada
-        Dim oPrecioTarifa As Decimal = VarsGloblales.oApoyo.GetPrecioTarifa(rvArticulo, 1, xVars.nID_Tarifa, 0, Date.Today)
+        Dim oPrecioTarifa As Decimal = VarsGloblales.oApoyo.GetPrecioTarifa(rvArticulo, 1, xVars.nID_Tarifa, 0, Date.Today, 0, False)
         oPrecioTarifa = Redondear(oPrecioTarifa, rvArticulo.Familias.DecPrecioVentas)
         ' A -1 result from the tariff lookup falls back to the article's base Precio.
         If oPrecioTarifa = -1 Then oPrecioTarifa = rvArticulo.Precio

@@ -281,7 +281,7 @@ Public Class FrmUltimasVentas
 
             For Each nRow In lstSeleccionados
                 Dim rvUltimasVentas = tvUltimasVentas(nRow)
-                Dim rvDocX As DocsXRow
+                Dim rvDocX As DocsXConTotalRow
                 ' Keys start at 1, not at the list index. This key names both the SQL variable and
                 ' the select that reads the identity back after Execute.
                 Dim _nRow As Integer = nRow + 1
@@ -335,7 +335,7 @@ Public Class FrmUltimasVentas
 
                 ' The line is valued only after price, discounts, units and taxes are set, because
                 ' the total depends on all of them.
-                rvDocX.Total = oApoyo.ValorarLineadoc(lEntrando:=False, rvLinDoc:=rvDocX, lGetCosteAque:=False)
+                rvDocX.Total = oApoyo.ValorarLineadoc(False, rvDocX, False)
 
                 'Si estamos en tablepos, comprobamos si hay uds depositarias
                 If lGestionUdsDepositarias AndAlso tvInfoUdsDepositarias IsNot Nothing Then
@@ -398,7 +398,7 @@ Public Class FrmUltimasVentas
                         Dim nIDArtEnvase As Integer = rvUltimasVentas.Articulos_Local.ID_ArticuloEnvase
                         Dim rvArtEnvaseBase As ArticulosRow = oArticulos.GetRowArticulo(nIDArtEnvase)
                         If rvArtEnvaseBase IsNot Nothing Then
-                            Dim rvDocXEnv As DocsXRow = xVars.tvDocX.AddNew
+                            Dim rvDocXEnv As DocsXConTotalRow = xVars.tvDocX.AddNew
                             With rvDocXEnv
                                 .Precio = rvArtEnvaseBase.Precio
                                 .Uds = rvDocX.Uds
@@ -412,7 +412,7 @@ Public Class FrmUltimasVentas
                                 oApoyo.BuscaImpuesto(rvArtEnvaseBase.ID_GrupoImpuesto, xVars.rvDoc.Fecha, xVars.rvCliente.RegFiscal, nIVA, nRE)
                                 .PorcentajeIVA = nIVA
                                 .PorcentajeRE = nRE
-                                .Total = oApoyo.ValorarLineadoc(lEntrando:=False, rvLinDoc:=rvDocXEnv, lGetCosteAque:=False)
+                                .Total = oApoyo.ValorarLineadoc(False, rvDocXEnv, False)
                             End With
                             ' The container line's key is the parent key times 9999. For example,
                             ' list row 0 gets key 1 for its line and 9999 for its container.
