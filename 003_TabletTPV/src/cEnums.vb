@@ -636,6 +636,7 @@ Public Class cEnums
         LiquidoNomina = 1 << 16
         ExportadoTablet = 1 << 17
         NoFacturarComisiones = 1 << 18
+        PagadoPorTarjeta = 1 << 19
     End Enum
     Public Enum eEfectos_TipoEfecto
         Ninguno
