@@ -1,4 +1,5 @@
 Partial Public Class Application
+    Inherits Global.System.Windows.Application
 
     Friend ReadOnly Property Info() As Global.Microsoft.VisualBasic.ApplicationServices.AssemblyInfo
         <Global.System.Diagnostics.DebuggerHidden()> _

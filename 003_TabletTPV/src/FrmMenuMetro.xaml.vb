@@ -141,21 +141,21 @@ Partial Public Class FrmMenuMetro
                 tileClientes.IsEnabled = True
                 ' A masked flag is converted to True when the bit is set and False when the result
                 ' is 0.
-                tileAlbaranCliente.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Albaranes_Cliente))
-                tilePedidoCliente.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Pedidos_Cliente))
-                tileFacturaCliente.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Facturas_Cliente))
+                tileAlbaranCliente.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.AlbaranCliente))
+                tilePedidoCliente.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.PedidoCliente))
+                tileFacturaCliente.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.FacturaCliente))
                 tileVisitas.IsEnabled = True
                 ' Enabled only when nDiasHistoricos > 0 and at least one of the delivery note,
                 ' order or invoice process bits is set. For example, a configuration with only the
                 ' invoice bit still enables it, and one with none of the three does not.
-                tileHistoricoDocumentosCliente.IsEnabled = (xAppVars.nDiasHistoricos > 0 AndAlso (Not ((oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Albaranes_Cliente)) <= 0 AndAlso (oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Pedidos_Cliente)) <= 0) OrElse CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Facturas_Cliente))))
-                tileHistoricoCobros.IsEnabled = (xAppVars.nDiasHistoricos > 0 AndAlso CBool(oConfig.rvConfig.Flags_Importacion And CInt(eFlagsImportacion.HistoricoCobros)))
+                tileHistoricoDocumentosCliente.IsEnabled = (xAppVars.nDiasHistoricos > 0 AndAlso (Not ((oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.AlbaranCliente)) <= 0 AndAlso (oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.PedidoCliente)) <= 0) OrElse CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.FacturaCliente))))
+                tileHistoricoCobros.IsEnabled = (xAppVars.nDiasHistoricos > 0 AndAlso CBool(oConfig.rvConfig.Flags_Importacion And CInt(eFlags_Importacion.HistoricoCobros)))
                 tileResumenEstado.IsEnabled = True
                 tileProveedores.IsEnabled = True
-                tileAlbaranProveedor.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Albaranes_Proveedor))
-                tilePedidoProveedor.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Pedidos_Proveedor))
-                tileHistoricoDocumentosProveedor.IsEnabled = (xAppVars.nDiasHistoricos > 0 AndAlso (CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Albaranes_Proveedor)) OrElse CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.Pedidos_Proveedor))))
-                tileGaleria.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlagsProcesos.GaleriaPrecios))
+                tileAlbaranProveedor.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.AlbaranProveedor))
+                tilePedidoProveedor.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.PedidoProveedor))
+                tileHistoricoDocumentosProveedor.IsEnabled = (xAppVars.nDiasHistoricos > 0 AndAlso (CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.AlbaranProveedor)) OrElse CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.PedidoProveedor))))
+                tileGaleria.IsEnabled = CBool(oConfig.rvConfig.Flags_Procesos And CInt(eFlags_Procesos.GaleriaPrecios))
                 tileActualizarStock.IsEnabled = True
                 ' Image extraction and reduction are only offered in debug mode.
                 tileExtraerImagenes.Visibility = CType(If(xAppVars.lIsDebug, Visibility.Visible, Visibility.Collapsed), Visibility)
@@ -167,7 +167,7 @@ Partial Public Class FrmMenuMetro
                 Dim cNombre As String = ""
                 Dim oSQL As NombresSQL = New NombresSQL
                 oSQL.SELEC({oSQL.NombreApellidos})
-                oSQL.WHERE(oSQL.TipoFicha.IGUAL(CInt(eFichas.Empresa)))
+                oSQL.WHERE(oSQL.TipoFicha.IGUAL(CInt(eNombres_TipoFicha.NuestraEmpresa)))
                 ' Shows the name on the Empresa record, or an empty string when there is none.
                 cNombre = oADO.ReturnSQLValue(Of String)(oSQL.GetSQL(True, False, False, True), "", False)
                 oSQL = Nothing
@@ -340,7 +340,7 @@ Partial Public Class FrmMenuMetro
         Dim oBlobs As New AppBlobsList
         With oBlobs.SQL
             .SELEC(.Articulos.Barras, .Recurso)
-            .WHERE(.TipoOrigen.IGUAL(CInt(eFichas.Articulos)))
+            .WHERE(.TipoOrigen.IGUAL(CInt(eAppBlobs_TipoOrigen_O.Articulos)))
         End With
         oBlobs.Execute(False, False, Nothing)
 
@@ -398,7 +398,7 @@ Partial Public Class FrmMenuMetro
                 Dim oBlobs As New AppBlobsList
                 With oBlobs.SQL
                     .SELEC(.evnevioID, .Recurso)
-                    .WHERE(.TipoOrigen.IGUAL(CInt(eFichas.Articulos)))
+                    .WHERE(.TipoOrigen.IGUAL(CInt(eAppBlobs_TipoOrigen_O.Articulos)))
                 End With
                 oBlobs.Execute(False, False, Nothing)
 

@@ -9,6 +9,13 @@ Public Class WatingWindow
         ' once the fade's Completed handler runs.
         board.Begin(Me)
     End Sub
+    ''' <summary>The fade-out the XAML holds in the window's resources under the key "board".</summary>
+    Private ReadOnly Property board As Storyboard
+        Get
+            Return CType(Resources("board"), Storyboard)
+        End Get
+    End Property
+
     Public Sub New()
         InitializeComponent()
         AddHandler board.Completed, New EventHandler(AddressOf OnAnimationCompleted)

@@ -197,7 +197,7 @@ Public Class cDlgPago
                     ' Cheque, cash and credit amounts are gathered per method, so the same method
                     ' chosen in several slots is saved as one record with the summed amount. Any
                     ' other method gets one record per slot.
-                    If rvMetodoPago.Como.InList({MetodosPagoRow.eComo.Cheque, MetodosPagoRow.eComo.Efectivo, MetodosPagoRow.eComo.Fiado}) Then
+                    If rvMetodoPago.Como.InList({eMetodos_Como.Talon, eMetodos_Como.Efectivo, eMetodos_Como.ACuenta}) Then
                         dictMetodosPago.Add(rvMetodoPago.evnevioID, CDec(oFrmDlg.getImporteVencimiento1.EditValue))
                     Else
                         oSQLVenc.INSERT(oSQLVenc.ID_ComoPago.SET_VALUE(CType(oFrmDlg.getComoPago1.SelectedItemValue, MetodosPagoRow).evnevioID),
@@ -218,7 +218,7 @@ Public Class cDlgPago
                     If dictMetodosPago.ContainsKey(rvMetodoPago.evnevioID) Then
                         dictMetodosPago(rvMetodoPago.evnevioID) += CDec(oFrmDlg.getImporteVencimiento2.EditValue)
                     Else
-                        If rvMetodoPago.Como.InList({MetodosPagoRow.eComo.Cheque, MetodosPagoRow.eComo.Efectivo, MetodosPagoRow.eComo.Fiado}) Then
+                        If rvMetodoPago.Como.InList({eMetodos_Como.Talon, eMetodos_Como.Efectivo, eMetodos_Como.ACuenta}) Then
                             dictMetodosPago.Add(rvMetodoPago.evnevioID, CDec(oFrmDlg.getImporteVencimiento2.EditValue))
                         Else
                             oSQLVenc.INSERT(oSQLVenc.ID_ComoPago.SET_VALUE(CType(oFrmDlg.getComoPago2.SelectedItemValue, MetodosPagoRow).evnevioID),
@@ -325,11 +325,11 @@ Public Class cDlgPago
 
         oSQLMP.WHERE(oSQLMP.Activo.IGUAL(0))
 
-        ' Customers are never offered Banco methods; otherwise TarjetaCredito is left out.
+        ' Customers are never offered bank-order (Orden) methods; otherwise card (Tarjeta) methods are left out.
         If lEsCliente Then
-            oSQLMP.WHERE(oSQLMP.Como.DISTINTO(MetodosPagoRow.eComo.Banco))
+            oSQLMP.WHERE(oSQLMP.Como.DISTINTO(eMetodos_Como.Orden))
         Else
-            oSQLMP.WHERE(oSQLMP.Como.DISTINTO(MetodosPagoRow.eComo.TarjetaCredito))
+            oSQLMP.WHERE(oSQLMP.Como.DISTINTO(eMetodos_Como.Tarjeta))
         End If
 
         oSQLMP.ORDER_BY(oSQLMP.NombreDoc)

@@ -146,18 +146,18 @@ Partial Public Class FrmConfig
             ' restore buttons, which the XAML starts disabled.
             chkModeloPersonalizado.IsChecked = .lModeloPersonalizado
             ' Cargo la lista de combo Modelos
-            getModelo.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cEnums.eTipoClaveValor.eReport_Modelo).VistaDEV
+            getModelo.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cStringsEnums.eTipoStrings.Report_Modelo).VistaDEV
             getModelo.SelectedIndex = .nModeloFactura
 
             ' A stored copy count of zero or less is shown as 1.
             getCopiasFacturas.EditValue = If(.nCopiasFacturas <= 0, 1, .nCopiasFacturas)
             getCopiasAlbaranes.EditValue = If(.nCopiasAlbaranes <= 0, 1, .nCopiasAlbaranes)
             ' Cargo la lista de combo para el tema
-            getDevTheme.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cEnums.eTipoClaveValor.eVenta_TemaDevExpress).VistaDEV
+            getDevTheme.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cStringsEnums.eTipoStrings.Dev_Themes).VistaDEV
             getDevTheme.SelectedIndex = .nTheme
-            getModoUltimasVentas.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cEnums.eTipoClaveValor.eModoUltimasVentas).VistaDEV
+            getModoUltimasVentas.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cStringsEnums.eTipoStrings.UltimasVentas_Modo).VistaDEV
             getModoUltimasVentas.SelectedIndex = .nModoUltimasVentas
-            getCobrosPendientesTipoMostrar.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cEnums.eTipoClaveValor.eCobrosPtesTipoMostrar).VistaDEV
+            getCobrosPendientesTipoMostrar.ItemsSource = oStringsEnums.GetCodigoValorListByTipo(cStringsEnums.eTipoStrings.CobrosPendientes_TipoMostrar).VistaDEV
             getCobrosPendientesTipoMostrar.SelectedIndex = .nCobrosPendientesTipoMostrar
             getColGaleriaImagenes.EditValue = .nColGaleriaImagenes
             getAuxArticulosBusquedas.EditValue = .nAuxArticulosBusquedas
