@@ -29,28 +29,28 @@ Public Class cExportacion
         Me.lDisposed = True
     End Sub
 
-    Dim tvDocs As DocsList
-    Dim dlDatos As cDataList
+    Protected tvDocs As DocsList
+    Protected dlDatos As cDataList
     Dim sqlDataImp As Data_Imp_O_SQL
     Dim sqlDataImpX As Data_ImpX_O_SQL
     Dim sqlDataImpClientes As Data_Imp_Clientes_O_SQL
-    Dim sqlBlobs As AppBlobs_O_SQL
+    Protected sqlBlobs As AppBlobs_O_SQL
 
     Dim nMaxEvnevioIDCreado As Integer
 
-    Dim dicNuevosClientes As Dictionary(Of Integer, Integer)
+    Protected dicNuevosClientes As Dictionary(Of Integer, Integer)
 
-    Dim oADOorigen As cADO
-    Dim dlDatosOrigen As cDataList
+    Protected oADOorigen As cADO
+    Protected dlDatosOrigen As cDataList
     ''' <summary>
     ''' 1/1/1753 is the earliest SQL Server datetime. The value stays unchanged when nDiasHistoricos
     ''' is 0 or less.
     ''' </summary>
     Dim dFechaHistoricos As Date = #1/1/1753#
     Dim nVisitas As Integer
-    Dim nClientesNuevosSinDocumentos As Integer
+    Protected nClientesNuevosSinDocumentos As Integer
 
-    Dim oGauge As FrmGauge
+    Protected oGauge As FrmGauge
 
     Sub New()
         VarsGloblales.oAppGlobal.ConfigureTablasRemotas()
@@ -90,7 +90,7 @@ Public Class cExportacion
 
             VarsGloblales.oAppGlobal.ConfigureTablasRemotas()
 
-            If Not oADOorigen.OpenConexionServer(VarsGloblales.oConfig.rvConfig.IP_Publica, StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA, StructsEvnevio.xAppVars.cSERVER_ORIGEN_USER, StructsEvnevio.xAppVars.cSERVER_ORIGEN_PASSWORD, False, True, False, System.Data.IsolationLevel.ReadUncommitted, Nothing) Then
+            If Not oADOorigen.OpenConexionServer(VarsGloblales.oConfig.rvConfig.IP_Publica, StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA & If(StructsEvnevio.xAppVars.IsVersionNet, "@E", ""), StructsEvnevio.xAppVars.cSERVER_ORIGEN_USER, StructsEvnevio.xAppVars.cSERVER_ORIGEN_PASSWORD, False, True, False, System.Data.IsolationLevel.ReadUncommitted, Nothing) Then
                 VarsGloblales.oApoyo.ShowMessage("No se ha podido conectar con el servidor:" & vbNewLine &
                                                  "Error: " & oADOorigen.cLastMsgError &
                                                  "Conexión:" & oADOorigen.cConexion,
@@ -101,7 +101,7 @@ Public Class cExportacion
         Else
             VarsGloblales.oAppGlobal.ConfigureTablasRemotas()
 
-            If Not oADOorigen.OpenConexionServer(StructsEvnevio.xAppVars.NombreServidorActual, StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA, StructsEvnevio.xAppVars.cSERVER_ORIGEN_USER, StructsEvnevio.xAppVars.cSERVER_ORIGEN_PASSWORD, False, True, False, System.Data.IsolationLevel.ReadCommitted, Nothing) Then
+            If Not oADOorigen.OpenConexionServer(StructsEvnevio.xAppVars.NombreServidorActual, StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA & If(StructsEvnevio.xAppVars.IsVersionNet, "@E", ""), StructsEvnevio.xAppVars.cSERVER_ORIGEN_USER, StructsEvnevio.xAppVars.cSERVER_ORIGEN_PASSWORD, False, True, False, System.Data.IsolationLevel.ReadCommitted, Nothing) Then
                 VarsGloblales.oApoyo.ShowMessage("No se ha podido conectar con el servidor:" & vbNewLine &
                                                  "Error: " & oADOorigen.cLastMsgError &
                                                  "Conexión:" & oADOorigen.cConexion,
@@ -234,7 +234,7 @@ Public Class cExportacion
     ''' Sends clients with ID_Origen 0 that have pending documents or visits. Each insert returns
     ''' its server id under the local id as key.
     ''' </summary>
-    Private Function ExportarClientes() As Boolean
+    Protected Overridable Function ExportarClientes() As Boolean
         oGauge.InformacionDetallada = "Cargando clientes a exportar"
 
         dlDatos.Clear()
@@ -313,7 +313,7 @@ Public Class cExportacion
     ''' <summary>
     ''' Loads the documents whose flag bit 1 is not set, with their lines, articles and payments.
     ''' </summary>
-    Private Function CargarDocumentos() As Boolean
+    Protected Overridable Function CargarDocumentos() As Boolean
         dlDatos.Clear()
         dlDatosOrigen.Clear()
 
@@ -388,7 +388,7 @@ Public Class cExportacion
     ''' Queues the header, lines and payments of one document as a single script keyed by its local
     ''' id.
     ''' </summary>
-    Private Sub GuardarDoc(rvDoc As DocsRow)
+    Protected Overridable Sub GuardarDoc(rvDoc As DocsRow)
         Dim oID_Doc As cSentencia
         Dim nTipoOrigenDoc As Integer
         Dim nID_OrigenDoc As Integer
@@ -581,7 +581,7 @@ Public Class cExportacion
     ''' Checks that every document got a server id and that its line count and unit sum match the
     ''' local data.
     ''' </summary>
-    Private Function ComprobarDocumentos() As Boolean
+    Protected Overridable Function ComprobarDocumentos() As Boolean
         dlDatosOrigen.Clear()
 
         Dim lstDocs As New Data_ImpX_O_List

@@ -624,6 +624,7 @@ Public Class cImportacionNET
 
 		Dim oProvs As New Proveedores_NET_List
 		With oProvs.SQL
+			.ID_EmpresaActualProveedoresX = oConfig.rvConfig.ID_Empresa
 			.SELEC(.ALL,
 				   .ProveedoresX.ID_ComoPago,
 				   .ProveedoresX.DtoLinea,
