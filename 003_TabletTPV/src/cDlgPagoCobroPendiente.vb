@@ -139,7 +139,7 @@ Public Class cDlgPagoCobroPendiente
     Private Sub get_GotFocus(o As Object, e1 As RoutedEventArgs)
         ' SelectAll is queued on the dispatcher so it runs after the focus change finishes, not
         ' inside it.
-        Dispatcher.CurrentDispatcher.BeginInvoke(Sub() CType(o, TextEdit).SelectAll())
+        Threading.Dispatcher.CurrentDispatcher.BeginInvoke(Sub() CType(o, TextEdit).SelectAll())
     End Sub
 
     Public Sub GetVarsForDAVs(ByRef oControl As IEvnevioValorCtls, eValidar As ValidarEventArgs, eClick As ClickEventArgs) Implements IClaseDialog.GetVarsForDAVs
