@@ -154,26 +154,30 @@ Public Class cExportacionNET
         Dim impTotal As Decimal = lstBases.Fn.Sum(Function(rv) rv.Total, Nothing)
 
         Dim rvCfg As ConfigRow = VarsGloblales.oConfig.rvConfig
+        ' The header: first the columns DocPro and DocCli share (reached late bound, the two table
+        ' classes share no type), then those of each.
+        Dim oCabecera As Object = If(lProveedor, CObj(New DocPro_NET_SQL With {.cTabla = "DocPro"}), New DocCli_NET_SQL With {.cTabla = "DocCli"})
+        With oCabecera
+            .INSERT(cID_Doc,
+                    .Tipo.SET_VALUE(rvDoc.Tipo, False),
+                    .Fecha.SET_VALUE(rvDoc.Fecha, False),
+                    .FechaAlta.SET_VALUE(Date.Now, False),
+                    .ID_ComoPago.SET_VALUE(rvDoc.ID_ComoPago, False),
+                    .ID_Serie.SET_VALUE(rvCfg.ID_Serie, False),
+                    .ID_Almacen.SET_VALUE(rvCfg.ID_Almacen, False),
+                    .ID_Usuario.SET_VALUE(rvCfg.ID_Usuario, False),
+                    .ID_Puesto.SET_VALUE(rvCfg.ID_Puesto, False),
+                    .ID_Delegacion.SET_VALUE(rvCfg.ID_Delegacion, False),
+                    .Comentario.SET_VALUE(rvDoc.Comentario, False),
+                    .BaseImponible.SET_VALUE(impBase, False),
+                    .TotalImporte.SET_VALUE(impTotal, False))
+        End With
         If lProveedor Then
-            With New DocPro_NET_SQL
-                .cTabla = "DocPro"
-                .INSERT(cID_Doc,
-                        .Tipo.SET_VALUE(rvDoc.Tipo, False),
-                        .TipoAlbaran.SET_VALUE(rvDoc.TipoAlbaran, False),
+            With DirectCast(oCabecera, DocPro_NET_SQL)
+                .INSERT(.TipoAlbaran.SET_VALUE(rvDoc.TipoAlbaran, False),
                         .NumeroOrigen.SET_VALUE(rvDoc.NumeroOrigen, False),
-                        .Fecha.SET_VALUE(rvDoc.Fecha, False),
-                        .FechaAlta.SET_VALUE(Date.Now, False),
                         .ID_Proveedor.SET_VALUE(rvDoc.Proveedores.ID_Origen, False),
-                        .ID_CuandoPago.SET_VALUE(rvDoc.Proveedores.Proveedores_OrigenNET.ProveedoresX.ID_CuandoPago, False),
-                        .ID_ComoPago.SET_VALUE(rvDoc.ID_ComoPago, False),
-                        .ID_Serie.SET_VALUE(rvCfg.ID_Serie, False),
-                        .ID_Almacen.SET_VALUE(rvCfg.ID_Almacen, False),
-                        .ID_Usuario.SET_VALUE(rvCfg.ID_Usuario, False),
-                        .ID_Puesto.SET_VALUE(rvCfg.ID_Puesto, False),
-                        .ID_Delegacion.SET_VALUE(rvCfg.ID_Delegacion, False),
-                        .Comentario.SET_VALUE(rvDoc.Comentario, False),
-                        .BaseImponible.SET_VALUE(impBase, False),
-                        .TotalImporte.SET_VALUE(impTotal, False))
+                        .ID_CuandoPago.SET_VALUE(rvDoc.Proveedores.Proveedores_OrigenNET.ProveedoresX.ID_CuandoPago, False))
                 sbSQL.AppendLine(.GetSQL(True, False, False, True))
             End With
             For Each rvDocX As DocsXRow In rvDoc.DocsX
@@ -182,30 +186,16 @@ Public Class cExportacionNET
         Else
             ' Clients created on the tablet take the ID that ExportarClientes got for them.
             Dim nID_Cliente As Integer = If(rvDoc.Clientes.ID_Origen > 0, rvDoc.Clientes.ID_Origen, dicNuevosClientes(rvDoc.ID_Cliente))
-            With New DocCli_NET_SQL
-                .cTabla = "DocCli"
-                .INSERT(cID_Doc,
-                        .Tipo.SET_VALUE(rvDoc.Tipo, False),
-                        .Numero.SET_VALUE(rvDoc.Numero, False),
-                        .Fecha.SET_VALUE(rvDoc.Fecha, False),
+            With DirectCast(oCabecera, DocCli_NET_SQL)
+                .INSERT(.Numero.SET_VALUE(rvDoc.Numero, False),
                         .FechaEntrega.SET_VALUE(rvDoc.FechaEntrega, False),
-                        .FechaAlta.SET_VALUE(Date.Now, False),
                         .ID_Cliente.SET_VALUE(nID_Cliente, False),
                         .ID_CuandoPago.SET_VALUE(rvDoc.Clientes.Clientes_OrigenNET.ClientesX.ID_CuandoPago, False),
-                        .ID_ComoPago.SET_VALUE(rvDoc.ID_ComoPago, False),
                         .ID_Tarifa.SET_VALUE(rvDoc.ID_TarifaOrigen, False),
                         .ID_TarifaExcepciones.SET_VALUE(rvDoc.ID_TarifaExcepciones, False),
-                        .ID_Serie.SET_VALUE(rvCfg.ID_Serie, False),
-                        .ID_Almacen.SET_VALUE(rvCfg.ID_Almacen, False),
-                        .ID_Usuario.SET_VALUE(rvCfg.ID_Usuario, False),
-                        .ID_Puesto.SET_VALUE(rvCfg.ID_Puesto, False),
                         .ID_AreaVenta.SET_VALUE(rvCfg.ID_AreaVenta, False),
-                        .ID_Delegacion.SET_VALUE(rvCfg.ID_Delegacion, False),
                         .ID_Agente1.SET_VALUE(rvCfg.ID_Agente1, False),
-                        .ID_Agente2.SET_VALUE(rvCfg.ID_Agente2, False),
-                        .Comentario.SET_VALUE(rvDoc.Comentario, False),
-                        .BaseImponible.SET_VALUE(impBase, False),
-                        .TotalImporte.SET_VALUE(impTotal, False))
+                        .ID_Agente2.SET_VALUE(rvCfg.ID_Agente2, False))
                 sbSQL.AppendLine(.GetSQL(True, False, False, True))
             End With
             For Each rvDocX As DocsXRow In rvDoc.DocsX
