@@ -82,15 +82,6 @@ Namespace DevExpress.Xpf.Grid
                 Return GetColumnByFieldName(fieldName)
             End Get
         End Property
-
-        Public Function GetColumnByFieldName(fieldName As String) As GridColumn
-            Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
-        End Function
-
-        ''' <summary>The column of that Name (x:Name), or Nothing.</summary>
-        Public Function GetColumnByName(name As String) As GridColumn
-            Return Me.FirstOrDefault(Function(c) c.Name = name)
-        End Function
     End Class
 
     <ContentProperty("Columns")>
@@ -161,15 +152,6 @@ Namespace DevExpress.Xpf.Grid
     ''' <summary>A data control over a tree: a grid whose view is a TreeListView.</summary>
     Public Class TreeListControl
         Inherits GridControl
-
-        Public Shadows Property View As TreeListView
-            Get
-                Return TryCast(MyBase.View, TreeListView)
-            End Get
-            Set(value As TreeListView)
-                MyBase.View = value
-            End Set
-        End Property
     End Class
 
     Public Class TreeListColumn

@@ -41,13 +41,6 @@ Namespace DevExpress.Xpf.Grid
         End Property
 
         Public Property Value As Object
-
-        ''' <summary>A field of the row this value belongs to, read from the grid's source list.</summary>
-        Public Function GetListSourceFieldValue(fieldName As String) As Object
-            Dim oLista = TryCast(Column?.Parent, GridControl)?.Lista
-            If oLista Is Nothing OrElse ListSourceRowIndex < 0 OrElse ListSourceRowIndex >= oLista.Count Then Return Nothing
-            Return GridValores.Leer(oLista(ListSourceRowIndex), fieldName)
-        End Function
     End Class
 
     Partial Public Class GridControl
