@@ -437,6 +437,8 @@ Public MustInherit Class cFichaBase
       ' repositioning is needed.
       If nBtn_Ficha <> 0 Then
          If lFichaDllClasesBase Then
+            ' ClasesBase's own forms (models, presets, search fields, Excel export) share one set of their buttons, made at first use.
+            If EvnevioAppBase.oBtnProcesos_ClasesBase Is Nothing Then EvnevioAppBase.oBtnProcesos_ClasesBase = New cProcesosBotones
             EvnevioAppBase.oBtnProcesos_ClasesBase.AddBotonesFicha(oFrmBase, nBtn_Ficha, dicBotonesFicha)
             EvnevioAppBase.oBtnProcesos_ClasesBase.ReposicionarBotones(oFrmBase, dicBotonesFicha)
          Else
