@@ -103,3 +103,44 @@ Public Class InformesAgendaTests
         Assert.Equal("Sala", oDestino.Appointments.Mappings.Location)
     End Sub
 End Class
+
+Public Class TextosCamposInformeTests
+    ''' <summary>
+    ''' The report form names its fields, filters and columns through cStringsReport from the descriptions and
+    ''' priorities the program loads: the table is matched without its database prefix and without regard to case,
+    ''' a field of a joined table carries that table's text, hidden flags and the priority of the report type apply.
+    ''' </summary>
+    <Fact>
+    Public Sub UnCampoTomaSuTextoSuTablaYSuPrioridad()
+        cStringsReport.tvDescripciones = New cStringsReport.StringReportList
+        cStringsReport.tvDescripciones.AddAllColumns()
+        With cStringsReport.tvDescripciones.AddNew
+            .ID_DescripcionInformes = 7 : .Tabla = "clientes" : .Campo = "nombre" : .Cabecera = "Cliente"
+            .Descripcion = "Nombre del cliente" : .OcultarOrden = 1 : .OcultarBusqueda = 0
+        End With
+        cStringsReport.tvPrioridades = New cStringsReport.PrioridadesReportList
+        cStringsReport.tvPrioridades.AddAllColumns()
+        With cStringsReport.tvPrioridades.AddNew
+            .ID_Prioridad = 1 : .TipoInforme = 5 : .AliasTabla = "Clientes" : .Campo = "Nombre" : .Prioridad = 3
+        End With
+        With cStringsReport.tvPrioridades.AddNew
+            .ID_Prioridad = 2 : .TipoInforme = 6 : .AliasTabla = "Clientes" : .Campo = "Nombre" : .Prioridad = 9
+        End With
+        cStringsReport.dicStringTablas = New Dictionary(Of String, String) From {{"CLIENTES", "Clientes del documento"}}
+
+        Dim v = cStringsReport.GetDescripcion("tpv.dbo.Clientes", "Documentos__Clientes", "Nombre", True, 5)
+        Assert.Equal("Nombre del cliente (Clientes del documento)", v.cDescripcion)
+        Assert.Equal("Nombre del cliente", v.cDescripcionEdit)
+        Assert.Equal("Clientes", v.cAliasTabla)
+        Assert.Equal(7, v.nID_Descripcion)
+        Assert.False(v.lOrdenable)
+        Assert.True(v.lVisibleEnBusqueda)
+        Assert.Equal(3, v.nPrioridad)
+        Assert.Equal("Cliente", cStringsReport.GetCabecera("Clientes", "Clientes", "NOMBRE", False).cCabecera)
+
+        ' A field with no description is shown, sortable and searchable, with no text of its own.
+        Dim vSin = cStringsReport.GetDescripcion("Clientes", "Clientes", "Telefono", True, 5)
+        Assert.Equal("", vSin.cDescripcion)
+        Assert.True(vSin.lOrdenable AndAlso vSin.lVisibleEnBusqueda)
+    End Sub
+End Class
