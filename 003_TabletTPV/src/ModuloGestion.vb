@@ -93,6 +93,11 @@ Public Module VarsGloblales
             .cSERVER_ORIGEN_DB_EMPRESA = oTabletINI.GetStr("SERVER_ORIGEN_DB_EMPRESA")
             .cSERVER_ORIGEN_USER = oTabletINI.GetStr("SERVER_ORIGEN_USER")
             .cSERVER_ORIGEN_PASSWORD = oTabletINI.GetStr("SERVER_ORIGEN_PASSWORD")
+            ' Whether the central server runs the NET version (else the VB6 one): it chooses the
+            ' data classes, the updater and the import and export.
+            .IsVersionNet = oTabletINI.GetBoolean("SERVER_ORIGEN_NET")
+            ' The session starts on the first server, the one the menu's server list shows first.
+            .NombreServidorActual = .cSERVER_ORIGEN_NAME
             .nID_Tablet = oTabletINI.GetInt32("ID_TABLET")
             .cIdentificadorTablet = oTabletINI.GetStr("IDENTIFICADOR_TABLET")
             .lGestionarRutas = oTabletINI.GetBoolean("GESTION_RUTAS")
@@ -119,6 +124,7 @@ Public Module VarsGloblales
             .nModeloFactura = oTabletINI.GetInt32("MODELO_FACTURAS")
             .nCopiasFacturas = oTabletINI.GetInt32("COPIAS_FACTURAS")
             .nCopiasAlbaranes = oTabletINI.GetInt32("COPIAS_ALBARANES")
+            .FacturaFile = NombreModeloFactura()
 
             .nDiasHistoricos = oTabletINI.GetInt32("DIAS_HISTORICOS")
             .lContenidoHistoricoDocs = oTabletINI.GetBoolean("CONTENIDO_HISTORICO_DOCS")
@@ -231,6 +237,86 @@ Public Module VarsGloblales
             oArticulos = New cArticulos
         End If
         Return True
+    End Function
+
+    ''' <summary>
+    ''' The invoice layout file's name (without .repx): the model chosen, and its Custom copy when
+    ''' the custom model is on (the copy the configuration imports or restores).
+    ''' </summary>
+    Public Function NombreModeloFactura() As String
+        Return CType(xAppVars.nModeloFactura, cEnums.eReport_Modelo).ToString & If(xAppVars.lModeloPersonalizado, "Custom", "")
+    End Function
+
+    ''' <summary>
+    ''' Writes the settings the configuration edits (xAppVars) back to the tablet's settings file,
+    ''' under the keys InitSesionEmpresa reads; the file's other lines stay. The password keeps the
+    ''' form it had, encrypted or not.
+    ''' </summary>
+    Public Function GuardarTabletINI() As Boolean
+        Dim oTabletINI As New TabletINI(AppTabletTPV.CurrentConfig.TabletINI)
+        oTabletINI.Load()
+        Dim ToINI = Function(l As Boolean) If(l, "1", "0")
+        With xAppVars
+            oTabletINI("SERVER_ORIGEN_NAME") = .cSERVER_ORIGEN_NAME
+            oTabletINI("SERVER_ORIGEN_NAME_2") = .cSERVER_ORIGEN_NAME_2
+            oTabletINI("SERVER_ORIGEN_DB_GRUPO") = .cSERVER_ORIGEN_DB_GRUPO
+            oTabletINI("SERVER_ORIGEN_DB_EMPRESA") = .cSERVER_ORIGEN_DB_EMPRESA
+            oTabletINI("SERVER_ORIGEN_USER") = .cSERVER_ORIGEN_USER
+            oTabletINI("SERVER_ORIGEN_PASSWORD") = If(oTabletINI.IsEncrypted(oTabletINI.QueryToken("SERVER_ORIGEN_PASSWORD")),
+                                                      oTabletINI.EnCrypt(.cSERVER_ORIGEN_PASSWORD), .cSERVER_ORIGEN_PASSWORD)
+            If .IsVersionNet Then
+                oTabletINI("GESTION_RUTAS") = ToINI(.lGestionarRutas)
+                oTabletINI("GESTION_ZONAS") = ToINI(.lGestionarZonas)
+                oTabletINI("NO_COBROS_TIEMPO_REAL") = ToINI(.lNoCobrosTiempoReal)
+                oTabletINI("DEUDAS_TOTALES") = ToINI(.lDeudasTotales)
+                oTabletINI("PENDIENTES_DEFECTO") = .metodoCobroDefecto
+                oTabletINI("COBROS_PENDIENTES_MOSTRAR") = CStr(.nCobrosPendientesTipoMostrar)
+            Else
+                oTabletINI("ID_TABLET") = CStr(.nID_Tablet)
+            End If
+            oTabletINI("EXPORTAR_COMENTARIOS_FINAL") = ToINI(.lExportarComentariosFinal)
+            oTabletINI("OCULTAR_OPCIONES_IMPRESION") = ToINI(.lOcultarOpcionesImpresion)
+            oTabletINI("MANTENER_FILTROS") = ToINI(.lMantenerFiltros)
+            oTabletINI("OCULTAR_UDS_REGALO") = ToINI(.lOcultarUdsRegalo)
+            oTabletINI("NOUSAR_TRANSACCIONSQL_IMPORTACION") = ToINI(.lNoUsarTransaccionSQLImportacion)
+            oTabletINI("IMPORTAR_TODAS_IMAGENES") = ToINI(.lForzarImportAllImages)
+            oTabletINI("TARIFAGALERIA_DEFECTO") = .tarifaGaleriaDefecto
+            oTabletINI("DECIMALES_PRECIO_IVA") = CStr(.nDecimalesPrecioIVA)
+            oTabletINI("AUTO_TECLADO") = ToINI(.lMostrarTeclado)
+            oTabletINI("MODELO_PERSONALIZADO") = ToINI(.lModeloPersonalizado)
+            oTabletINI("MODELO_FACTURAS") = CStr(.nModeloFactura)
+            oTabletINI("COPIAS_FACTURAS") = CStr(.nCopiasFacturas)
+            oTabletINI("COPIAS_ALBARANES") = CStr(.nCopiasAlbaranes)
+            oTabletINI("DIAS_HISTORICOS") = CStr(.nDiasHistoricos)
+            oTabletINI("CONTENIDO_HISTORICO_DOCS") = ToINI(.lContenidoHistoricoDocs)
+            oTabletINI("CONTENIDO_HISTORICO_DOCS_COMENTARIOS") = ToINI(.lContenidoHistoricoDocsComentarios)
+            oTabletINI("DEV_THEME") = CStr(.nTheme)
+            oTabletINI("MODO_ULTIMAS_VENTAS") = CStr(.nModoUltimasVentas)
+            oTabletINI("COL_GALERIA_IMAGENES") = CStr(.nColGaleriaImagenes)
+            oTabletINI("AUx_ARTICULOS_BUSQUEDA") = CStr(.nAuxArticulosBusquedas)
+        End With
+        Return oTabletINI.Save()
+    End Function
+
+    ''' <summary>
+    ''' Asks for the access password before the database is created or the configuration opened:
+    ''' the database server administrator's password (PASSWORDSA of the program's settings, the
+    ''' account that creating the database needs). Without one configured, access is refused.
+    ''' </summary>
+    Public Function ContraseñaAcceso() As Boolean
+        Dim cContraseña As String = AppTabletTPV.CurrentConfig.SQLPasswordSA
+        If Empty.IsEmpty(cContraseña) Then
+            oApoyo.ShowMessage("No hay contraseña de acceso en la configuración del programa (PASSWORDSA)", FrmMessage.eTipoMensaje.Error)
+            Return False
+        End If
+        Dim oFrmGet As New FrmGet
+        oFrmGet.IsPassword = True
+        oFrmGet.Etiqueta = "Introduzca la contraseña de acceso"
+        oFrmGet.Run()
+        If Not oFrmGet.Resultado Then Return False
+        If String.Equals(oFrmGet.Contenido, cContraseña, StringComparison.Ordinal) Then Return True
+        oApoyo.ShowMessage("La contraseña no es correcta", FrmMessage.eTipoMensaje.Error)
+        Return False
     End Function
 
     Public Sub EndSesionEmpresa()

@@ -229,7 +229,7 @@ Public Class cApoyo
         oMsg.AddChk(cCadChk)
         oMsg.Run()
         YN_MessageWithChk = oMsg.Resultado
-        lChkIsChecked = oMsg.IsChecked(1)
+        lChkIsChecked = oMsg.ValorCheckBox(1)
     End Function
 
     Public Sub SetTheme(nTheme As cEnums.eDevThemes)

@@ -96,6 +96,30 @@ Public Class cReport
 		RemoveHandler oXtraReport.PrintingSystem.EndPrint, AddressOf report_EndPrint
 	End Sub
 
+	''' <summary>
+	''' Opens the layout in the report designer with the data bound, so its field list shows them.
+	''' The design panel gets the program's report controls in its toolbox
+	''' (DesignMdiController_DesignPanelLoaded), and saving, or closing with changes and choosing to
+	''' keep them, writes the layout back to cPath (SaveToFileCommandHandler).
+	''' </summary>
+	Public Sub LanzarDiseñador(oDatos As cReportDataSource, cPath As String)
+		If oXtraReport Is Nothing Then
+			CargarReport(cPath)
+		End If
+		oXtraReport.DataSource = oDatos
+
+		Using oDesignTool As New ReportDesignTool(oXtraReport)
+			With oDesignTool.DesignRibbonForm.DesignMdiController
+				AddHandler .DesignPanelLoaded, AddressOf DesignMdiController_DesignPanelLoaded
+				AddHandler .DesignPanelLoaded, Sub(sender As Object, e As DesignerLoadedEventArgs)
+												   Dim oPanel = CType(sender, XRDesignPanel)
+												   oPanel.AddCommandHandler(New SaveToFileCommandHandler(oPanel, cPath))
+											   End Sub
+			End With
+			oDesignTool.ShowRibbonDesignerDialog()
+		End Using
+	End Sub
+
 	Public Sub ExportarPDF(oDatos As cReportDataSource, cPath As String, cPathExport As String)
 		'Creamos el report y le metemos lo datos
 		If oXtraReport Is Nothing Then
