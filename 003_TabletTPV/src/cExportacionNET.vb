@@ -62,11 +62,11 @@ Public Class cExportacionNET
         With New DocsSQL
             .SELECT_DISTINCT(.ID_Cliente)
             .WHERE(.Flags.BIT_INACTIVO(eDocs_Flags.Exportado))
-            cSQLConDocumentos = .GetSQL(True, False, False, True)
+            cSQLConDocumentos = .GetSQL
         End With
         With New VisitasSQL
             .SELECT_DISTINCT(.ID_Cliente)
-            cSQLConVisitas = .GetSQL(True, False, False, True)
+            cSQLConVisitas = .GetSQL
         End With
 
         Dim clList As New ClientesList

@@ -478,7 +478,6 @@ Public Class cImportacionNET
 
 		Dim cSQLIDs As String
 		With New Clientes_NET_SQL
-			.ID_EmpresaActualClientesX = oConfig.rvConfig.ID_Empresa
 			.SELEC(.evnevioID)
 			FiltrarClientes(.ReturnMe)
 			cSQLIDs = .GetSQL
@@ -573,11 +572,16 @@ Public Class cImportacionNET
 		oGauge.InformacionDetallada = "Actualizando tarifas"
 
 		Dim cSQL As String
+		Dim cSQLTarifas As String
 		With New TarifasArticulos_NET_SQL
 			.SELEC(.verialID, .Activo, .FechaAlta, .FechaModificacion, .ADD_STR("Clave", "TARIFAS"), .Nombre, .ID_TarifaPrecioBase, .Opciones)
 			.WHERE(.Activo.ISEMPTY)
 			.WHERE_OR(.ID_Empresa.ISEMPTY, .ID_Empresa.IGUAL(oConfig.rvConfig.ID_Empresa))
 			cSQL = .GetSQL
+			.SELEC(.verialID)
+			.WHERE(.Activo.ISEMPTY)
+			.WHERE_OR(.ID_Empresa.ISEMPTY, .ID_Empresa.IGUAL(oConfig.rvConfig.ID_Empresa))
+			cSQLTarifas = .GetSQL
 		End With
 		With New GruposSQL
 			ReemplazarTabla(oDL, "Grupos", cSQL, .ReturnMe, .evnevioID, .Activo, .FechaAlta, .FechaModificacion, .Clave, .Valor, .ID_TarifaPrecioBase, .OpcionesTarifasArticulos)
@@ -586,7 +590,7 @@ Public Class cImportacionNET
 		With New Tarifas_NET_SQL
 			.SELEC(.verialID, .ID_Categoria, .ID_CriterioTarifa, .ID_TarifaArticulos, .Como, .Valor, .DtoAdicional, .DtoEurosXUd,
 				   .FechaInicial, .FechaFinal, .UdsMin, .ID_Articulo, .ID_Fabricante)
-			.WHERE(.ID_TarifaArticulos.ISNOTEMPTY)
+			.WHERE(.ID_TarifaArticulos.EN_SQL(cSQLTarifas))
 			cSQL = .GetSQL
 		End With
 		With New TarifasSQL
@@ -599,11 +603,13 @@ Public Class cImportacionNET
 	End Function
 
 	''' <summary>
-	''' The clients of the tablet: active and, when the tablet has zones, of one of them.
+	''' The clients of the tablet: active, with their data in the tablet's company (ClientesX)
+	''' and, when the tablet has zones, of one of them.
 	''' </summary>
 	Private Sub FiltrarClientes(oCli As Clientes_NET_SQL)
 		With oCli
-			.WHERE(.Activo.ISEMPTY)
+			.ID_EmpresaActualClientesX = oConfig.rvConfig.ID_Empresa
+			.WHERE(.Activo.ISEMPTY, .ClientesX.ID_Empresa.IGUAL(oConfig.rvConfig.ID_Empresa))
 			Dim lstZonas As List(Of Integer) = (From c In oConfig.rvConfig.ZonasClientes.Split(","c) Where IsNumeric(c) Select CInt(c)).ToList
 			If lstZonas.Count > 0 Then .WHERE(.ID_Zona.EN(lstZonas, 1))
 		End With
