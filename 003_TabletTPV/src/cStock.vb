@@ -90,7 +90,7 @@ Public Class cStock
             Dim tList As New ArtStocks_NET_List()
             With tList.SQL
                 If IsPublicIP Then
-                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_GRUPO + "@E.dbo.ArtStocks"
+                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA + "@E.dbo.ArtStocks"
                 End If
                 .SELEC(.ID_Articulo, .ID_Almacen, .Stock, .Lote, .Caducidad)
                 Dim cSQL As New ArticulosSQL()
@@ -163,7 +163,7 @@ Public Class cStock
             Dim tList As New ArtStocks_O_List()
             With tList.SQL
                 If IsPublicIP Then
-                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_GRUPO + ".dbo.ArtStocks"
+                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA + ".dbo.ArtStocks"
                 End If
                 .SELEC(.ID_Articulo, .ID_Almacen, .Stock)
                 Dim cSQL As New ArticulosSQL()
@@ -232,7 +232,7 @@ Public Class cStock
             Dim tList As New ArtStocks_NET_List()
             With tList.SQL
                 If IsPublicIP Then
-                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_GRUPO + ".dbo.ArtStocks"
+                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA + "@E.dbo.ArtStocks"
                 End If
                 .SELEC(.ID_Articulo, .ID_Almacen, .Stock, .Lote, .Caducidad)
                 ' Only positive rows are read. For lot or expiry articles each one is inserted,
@@ -268,7 +268,7 @@ Public Class cStock
             Dim tList As New ArtStocks_O_List()
             With tList.SQL
                 If IsPublicIP Then
-                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_GRUPO + ".dbo.ArtStocks"
+                    .cTabla = "[" + oConfig.rvConfig.IP_Publica + "]." + StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA + ".dbo.ArtStocks"
                 End If
                 .SELEC(.ID_Articulo, .ID_Almacen, .Stock)
                 .WHERE(.ID_Articulo.IGUAL(rvArticulo.ID_Origen))
