@@ -137,10 +137,11 @@ Public Class RichTextEditorWindow
             Case eTextFormat.WordML
                 Me.reEditor.WordMLText = cTexto
         End Select
-        ' Read-only turns the buttons into a single close button. Accept then behaves as
-        ' cancel in Guardar.
+        ' DVRichEdit starts read-only (as a display control), so the editor is made editable unless
+        ' asked otherwise. Read-only turns the buttons into a single close button. Accept then behaves
+        ' as cancel in Guardar.
+        reEditor.ReadOnly = Opciones.IsReadOnly
         If Opciones.IsReadOnly Then
-            reEditor.ReadOnly = True
             btnOkCancel.Modo = VCOkCancel.eModos.Cerrar
         End If
         If nFormatoTexto = eTextFormat.TextoPlano Then
