@@ -193,7 +193,9 @@ Namespace DevExpress.Xpf.Editors
             Dim oItems = Items
             For i = 0 To oItems.Count - 1
                 Dim oV = ValorDe(oItems(i))
-                If Object.Equals(oV, oValor) OrElse (oV IsNot Nothing AndAlso DevExpress.Data.Filtering.CriteriaOperator.Comparar(oV, oValor) = 0) Then Return i
+                If Object.Equals(oV, oValor) Then Return i
+                ' A plain value may come as another type (an Integer for a Short, a text for a number).
+                If TypeOf oV Is IConvertible AndAlso TypeOf oValor Is IConvertible AndAlso DevExpress.Data.Filtering.CriteriaOperator.Comparar(oV, oValor) = 0 Then Return i
             Next
             Return -1
         End Function
