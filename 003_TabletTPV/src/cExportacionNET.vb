@@ -94,7 +94,6 @@ Public Class cExportacionNET
         For Each rv As ClientesRow In clList
             Dim cID_Cliente As String = "@ID_Cliente" & rv.evnevioID
             Dim oID_Cliente As cSentencia = cID_Cliente
-            Dim sbSQL As New Text.StringBuilder
             With New Clientes_NET_SQL
                 .cTabla = "Clientes"
                 .INSERT(cID_Cliente,
@@ -115,7 +114,7 @@ Public Class cExportacionNET
                         .Fax.SET_VALUE(rv.Fax, False),
                         .RegFiscal.SET_VALUE(rv.RegFiscal, False),
                         .ID_Zona.SET_VALUE(rv.ID_Zona, False))
-                sbSQL.AppendLine(.GetSQL(True, False, False, True))
+                dlDatosOrigen.AddUpdate(.ReturnMe)
             End With
             With New ClientesX_NET_SQL
                 .cTabla = "ClientesX"
@@ -126,9 +125,9 @@ Public Class cExportacionNET
                         .DtoLinea.SET_VALUE(rv.DtoLinea, False),
                         .DtoPPago.SET_VALUE(rv.DtoPPago, False),
                         .ID_Agente1.SET_VALUE(VarsGloblales.oConfig.rvConfig.ID_Agente1, False))
-                sbSQL.AppendLine(.GetSQL(True, False, False, True))
+                dlDatosOrigen.AddUpdate(.ReturnMe)
             End With
-            dlDatosOrigen.AddSelectObject(rv.evnevioID.ToString, sbSQL.ToString & "SELECT " & cID_Cliente & ";" & vbNewLine)
+            dlDatosOrigen.AddSelectObject(rv.evnevioID.ToString, "SELECT " & cID_Cliente & ";" & vbNewLine)
         Next
         If Not dlDatosOrigen.Execute(False, False, False, True, Nothing, "", "") Then Return False
 
@@ -140,14 +139,13 @@ Public Class cExportacionNET
     End Function
 
     ''' <summary>
-    ''' Queues one document as a single script keyed by its local ID: the header, its lines and, for
+    ''' Queues one document into the batch, keyed by its local ID: the header, its lines and, for
     ''' a client document, the payments taken on the tablet as paid Efectos of the document; the
-    ''' script returns the new document's ID. cExportacion.GuardarDocumentos runs them.
+    ''' last statement returns the new document's ID. cExportacion.GuardarDocumentos runs the batch.
     ''' </summary>
     Protected Overrides Sub GuardarDoc(rvDoc As DocsRow)
         Dim cID_Doc As String = "@ID_Doc" & rvDoc.evnevioID
         Dim oID_Doc As cSentencia = cID_Doc
-        Dim sbSQL As New Text.StringBuilder
         Dim lProveedor As Boolean = rvDoc.ID_Proveedor > 0
         Dim lstBases As BasesList = VarsGloblales.oApoyo.ValorarDoc(rvDoc.DocsX, lProveedor)
         Dim impBase As Decimal = lstBases.Fn.Sum(Function(rv) rv.BaseImponible, Nothing)
@@ -178,10 +176,10 @@ Public Class cExportacionNET
                         .NumeroOrigen.SET_VALUE(rvDoc.NumeroOrigen, False),
                         .ID_Proveedor.SET_VALUE(rvDoc.Proveedores.ID_Origen, False),
                         .ID_CuandoPago.SET_VALUE(rvDoc.Proveedores.Proveedores_OrigenNET.ProveedoresX.ID_CuandoPago, False))
-                sbSQL.AppendLine(.GetSQL(True, False, False, True))
+                dlDatosOrigen.AddUpdate(.ReturnMe)
             End With
             For Each rvDocX As DocsXRow In rvDoc.DocsX
-                GuardarLinea(New DocProX_NET_SQL With {.cTabla = "DocProX"}, oID_Doc, rvDocX, sbSQL)
+                GuardarLinea(New DocProX_NET_SQL With {.cTabla = "DocProX"}, oID_Doc, rvDocX)
             Next
         Else
             ' Clients created on the tablet take the ID that ExportarClientes got for them.
@@ -196,13 +194,13 @@ Public Class cExportacionNET
                         .ID_AreaVenta.SET_VALUE(rvCfg.ID_AreaVenta, False),
                         .ID_Agente1.SET_VALUE(rvCfg.ID_Agente1, False),
                         .ID_Agente2.SET_VALUE(rvCfg.ID_Agente2, False))
-                sbSQL.AppendLine(.GetSQL(True, False, False, True))
+                dlDatosOrigen.AddUpdate(.ReturnMe)
             End With
             For Each rvDocX As DocsXRow In rvDoc.DocsX
                 With New DocCliX_NET_SQL
                     .cTabla = "DocCliX"
                     .INSERT(.DtoEurosXUd.SET_VALUE(rvDocX.DtoEurosXUd, False))
-                    GuardarLinea(.ReturnMe, oID_Doc, rvDocX, sbSQL)
+                    GuardarLinea(.ReturnMe, oID_Doc, rvDocX)
                 End With
             Next
             For Each rvVencimiento As VencimientosRow In rvDoc.Vencimientos
@@ -222,19 +220,19 @@ Public Class cExportacionNET
                             .ID_Usuario.SET_VALUE(rvCfg.ID_Usuario, False),
                             .ID_Puesto.SET_VALUE(rvCfg.ID_Puesto, False),
                             .ID_Delegacion.SET_VALUE(rvCfg.ID_Delegacion, False))
-                    sbSQL.AppendLine(.GetSQL(True, False, False, True))
+                    dlDatosOrigen.AddUpdate(.ReturnMe)
                 End With
             Next
         End If
 
-        dlDatosOrigen.AddSelectObject(rvDoc.evnevioID.ToString, sbSQL.ToString & "SELECT " & cID_Doc & ";" & vbNewLine)
+        dlDatosOrigen.AddSelectObject(rvDoc.evnevioID.ToString, "SELECT " & cID_Doc & ";" & vbNewLine)
     End Sub
 
     ''' <summary>
     ''' Queues one line into DocCliX or DocProX, whose line columns are the same; the two table
     ''' classes share no type, so the columns are reached late bound.
     ''' </summary>
-    Private Shared Sub GuardarLinea(oLineas As Object, oID_Doc As cSentencia, rvDocX As DocsXRow, sbSQL As Text.StringBuilder)
+    Private Sub GuardarLinea(oLineas As Object, oID_Doc As cSentencia, rvDocX As DocsXRow)
         With oLineas
             .INSERT(.ID_Documento.SET_VALUE(oID_Doc, False),
                     .ID_Almacen.SET_VALUE(VarsGloblales.oConfig.rvConfig.ID_Almacen, False),
@@ -249,7 +247,7 @@ Public Class cExportacionNET
                     .DtoLinea.SET_VALUE(rvDocX.DtoLinea, False),
                     .PorcentajeIVA.SET_VALUE(rvDocX.PorcentajeIVA, False),
                     .PorcentajeRE.SET_VALUE(rvDocX.PorcentajeRE, False))
-            sbSQL.AppendLine(.GetSQL(True, False, False, True))
+            dlDatosOrigen.AddUpdate(CType(oLineas, cDatosSQL))
         End With
     End Sub
 
