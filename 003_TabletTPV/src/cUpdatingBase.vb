@@ -59,9 +59,10 @@ Public MustInherit Class cUpdatingBase
         Try
             For Each oUpd In lstPendientes
                 oGauge.InformacionDetallada = "Actualización del " & oUpd.dFecha.ToString("dd/MM/yyyy HH:mm")
-                If Not RunActualizacion(oUpd) Then
+                Dim cError As String = ""
+                If Not RunActualizacion(oUpd, cError) Then
                     oApoyo.ShowMessage("No se ha podido aplicar la actualización de la base de datos del " & oUpd.dFecha.ToString("dd/MM/yyyy HH:mm") &
-                                       If(DatabaseAccess.cLastMsgError = "", "", vbNewLine & DatabaseAccess.cLastMsgError), FrmMessage.eTipoMensaje.Error)
+                                       If(cError = "", "", vbNewLine & cError), FrmMessage.eTipoMensaje.Error)
                     Return False
                 End If
                 nCambios += oUpd.nCambios
@@ -73,14 +74,18 @@ Public MustInherit Class cUpdatingBase
         Return True
     End Function
 
-    ''' <summary>One step and the record of its date, committed together or rolled back together.</summary>
-    Private Function RunActualizacion(oUpd As ActualizacionDB) As Boolean
+    ''' <summary>
+    ''' One step and the record of its date, committed together or rolled back together. cError: the
+    ''' database's last error (or the exception's) when the step fails.
+    ''' </summary>
+    Private Function RunActualizacion(oUpd As ActualizacionDB, ByRef cError As String) As Boolean
         If oUpd.lTransaccion Then DatabaseAccess.BeginTrans(GetTransName, 30)
         Dim lOK As Boolean
         Try
             lOK = oUpd.fnActualizar.Invoke() AndAlso GuardarVersion(oUpd.dFecha)
+            If Not lOK Then cError = DatabaseAccess.cLastMsgError
         Catch ex As Exception
-            oApoyo.ShowMessage(ex.Message, FrmMessage.eTipoMensaje.Error)
+            cError = ex.Message
             lOK = False
         End Try
         If oUpd.lTransaccion Then
