@@ -79,7 +79,7 @@ Namespace DevExpress.Xpf.Grid
         ''' <summary>The column of a field, or Nothing.</summary>
         Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
             Get
-                Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
+                Return GetColumnByFieldName(fieldName)
             End Get
         End Property
     End Class
@@ -154,9 +154,18 @@ Namespace DevExpress.Xpf.Grid
         Inherits GridControl
     End Class
 
+    Public Class TreeListColumn
+        Inherits GridColumn
+    End Class
+
+    Partial Public Class TreeListView
+        Public Property ShowAutoFilterRow As Boolean
+    End Class
+
     Partial Public Class DataViewBase
         ''' <summary>The visible index of the topmost row shown.</summary>
         Public Property TopRowIndex As Integer
+        Public Property ScrollingMode As ScrollingMode = ScrollingMode.Smart
     End Class
 
     Partial Public Class TableView
