@@ -221,14 +221,14 @@ Partial Public Class MultiSelectGridPopup
         Me.ShowAlways = True
     End Sub
 
-    Public Sub Init(oControl As Controls.Control, dtDatos As DataTable, Optional cColumnIdentificadores As String = "verialID")
+    Public Sub Init(oControl As Controls.Control, dtDatos As DataTable, Optional cColumnIdentificadores As String = "evnevioID")
         ' The popup works on a copy because RunLista adds the chkDato column and writes ticks into
         ' it; the caller's table keeps its shape.
         Me.dtDatosGrid = dtDatos.Copy()
         Me.Init(oControl, cColumnIdentificadores)
     End Sub
 
-    Public Sub InitDatosList(oControl As Controls.Control, Optional cColumnIdentificadores As String = "verialID")
+    Public Sub InitDatosList(oControl As Controls.Control, Optional cColumnIdentificadores As String = "evnevioID")
         Me.Init(oControl, cColumnIdentificadores)
     End Sub
 

@@ -714,8 +714,8 @@ Public MustInherit Class ValidationHandler
                         Else
                             Dim nCodigo As Integer = rvBindingControlFocus.ValorOriginal
                             ' AndAlso binds tighter than OrElse, so this reads: status 0, or
-                            ' (Inactivo and the row's verialID equals the originally bound code).
-                            Return eStatus = 0 OrElse eStatus = cFichaDBBase.eDBStatus.Inactivo AndAlso CInt(rvRow.GetItem("verialID")) = nCodigo
+                            ' (Inactivo and the row's evnevioID equals the originally bound code).
+                            Return eStatus = 0 OrElse eStatus = cFichaDBBase.eDBStatus.Inactivo AndAlso CInt(rvRow.GetItem("evnevioID")) = nCodigo
                         End If
                     End If
                 End If
