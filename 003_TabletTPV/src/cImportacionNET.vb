@@ -85,14 +85,14 @@ Public Class cImportacionNET
 				.WHERE(.Tipo.IGUAL(nTipo),
 					   .Fecha.YEAR.IGUAL(Today.Year),
 					   .ID_Serie.IGUAL(oPDA.ID_Serie))
-				oDL.AddSelectObject("Servidor" & nTipo, .GetSQL)
+				oDL.AddSelectObject("Servidor" & nTipo, .ReturnMe)
 			End With
 			With New DocsSQL
 				.SELEC(.Numero.MAX)
 				.WHERE(.Tipo.IGUAL(nTipo),
 					   .Fecha.YEAR.IGUAL(Today.Year),
 					   .ID_Proveedor.ISEMPTY)
-				oDL.AddSelectObject("Local" & nTipo, .GetSQL)
+				oDL.AddSelectObject("Local" & nTipo, .ReturnMe)
 			End With
 		Next
 
@@ -225,7 +225,7 @@ Public Class cImportacionNET
 			.SELEC(.verialID)
 			FiltrarArticulos(.ReturnMe, .ReturnMe)
 			.WHERE_OR(.Perfiles.GestionLotes.ISNOTEMPTY, .Perfiles.GestionCaducidad.ISNOTEMPTY)
-			oDL.AddSelectList("IDLoteCaducidad", .GetSQL)
+			oDL.AddSelectList("IDLoteCaducidad", .ReturnMe)
 		End With
 
 		If Not oDL.Execute() Then Return False
@@ -380,7 +380,7 @@ Public Class cImportacionNET
 		End With
 
 		Dim oDL As New cDataList
-		oDL.AddSelectList("ID", oIDs.GetSQL)
+		oDL.AddSelectList("ID", oIDs)
 		Dim oArtsLocal As New ArticulosList
 		With oArtsLocal.SQL
 			.SELEC(.evnevioID, .ID_Origen)
@@ -414,8 +414,8 @@ Public Class cImportacionNET
 
 				Dim oBlob As New AppBlobsSQL
 				With oBlob
-					Dim nID_Blob As Integer = .INSERT_EXECUTE(.TipoOrigen.SET_VALUE(oImg.TipoOrigen),
-															  .TipoRecurso.SET_VALUE(oImg.TipoRecurso),
+					Dim nID_Blob As Integer = .INSERT_EXECUTE(.TipoOrigen.SET_VALUE(cEnums.eAppBlobs_TipoOrigen_O.Articulos),
+															  .TipoRecurso.SET_VALUE(cEnums.eAppBlobs_TipoRecurso.JPEG),
 															  .ID_Origen.SET_VALUE(oArtLocal.evnevioID),
 															  .FechaModificacion.SET_VALUE(oImg.FechaModificacion),
 															  .Orden.SET_VALUE(oImg.Orden),
