@@ -32,14 +32,14 @@ Public Class Arboles_NET_Row
     Protected _Arboles_Padre As Arboles_NET_Row       'Arboles
 
     <PropID(1)> _
-    Public Property verialID() As Integer
+    Public Property evnevioID() As Integer
         Get
             ' A loaded zero is a real value. An unloaded field throws rather than passing off
             ' 0 as data.
             If l_verialID Then
                 Return _verialID
             Else
-                Throw NoInicializado("verialID")
+                Throw NoInicializado("evnevioID")
             End If
         End Get
         Set(ByVal value As Integer)
@@ -52,7 +52,7 @@ Public Class Arboles_NET_Row
             If _verialID = value Then Exit Property
 
             _verialID = value
-            OnPropertyChanged("verialID")
+            OnPropertyChanged("evnevioID")
         End Set
     End Property
 
@@ -286,7 +286,7 @@ Public Class Arboles_NET_Row
     Public Overrides Sub SetValue(nID_Property As Integer, xValue As Object, ByRef lSet As Boolean)
         Select Case nID_Property
             Case Props.verialID
-                verialID = xValue
+                evnevioID = xValue
             Case Props.Activo
                 Activo = xValue
             Case Props.FechaAlta

@@ -16,19 +16,19 @@ Public Class Arboles_O_Row
 #Region " verialID "
     Protected l_verialID As Boolean
     Protected _verialID As Int32
-	Public Property verialID() As Int32
+	Public Property evnevioID() As Int32
         Get
             If Me.l_verialID Then
                 Return (Me._verialID)
             Else
-                Throw Me.NoInicializado("verialID")
+                Throw Me.NoInicializado("evnevioID")
             End If
         End Get
         Set(value As Int32)
 
 			
 			' The flag is raised before the comparison, so assigning a value equal to the current
-			' one still makes the field readable. On a fresh row, setting verialID to 0 raises no
+			' one still makes the field readable. On a fresh row, setting evnevioID to 0 raises no
 			' change notification, since the backing field already holds 0, but the getter stops
 			' throwing.
 			Me.l_verialID = True
@@ -37,7 +37,7 @@ Public Class Arboles_O_Row
             If Not Me._verialID.Equals(value) Then
                 Me._verialID = value
 
-                Me.OnPropertyChanged("verialID")
+                Me.OnPropertyChanged("evnevioID")
 
             End If
 

@@ -375,12 +375,12 @@ Public Class Articulos_NET_Row
 	''' property is added, the two have to be kept in step by hand.
 	''' </summary>
 	<PropID(1)>
-	Public Property evnevioID As Integer
+	Public Property verialID As Integer
 		Get
 			If l_evnevioID Then
 				Return _evnevioID
 			Else
-				Throw NoInicializado("evnevioID")
+				Throw NoInicializado("verialID")
 			End If
 		End Get
 		Set(value As Integer)
@@ -389,7 +389,7 @@ Public Class Articulos_NET_Row
 			l_evnevioID = True
 			If _evnevioID <> value Then
 				_evnevioID = value
-				OnPropertyChanged("evnevioID")
+				OnPropertyChanged("verialID")
 			End If
 		End Set
 	End Property
@@ -2721,7 +2721,7 @@ Public Class Articulos_NET_Row
         ' rounded to even, so 2.5 gives 2 and 3.5 gives 4.
         Select Case nID_Property
 			Case Props.evnevioID
-				evnevioID = xValue
+				verialID = xValue
 			Case Props.Activo
 				Activo = xValue
 			Case Props.FechaAlta

@@ -252,12 +252,12 @@ Public Class Articulos_O_Row
     ''' NoInicializado, passing the public property name. The setter marks the flag first, then
     ''' stores the value and raises PropertyChanged only on a real change.
     ''' </summary>
-    Public Property evnevioID As Integer
+    Public Property verialID As Integer
         Get
             ' NoInicializado only builds the exception, and the getter is what throws it. Any
             ' caller that reads a column not included in the load gets an exception, not a
             ' default.
-            If l_evnevioID Then Return _evnevioID Else Throw NoInicializado("evnevioID")
+            If l_evnevioID Then Return _evnevioID Else Throw NoInicializado("verialID")
         End Get
         Set(value As Integer)
             ' The flag is set before the comparison and outside the If on purpose. Assigning the
@@ -267,7 +267,7 @@ Public Class Articulos_O_Row
             l_evnevioID = True
             If Not _evnevioID.Equals(value) Then
                 _evnevioID = value
-                OnPropertyChanged("evnevioID")
+                OnPropertyChanged("verialID")
             End If
         End Set
     End Property

@@ -2376,7 +2376,7 @@ Public Class Clientes_NET_Row
     ''' Created on first read and kept for the life of the row, so every caller shares one list. It
     ''' has no PropID and no SetValue case, so the data layer cannot replace it by id.
     ''' </summary>
-    Public ReadOnly Property ClientesX_NET_List As ClientesX_NET_List
+    Public ReadOnly Property ClientesXList As ClientesX_NET_List
         Get
             ' A Nothing field means the list has not been asked for yet. After the first read the
             ' property never returns Nothing.

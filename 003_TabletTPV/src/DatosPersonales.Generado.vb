@@ -53,12 +53,12 @@ Public MustInherit Class DatosPersonales_NET_Row
     ''' All scalar properties follow this pattern. The getter throws NoInicializado with the
     ''' property name until the setter has run once.
     ''' </summary>
-    Public Property verialID As Integer
+    Public Property evnevioID As Integer
         Get
             If l_verialID Then
                 Return _verialID
             Else
-                Throw NoInicializado("verialID")
+                Throw NoInicializado("evnevioID")
             End If
         End Get
         Set(value As Integer)
@@ -70,7 +70,7 @@ Public MustInherit Class DatosPersonales_NET_Row
             ' views are not refreshed for repeated identical assignments.
             If Not _verialID.Equals(value) Then
                 _verialID = value
-                OnPropertyChanged("verialID")
+                OnPropertyChanged("evnevioID")
             End If
         End Set
     End Property

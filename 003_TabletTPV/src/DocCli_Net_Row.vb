@@ -441,7 +441,7 @@ Public Class DocCli_NET_Row
 
 
     <PropID(1)>
-    Public Property evnevioID As Integer
+    Public Property verialID As Integer
         Get
             ' Reading a field that was never assigned throws the exception built by NoInicializado
             ' instead of returning the type default. A caller must only read fields its load
@@ -449,7 +449,7 @@ Public Class DocCli_NET_Row
             If l_evnevioID Then
                 Return _evnevioID
             Else
-                Throw NoInicializado("evnevioID")
+                Throw NoInicializado("verialID")
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -461,7 +461,7 @@ Public Class DocCli_NET_Row
             ' refresh bindings.
             If _evnevioID <> Value Then
                 _evnevioID = Value
-                OnPropertyChanged("evnevioID")
+                OnPropertyChanged("verialID")
             End If
         End Set
     End Property
@@ -2297,7 +2297,7 @@ Public Class DocCli_NET_Row
         ' setter runs, so the field, its flag and lSet are left as they were.
         Select Case nID_Property
             Case 1
-                evnevioID = xValue
+                verialID = xValue
             Case 2
                 FechaAlta = xValue
             Case 3

@@ -66,16 +66,16 @@ Public Class DocCli_O_Row
     ''' setter sets the flag, then compares with Integer.Equals and raises the change only on a
     ''' difference. Integer fields start at 0.
     ''' </summary>
-    Public Property evnevioID As Integer
+    Public Property verialID As Integer
         Get
             ' NoInicializado builds the exception thrown here. The name passed is the property's
             ' own, so the error says which field was read before being loaded.
-            If l_evnevioID Then Return _evnevioID Else Throw NoInicializado("evnevioID")
+            If l_evnevioID Then Return _evnevioID Else Throw NoInicializado("verialID")
         End Get
         Set(Value As Integer)
             ' The flag is set before the comparison. So assigning the type's default to a field
             ' that was never loaded marks it loaded without raising any change. Example: on a new
-            ' row, evnevioID = 0 finds _evnevioID already 0, sets l_evnevioID and stays silent.
+            ' row, verialID = 0 finds _evnevioID already 0, sets l_evnevioID and stays silent.
             ' A later read returns 0 instead of throwing.
             l_evnevioID = True
             If Not _evnevioID.Equals(Value) Then
@@ -83,7 +83,7 @@ Public Class DocCli_O_Row
                 ' This string must match the property name exactly, or WPF bindings on the
                 ' property will not refresh. Renaming a property means changing its literal too,
                 ' here and in every other setter.
-                MyBase.OnPropertyChanged("evnevioID")
+                MyBase.OnPropertyChanged("verialID")
             End If
         End Set
     End Property

@@ -216,7 +216,7 @@ Public Class Efectos_NET_Row
 #Region "Propiedades"
 	''' <remarks/>
 	<cRowBase.PropID(1)>
-	Public Property verialID() As Integer
+	Public Property evnevioID() As Integer
 		Get
 			' Reading a field before it has been assigned, through its setter or SetValue, throws
 			' the exception built by NoInicializado instead of returning 0. Callers reading
@@ -224,20 +224,20 @@ Public Class Efectos_NET_Row
 			If l_verialID Then
 				Return (_verialID)
 			Else
-				Throw NoInicializado("verialID")
+				Throw NoInicializado("evnevioID")
 			End If
 		End Get
 		Set
 			' The loaded flag is raised before the comparison, and it is raised even when the
 			' value does not change. Assigning the default therefore marks the field loaded
-			' without any notification. Example: on a new row, verialID = 0 sets l_verialID to
-			' True, yet no "verialID" change is reported, because _verialID already holds 0.
+			' without any notification. Example: on a new row, evnevioID = 0 sets l_verialID to
+			' True, yet no "evnevioID" change is reported, because _verialID already holds 0.
 			l_verialID = True
 			If Not _verialID = value Then
 				_verialID = value
 				' The notification is raised after the field is updated, so a handler reading
-				' verialID sees the new value.
-				OnPropertyChanged("verialID")
+				' evnevioID sees the new value.
+				OnPropertyChanged("evnevioID")
 			End If
 		End Set
 	End Property
@@ -1798,7 +1798,7 @@ Public Class Efectos_NET_Row
 				' numeric or date property, throws InvalidCastException. In that case the row, its
 				' loaded flag and lSet are all left as they were. Nothing converts to the type's
 				' default, for example 0 for Integer.
-				verialID = xValue
+				evnevioID = xValue
 			Case 2
 				FechaAlta = xValue
 			Case 3

@@ -48,12 +48,12 @@ Public Class Proveedores_O_Row
     ''' No setter in this class validates its input; any value the type allows is stored as given,
     ''' for example DiaPago1 = 0 or Riesgo below zero.
     ''' </summary>
-    Public Property verialID As Integer
+    Public Property evnevioID As Integer
         Get
             ' The getter has no fallback. Before any assignment it throws the exception built by
             ' NoInicializado with the field name, which identifies the column that was never
             ' loaded.
-            If l_verialID Then Return _verialID Else Throw NoInicializado("verialID")
+            If l_verialID Then Return _verialID Else Throw NoInicializado("evnevioID")
         End Get
         Set(ByVal value As Integer)
             ' The flag is set before the comparison. Assigning the value already held, such as 0
@@ -62,7 +62,7 @@ Public Class Proveedores_O_Row
             ' Notification fires only on an actual change. Assigning the same value again is
             ' silent, so listeners see nothing.
             If Not _verialID.Equals(value) Then
-                _verialID = value : OnPropertyChanged("verialID")
+                _verialID = value : OnPropertyChanged("evnevioID")
             End If
         End Set
     End Property

@@ -49,12 +49,12 @@ Public Class Provincias_NET_Row
     End Enum
 
     <PropID(Props.verialID)> _
-  Public Property verialID() As Integer
+  Public Property evnevioID() As Integer
         Get
             If l_verialID Then
                 Return (_verialID)
             Else
-                Throw NoInicializado("verialID")
+                Throw NoInicializado("evnevioID")
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -64,7 +64,7 @@ Public Class Provincias_NET_Row
             l_verialID = True
             If Not (_verialID = Value) Then
                 _verialID = Value
-                OnPropertyChanged("verialID")
+                OnPropertyChanged("evnevioID")
             End If
         End Set
     End Property
@@ -243,7 +243,7 @@ Public Class Provincias_NET_Row
     ''' </summary>
     Public Overloads Overrides Sub SetValue(ByVal nID_Property As Integer, ByVal xValue As Object, ByRef lSet As Boolean)
         Select Case nID_Property
-            Case Props.verialID : Me.verialID = xValue
+            Case Props.verialID : Me.evnevioID = xValue
             Case Props.Activo : Me.Activo = xValue
             Case Props.FechaAlta : Me.FechaAlta = xValue
             Case Props.FechaModificacion : Me.FechaModificacion = xValue

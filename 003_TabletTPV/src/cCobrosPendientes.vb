@@ -130,7 +130,7 @@ Public Class cCobrosPendientes
                 .DELETE(.ID_DocOrigen.ISNOTEMPTY, .Pagado.IGUAL(eFiltroComboTriState_T10.No), .Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
 
                 If oEfectos.Count > 0 Then
-                    .DELETE(.ID_Origen.NO_EN(oEfectos.Fn.DistinctValues(Function(rv) rv.verialID).ToList), .Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
+                    .DELETE(.ID_Origen.NO_EN(oEfectos.Fn.DistinctValues(Function(rv) rv.evnevioID).ToList), .Flags.BIT_INACTIVO(eVencimientos_Flags.Inmutable))
                 End If
 
                 If nID_Cliente > 0 Then
@@ -141,16 +141,16 @@ Public Class cCobrosPendientes
                 For Each oEfecto In oEfectos
                     .UPDATE(.Concepto.SET_VALUE(oEfecto.Concepto),
                         .Importe.SET_VALUE(oEfecto.Importe),
-                        .ID_Origen.SET_VALUE(oEfecto.verialID),
+                        .ID_Origen.SET_VALUE(oEfecto.evnevioID),
                         .ID_DocOrigen.SET_VALUE(oEfecto.ID_Origen),
                         .Tipo.SET_VALUE(eEfectos_TipoQuien.Clientes),
                         .ID_Quien.SET_VALUE(oEfecto.ID_Quien),
                         .FechaDocOrigen.SET_VALUE(oEfecto.DocCli_Origen.FechaOrigen),
                         .TipoDocOrigen.SET_VALUE(oEfecto.DocCli_Origen.Tipo)
                         )
-                    If lstVtosInmutables.Contains(oEfecto.verialID) Then
+                    If lstVtosInmutables.Contains(oEfecto.evnevioID) Then
                         'Update
-                        .WHERE(.ID_Origen.IGUAL(oEfecto.verialID))
+                        .WHERE(.ID_Origen.IGUAL(oEfecto.evnevioID))
                     Else
                         ' The payment method is set only on insert, so an existing row keeps its
                         ' local payment method.
@@ -159,7 +159,7 @@ Public Class cCobrosPendientes
                         .INSERT()
                         ' Only inserted ids are reported. The caller flags exactly these on the
                         ' server.
-                        lstNuevos.Add(oEfecto.verialID)
+                        lstNuevos.Add(oEfecto.evnevioID)
                     End If
 
                     oDL.AddUpdate(.ReturnMe)

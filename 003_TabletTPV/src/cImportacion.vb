@@ -456,7 +456,7 @@ Public Class cImportacion
 
 			For Each oArtRow As Articulos_O_Row In oArtOp
 				With oArtSQL
-					.UPDATE(.ID_Origen.SET_VALUE(oArtRow.evnevioID),
+					.UPDATE(.ID_Origen.SET_VALUE(oArtRow.verialID),
 							.Activo.SET_VALUE(oArtRow.Activo),
 							.Opciones.SET_VALUE(oArtRow.Opciones),
 							.TipoFicha.SET_VALUE(oArtRow.TipoFicha),
@@ -494,7 +494,7 @@ Public Class cImportacion
 					If Empty.IsEmpty(oArtRow.ArticulosLocal.evnevioID) Then
 						.INSERT()
 					Else
-						.WHERE(.ID_Origen.IGUAL(oArtRow.evnevioID))
+						.WHERE(.ID_Origen.IGUAL(oArtRow.verialID))
 					End If
 
 					oDL.AddUpdate(.ReturnMe)
@@ -1213,7 +1213,7 @@ Public Class cImportacion
 
 			With New ProveedoresSQL
 				.UPDATE(.Activo.SET_VALUE(oProvOp.Activo),
-						.ID_Origen.SET_VALUE(oProvOp.verialID),
+						.ID_Origen.SET_VALUE(oProvOp.evnevioID),
 						.RegFiscal.SET_VALUE(oProvOp.RegFiscal),
 						.ID_ComoPago.SET_VALUE(oProvOp.ID_ComoPago),
 						.FechaAlta.SET_VALUE(oProvOp.FechaAlta),
@@ -1236,7 +1236,7 @@ Public Class cImportacion
 				If Empty.IsEmpty(oProvOp.ProveedoresLocal.evnevioID) Then
 					.INSERT()
 				Else
-					.WHERE(.ID_Origen.IGUAL(oProvOp.verialID))
+					.WHERE(.ID_Origen.IGUAL(oProvOp.evnevioID))
 				End If
 
 				oDL.AddUpdate(.ReturnMe)

@@ -254,7 +254,7 @@ Public Class cImportacionNET
 
 		For Each oArt As Articulos_NET_Row In oArts
 			With New ArticulosSQL
-				.UPDATE(.ID_Origen.SET_VALUE(oArt.evnevioID),
+				.UPDATE(.ID_Origen.SET_VALUE(oArt.verialID),
 						.Activo.SET_VALUE(oArt.Activo),
 						.Opciones.SET_VALUE(oArt.Opciones),
 						.TipoFicha.SET_VALUE(oArt.TipoFicha),
@@ -293,7 +293,7 @@ Public Class cImportacionNET
 				If Empty.IsEmpty(oArt.ArticulosLocal.evnevioID) Then
 					.INSERT()
 				Else
-					.WHERE(.ID_Origen.IGUAL(oArt.evnevioID))
+					.WHERE(.ID_Origen.IGUAL(oArt.verialID))
 				End If
 				oDL.AddUpdate(.ReturnMe)
 			End With
@@ -511,7 +511,7 @@ Public Class cImportacionNET
 			End If
 
 			With New ClientesSQL
-				.UPDATE(.ID_Origen.SET_VALUE(oCli.verialID),
+				.UPDATE(.ID_Origen.SET_VALUE(oCli.evnevioID),
 						.Activo.SET_VALUE(oCli.Activo),
 						.RegFiscal.SET_VALUE(oCli.RegFiscal),
 						.ID_Empresa.SET_VALUE(oConfig.rvConfig.ID_Empresa),
@@ -552,7 +552,7 @@ Public Class cImportacionNET
 				If Empty.IsEmpty(oCli.ClientesLocal.evnevioID) Then
 					.INSERT()
 				Else
-					.WHERE(.ID_Origen.IGUAL(oCli.verialID))
+					.WHERE(.ID_Origen.IGUAL(oCli.evnevioID))
 				End If
 				oDL.AddUpdate(.ReturnMe)
 			End With
@@ -649,7 +649,7 @@ Public Class cImportacionNET
 		For Each oProv As Proveedores_NET_Row In oProvs
 			With New ProveedoresSQL
 				.UPDATE(.Activo.SET_VALUE(oProv.Activo),
-						.ID_Origen.SET_VALUE(oProv.verialID),
+						.ID_Origen.SET_VALUE(oProv.evnevioID),
 						.Tipo.SET_VALUE(oProv.Tipo),
 						.RegFiscal.SET_VALUE(oProv.RegFiscal),
 						.ID_ComoPago.SET_VALUE(oProv.ProveedoresX.ID_ComoPago),
@@ -672,7 +672,7 @@ Public Class cImportacionNET
 				If Empty.IsEmpty(oProv.ProveedoresLocal.evnevioID) Then
 					.INSERT()
 				Else
-					.WHERE(.ID_Origen.IGUAL(oProv.verialID))
+					.WHERE(.ID_Origen.IGUAL(oProv.evnevioID))
 				End If
 				oDL.AddUpdate(.ReturnMe)
 			End With
@@ -933,7 +933,7 @@ Public Class cImportacionNET
 			.DELETE(.evnevioID.MAYOR(0))
 			oDL.AddUpdate(.ReturnMe)
 
-			.INSERT(.ID_Ficha.SET_VALUE(oEmp.verialID),
+			.INSERT(.ID_Ficha.SET_VALUE(oEmp.evnevioID),
 					.TipoFicha.SET_VALUE(cEnums.eNombres_TipoFicha.NuestraEmpresa),
 					.Nombre.SET_VALUE(oEmp.Nombre),
 					.Apellidos.SET_VALUE(String.Concat(oEmp.Apellido1, " ", oEmp.Apellido2).Trim),

@@ -308,7 +308,7 @@ Public Class cUpdatingNET
                 .UPDATE(.ID_ArticuloEnvase.SET_VALUE(oArtNETRow.ID_ArticuloEnvase))
                 ' Remote rows are matched to local rows by comparing the remote evnevioID with
                 ' the local ID_Origen, not with the local evnevioID.
-                .WHERE(.ID_Origen.IGUAL(oArtNETRow.evnevioID))
+                .WHERE(.ID_Origen.IGUAL(oArtNETRow.verialID))
                 Call oData.AddUpdate(.ReturnMe)
             End With
         Next
@@ -317,7 +317,7 @@ Public Class cUpdatingNET
             With oCliSQL
                 .UPDATE(.DtoEnvases.SET_VALUE(oCliNETRow.ClientesX.DtoEnvases),
                         .Riesgo.SET_VALUE(oCliNETRow.Riesgo))
-                .WHERE(.ID_Origen.IGUAL(oCliNETRow.verialID))
+                .WHERE(.ID_Origen.IGUAL(oCliNETRow.evnevioID))
                 Call oData.AddUpdate(.ReturnMe)
             End With
         Next
@@ -451,7 +451,7 @@ Public Class cUpdatingNET
                 With oArtSQL
                     .UPDATE(.VenderUdsAux.SET_VALUE(oItemNETRow.VenderUdsAux),
                             .RelacionUdsAux.SET_VALUE(oItemNETRow.RelacionUdsAux))
-                    .WHERE(.ID_Origen.IGUAL(oItemNETRow.evnevioID))
+                    .WHERE(.ID_Origen.IGUAL(oItemNETRow.verialID))
                     Call oData.AddUpdate(.ReturnMe)
                 End With
             Next
@@ -551,7 +551,7 @@ Public Class cUpdatingNET
                 ' Only the first 50 characters of the remote fiscal name are kept. A later step
                 ' changes the type of this field.
                 .UPDATE(.NombreFiscal.SET_VALUE(oCliNETRow.NombreFiscalReal.Left(50)))
-                .WHERE(.ID_Origen.IGUAL(oCliNETRow.verialID))
+                .WHERE(.ID_Origen.IGUAL(oCliNETRow.evnevioID))
                 oData.AddUpdate(.ReturnMe)
             End With
         Next
@@ -863,7 +863,7 @@ Public Class cUpdatingNET
         For Each oCliNETRow In oCliesNET
             With oCliSQL
                 .UPDATE(.ID_Zona.SET_VALUE(oCliNETRow.ID_Zona))
-                .WHERE(.ID_Origen.IGUAL(oCliNETRow.verialID))
+                .WHERE(.ID_Origen.IGUAL(oCliNETRow.evnevioID))
                 Call oData.AddUpdate(.ReturnMe)
             End With
         Next
@@ -962,7 +962,7 @@ Public Class cUpdatingNET
             For Each oEfecNETRow In oEfecsNET
                 With oVenSQL
                     .UPDATE(.TipoDocOrigen.SET_VALUE(CInt(oEfecNETRow.DocCli_Origen.Tipo)))
-                    .WHERE(.ID_Origen.IGUAL(oEfecNETRow.verialID))
+                    .WHERE(.ID_Origen.IGUAL(oEfecNETRow.evnevioID))
                     oData.AddUpdate(.ReturnMe)
                 End With
             Next
