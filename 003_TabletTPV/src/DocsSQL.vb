@@ -8,10 +8,10 @@ Public Class DocsSQL
     Inherits cDatosSQL
 
     ''' <summary>
-    ''' The key member is evnevioID, bound to the ID_Docs column. IdentificadorTabla returns it as
+    ''' The key member is evnevioID, bound to the evnevioID column. IdentificadorTabla returns it as
     ''' this table's identifier.
     ''' </summary>
-    Public evnevioID As New cFieldSQL(Of Integer)("ID_Docs")
+    Public evnevioID As New cFieldSQL(Of Integer)("evnevioID")
     Public Tipo As New cFieldSQL(Of Integer)("Tipo")
     Public TipoAlbaran As New cFieldSQL(Of Integer)("TipoAlbaran")
     Public ID_SerieOrigen As New cFieldSQL(Of Integer)("ID_SerieOrigen")

@@ -8,15 +8,15 @@ Public Class DocsXSQL
 
 
     ''' <summary>
-    ''' The key evnevioID is bound to column ID_DocsX. The member named ID_DocsX below is bound to
-    ''' a different column, ID_DocsX2.
+    ''' The key evnevioID is bound to column evnevioID; the member ID_DocsX below, to column
+    ''' ID_DocsX.
     ''' </summary>
-    Public evnevioID As New cFieldSQL(Of Integer)("ID_DocsX")
+    Public evnevioID As New cFieldSQL(Of Integer)("evnevioID")
     Public ID_Docs As New cFieldSQL(Of Integer)("ID_Docs")
     ''' <summary>
-    ''' This is not the line key: it reads column ID_DocsX2.
+    ''' This is not the line key: it reads column ID_DocsX.
     ''' </summary>
-    Public ID_DocsX As New cFieldSQL(Of Integer)("ID_DocsX2")
+    Public ID_DocsX As New cFieldSQL(Of Integer)("ID_DocsX")
     Public ID_Articulo As New cFieldSQL(Of Integer)("ID_Articulo")
     Public EsComentario As New cFieldSQL(Of Integer)("EsComentario")
     Public Barras As New cFieldSQL(Of String)("Barras")

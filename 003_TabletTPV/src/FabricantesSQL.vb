@@ -6,13 +6,12 @@ Imports EvnevioDatos
 Public Class FabricantesSQL
     Inherits cDatosSQL
 
-    Public evnevioID As New cFieldSQL(Of Integer)("ID_Fabricantes")
+    Public evnevioID As New cFieldSQL(Of Integer)("evnevioID")
     Public Activo As New cFieldSQL(Of Integer)("Activo")
     ''' <summary>
-    ''' The member ID_Origen is bound to column ID_Fabricantes_Origen, so the member name and the
-    ''' column name differ.
+    ''' The member ID_Origen is bound to column ID_Origen.
     ''' </summary>
-    Public ID_Origen As New cFieldSQL(Of Integer)("ID_Fabricantes_Origen")
+    Public ID_Origen As New cFieldSQL(Of Integer)("ID_Origen")
     Public FechaAlta As New cFieldSQL(Of Date)("FechaAlta")
     Public FechaModificacion As New cFieldSQL(Of Date)("FechaModificacion")
 

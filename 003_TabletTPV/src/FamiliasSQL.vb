@@ -7,7 +7,7 @@ Imports EvnevioDatos
 Public Class FamiliasSQL
     Inherits cDatosSQL
 
-    Public evnevioID As New cFieldSQL(Of Integer)("ID_Familias")
+    Public evnevioID As New cFieldSQL(Of Integer)("evnevioID")
     Public Activo As New cFieldSQL(Of Integer)("Activo")
 
     Public DecPrecioCompras As New cFieldSQL(Of Integer)("DecPrecioCompras")
