@@ -7,6 +7,11 @@ Namespace DevExpress.Data
         Ascending
         Descending
     End Enum
+
+    Public Enum SummaryItemType
+        Sum
+        None
+    End Enum
 End Namespace
 
 Namespace DevExpress.Data.Filtering
@@ -45,13 +50,10 @@ Namespace DevExpress.Data.Filtering
         Contains
     End Enum
 
-    ''' <summary>How a typed text matches a value.</summary>
+    ''' <summary>How a lookup's typed text matches its items.</summary>
     Public Enum FilterCondition
         [Default]
         StartsWith
-        Contains
-        [Like]
-        Equals
     End Enum
 
     ''' <summary>A filter expression. Evaluate gives its value for one row, reading fields through the getter.</summary>

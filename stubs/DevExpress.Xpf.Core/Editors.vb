@@ -19,26 +19,18 @@ Namespace DevExpress.Xpf.Editors
     End Class
 
     Public Delegate Sub ValidationEventHandler(sender As Object, e As ValidationEventArgs)
-    ''' <summary>An editor's value being validated: a handler sets IsValid False (with ErrorContent) to refuse it.</summary>
+    ''' <summary>An editor's value being posted (Validate); Value is the value.</summary>
     Public Class ValidationEventArgs
         Inherits RoutedEventArgs
         Public Sub New(oValue As Object)
             Value = oValue
         End Sub
         Public ReadOnly Property Value As Object
-        Public Property IsValid As Boolean = True
-        Public Property ErrorContent As Object
     End Class
 
     Public Enum MaskType
         None
-        Simple
-        Regular
-        RegEx
         Numeric
-        DateTime
-        DateTimeAdvancingCaret
-        TimeSpan
     End Enum
 
     ''' <summary>An editor: a control whose value is EditValue. A change of the value raises the routed EditValueChanged.</summary>
@@ -103,12 +95,10 @@ Namespace DevExpress.Xpf.Editors
             [RaiseEvent](New EditValueChangedEventArgs(oldValue, newValue) With {.RoutedEvent = EditValueChangedEvent, .Source = Me})
         End Sub
 
-        ''' <summary>Raises Validate with the current value; False when a handler refused it.</summary>
-        Public Function DoValidate() As Boolean
-            Dim e As New ValidationEventArgs(EditValue)
-            RaiseEvent Validate(Me, e)
-            Return e.IsValid
-        End Function
+        ''' <summary>Raises Validate with the current value.</summary>
+        Public Sub DoValidate()
+            RaiseEvent Validate(Me, New ValidationEventArgs(EditValue))
+        End Sub
 
         ''' <summary>Empties the value.</summary>
         Public Overridable Sub Clear()

@@ -5,16 +5,13 @@ Imports System.Windows.Markup
 Imports System.Windows.Media
 
 Namespace DevExpress.Xpf.Editors
-    ''' <summary>A check box: IsChecked and EditValue follow each other; a change raises Checked, Unchecked or Indeterminate.</summary>
+    ''' <summary>A check box: IsChecked and EditValue follow each other; a change to True or False raises Checked or Unchecked.</summary>
     <ContentProperty("Content")>
     Public Class CheckEdit
         Inherits BaseEdit
 
         Public Shared ReadOnly IsCheckedProperty As DependencyProperty = DependencyProperty.Register("IsChecked", GetType(Boolean?), GetType(CheckEdit),
             New FrameworkPropertyMetadata(CType(False, Boolean?), FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, Sub(d, e) CType(d, CheckEdit).CambioChecked(e.NewValue)))
-        Public Shared ReadOnly CheckedEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Checked", RoutingStrategy.Bubble, GetType(RoutedEventHandler), GetType(CheckEdit))
-        Public Shared ReadOnly UncheckedEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Unchecked", RoutingStrategy.Bubble, GetType(RoutedEventHandler), GetType(CheckEdit))
-        Public Shared ReadOnly IndeterminateEvent As RoutedEvent = EventManager.RegisterRoutedEvent("Indeterminate", RoutingStrategy.Bubble, GetType(RoutedEventHandler), GetType(CheckEdit))
 
         Private lSincronizando As Boolean
 
@@ -22,41 +19,8 @@ Namespace DevExpress.Xpf.Editors
             EditValue = False
         End Sub
 
-        Public Custom Event Checked As RoutedEventHandler
-            AddHandler(value As RoutedEventHandler)
-                [AddHandler](CheckedEvent, value)
-            End AddHandler
-            RemoveHandler(value As RoutedEventHandler)
-                [RemoveHandler](CheckedEvent, value)
-            End RemoveHandler
-            RaiseEvent(sender As Object, e As RoutedEventArgs)
-                [RaiseEvent](e)
-            End RaiseEvent
-        End Event
-
-        Public Custom Event Unchecked As RoutedEventHandler
-            AddHandler(value As RoutedEventHandler)
-                [AddHandler](UncheckedEvent, value)
-            End AddHandler
-            RemoveHandler(value As RoutedEventHandler)
-                [RemoveHandler](UncheckedEvent, value)
-            End RemoveHandler
-            RaiseEvent(sender As Object, e As RoutedEventArgs)
-                [RaiseEvent](e)
-            End RaiseEvent
-        End Event
-
-        Public Custom Event Indeterminate As RoutedEventHandler
-            AddHandler(value As RoutedEventHandler)
-                [AddHandler](IndeterminateEvent, value)
-            End AddHandler
-            RemoveHandler(value As RoutedEventHandler)
-                [RemoveHandler](IndeterminateEvent, value)
-            End RemoveHandler
-            RaiseEvent(sender As Object, e As RoutedEventArgs)
-                [RaiseEvent](e)
-            End RaiseEvent
-        End Event
+        Public Event Checked As RoutedEventHandler
+        Public Event Unchecked As RoutedEventHandler
 
         Public Property IsChecked As Boolean?
             Get
@@ -75,8 +39,11 @@ Namespace DevExpress.Xpf.Editors
                 EditValue = oNuevo
                 lSincronizando = False
             End If
-            Dim oEvento = If(Not oNuevo.HasValue, IndeterminateEvent, If(oNuevo.Value, CheckedEvent, UncheckedEvent))
-            [RaiseEvent](New RoutedEventArgs(oEvento, Me))
+            If oNuevo = True Then
+                RaiseEvent Checked(Me, New RoutedEventArgs)
+            ElseIf oNuevo = False Then
+                RaiseEvent Unchecked(Me, New RoutedEventArgs)
+            End If
         End Sub
 
         Protected Overrides Sub OnEditValueChanged(oldValue As Object, newValue As Object)
@@ -106,7 +73,6 @@ Namespace DevExpress.Xpf.Editors
     Public Enum ContentDisplayMode
         None
         Value
-        Content
     End Enum
 
     ''' <summary>An editor of a number between Minimum and Maximum (Value is its EditValue).</summary>

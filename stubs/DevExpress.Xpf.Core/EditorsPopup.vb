@@ -14,7 +14,7 @@ Namespace DevExpress.Xpf.Editors
         Public Property Cancel As Boolean
     End Class
 
-    ''' <summary>How an editor edits its value; LookUp editors filter their items through it.</summary>
+    ''' <summary>How an editor edits its value (made by CreateEditStrategy).</summary>
     Public Class EditStrategyBase
         Public Sub New(oEditor As BaseEdit)
             Editor = oEditor
@@ -89,22 +89,10 @@ Namespace DevExpress.Xpf.Editors
 
         Public Shared ReadOnly ItemsSourceProperty As DependencyProperty = DependencyProperty.Register("ItemsSource", GetType(Object), GetType(LookUpEditBase),
             New PropertyMetadata(Nothing, Sub(d, e) CType(d, LookUpEditBase).Reelegir()))
-        Public Shared ReadOnly SelectedIndexChangedEvent As RoutedEvent = EventManager.RegisterRoutedEvent("SelectedIndexChanged", RoutingStrategy.Direct, GetType(RoutedEventHandler), GetType(LookUpEditBase))
 
-        Private oStrategy As EditStrategyBase
         Private nSelectedIndex As Integer = -1
 
-        Public Custom Event SelectedIndexChanged As RoutedEventHandler
-            AddHandler(value As RoutedEventHandler)
-                [AddHandler](SelectedIndexChangedEvent, value)
-            End AddHandler
-            RemoveHandler(value As RoutedEventHandler)
-                [RemoveHandler](SelectedIndexChangedEvent, value)
-            End RemoveHandler
-            RaiseEvent(sender As Object, e As RoutedEventArgs)
-                [RaiseEvent](e)
-            End RaiseEvent
-        End Event
+        Public Event SelectedIndexChanged As RoutedEventHandler
 
         Public Property ItemsSource As Object
             Get
@@ -119,7 +107,6 @@ Namespace DevExpress.Xpf.Editors
         Public Property ValueMember As String = ""
         Public Property IsTextEditable As Boolean = True
         Public Property ImmediatePopup As Boolean
-        ''' <summary>How a typed search text matches the items' display text (Default: StartsWith).</summary>
         Public Property FilterCondition As DevExpress.Data.Filtering.FilterCondition = DevExpress.Data.Filtering.FilterCondition.Default
 
         ''' <summary>The items of ItemsSource, in order.</summary>
@@ -131,14 +118,6 @@ Namespace DevExpress.Xpf.Editors
                 If TypeOf oFuente Is IList Then Return DirectCast(oFuente, IList)
                 If TypeOf oFuente Is IEnumerable Then Return System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast(Of Object)(DirectCast(oFuente, IEnumerable)))
                 Return New List(Of Object)
-            End Get
-        End Property
-
-        ''' <summary>The editor's edit strategy, made once by CreateEditStrategy.</summary>
-        Protected ReadOnly Property EditStrategy As EditStrategyBase
-            Get
-                If oStrategy Is Nothing Then oStrategy = CreateEditStrategy()
-                Return oStrategy
             End Get
         End Property
 
@@ -217,7 +196,7 @@ Namespace DevExpress.Xpf.Editors
         Private Sub FijarIndice(n As Integer)
             If n = nSelectedIndex Then Return
             nSelectedIndex = n
-            [RaiseEvent](New RoutedEventArgs(SelectedIndexChangedEvent, Me))
+            RaiseEvent SelectedIndexChanged(Me, New RoutedEventArgs)
         End Sub
 
         Protected Overrides Sub OnEditValueChanged(oldValue As Object, newValue As Object)
@@ -231,18 +210,12 @@ Namespace DevExpress.Xpf.Editors
             Return DevExpress.Xpf.Grid.GridValores.Texto(Miembro(Items(n), DisplayMember))
         End Function
 
-        ''' <summary>A typed text picks the item it names; any other text is a search text (see LookUpEditStrategy) and leaves the value empty.</summary>
+        ''' <summary>A typed text picks the item it names; any other text leaves the value empty.</summary>
         Protected Overrides Function ValorDeTexto(cTexto As String) As Object
-            Dim oItems = Items
-            For Each oItem In oItems
+            For Each oItem In Items
                 If String.Equals(DevExpress.Xpf.Grid.GridValores.Texto(Miembro(oItem, DisplayMember)), cTexto, StringComparison.CurrentCultureIgnoreCase) Then Return ValorDe(oItem)
             Next
-            Buscar(cTexto)
             Return Nothing
         End Function
-
-        ''' <summary>A text typed that names no item.</summary>
-        Protected Overridable Sub Buscar(cTexto As String)
-        End Sub
     End Class
 End Namespace

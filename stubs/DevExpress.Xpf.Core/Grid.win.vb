@@ -41,6 +41,13 @@ Namespace DevExpress.Xpf.Grid
         End Property
 
         Public Property Value As Object
+
+        ''' <summary>The value of another field (a dotted path too) of the same source row (FrmHistoricoDocumentos builds its unbound columns from them); Nothing without a grid.</summary>
+        Public Function GetListSourceFieldValue(fieldName As String) As Object
+            Dim oGrid = TryCast(Column?.Parent, GridControl)
+            If oGrid Is Nothing Then Return Nothing
+            Return GridValores.Leer(oGrid.GetRow(oGrid.GetRowHandleByListIndex(ListSourceRowIndex)), fieldName)
+        End Function
     End Class
 
     Partial Public Class GridControl

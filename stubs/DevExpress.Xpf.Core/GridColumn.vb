@@ -2,6 +2,7 @@
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Data
+Imports DevExpress.Data.Filtering
 
 Namespace DevExpress.XtraGrid
     Public Enum ColumnGroupInterval
@@ -172,9 +173,50 @@ Namespace DevExpress.Xpf.Grid
             End Set
         End Property
         Public Property GroupInterval As DevExpress.XtraGrid.ColumnGroupInterval = DevExpress.XtraGrid.ColumnGroupInterval.Default
+
+        ''' <summary>The auto filter row's value: when not empty, only the rows whose value of this column fits it (by AutoFilterCondition) are shown.</summary>
+        Public Shared ReadOnly AutoFilterValueProperty As DependencyProperty = Registrar("AutoFilterValue", GetType(Object), Nothing, AddressOf OnDatosChanged)
+
+        Public Property AutoFilterValue As Object
+            Get
+                Return GetValue(AutoFilterValueProperty)
+            End Get
+            Set(value As Object)
+                SetValue(AutoFilterValueProperty, value)
+            End Set
+        End Property
+
+        Public Property FixedWidth As Boolean
+        Public Property AllowDragging As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
+        Public Property AllowGrouping As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
+        Public Property AllowSorting As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
+        Public Property HeaderToolTip As Object
+        Public Property MinWidth As Double
+        Public Property CellTemplate As DataTemplate
+
+        ''' <summary>
+        ''' Whether a row fits the auto filter value: Contains finds the text anywhere, Equals needs an equal value, Like and
+        ''' Default (on text) need the value to begin with it, without case; Default on other values needs an equal value.
+        ''' </summary>
+        Friend Function PasaAutoFiltro(oRow As Object) As Boolean
+            Dim oFiltro = AutoFilterValue
+            If CriteriaOperator.EsNulo(oFiltro) OrElse CriteriaOperator.Texto(oFiltro) = "" Then Return True
+            Dim oValor = GridValores.Leer(oRow, RutaValor)
+            Dim cValor = CriteriaOperator.Texto(oValor)
+            Dim cFiltro = CriteriaOperator.Texto(oFiltro)
+            Select Case AutoFilterCondition
+                Case AutoFilterCondition.Contains
+                    Return cValor.IndexOf(cFiltro, StringComparison.CurrentCultureIgnoreCase) >= 0
+                Case AutoFilterCondition.Equals
+                    Return CriteriaOperator.Comparar(oValor, oFiltro) = 0
+                Case AutoFilterCondition.Default
+                    If Not (TypeOf oValor Is String OrElse CriteriaOperator.EsNulo(oValor)) Then Return CriteriaOperator.Comparar(oValor, oFiltro) = 0
+            End Select
+            Return cValor.StartsWith(cFiltro, StringComparison.CurrentCultureIgnoreCase)
+        End Function
     End Class
 
-    ''' <summary>The grid's columns; each one added gets the grid as its logical parent.</summary>
+    ''' <summary>The grid's columns, also looked up by field or by name; each one added gets the grid as its logical parent.</summary>
     Public Class GridColumnCollection
         Inherits System.Collections.ObjectModel.ObservableCollection(Of GridColumn)
 
@@ -183,6 +225,23 @@ Namespace DevExpress.Xpf.Grid
         Public Sub New(oOwner As GridControl)
             oGrid = oOwner
         End Sub
+
+        ''' <summary>The column of a field, or Nothing.</summary>
+        Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
+            Get
+                Return GetColumnByFieldName(fieldName)
+            End Get
+        End Property
+
+        ''' <summary>The first column bound to the field, or Nothing.</summary>
+        Public Function GetColumnByFieldName(fieldName As String) As GridColumn
+            Return Me.FirstOrDefault(Function(c) c.FieldName = fieldName)
+        End Function
+
+        ''' <summary>The column of that name (x:Name), or Nothing.</summary>
+        Public Function GetColumnByName(name As String) As GridColumn
+            Return Me.FirstOrDefault(Function(c) c.Name = name)
+        End Function
 
         Protected Overrides Sub InsertItem(index As Integer, item As GridColumn)
             MyBase.InsertItem(index, item)

@@ -1,9 +1,10 @@
-' Stand-in for DevExpress 19.1's grid control: GridControl over its ItemsSource (row handles, cells, focus, selection, filtering, sorting, grouping), no rendering.
+' Stand-in for DevExpress 19.1's grid control: GridControl over its ItemsSource (row handles, cells, focus, selection, filtering, sorting, grouping), its summaries and detail descriptor, no rendering.
 Imports System.Collections.ObjectModel
 Imports System.Collections.Specialized
 Imports System.ComponentModel
 Imports System.Windows
 Imports System.Windows.Controls
+Imports System.Windows.Data
 Imports System.Windows.Markup
 
 <Assembly: XmlnsDefinition("http://schemas.devexpress.com/winfx/2008/xaml/grid", "DevExpress.Xpf.Grid")>
@@ -208,6 +209,7 @@ Namespace DevExpress.Xpf.Grid
     ''' The grid. Data rows get handles 0, 1, 2... in display order (filtered, grouped, sorted); group rows get -1, -2...
     ''' With no filter, sorting or grouping a row's handle equals its list index.
     ''' </summary>
+    <ContentProperty("Columns")>
     Partial Public Class GridControl
         Inherits DataControlBase
 
@@ -225,6 +227,10 @@ Namespace DevExpress.Xpf.Grid
         Public Property CurrentColumn As GridColumn
         Public Property AutoGenerateColumns As AutoGenerateColumnsMode = AutoGenerateColumnsMode.None
         Public Property AutoExpandAllGroups As Boolean
+        Public Property AllowLiveDataShaping As Boolean
+        Public Property EnableSmartColumnsGeneration As Boolean
+        Public Property DetailDescriptor As DataControlDetailDescriptor
+        Public ReadOnly Property TotalSummary As New GridSummaryItemCollection
 
         Public Property FilterCriteria As DevExpress.Data.Filtering.CriteriaOperator
             Get
@@ -234,6 +240,57 @@ Namespace DevExpress.Xpf.Grid
                 SetValue(FilterCriteriaProperty, value)
             End Set
         End Property
+
+        ''' <summary>The row that has the focus (the current item).</summary>
+        Public Function GetFocusedRow() As Object
+            Return CurrentItem
+        End Function
+
+        ''' <summary>The selected row; with no multiple selection, the current item.</summary>
+        Public Property SelectedItem As Object
+            Get
+                Return If(SelectedItems.Count > 0, SelectedItems(0), CurrentItem)
+            End Get
+            Set(value As Object)
+                SelectedItems.Clear()
+                If value IsNot Nothing Then SelectedItems.Add(value)
+                CurrentItem = value
+            End Set
+        End Property
+
+        Public Function IsRowVisible(rowHandle As Integer) As Boolean
+            Return Filas.Visibles.Contains(rowHandle)
+        End Function
+
+        ''' <summary>Sorts by the field's column after the columns already sorted.</summary>
+        Public Sub SortBy(fieldName As String, Optional sortOrder As DevExpress.Data.ColumnSortOrder = DevExpress.Data.ColumnSortOrder.Ascending)
+            Dim column = Columns(fieldName)
+            If column Is Nothing Then Return
+            If Not column.EstaOrdenada Then column.SortIndex = Columns.Where(Function(c) c IsNot column AndAlso c.EstaOrdenada).Count
+            column.SortOrder = sortOrder
+        End Sub
+
+        ''' <summary>Groups the rows by the field's column, inside the groups there are (a column already grouped stays as it is).</summary>
+        Public Sub GroupBy(fieldName As String, Optional sortOrder As DevExpress.Data.ColumnSortOrder = DevExpress.Data.ColumnSortOrder.Ascending)
+            GroupBy(Columns(fieldName), sortOrder)
+        End Sub
+
+        Public Sub GroupBy(column As GridColumn, Optional sortOrder As DevExpress.Data.ColumnSortOrder = DevExpress.Data.ColumnSortOrder.Ascending)
+            If column Is Nothing OrElse column.GroupIndex >= 0 Then Return
+            column.SortOrder = sortOrder
+            column.GroupIndex = GroupCount
+        End Sub
+
+        ''' <summary>Ungroups the field's column; the columns grouped inside it move up a level.</summary>
+        Public Sub UngroupBy(fieldName As String)
+            Dim column = Columns(fieldName)
+            If column Is Nothing OrElse column.GroupIndex < 0 Then Return
+            Dim nNivel = column.GroupIndex
+            column.GroupIndex = -1
+            For Each oCol In Columns.Where(Function(c) c.GroupIndex > nNivel).ToList
+                oCol.GroupIndex -= 1
+            Next
+        End Sub
 
         Protected Overrides Sub OnItemsSourceChanged(oldValue As Object, newValue As Object)
             MyBase.OnItemsSourceChanged(oldValue, newValue)
@@ -404,5 +461,26 @@ Namespace DevExpress.Xpf.Grid
         Public ReadOnly Property ListSourceRowIndex As Integer
         Public Property Visible As Boolean
         Public Property Handled As Boolean
+    End Class
+
+    ''' <summary>A summary of a column over all the rows (the stand-in shows none).</summary>
+    Public Class GridSummaryItem
+        Inherits DependencyObject
+        Public Property FieldName As String = ""
+        Public Property SummaryType As DevExpress.Data.SummaryItemType = DevExpress.Data.SummaryItemType.None
+        Public Property DisplayFormat As String = ""
+        Public Property Visible As Boolean = True
+    End Class
+
+    Public Class GridSummaryItemCollection
+        Inherits ObservableCollection(Of GridSummaryItem)
+    End Class
+
+    ''' <summary>The detail of a master row: a data control whose rows come from the master row through ItemsSourceBinding.</summary>
+    <ContentProperty("DataControl")>
+    Public Class DataControlDetailDescriptor
+        Inherits DependencyObject
+        Public Property ItemsSourceBinding As BindingBase
+        Public Property DataControl As DataControlBase
     End Class
 End Namespace

@@ -21,6 +21,20 @@ Namespace DevExpress.Xpf.Grid
         ParentBranch
     End Enum
 
+    ''' <summary>A data control over a tree: a grid whose view is a TreeListView (frmCategorias expands the nodes through it).</summary>
+    Public Class TreeListControl
+        Inherits GridControl
+
+        Public Shadows Property View As TreeListView
+            Get
+                Return TryCast(MyBase.View, TreeListView)
+            End Get
+            Set(value As TreeListView)
+                MyBase.View = value
+            End Set
+        End Property
+    End Class
+
     ''' <summary>
     ''' A view of the rows as a tree. With KeyFieldName and ParentFieldName set and the grid bound, the nodes are built from the
     ''' rows (a row whose parent key matches no row is a root) and their handles are the list indexes; otherwise the nodes are

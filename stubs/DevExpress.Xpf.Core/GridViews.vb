@@ -4,6 +4,14 @@ Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Media
 
+Namespace DevExpress.Xpf.Core
+    ''' <summary>When a cell's editor opens.</summary>
+    Public Enum EditorShowMode
+        [Default]
+        MouseUp
+    End Enum
+End Namespace
+
 Namespace DevExpress.Xpf.Grid
     Public Enum GridViewNavigationStyle
         Row
@@ -20,6 +28,11 @@ Namespace DevExpress.Xpf.Grid
     Public Enum ScrollingMode
         Smart
         SmoothScrolling
+    End Enum
+
+    Public Enum CardLayout
+        Rows
+        Columns
     End Enum
 
     Public Enum UseLightweightTemplates
@@ -82,6 +95,9 @@ Namespace DevExpress.Xpf.Grid
         Public Property AutoWidth As Boolean
         Public Property ShowFilterPanelMode As ShowFilterPanelMode = ShowFilterPanelMode.Default
         Public Property RowStyle As Style
+        ''' <summary>The visible index of the topmost row shown.</summary>
+        Public Property TopRowIndex As Integer
+        Public Property ScrollingMode As ScrollingMode = ScrollingMode.Smart
         ''' <summary>Actions applied to the column header menu (items removed by name, ...).</summary>
         Public ReadOnly Property ColumnMenuCustomizations As New DevExpress.Xpf.Bars.BarManagerActionCollection
 
@@ -120,6 +136,17 @@ Namespace DevExpress.Xpf.Grid
 
         Public Property ShowAutoFilterRow As Boolean
         Public Property UseLightweightTemplates As UseLightweightTemplates = UseLightweightTemplates.All
+        Public Property ShowTotalSummary As Boolean
+        Public Property ShowSearchPanelFindButton As Boolean
+        ''' <summary>The fields the search panel searches, separated by semicolons.</summary>
+        Public Property SearchColumns As String = ""
+        Public Property ShowVisibilityPanel As Boolean
+        Public Property EnableImmediatePosting As Boolean
+        Public Property ShowGroupSortIndicators As Boolean = True
+        Public Property ShowGroupedColumns As Boolean
+        Public Property ShowCheckBoxSelectorColumn As Boolean
+        Public Property RowTemplate As DataTemplate
+        Public Property EditorShowMode As DevExpress.Xpf.Core.EditorShowMode = DevExpress.Xpf.Core.EditorShowMode.Default
 
         Public Function CalcHitInfo(d As DependencyObject) As TableViewHitInfo
             Dim x = BuscarFila(d)
@@ -129,6 +156,9 @@ Namespace DevExpress.Xpf.Grid
 
     Public Class CardView
         Inherits GridViewBase
+
+        Public Property CardLayout As CardLayout = CardLayout.Rows
+        Public Property CardTemplate As DataTemplate
 
         Public Function CalcHitInfo(d As DependencyObject) As CardViewHitInfo
             Dim x = BuscarFila(d)

@@ -402,6 +402,28 @@ Namespace DevExpress.XtraReports.UI
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
+
+    ''' <summary>Opens a report in the designer's ribbon form.</summary>
+    Public Class ReportDesignTool
+        Implements IDisposable
+
+        Private ReadOnly oReport As XtraReport
+
+        Public Sub New(report As XtraReport)
+            oReport = report
+        End Sub
+
+        Public ReadOnly Property DesignRibbonForm As New DevExpress.XtraReports.UserDesigner.XRDesignRibbonForm
+
+        ''' <summary>Opens the report in the form's design panel (its DesignPanelLoaded handlers run); no designer window is present to show.</summary>
+        Public Sub ShowRibbonDesignerDialog()
+            DesignRibbonForm.DesignMdiController.OpenReport(oReport)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            DesignRibbonForm.Dispose()
+        End Sub
+    End Class
 End Namespace
 
 Namespace DevExpress.XtraReports.Serialization

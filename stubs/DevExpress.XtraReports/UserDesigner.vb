@@ -1,4 +1,4 @@
-' Stand-in for DevExpress 19.1's end-user report designer (DevExpress.XtraReports.UserDesigner): the design panel, its commands and their handlers; there is no design surface.
+' Stand-in for DevExpress 19.1's end-user report designer (DevExpress.XtraReports.UserDesigner): the design panel, its commands and their handlers, the ribbon form that TabletTPV's cReport.LanzarDiseñador opens; there is no design surface.
 Imports System.ComponentModel.Design
 Imports DevExpress.XtraReports.UI
 
@@ -128,6 +128,17 @@ Namespace DevExpress.XtraReports.UserDesigner
         Protected Overrides Sub Dispose(disposing As Boolean)
             If disposing Then _ActiveDesignPanel?.Dispose()
             MyBase.Dispose(disposing)
+        End Sub
+    End Class
+
+    ''' <summary>The designer's ribbon form: its MDI controller opens the report in a design panel. There is no window.</summary>
+    Public Class XRDesignRibbonForm
+        Implements IDisposable
+
+        Public ReadOnly Property DesignMdiController As New XRDesignMdiController
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            DesignMdiController.Dispose()
         End Sub
     End Class
 

@@ -22,6 +22,12 @@ Namespace EvnevioCtls
             Return aLista IsNot Nothing AndAlso aLista.Any(Function(x) Iguales(xValor, x))
         End Function
 
+        ''' <summary>A number against an array of enum members given whole (Como.InList({eMetodos_Como.Talon, ...}), which the two ParamArray forms leave ambiguous): compared as data.</summary>
+        <Extension>
+        Public Function InList(Of T)(nValor As Integer, aLista As T()) As Boolean
+            Return aLista IsNot Nothing AndAlso aLista.Any(Function(x) Iguales(nValor, x))
+        End Function
+
         <Extension>
         Public Function NotInList(Of T)(xValor As T, ParamArray aLista() As T) As Boolean
             Return Not InList(xValor, aLista)

@@ -1,4 +1,4 @@
-' Stand-in for the maker's data layer EvnevioDatos: the DDL helper that creates a database, its tables, columns and indexes.
+' Stand-in for the maker's data layer EvnevioDatos: the DDL helper that creates a database, its tables, columns and indexes, and changes a column's type.
 Imports System.Data
 
 Namespace EvnevioDatos
@@ -32,7 +32,16 @@ Namespace EvnevioDatos
 
         ''' <summary>ALTER TABLE ... ADD for one nullable column; nAncho -1 is varchar(max), nDecimales counts for decimal only.</summary>
         Public Function CreateColumnStr(cTabla As String, cColumna As String, nTipo As SqlDbType, nAncho As Integer, nDecimales As Integer, lSparse As Boolean) As String
-            Return "ALTER TABLE " & Corchetes(cTabla) & " ADD " & Corchetes(cColumna) & " " & TipoSQL(nTipo, nAncho, nDecimales) & If(lSparse, " SPARSE", "") & " NULL"
+            Return ColumnaStr(cTabla, " ADD ", cColumna, nTipo, nAncho, nDecimales, lSparse)
+        End Function
+
+        ''' <summary>ALTER TABLE ... ALTER COLUMN to the given type, nullable; the sizes as in CreateColumnStr (the updater's UpdateFieldType in TabletTPV calls it).</summary>
+        Public Function AlterColumnStr(cTabla As String, cColumna As String, nTipo As SqlDbType, nAncho As Integer, nDecimales As Integer, lSparse As Boolean) As String
+            Return ColumnaStr(cTabla, " ALTER COLUMN ", cColumna, nTipo, nAncho, nDecimales, lSparse)
+        End Function
+
+        Private Shared Function ColumnaStr(cTabla As String, cAccion As String, cColumna As String, nTipo As SqlDbType, nAncho As Integer, nDecimales As Integer, lSparse As Boolean) As String
+            Return "ALTER TABLE " & Corchetes(cTabla) & cAccion & Corchetes(cColumna) & " " & TipoSQL(nTipo, nAncho, nDecimales) & If(lSparse, " SPARSE", "") & " NULL"
         End Function
 
         ''' <summary>CREATE INDEX IX_Tabla_Columna on one column. lSparse, lX: flags of the callers; unused.</summary>

@@ -1,7 +1,7 @@
 ' Stand-in for EvnevioDatos' cListaGet: a list of code/value pairs that a drop-down shows (FrmMenuMetro lists the origin servers in one).
 Namespace EvnevioDatos
     ''' <summary>Code/value pairs for a drop-down; the drop-down shows ValorLista and gives CodigoLista.</summary>
-    Partial Public Class cListaGet
+    Public Class cListaGet
         ''' <summary>The pairs, in the order added.</summary>
         Public ReadOnly oDtLista As New CodigoValorList
 
