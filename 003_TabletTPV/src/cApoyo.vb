@@ -566,7 +566,7 @@ Public Class cApoyo
     Public Function GetPrecioTarifa(ByVal rvArticulo As ArticulosRow, ByVal nUds As Decimal,
                                     ByVal nID_Tarifa As Integer, ByVal nID_TarifaExcepciones As Integer,
                                     ByVal dFecha As Date,
-                                    Optional ByRef nDto As Decimal = 0, Optional ByRef lBorrarDto As Boolean = False,
+                                    ByRef nDto As Decimal, ByRef lBorrarDto As Boolean,
                                     Optional ByRef nUdsRegalo As Decimal = 0, Optional ByRef nDtoEurosXUd As Decimal = 0) As Decimal
         If xAppVars.IsVersionNet Then
             Return GetPrecioTarifaNET(rvArticulo, nUds, nID_Tarifa, nID_TarifaExcepciones, dFecha, nDto, lBorrarDto, nUdsRegalo, nDtoEurosXUd)

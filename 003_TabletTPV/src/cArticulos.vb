@@ -169,7 +169,7 @@ Public Class cArticulos
 
                     ' Today is passed, so the cached price reflects the day it was calculated and
                     ' is not refreshed after Seleccionada is set.
-                    rvArt.SetPrecioTarifa(nIDTarifa, oApoyo.GetPrecioTarifa(rvArt, 1, nIDTarifa, 0, Today).Redondear(rvArt.Familias.DecPrecioVentas))
+                    rvArt.SetPrecioTarifa(nIDTarifa, oApoyo.GetPrecioTarifa(rvArt, 1, nIDTarifa, 0, Today, 0, False).Redondear(rvArt.Familias.DecPrecioVentas))
                     nCount += 1
                     oGauge.Valor = nCount
                 Next

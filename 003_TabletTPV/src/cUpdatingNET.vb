@@ -689,7 +689,7 @@ Public Class cUpdatingNET
                     .cTabla = "Efectos"
                     ' Here the bit is set on the central server, not locally, for every effect
                     ' whose id is in the list.
-                    .UPDATE(.Opciones.SET_BITS(CInt(cEnums.eEfectos_Opciones.NoFacturarComisiones)))
+                    .UPDATE(.Opciones.SET_BITS(CInt(cEnums.eEfectos_Opciones.PagadoPorTarjeta)))
                     .WHERE(.evnevioID.EN(osList, 1))
                 End With
                 Call .ExecuteCommand(oEfecSQL.GetSQL(True), True)
