@@ -101,7 +101,7 @@ Namespace DevExpress.Xpf.Editors
         End Sub
 
         ''' <summary>Empties the value.</summary>
-        Public Overridable Sub Clear()
+        Public Sub Clear()
             EditValue = Nothing
         End Sub
 

@@ -476,7 +476,7 @@ Namespace DevExpress.Xpf.Grid
         Inherits ObservableCollection(Of GridSummaryItem)
     End Class
 
-    ''' <summary>The detail of a master row: a data control whose rows come from the master row through ItemsSourceBinding.</summary>
+    ''' <summary>The detail of a master row: DataControl would show the rows that ItemsSourceBinding reads from it (the stand-in shows no details).</summary>
     <ContentProperty("DataControl")>
     Public Class DataControlDetailDescriptor
         Inherits DependencyObject

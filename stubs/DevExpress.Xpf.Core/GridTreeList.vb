@@ -140,8 +140,7 @@ Namespace DevExpress.Xpf.Grid
             Recorrer(oNodes, aRet, False)
             Return aRet
         End Function
-        ''' <summary>The nodes shown: depth first, the children of expanded nodes only.</summary>
-        ''' <summary>The nodes shown: those under expanded parents that fit the grid's filters, or hold a node that fits.</summary>
+        ''' <summary>The nodes shown, depth first: those under expanded parents that fit the grid's filters, or hold a node that fits.</summary>
         Friend Function NodosVisibles() As List(Of TreeListNode)
             Dim aRet As New List(Of TreeListNode)
             Dim oGrid = TryCast(DataControl, GridControl)

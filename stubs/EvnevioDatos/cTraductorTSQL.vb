@@ -390,7 +390,7 @@ Namespace EvnevioDatos
             Return resultado
         End Function
 
-        ''' <summary>Column types in CREATE TABLE (...) and ALTER TABLE ... ADD col type: IDENTITY, SPARSE, CLUSTERED too.</summary>
+        ''' <summary>Column types in CREATE TABLE (...), ALTER TABLE ... ADD col type and ALTER TABLE ... ALTER COLUMN col type (MODIFY COLUMN in MariaDB): IDENTITY, SPARSE, CLUSTERED too.</summary>
         Private Shared Sub TraducirTiposDDL(nodos As List(Of cToken))
             Dim nAdd = nodos.FindIndex(Function(x) x.Es("ADD"))
             If nodos.Count > 1 AndAlso nodos(1).Es("TABLE") Then
