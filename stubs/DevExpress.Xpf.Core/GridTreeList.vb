@@ -21,6 +21,20 @@ Namespace DevExpress.Xpf.Grid
         ParentBranch
     End Enum
 
+    ''' <summary>A data control over a tree: a grid whose view is a TreeListView (frmCategorias expands the nodes through it).</summary>
+    Public Class TreeListControl
+        Inherits GridControl
+
+        Public Shadows Property View As TreeListView
+            Get
+                Return TryCast(MyBase.View, TreeListView)
+            End Get
+            Set(value As TreeListView)
+                MyBase.View = value
+            End Set
+        End Property
+    End Class
+
     ''' <summary>
     ''' A view of the rows as a tree. With KeyFieldName and ParentFieldName set and the grid bound, the nodes are built from the
     ''' rows (a row whose parent key matches no row is a root) and their handles are the list indexes; otherwise the nodes are
@@ -126,8 +140,7 @@ Namespace DevExpress.Xpf.Grid
             Recorrer(oNodes, aRet, False)
             Return aRet
         End Function
-        ''' <summary>The nodes shown: depth first, the children of expanded nodes only.</summary>
-        ''' <summary>The nodes shown: those under expanded parents that fit the grid's filters, or hold a node that fits.</summary>
+        ''' <summary>The nodes shown, depth first: those under expanded parents that fit the grid's filters, or hold a node that fits.</summary>
         Friend Function NodosVisibles() As List(Of TreeListNode)
             Dim aRet As New List(Of TreeListNode)
             Dim oGrid = TryCast(DataControl, GridControl)
