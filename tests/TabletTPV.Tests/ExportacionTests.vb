@@ -1,8 +1,9 @@
-' The export of the tablet's documents into the ERP's import tables (cExportacion.vb, not in the build yet: its steps
-' are written out here as it takes them, with the document's values in place of its DocsRow).
+' The export of the tablet's documents into the ERP's import tables (cExportacion.vb, the VB6 version): the steps
+' that run without the progress window. CargarDocumentos, GuardarDocumentos and the others write to the window
+' (oGauge, a WPF window) and are not run here; the documents are built as CargarDocumentos loads them.
 Imports System.Data
-Imports System.Text
 Imports EvnevioDatos
+Imports StructsEvnevio
 Imports TabletTPV
 Imports TabletTPV.cEnums
 Imports Xunit
@@ -10,105 +11,80 @@ Imports Xunit
 <Collection("BaseDatos")>
 Public Class ExportacionTests
     Private ReadOnly db As BaseDatos
-    Private Const nID_Tablet As Integer = 7
-    ' Members of enums not in the build yet: eTipoOrigen, eData_Imp_X_TipoContenido.
-    Private Const kArticulo As Integer = 1, kCliente As Integer = 2, kNoExportar As Integer = 99, kPago As Integer = 1
-    Private ReadOnly sqlDataImp As New Data_Imp_O_SQL With {.cTabla = "Data_Imp"}
-    Private ReadOnly sqlDataImpX As New Data_ImpX_O_SQL With {.cTabla = "Data_ImpX"}
-    Private ReadOnly dlDatosOrigen As New cDataList(Nothing)
+
+    ''' <summary>The export on its own connection to the company's database, with its document steps in reach.</summary>
+    Private Class Exportacion
+        Inherits cExportacion
+        Public Sub New(oADO As cADO)
+            oADOorigen = oADO
+            dlDatosOrigen = New cDataList(Nothing) With {.ADOactual = oADO}
+        End Sub
+        ''' <summary>GuardarDoc queues each document's script under its local ID in dlDatosOrigen.</summary>
+        Public Function Guardar(ParamArray aDocs As DocsRow()) As cDataList
+            For Each rvDoc In aDocs
+                tvDocs.Add(rvDoc)
+                GuardarDoc(rvDoc)
+            Next
+            Return dlDatosOrigen
+        End Function
+        Public Function Comprobar() As Boolean
+            Return ComprobarDocumentos()
+        End Function
+    End Class
 
     Public Sub New(db As BaseDatos)
         Me.db = db
-        db.CrearTabla(BaseDatos.cDBEmpresa, "Data_Imp", sqlDataImp)
-        db.CrearTabla(BaseDatos.cDBEmpresa, "Data_ImpX", sqlDataImpX)
+        xAppVars.IsVersionNet = False
+        xAppVars.nID_Tablet = 7
+        oAppGlobal = New cAppGlobal
+        oApoyo = New cApoyo
+        oConfig.rvConfig.ID_Almacen = 2
+        oConfig.rvConfig.ID_Usuario = 9
+        db.CrearTabla(BaseDatos.cDBEmpresa, "Data_Imp", New Data_Imp_O_SQL)
+        db.CrearTabla(BaseDatos.cDBEmpresa, "Data_ImpX", New Data_ImpX_O_SQL)
     End Sub
 
+    ''' <summary>A client's order as CargarDocumentos loads it: lines (a text is a comment line) and a payment.</summary>
+    Private Shared Function Pedido(nDoc As Integer, aLineas As Object(), nPago As Decimal) As DocsRow
+        Dim rvDoc As New DocsRow With {.evnevioID = nDoc, .Numero = nDoc, .Tipo = eDocCli_Tipo.Pedido, .Fecha = #3/1/2024#,
+                                       .ID_Cliente = 5, .ID_Proveedor = 0, .ID_ComoPago = 1, .ID_TarifaOrigen = 0,
+                                       .Clientes = New ClientesRow With {.ID_Origen = 300 + nDoc, .Clientes_Origen = New Clientes_O_Row With {.ID_CuandoPago = 0}}}
+        For Each oLinea In aLineas
+            If TypeOf oLinea Is String Then
+                rvDoc.DocsX.Add(New DocsXRow With {.EsComentario = 1, .Descripcion = oLinea, .Uds = 0, .UdsRegalo = 0, .Precio = 0, .DtoLinea = 0, .PorcentajeIVA = 0, .PorcentajeRE = 0})
+            Else
+                rvDoc.DocsX.Add(New DocsXRow With {.EsComentario = 0, .Uds = oLinea, .UdsRegalo = 0, .Precio = 1.5D, .DtoLinea = 0, .PorcentajeIVA = 0, .PorcentajeRE = 0, .Comentario = "",
+                                                   .Articulos = New ArticulosRow With {.ID_Origen = 500, .Barras = "8400000000017"}})
+            End If
+        Next
+        If nPago <> 0 Then rvDoc.Vencimientos.Add(New VencimientosRow With {.Importe = nPago, .ID_ComoPago = 1})
+        Return rvDoc
+    End Function
+
     <Fact>
-    Public Sub GuardarDocumentos_EnviaCadaDocumentoConSusLineasYPagos_YComprobarDocumentosLosCuadra()
+    Public Sub GuardarDoc_EnviaCadaDocumentoConSusLineasYPagos_YComprobarDocumentosLosCuadra()
         ' A document imported before this export.
         db.Ejecutar($"INSERT INTO `{BaseDatos.cDBEmpresa}`.Data_Imp (evnevioID) VALUES (40); INSERT INTO `{BaseDatos.cDBEmpresa}`.Data_ImpX (ID_Data_Imp, Uds) VALUES (40, 9)")
         ' Exportar: a connection of its own on the company's database, in the transaction "Exportacion".
         Dim oADOorigen As New cADO(False, Nothing)
         Assert.True(oADOorigen.OpenConexionServer(BaseDatos.cServidor, BaseDatos.cDBEmpresa, "tpv", "tpv", False, True, False, IsolationLevel.ReadCommitted, Nothing))
-        dlDatosOrigen.ADOactual = oADOorigen
         Assert.True(oADOorigen.BeginTrans("Exportacion", 30, False))
+        Dim oExportacion As New Exportacion(oADOorigen)
 
-        ' CargarDocumentos: the last header before this export.
-        Dim nMaxEvnevioIDCreado As Integer
-        With sqlDataImp
-            .SELEC(.evnevioID.MAX)
-            nMaxEvnevioIDCreado = oADOorigen.ReturnSQLInt(.GetSQL(True, False, False, True), False)
-        End With
-        Assert.Equal(40, nMaxEvnevioIDCreado)
+        ' Document 57: lines of 2, 0 and 5 units and a payment; document 58: a comment line. All scripts run in one
+        ' batch, each giving back its header's new ID, which GuardarDocumentos keeps as the document's ID_DocDestino.
+        Dim rv57 = Pedido(57, {2D, 0D, 5D}, 30D), rv58 = Pedido(58, {"Entregar por la tarde"}, 0D)
+        Dim dlScripts = oExportacion.Guardar(rv57, rv58)
+        Assert.True(dlScripts.Execute(False, False, False, True, Nothing, "", ""))
+        rv57.ID_DocDestino = dlScripts.GetInt32("57") : rv58.ID_DocDestino = dlScripts.GetInt32("58")
+        Assert.Equal({41, 42}, {rv57.ID_DocDestino, rv58.ID_DocDestino})
+        Assert.Equal(357, oADOorigen.ReturnSQLInt($"SELECT ID_Emisor FROM Data_Imp WHERE evnevioID = 41 AND TipoEmisor = {CInt(eData_Imp_TipoEmisor.Cliente)}"))
+        Assert.Equal(4, oADOorigen.ReturnSQLInt("SELECT COUNT(*) FROM Data_ImpX WHERE ID_Data_Imp = 41"))
 
-        ' GuardarDocumentos: one script per document, all in one batch, each giving back its header's new ID.
-        ' Document 57: lines of 2, 0 and 5 units and a payment; document 58: a comment line.
-        GuardarDoc(57, {2D, 0D, 5D}, 30D)
-        GuardarDoc(58, {"Entregar por la tarde"}, 0D)
-        Assert.True(dlDatosOrigen.Execute(False, False, False, True, Nothing, "", ""))
-        Dim nID57 = dlDatosOrigen.GetInt32("57"), nID58 = dlDatosOrigen.GetInt32("58")
-        Assert.Equal({41, 42}, {nID57, nID58})
-        Assert.Equal(357, oADOorigen.ReturnSQLInt($"SELECT ID_Emisor FROM Data_Imp WHERE evnevioID = {nID57} AND TipoEmisor = {kCliente}"))
-
-        ' ComprobarDocumentos: rows and units of each new header (lines plus payments: 4 rows and 7 units for 57).
-        dlDatosOrigen.Clear()
-        Dim lstDocs As New Data_ImpX_O_List
-        With sqlDataImpX
-            .SELEC(.COUNT.AS_ALIAS("Paginas"), .Uds.SUM.AS_ALIAS("Uds"), .ID_Data_Imp)
-            If nMaxEvnevioIDCreado > 0 Then .WHERE(.ID_Data_Imp.MAYOR(nMaxEvnevioIDCreado))
-            .GROUP_BY(.ID_Data_Imp)
-            dlDatosOrigen.AddSelect(sqlDataImpX, lstDocs, "", False, False, Nothing)
-        End With
-        Assert.True(dlDatosOrigen.Execute(True, False, False, True, Nothing, "", ""))
-        Assert.Equal({$"{nID57} 4 7", $"{nID58} 1 0"}, lstDocs.Select(Function(rv) $"{rv.ID_Data_Imp} {rv.Paginas} {rv.Uds:0.##}").OrderBy(Function(c) c).ToArray)
+        ' ComprobarDocumentos: rows and units of each new header match its lines plus payments (4 rows and 7 units for 57).
+        Assert.True(oExportacion.Comprobar())
         Assert.True(oADOorigen.CommitTrans("Exportacion"))
         oADOorigen.Dispose()
-    End Sub
-
-    ''' <summary>GuardarDoc for a client's order: the header, its lines (a text is a comment line) and its payment.</summary>
-    Private Sub GuardarDoc(nDoc As Integer, aLineas As Object(), nPago As Decimal)
-        Dim sbSQL As New StringBuilder
-        Dim cID_Doc As String = "@ID_Evnevio" & nDoc
-        Dim oID_Doc As cSentencia = cID_Doc
-        With sqlDataImp
-            .INSERT(cID_Doc,
-                    .FechaOrigen.SET_VALUE(#3/1/2024#, False),
-                    .TipoOrigen.SET_VALUE(4, False),
-                    .ID_Origen.SET_VALUE(nID_Tablet, False),
-                    .ID_Almacen.SET_VALUE(2, False),
-                    .ID_Usuario.SET_VALUE(9, False),
-                    .ID_ComoPago.SET_VALUE(1, False))
-            .INSERT(.NumeroOrigen.SET_VALUE(nDoc, False))
-            .INSERT(.TipoDocumento.SET_VALUE(eData_Imp_TipoDoc.DocumentoCliente, False),
-                    .DocPro_Tipo.SET_VALUE(2, False),
-                    .ID_TarifaArticulos.SET_VALUE(0, False))
-            .UPDATE(.TipoEmisor.SET_VALUE(kCliente, False), .ID_Emisor.SET_VALUE(300 + nDoc, False))
-            sbSQL.AppendLine(.GetSQL(True, False, False, True))
-        End With
-        For Each oLinea In aLineas
-            With sqlDataImpX
-                .INSERT(.ID_Data_Imp.SET_VALUE(oID_Doc, False))
-                If TypeOf oLinea Is String Then
-                    .INSERT(.TipoOrigen.SET_VALUE(kNoExportar, False), .Nombre.SET_VALUE(oLinea, False))
-                Else
-                    .INSERT(.TipoOrigen.SET_VALUE(kArticulo, False), .ID_Origen.SET_VALUE(500, False),
-                            .Barras.SET_VALUE("8400000000017", False), .Comentario.SET_VALUE("", False))
-                    If oLinea <> 0 Then .INSERT(.Uds.SET_VALUE(oLinea, False))
-                    .INSERT(.PrecioVenta.SET_VALUE(1.5D, False))
-                End If
-                sbSQL.AppendLine(.GetSQL(True, False, False, True))
-            End With
-        Next
-        If nPago <> 0 Then
-            With sqlDataImpX
-                .INSERT(.ID_Data_Imp.SET_VALUE(oID_Doc, False),
-                        .TipoContenido.SET_VALUE(kPago, False),
-                        .ImportePago.SET_VALUE(nPago, False),
-                        .ID_ComoPago.SET_VALUE(1, False))
-                sbSQL.AppendLine(.GetSQL(True, False, False, True))
-            End With
-        End If
-        dlDatosOrigen.AddSelectObject(nDoc.ToString, sbSQL.ToString & "SELECT " & oID_Doc.GetSQL())
     End Sub
 
 End Class
