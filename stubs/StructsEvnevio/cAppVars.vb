@@ -2,15 +2,6 @@
 Namespace StructsEvnevio
     ''' <summary>The session's settings and identity, as plain fields: the session fills them at start and the program reads them.</summary>
     Public Class cAppVars
-        ''' <summary>Which pending collections the list shows (the setting COBROS_PENDIENTES_MOSTRAR, the order of its literals).</summary>
-        Public Enum eCobrosPendientesTipoMostrar
-            Todos = 0
-            ''' <summary>Those of invoices and simplified invoices.</summary>
-            Facturado = 1
-            ''' <summary>Those of delivery notes.</summary>
-            Ventas = 2
-        End Enum
-
         ''' <summary>True when the origin ERP is the .NET one (the *_NET* tables), False for the VB6 one (*_O*).</summary>
         Public IsVersionNet As Boolean
         ''' <summary>Decimals of prices with VAT; the session falls back to 2 when the INI gives none.</summary>
@@ -72,7 +63,7 @@ Namespace StructsEvnevio
         Public nDiasHistoricos As Integer
         Public nTheme As Integer
         Public nModoUltimasVentas As Integer
-        ''' <summary>An eCobrosPendientesTipoMostrar.</summary>
+        ''' <summary>A cEnums.eCobrosPendientes_TipoMostrar (TabletTPV).</summary>
         Public nCobrosPendientesTipoMostrar As Integer
         Public nColGaleriaImagenes As Integer
         Public nAuxArticulosBusquedas As Integer
