@@ -204,7 +204,7 @@ Namespace EvnevioDatos
             lstHistorial.Insert(0, cSQL)
             If lstHistorial.Count > nMaxHistorial Then lstHistorial.RemoveAt(nMaxHistorial)
             If Not HayConexion(lOcultarError) Then Return Nothing
-            Dim oTraductor As New cTraductorTSQL(TransaccionActual IsNot Nothing)
+            Dim oTraductor As New cTraductorTSQL(TransaccionActual IsNot Nothing, cDatabase)
             Dim ds As New DataSet
             Try
                 Dim cMariaDB = oTraductor.Traducir(cSQL)

@@ -7,7 +7,8 @@ Namespace EvnevioDatos
     ''' Translates a T-SQL batch into MariaDB statements: a tokenizer that skips string literals,
     ''' a splitter into statements (T-SQL needs no ";" between them) and a few rewrites per
     ''' statement and per expression. It is not a full SQL parser: it covers what the project and
-    ''' the query builder send.
+    ''' the query builder send. A CREATE PROCEDURE with a MariaDB body passes as written; SQL Server's
+    ''' CLR assemblies and their procedures go through cEnsambladosCLR.
     ''' </summary>
     Friend NotInheritable Class cTraductorTSQL
 
@@ -25,6 +26,7 @@ Namespace EvnevioDatos
             Public Texto As String
             Public Partes As List(Of String)        ' parts of a Nombre (brackets removed)
             Public Espacio As Boolean               ' whitespace before it
+            Public Inicio As Integer                ' its position in the batch's text
             Public Hijos As List(Of cToken)         ' the content of a "(...)" group; Texto = "("
 
             Public ReadOnly Property EsGrupo As Boolean
@@ -55,16 +57,22 @@ Namespace EvnevioDatos
 
         Private ReadOnly lEnTransaccion As Boolean
         Private lAnidado As Boolean
+        Private cFuente As String = ""
 
         ''' <summary>The database named by the last USE of the batch, "" when there is none.</summary>
         Public Property BaseDatosUse As String = ""
 
-        Public Sub New(lEnTransaccion As Boolean)
+        Private ReadOnly cBaseDatos As String
+
+        ''' <summary>cBaseDatos: the connection's current database, where the batch starts.</summary>
+        Public Sub New(lEnTransaccion As Boolean, Optional cBaseDatos As String = "")
             Me.lEnTransaccion = lEnTransaccion
+            Me.cBaseDatos = cBaseDatos
         End Sub
 
         ''' <summary>Translates a batch; the statements come back joined by ";" (empty when nothing is left to run).</summary>
         Public Function Traducir(cSQL As String) As String
+            cFuente = cSQL
             Dim lstSentencias = Partir(Tokenizar(cSQL))
             Dim sb As New StringBuilder
             Dim i As Integer = 0
@@ -103,7 +111,7 @@ Namespace EvnevioDatos
                     i = If(nFin < 0, n, nFin + 2)
                     lEspacio = True : Continue While
                 End If
-                Dim t As New cToken With {.Espacio = lEspacio}
+                Dim t As New cToken With {.Espacio = lEspacio, .Inicio = i}
                 lEspacio = False
                 If (c = "N"c OrElse c = "n"c) AndAlso i + 1 < n AndAlso cSQL(i + 1) = "'"c AndAlso (i = 0 OrElse Not EsCharNombre(cSQL(i - 1))) Then
                     i += 1 : c = "'"c
@@ -219,6 +227,7 @@ Namespace EvnevioDatos
             Dim nNivel As Integer = 0, nCase As Integer = 0
             Dim lSetVisto As Boolean = False, lOrigenVisto As Boolean = False
             For Each t In lst
+                If EsCreateRutina(actual) Then actual.Add(t) : Continue For
                 If t.Tipo = eTok.Simbolo AndAlso t.Texto = "(" Then nNivel += 1
                 If t.Tipo = eTok.Simbolo AndAlso t.Texto = ")" Then nNivel = Math.Max(0, nNivel - 1)
                 If nNivel = 0 AndAlso t.Tipo = eTok.Simbolo AndAlso t.Texto = ";" Then
@@ -259,10 +268,27 @@ Namespace EvnevioDatos
             Return lstSent
         End Function
 
+        ''' <summary>CREATE [OR REPLACE | OR ALTER] PROCEDURE | PROC | FUNCTION: as in T-SQL, its body runs to the end of the batch.</summary>
+        Private Shared Function EsCreateRutina(lst As List(Of cToken)) As Boolean
+            If lst.Count < 2 OrElse Not lst(0).Es("CREATE") Then Return False
+            Dim k = If(lst(1).Es("OR"), 3, 1)
+            Return k < lst.Count AndAlso lst(k).Es("PROCEDURE", "PROC", "FUNCTION")
+        End Function
+
         ''' <summary>Translates the statement at i (an IF takes its bodies too) and moves i past it.</summary>
         Private Function TraducirSentencia(lstSent As List(Of List(Of cToken)), ByRef i As Integer) As String
             Dim lst = lstSent(i)
             i += 1
+            If lst(0).Es("IF") AndAlso i < lstSent.Count AndAlso EsPruebaDeExistencia(lst, lstSent(i)) AndAlso
+               Not (i + 1 < lstSent.Count AndAlso lstSent(i + 1).Count = 1 AndAlso lstSent(i + 1)(0).Es("ELSE")) Then
+                ' IF <it exists> DROP it -> DROP ... IF EXISTS
+                Dim lstDrop = lstSent(i)
+                i += 1
+                Dim lstNueva As New List(Of cToken)(lstDrop.GetRange(0, 2))
+                lstNueva.Add(New cToken With {.Tipo = eTok.Crudo, .Texto = "IF EXISTS", .Espacio = True})
+                lstNueva.AddRange(lstDrop.GetRange(2, lstDrop.Count - 2))
+                Return TraducirSimple(lstNueva)
+            End If
             If lst(0).Es("IF") Then
                 ' IF cond stmt [ELSE stmt] -> IF cond THEN stmt; [ELSE stmt;] END IF, in an anonymous block
                 Dim lExterior = Not lAnidado
@@ -281,8 +307,32 @@ Namespace EvnevioDatos
             Return TraducirSimple(lst)
         End Function
 
+        ''' <summary>
+        ''' IF &lt;cond&gt; DROP kind name, where cond asks SQL Server's catalogue (OBJECT_ID, ASSEMBLYPROPERTY) whether that
+        ''' same object exists: the T-SQL way of DROP ... IF EXISTS.
+        ''' </summary>
+        Private Shared Function EsPruebaDeExistencia(lst As List(Of cToken), lstDrop As List(Of cToken)) As Boolean
+            If lstDrop.Count <> 3 OrElse Not lstDrop(0).Es("DROP") Then Return False
+            Dim cNombre = UltimaParte(lstDrop(2))
+            For k = 0 To lst.Count - 3
+                If lst(k).Es("OBJECT_ID", "ASSEMBLYPROPERTY") AndAlso lst(k + 1).Es("(") AndAlso lst(k + 2).Tipo = eTok.Cadena Then
+                    Dim tNombre As New cToken
+                    Dim cLiteral = lst(k + 2).Texto
+                    LeerNombre(cLiteral.Substring(1, cLiteral.Length - 2).Replace("''", "'"), 0, tNombre)
+                    If String.Equals(UltimaParte(tNombre), cNombre, StringComparison.OrdinalIgnoreCase) Then Return True
+                End If
+            Next
+            Return False
+        End Function
+
+        Private Shared Function UltimaParte(t As cToken) As String
+            Return If(t.Partes IsNot Nothing, t.Partes(t.Partes.Count - 1), t.Texto)
+        End Function
+
         Private Function TraducirSimple(lst As List(Of cToken)) As String
             Dim t0 = lst(0)
+            If EsCreateRutina(lst) Then Return TraducirCreateRutina(lst)
+            If lst.Count >= 3 AndAlso t0.Es("CREATE", "DROP") AndAlso lst(1).Es("ASSEMBLY") Then Return TraducirAssembly(lst)
             Select Case t0.Texto.ToUpperInvariant
                 Case "DECLARE"
                     Return TraducirDeclare(Agrupar(lst.GetRange(1, lst.Count - 1)))
@@ -323,6 +373,55 @@ Namespace EvnevioDatos
             Reescribir(nodos)
             Return Emitir(nodos)
         End Function
+
+        ''' <summary>
+        ''' A routine with a MariaDB body (CREATE PROCEDURE p(IN a INT, ...) BEGIN ... END) goes to the server as written; a
+        ''' SQL Server CLR procedure (CREATE PROCEDURE p @a int, ... AS EXTERNAL NAME [assembly].[class].[method]) gets its
+        ''' parameters translated and its body from the assembly (cEnsambladosCLR).
+        ''' </summary>
+        Private Function TraducirCreateRutina(lst As List(Of cToken)) As String
+            Dim nAs = lst.Count - 4
+            If nAs < 2 OrElse Not (lst(nAs).Es("AS") AndAlso lst(nAs + 1).Es("EXTERNAL") AndAlso lst(nAs + 2).Es("NAME")) Then
+                Return cFuente.Substring(lst(0).Inicio).Trim.TrimEnd(";"c)
+            End If
+            Dim tExterno = lst(lst.Count - 1)
+            If tExterno.Partes Is Nothing OrElse tExterno.Partes.Count <> 3 Then Throw New NotSupportedException("EXTERNAL NAME debe ser [ensamblado].[clase].[método].")
+            Dim nNombre = If(lst(1).Es("OR"), 4, 2)
+            Dim lstParams = Agrupar(lst.GetRange(nNombre + 1, nAs - nNombre - 1))
+            If lstParams.Count = 1 AndAlso lstParams(0).EsGrupo Then lstParams = lstParams(0).Hijos
+            Dim lstDef As New List(Of String)
+            For Each parte In PartirPorComas(lstParams)
+                If parte.Count < 2 Then Continue For
+                Dim gArgs = If(parte.Count > 2 AndAlso parte(2).EsGrupo, parte(2).Hijos, Nothing)
+                Dim cTipo = If(TipoMariaDB(parte(1).Texto, gArgs, True), parte(1).Texto)
+                lstDef.Add(If(parte.Exists(Function(x) x.Es("OUTPUT", "OUT")), "INOUT ", "IN ") & Citar(parte(0).Texto.TrimStart("@"c)) & " " & cTipo)
+            Next
+            Dim p = tExterno.Partes
+            Return "CREATE " & If(nNombre = 4, "OR REPLACE ", "") & "PROCEDURE " & EmitirToken(lst(nNombre)) & "(" & String.Join(", ", lstDef) & ")" & vbLf &
+                   cEnsambladosCLR.Cuerpo(BaseDatosActual, p(0), p(1), p(2))
+        End Function
+
+        ''' <summary>
+        ''' CREATE ASSEMBLY a [AUTHORIZATION o] FROM 'file' [WITH ...] and DROP ASSEMBLY [IF EXISTS] a: the data layer keeps
+        ''' the assembly (cEnsambladosCLR); nothing runs on the server.
+        ''' </summary>
+        Private Function TraducirAssembly(lst As List(Of cToken)) As String
+            If lst(0).Es("DROP") Then
+                cEnsambladosCLR.Quitar(BaseDatosActual, UltimaParte(lst(lst.Count - 1)), lst.Exists(Function(x) x.Tipo = eTok.Crudo AndAlso x.Texto = "IF EXISTS"))
+                Return ""
+            End If
+            Dim nFrom = lst.FindIndex(Function(x) x.Es("FROM"))
+            If nFrom < 0 OrElse nFrom + 1 >= lst.Count OrElse lst(nFrom + 1).Tipo <> eTok.Cadena Then Throw New NotSupportedException("CREATE ASSEMBLY: solo FROM 'fichero'.")
+            Dim cLiteral = lst(nFrom + 1).Texto
+            cEnsambladosCLR.Crear(BaseDatosActual, UltimaParte(lst(2)), cLiteral.Substring(1, cLiteral.Length - 2).Replace("''", "'"))
+            Return ""
+        End Function
+
+        Private ReadOnly Property BaseDatosActual As String
+            Get
+                Return If(BaseDatosUse <> "", BaseDatosUse, cBaseDatos)
+            End Get
+        End Property
 
         ''' <summary>DECLARE @a int [= x], @b varchar(10) -> SET @a = x, @b = NULL</summary>
         Private Function TraducirDeclare(nodos As List(Of cToken)) As String
