@@ -6,8 +6,8 @@ Public Class FrmGauge
 
 #Region "Constructores"
 	''' <summary>
-	''' ValorMax must not be zero because Valor divides by it. For example, with ValorMax 200 and
-	''' Valor 50, the bar gets 0.25.
+	''' ValorMax must not be zero because Valor divides by it. The bar shows Valor as a percentage of
+	''' ValorMax (its range is 0 to 100): with ValorMax 200 and Valor 50, the bar gets 25.
 	''' </summary>
 	Public Sub New(ValorMax As Decimal, cMensaje As String, Optional nValorInicial As Decimal = 0, Optional lIsCancelable As Boolean = False)
 		' Esta llamada es exigida por el diseñador.
@@ -69,7 +69,7 @@ Public Class FrmGauge
 
 	Public WriteOnly Property Valor As Decimal
 		Set(value As Decimal)
-			Me.barGauge.Value = value / nValorMax
+			Me.barGauge.Value = value * 100 / nValorMax
 			EvnevioCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)
 		End Set
 	End Property

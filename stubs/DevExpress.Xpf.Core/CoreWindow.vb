@@ -22,6 +22,15 @@ Namespace DevExpress.Xpf.Core
         Public Property ShowIcon As Boolean = True
         Public Property ShowTitle As Boolean = True
 
+        ''' <summary>The caption's parts also carry their names as Name, which is what FindElementByName compares.</summary>
+        Public Overrides Sub OnApplyTemplate()
+            MyBase.OnApplyTemplate()
+            For Each nParte As OtherParts In [Enum].GetValues(GetType(OtherParts))
+                Dim oParte = TryCast(GetTemplateChild(nParte.ToString), FrameworkElement)
+                If oParte IsNot Nothing Then oParte.Name = nParte.ToString
+            Next
+        End Sub
+
         Private Shared Function Plantilla() As ControlTemplate
             Dim oPanel As New FrameworkElementFactory(GetType(DockPanel))
             Dim oSeparador As New FrameworkElementFactory(GetType(Border)) With {.Name = OtherParts.CaptionSeparator.ToString}
