@@ -266,6 +266,14 @@ Public Class cImportacion
 
 		End If
 
+		' The company is the one the post's setting Puestos.ID_Empresa names (as ImportarDatosEmpresa reads it);
+		' its fiscal regime is the setting below.
+		With New XSettings_O_SQL
+			.SELEC(.Valor.CAST(eTipoDatoSQL.KTipoNumerico))
+			.WHERE(.ID_Destino.IGUAL(xAppVars.nID_Puesto), .Settings.Tabla.IGUAL("Puestos"), .Settings.Propiedad.IGUAL("ID_Empresa"))
+			xAppVars.nID_Empresa = oADO.ReturnSQLInt(.GetSQL)
+		End With
+
 		Dim oXSOP As New XSettings_O_SQL
 		With oXSOP
 			.SELEC(.Valor)
