@@ -1,37 +1,53 @@
-' The INI file of the application core (AppINI, what EvnevioAppCore.ReadINIFile hands to ReadINI): values marked "@" are kept encrypted (VC_Crypt).
+' The tablet's settings file TABLET.INI, through the program's TabletINI as InitSesionEmpresa reads it and GuardarTabletINI
+' writes it, on a copy of the file the build ships (copied to the output folder).
 Imports System.IO
-Imports EvnevioCtls
+Imports TabletTPV
 Imports Xunit
 
 Public Class IniTests
 
     <Fact>
-    Sub ValorCifradoSeLeeClaroYSeGuardaCifrado()
-        Dim cFichero As String = Path.Combine(Path.GetTempPath, "ServerNet_" & Guid.NewGuid.ToString("N") & ".ini")
+    Sub TabletINIEnviadoSeLeeYSeGuardaConservandoLasDemasLineas()
+        Dim cFichero As String = Path.Combine(Path.GetTempPath, "TABLET_" & Guid.NewGuid.ToString("N") & ".INI")
+        File.Copy(Path.Combine(AppContext.BaseDirectory, "TABLET.INI"), cFichero)
         Try
-            Dim cCifrado As String = Nothing
-            Assert.Equal(VC_Crypt.OK, VC_Crypt.EnCrypt("secreto", cCifrado, Nothing))
-            File.WriteAllText(cFichero, "; conexión" & vbCrLf & "SERVIDOR=127.0.0.1" & vbCrLf & "PASSWORD=@" & cCifrado & vbCrLf)
+            Dim oINI As New TabletINI(cFichero)
+            Assert.True(oINI.Load())
+            ' What the session connects with: the local database, the ERP's server, databases and login, its version.
+            Assert.Equal("GestionTPVTablet", oINI.GetStr("DB_NAME_TABLET"))
+            Assert.Equal("127.0.0.1", oINI.GetStr("SERVER_ORIGEN_NAME"))
+            Assert.NotEqual("", oINI.GetStr("SERVER_ORIGEN_DB_GRUPO"))
+            Assert.NotEqual("", oINI.GetStr("SERVER_ORIGEN_DB_EMPRESA"))
+            Assert.Equal("tpv", oINI.GetStr("SERVER_ORIGEN_USER"))
+            Assert.Equal("tpv", oINI.GetStr("SERVER_ORIGEN_PASSWORD"))
+            Assert.False(oINI.GetBoolean("SERVER_ORIGEN_NET"))
+            Assert.Equal(1, oINI.GetInt32("ID_TABLET"))
+            Assert.Equal(2, oINI.GetInt32("DECIMALES_PRECIO_IVA"))
 
-            Dim oINI As New AppINI
-            Assert.Equal(INIFile.INI_OK, oINI.ReadDataFile(cFichero))
-            Assert.Equal("127.0.0.1", oINI("servidor"))
-            Assert.Equal("secreto", oINI("PASSWORD"))
+            ' As GuardarTabletINI: a changed value, and the password stored encrypted.
+            Dim aAntes As String() = File.ReadAllLines(cFichero)
+            oINI("DEV_THEME") = "1"
+            oINI("SERVER_ORIGEN_PASSWORD") = oINI.EnCrypt("otra clave")
+            Assert.True(oINI.Save())
 
-            oINI("PASSWORD") = "otra clave"
-            oINI("USER") = "tpv"
-            Assert.Equal(INIFile.INI_OK, oINI.SaveDataFile(cFichero))
+            Dim aDespues As String() = File.ReadAllLines(cFichero)
+            Assert.Equal(aAntes.Length, aDespues.Length)
+            For n As Integer = 0 To aAntes.Length - 1
+                If aAntes(n).StartsWith("DEV_THEME=") Then
+                    Assert.Equal("DEV_THEME=1", aDespues(n))
+                ElseIf aAntes(n).StartsWith("SERVER_ORIGEN_PASSWORD=") Then
+                    Assert.StartsWith("SERVER_ORIGEN_PASSWORD=@", aDespues(n))
+                    Assert.DoesNotContain("otra clave", aDespues(n))
+                Else
+                    Assert.Equal(aAntes(n), aDespues(n))
+                End If
+            Next
 
-            Dim cTexto As String = File.ReadAllText(cFichero)
-            Assert.StartsWith("; conexión" & vbCrLf & "SERVIDOR=127.0.0.1" & vbCrLf & "PASSWORD=@", cTexto)
-            Assert.DoesNotContain("otra clave", cTexto)
-            Assert.Contains("USER=tpv", cTexto)
-
-            Dim oRelectura As New AppINI
-            Assert.Equal(INIFile.INI_OK, oRelectura.ReadDataFile(cFichero))
-            Assert.Equal("otra clave", oRelectura("PASSWORD"))
-            Assert.Equal("tpv", oRelectura.GetStr("USER"))
-            Assert.Equal(INIFile.INI_FILE_NOT_FOUND, New AppINI().ReadDataFile(cFichero & ".no"))
+            Dim oRelectura As New TabletINI(cFichero)
+            Assert.Equal("otra clave", oRelectura.GetStr("SERVER_ORIGEN_PASSWORD"))
+            Assert.True(oRelectura.IsEncrypted(oRelectura.QueryToken("SERVER_ORIGEN_PASSWORD")))
+            Assert.Equal(1, oRelectura.GetInt32("DEV_THEME"))
+            Assert.False(New TabletINI(cFichero & ".no").Load())
         Finally
             File.Delete(cFichero)
         End Try
