@@ -215,44 +215,12 @@ Namespace DevExpress.Xpf.LayoutControl
         End Sub
     End Class
 
-    ''' <summary>A tile: a clickable box with a header and content; the header shows along its bottom, a disabled tile dimmed.</summary>
+    ''' <summary>A tile: a clickable box with a header and content.</summary>
     Public Class Tile
         Inherits Button
 
-        Public Shared ReadOnly HeaderProperty As DependencyProperty = DependencyProperty.Register("Header", GetType(Object), GetType(Tile))
-
-        Public Sub New()
-            Template = Plantilla()
-        End Sub
-
         Public Property Header As Object
-            Get
-                Return GetValue(HeaderProperty)
-            End Get
-            Set(value As Object)
-                SetValue(HeaderProperty, value)
-            End Set
-        End Property
-
         Public Property Size As TileSize = TileSize.Large
-
-        Private Shared Function Plantilla() As ControlTemplate
-            Dim oBorde As New FrameworkElementFactory(GetType(Border))
-            oBorde.SetValue(Border.PaddingProperty, New Thickness(8))
-            oBorde.SetBinding(Border.BackgroundProperty, New System.Windows.Data.Binding("Background") With {.RelativeSource = System.Windows.Data.RelativeSource.TemplatedParent})
-            Dim oPanel As New FrameworkElementFactory(GetType(DockPanel))
-            Dim oCabecera As New FrameworkElementFactory(GetType(ContentPresenter))
-            oCabecera.SetValue(DockPanel.DockProperty, Dock.Bottom)
-            oCabecera.SetBinding(ContentPresenter.ContentProperty, New System.Windows.Data.Binding("Header") With {.RelativeSource = System.Windows.Data.RelativeSource.TemplatedParent})
-            oPanel.AppendChild(oCabecera)
-            oPanel.AppendChild(New FrameworkElementFactory(GetType(ContentPresenter)))
-            oBorde.AppendChild(oPanel)
-            Dim oPlantilla As New ControlTemplate(GetType(Tile)) With {.VisualTree = oBorde}
-            Dim oDesactivado As New Trigger With {.Property = UIElement.IsEnabledProperty, .Value = False}
-            oDesactivado.Setters.Add(New Setter(UIElement.OpacityProperty, 0.4))
-            oPlantilla.Triggers.Add(oDesactivado)
-            Return oPlantilla
-        End Function
     End Class
 
     ''' <summary>A panel of tiles.</summary>
