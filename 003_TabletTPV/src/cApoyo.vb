@@ -607,10 +607,10 @@ Public Class cApoyo
                     Case 2
                         nDto = .Valor.Redondear(4, 0)
                     Case 3
-                        nPrecio = nPrecio * (1 + .Valor / 100).Redondear(rvArticulo.Familias.DecPrecioVentas, 0)
+                        nPrecio = (nPrecio * (1 + .Valor / 100)).Redondear(rvArticulo.Familias.DecPrecioVentas, 0)
                         lBorrarDto = True
                     Case 4
-                        nPrecio = rvArticulo.Coste * (1 + .Valor / 100).Redondear(rvArticulo.Familias.DecPrecioVentas, 0)
+                        nPrecio = (rvArticulo.Coste * (1 + .Valor / 100)).Redondear(rvArticulo.Familias.DecPrecioVentas, 0)
                         lBorrarDto = True
                     Case 1
                         nPrecio = .Valor.Redondear(rvArticulo.Familias.DecPrecioVentas, 0)

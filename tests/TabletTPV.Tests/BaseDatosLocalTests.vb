@@ -79,6 +79,16 @@ Public Class BaseDatosLocalTests
     End Sub
 
     <Fact>
+    Public Sub VB6_ElPorcentajeSobreElPrecioYElMargenSobreElCoste_DanElPrecioRedondeado()
+        Instalar(False)
+        Fila(5, cEnums.eTarifas_Como_VB6.DtoPrecio, -12.5D, nFabricante:=30)
+        Fila(6, cEnums.eTarifas_Como_VB6.MargenCoste, 12.5D, nFabricante:=30)
+
+        Assert.Equal(17.5D, Precio(1, 5))
+        Assert.Equal(13.5D, Precio(1, 6))
+    End Sub
+
+    <Fact>
     Public Sub NET_GetTarifaTablet_SeInstalaYDaElPorcentajeSobreElPrecioDelFabricanteYSuDescuentoPorUnidad()
         Instalar(True)
         Fila(5, cEnums.eTarifas_Como_NET.DtoPrecio, -10, nFabricante:=30, nDtoEurosXUd:=0.5D)
