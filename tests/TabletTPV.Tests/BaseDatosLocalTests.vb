@@ -1,5 +1,6 @@
 ' The local database's price procedure (cApoyo.CrearBaseDatos installs it: ProcTarifa.sql in the VB6 version, the CLR
-' assembly SqlServerProject.dll in the NET one) and the prices cApoyo.GetPrecioTarifa gets from it on MariaDB.
+' assembly SqlServerProject.dll in the NET one) and the prices cApoyo.GetPrecioTarifa gets from it on MariaDB; the rules of
+' the rows are those of ProcTarifa.sql (GetTarifaTablet is a stand-in's).
 ' CrearBaseDatos and CrearProcedimientosAlmacenados cannot run here (a WPF DoEvents; AppTabletTPV, a WPF Application).
 Imports ClasesBase
 Imports StructsEvnevio
@@ -112,38 +113,32 @@ Public Class BaseDatosLocalTests
         Assert.Equal(10D, nDto)
     End Sub
 
-    <Theory>
-    <InlineData(False)>
-    <InlineData(True)>
-    Public Sub LaFilaMasConcreta_ElArticuloSobreElFabricanteYEsteSobreLaCategoria(lNet As Boolean)
-        Instalar(lNet)
-        Fila(5, cEnums.eTarifas_Como_NET.PrecioDirecto, 9, nCategoria:=40)
-        Fila(5, cEnums.eTarifas_Como_NET.PrecioDirecto, 8, nFabricante:=30)
+    <Fact>
+    Public Sub VB6_LaFilaMasConcreta_ElArticuloSobreElFabricanteYEsteSobreLaCategoria()
+        Instalar(False)
+        Fila(5, cEnums.eTarifas_Como_VB6.PrecioDirecto, 9, nCategoria:=40)
+        Fila(5, cEnums.eTarifas_Como_VB6.PrecioDirecto, 8, nFabricante:=30)
         Assert.Equal(8D, Precio(1, 5))
 
-        Fila(5, cEnums.eTarifas_Como_NET.PrecioDirecto, 7, nArticulo:=100)
+        Fila(5, cEnums.eTarifas_Como_VB6.PrecioDirecto, 7, nArticulo:=100)
         Assert.Equal(7D, Precio(1, 5))
     End Sub
 
-    <Theory>
-    <InlineData(False)>
-    <InlineData(True)>
-    Public Sub LaTarifaDeExcepciones_PasaPorDelanteDeLaNormal(lNet As Boolean)
-        Instalar(lNet)
-        Fila(5, cEnums.eTarifas_Como_NET.PrecioDirecto, 7, nArticulo:=100)
-        Fila(6, cEnums.eTarifas_Como_NET.PrecioDirecto, 6, nCategoria:=40)
+    <Fact>
+    Public Sub VB6_LaTarifaDeExcepciones_PasaPorDelanteDeLaNormal()
+        Instalar(False)
+        Fila(5, cEnums.eTarifas_Como_VB6.PrecioDirecto, 7, nArticulo:=100)
+        Fila(6, cEnums.eTarifas_Como_VB6.PrecioDirecto, 6, nCategoria:=40)
 
         Assert.Equal(6D, Precio(1, 5, 6))
     End Sub
 
-    <Theory>
-    <InlineData(False)>
-    <InlineData(True)>
-    Public Sub UnaFilaValeDesdeSusUdsMinYHastaSuFechaFinal(lNet As Boolean)
-        Instalar(lNet)
-        Fila(5, cEnums.eTarifas_Como_NET.PrecioDirecto, 7, nArticulo:=100)
-        Fila(5, cEnums.eTarifas_Como_NET.PrecioDirecto, 6, nArticulo:=100, nUdsMin:=10)
-        Fila(5, cEnums.eTarifas_Como_NET.PrecioDirecto, 5, nArticulo:=100, cFechaFinal:="'2025-06-14'")
+    <Fact>
+    Public Sub VB6_UnaFilaValeDesdeSusUdsMinYHastaSuFechaFinal()
+        Instalar(False)
+        Fila(5, cEnums.eTarifas_Como_VB6.PrecioDirecto, 7, nArticulo:=100)
+        Fila(5, cEnums.eTarifas_Como_VB6.PrecioDirecto, 6, nArticulo:=100, nUdsMin:=10)
+        Fila(5, cEnums.eTarifas_Como_VB6.PrecioDirecto, 5, nArticulo:=100, cFechaFinal:="'2025-06-14'")
 
         Assert.Equal(7D, Precio(9, 5))
         Assert.Equal(6D, Precio(12, 5))
