@@ -541,9 +541,10 @@ Public Class FrmClientes
         End If
     End Function
     ''' <summary>
-    ''' cCIF is ByRef, so any rewrite here reaches ValidarNIF's caller.
+    ''' cCIF is ByVal: a NIE's X, Y or Z becomes its digit only for the check, and the NIF saved
+    ''' keeps its letter.
     ''' </summary>
-    Private Function Check_CIF(ByRef cCIF As String) As Boolean
+    Private Function Check_CIF(ByVal cCIF As String) As Boolean
         Dim nWeight_ControlNumeric As String = If(cCIF.Length > 1, cCIF.Substring(1, 1), "")
         ' A CIF or NIE must be exactly 9 characters long, with a digit in the second position.
         If Not cCIF.Length = 9 Or nWeight_ControlNumeric < "0" Or nWeight_ControlNumeric > "9" Then
@@ -1023,7 +1024,7 @@ Public Class FrmClientes
             grd.Columns.Item("CPostal").AutoFilterValue = getCPostal.Text
             grd.Columns.Item("Telefono1").AutoFilterValue = getTelefono.Text
             grd.Columns.Item("Movil").AutoFilterValue = getMovil.Text
-            grd.Columns.Item("Grupos_Tarifas.Valor").AutoFilterValue = getTarifa.Text
+            grd.Columns.Item("Grupos_Tarifa.Valor").AutoFilterValue = getTarifa.Text
             grd.Columns.Item("MetodosPago.NombreDoc").AutoFilterValue = getComoPago.Text
             grd.Columns.Item("Zonas.Nombre").AutoFilterValue = getZona.Text
             grd.Columns.Item("OrdenZona").AutoFilterValue = getOrdenZona.Text
@@ -1040,7 +1041,7 @@ Public Class FrmClientes
             grd.Columns.Item("CPostal").AutoFilterValue = Nothing
             grd.Columns.Item("Telefono1").AutoFilterValue = Nothing
             grd.Columns.Item("Movil").AutoFilterValue = Nothing
-            grd.Columns.Item("Grupos_Tarifas.Valor").AutoFilterValue = Nothing
+            grd.Columns.Item("Grupos_Tarifa.Valor").AutoFilterValue = Nothing
             grd.Columns.Item("MetodosPago.NombreDoc").AutoFilterValue = Nothing
             grd.Columns.Item("Zonas.Nombre").AutoFilterValue = Nothing
             grd.Columns.Item("OrdenZona").AutoFilterValue = Nothing

@@ -10,15 +10,18 @@ Namespace EvnevioCtls
             Return Math.Round(nValor, nDecimales, If(nModo = 0, MidpointRounding.AwayFromZero, MidpointRounding.ToEven))
         End Function
 
-        ''' <summary>True when the value equals one of the list's.</summary>
+        ''' <summary>
+        ''' True when the value equals one of the list's. The values are comparable (numbers, enums, texts), so a
+        ''' window's InList(x, a, b) calls the function, not an extension of the window itself (Me).
+        ''' </summary>
         <Extension>
-        Public Function InList(Of T)(xValor As T, ParamArray aLista() As T) As Boolean
+        Public Function InList(Of T As IComparable)(xValor As T, ParamArray aLista() As T) As Boolean
             Return aLista IsNot Nothing AndAlso aLista.Contains(xValor)
         End Function
 
         ''' <summary>The same for values of mixed types (an Integer and enum members): compared as data (5 equals 5D and an enum member of 5).</summary>
         <Extension>
-        Public Function InList(xValor As Object, ParamArray aLista() As Object) As Boolean
+        Public Function InList(xValor As IComparable, ParamArray aLista() As Object) As Boolean
             Return aLista IsNot Nothing AndAlso aLista.Any(Function(x) Iguales(xValor, x))
         End Function
 
@@ -29,18 +32,18 @@ Namespace EvnevioCtls
         End Function
 
         <Extension>
-        Public Function NotInList(Of T)(xValor As T, ParamArray aLista() As T) As Boolean
+        Public Function NotInList(Of T As IComparable)(xValor As T, ParamArray aLista() As T) As Boolean
             Return Not InList(xValor, aLista)
         End Function
 
         <Extension>
-        Public Function NotInList(xValor As Object, ParamArray aLista() As Object) As Boolean
+        Public Function NotInList(xValor As IComparable, ParamArray aLista() As Object) As Boolean
             Return Not InList(xValor, aLista)
         End Function
 
         ''' <summary>True when the enum value is none of the members listed.</summary>
         <Extension>
-        Public Function NotInEnumList(Of T As Structure)(xValor As T, ParamArray aLista() As T) As Boolean
+        Public Function NotInEnumList(Of T As {Structure, IComparable})(xValor As T, ParamArray aLista() As T) As Boolean
             Return Not InList(xValor, aLista)
         End Function
 
@@ -65,7 +68,7 @@ Namespace EvnevioCtls
 
         ''' <summary>True when the value equals one of the list's (InList under the name of the SQL builder's IN).</summary>
         <Extension>
-        Public Function EN(Of T)(xValor As T, ParamArray aLista() As T) As Boolean
+        Public Function EN(Of T As IComparable)(xValor As T, ParamArray aLista() As T) As Boolean
             Return InList(xValor, aLista)
         End Function
 
