@@ -266,7 +266,15 @@ Namespace EvnevioDatos
             Next
         End Sub
 
+        ''' <summary>
+        ''' The first row that meets the condition; given a key (oX2, a function of the row), the one of greatest key
+        ''' (cApoyo.BuscaImpuestoVB6: the rate of latest FechaInicial in force).
+        ''' </summary>
         Public Function SelectRow(oCondicion As Func(Of T, Boolean), Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As T
+            Dim oClave = TryCast(oX2, [Delegate])
+            If oClave IsNot Nothing Then
+                Return Me.Where(oCondicion).OrderByDescending(Function(r) CType(oClave.DynamicInvoke(r), IComparable)).FirstOrDefault
+            End If
             For Each r In Me
                 If oCondicion(r) Then Return r
             Next
