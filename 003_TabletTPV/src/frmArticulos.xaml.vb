@@ -917,6 +917,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
         dlg.xVars.rvDocX = rvDocX
         dlg.xVars.lEditable = lEditable
         dlg.xVars.lStockEspecial = lStockEspecial
+        dlg.xVars.lCompra = xVars.rvProveedor IsNot Nothing
         If rvUdsDepositarias IsNot Nothing Then
             dlg.xVars.nUdsDepositarias = rvUdsDepositarias.UdsDepQuedan
         End If
