@@ -83,6 +83,7 @@ Public Class FrmDocsProveedores
             .SELEC(.Proveedores.NombreApellidos,
                    .Proveedores.evnevioID,
                    .Proveedores.DtoLinea,
+                   .Proveedores.RegFiscal,
                    .Grupos_Tarifa.evnevioID,
                    .Grupos_Tarifa.Valor)
             .WHERE(.ID_Proveedor.ISNOTEMPTY,
