@@ -14,6 +14,10 @@ Public Class DocumentosTests
     Private Shared ReadOnly dFecha As New Date(2025, 6, 15)
     Private ReadOnly db As BaseDatos
 
+    ' The session's globals these tests set, given back as they were.
+    Private ReadOnly oAntes As (String, Integer, Boolean, cApoyo, cConfig) =
+        (xAppVars.cDB_NAME_TABLET, xAppVars.nDecimalesDivisa, xAppVars.IsVersionNet, VarsGloblales.oApoyo, VarsGloblales.oConfig)
+
     Public Sub New(db As BaseDatos)
         Me.db = db
         db.Ejecutar($"DROP DATABASE IF EXISTS `{cDB}`; CREATE DATABASE `{cDB}`")
@@ -25,6 +29,8 @@ Public Class DocumentosTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        xAppVars.cDB_NAME_TABLET = oAntes.Item1 : xAppVars.nDecimalesDivisa = oAntes.Item2 : xAppVars.IsVersionNet = oAntes.Item3
+        VarsGloblales.oApoyo = oAntes.Item4 : VarsGloblales.oConfig = oAntes.Item5
         db.oADO.ChangeDataBase(BaseDatos.cDBTablet)
         db.Ejecutar($"DROP DATABASE IF EXISTS `{cDB}`")
     End Sub
