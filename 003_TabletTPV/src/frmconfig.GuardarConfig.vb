@@ -67,6 +67,8 @@ Partial Public Class FrmConfig
             oApoyo.ShowMessage("No se ha podido guardar la configuración en el fichero " & AppTabletTPV.CurrentConfig.TabletINI, FrmMessage.eTipoMensaje.Error)
             Return False
         End If
+        ' The theme chosen takes effect now: the menu repaints with the ColorTheme resource that SetTheme sets.
+        oApoyo.SetTheme(CType(xAppVars.nTheme, cEnums.eDevThemes))
         Return True
     End Function
 

@@ -38,6 +38,8 @@ Namespace DevExpress.Xpf.Grid
         Public Shared ReadOnly ViewProperty As DependencyProperty = DependencyProperty.Register("View", GetType(DataViewBase), GetType(DataControlBase),
             New PropertyMetadata(Nothing, Sub(d, e) CType(d, DataControlBase).CambioView(e.OldValue, e.NewValue)))
 
+        ''' <summary>CurrentItemChanged is raised as a routed event: its Source and OriginalSource are the grid (FrmGaleria's three grids share one handler and read it).</summary>
+        Private Shared ReadOnly oEventoCurrentItemChanged As RoutedEvent = EventManager.RegisterRoutedEvent("CurrentItemChanged", RoutingStrategy.Direct, GetType(CurrentItemChangedEventHandler), GetType(DataControlBase))
         Public Event CurrentItemChanged As CurrentItemChangedEventHandler
 
         Public Sub New()
@@ -122,7 +124,7 @@ Namespace DevExpress.Xpf.Grid
                 View.FocusedRowHandle = GetRowHandleByItem(oNuevo)
                 lSincronizando = False
             End If
-            RaiseEvent CurrentItemChanged(Me, New CurrentItemChangedEventArgs(oAnterior, oNuevo))
+            RaiseEvent CurrentItemChanged(Me, New CurrentItemChangedEventArgs(oAnterior, oNuevo) With {.RoutedEvent = oEventoCurrentItemChanged, .Source = Me})
         End Sub
 
         ''' <summary>Called by the view when its focused row moves: the current item follows.</summary>
