@@ -1,6 +1,6 @@
-' The databases of the tests on MariaDB (README, "Database"): the tablet's own, the ERP company's two (the one the
-' export writes into, and its "@E" data database that the NET version reads through the linked server), and the ERP's
-' group database (countries, provinces, users).
+' The databases of the tests on MariaDB (README, "Database"): the tablet's own, the ERP company's three (the one the
+' export writes into, its "@E" data database that the NET version reads through the linked server, and its "@X"
+' sales-area database), and the ERP's group database (countries, provinces, users).
 Imports System.Reflection
 Imports ClasesBase
 Imports EvnevioDatos
@@ -21,6 +21,8 @@ Public Class BaseDatos
     Public Const cDBEmpresa As String = "tpv_test_erp"
     ''' <summary>The company's data database, as cAppGlobal.ConfigureTablasRemotasNET names it (cDBEmpresa &amp; "@E").</summary>
     Public Const cDBEmpresaDatos As String = cDBEmpresa & "@E"
+    ''' <summary>The company's sales-area database (cDBEmpresa &amp; "@X"), where cStock and cCobrosPendientes read what the sales areas took.</summary>
+    Public Const cDBEmpresaVentas As String = cDBEmpresa & "@X"
     ''' <summary>xAppVars.cSERVER_ORIGEN_DB_GRUPO: the group's tables, as cAppGlobal.ConfigureTablasRemotas names them.</summary>
     Public Const cDBGrupo As String = "tpv_test_grupo"
 
@@ -30,7 +32,7 @@ Public Class BaseDatos
     Public Sub New()
         oCn = New MySqlConnection($"Server={cServidor};Port=3306;User ID=tpv;Password=tpv;AllowUserVariables=true")
         oCn.Open()
-        For Each cDB In {cDBTablet, cDBEmpresa, cDBEmpresaDatos, cDBGrupo}
+        For Each cDB In {cDBTablet, cDBEmpresa, cDBEmpresaDatos, cDBEmpresaVentas, cDBGrupo}
             Ejecutar($"DROP DATABASE IF EXISTS `{cDB}`; CREATE DATABASE `{cDB}`")
         Next
         ' As cAppGlobal.OpenConexion and InitSesionEmpresa: the principal connection opens on master, then moves to the tablet's database.
@@ -67,7 +69,7 @@ Public Class BaseDatos
 
     Public Sub Dispose() Implements IDisposable.Dispose
         oADO.Dispose()
-        For Each cDB In {cDBTablet, cDBEmpresa, cDBEmpresaDatos, cDBGrupo}
+        For Each cDB In {cDBTablet, cDBEmpresa, cDBEmpresaDatos, cDBEmpresaVentas, cDBGrupo}
             Ejecutar($"DROP DATABASE IF EXISTS `{cDB}`")
         Next
         oCn.Dispose()
