@@ -25,6 +25,8 @@ Partial Public Class FrmConfig
             .cSERVER_ORIGEN_DB_EMPRESA = Texto(getBDEmpresa.EditValue)
             .cSERVER_ORIGEN_USER = Texto(getUsuarioDB.EditValue)
             .cSERVER_ORIGEN_PASSWORD = Texto(getContraseñaDB.EditValue)
+            ' A server renamed away: the session goes on with the first one, the one the menu's list then shows.
+            If .NombreServidorActual <> .cSERVER_ORIGEN_NAME AndAlso .NombreServidorActual <> .cSERVER_ORIGEN_NAME_2 Then .NombreServidorActual = .cSERVER_ORIGEN_NAME
 
             If .IsVersionNet Then
                 .lGestionarRutas = chkGestionarRutas.IsChecked.GetValueOrDefault

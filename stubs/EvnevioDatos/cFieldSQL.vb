@@ -133,11 +133,11 @@ Namespace EvnevioDatos
             Return oT.GuardarBlob(Me, aBytes, nID, oADO)
         End Function
 
-        ''' <summary>Encodes the WPF image (PNG) and writes it into this column of the row nID.</summary>
+        ''' <summary>Encodes the WPF image as the resource type nTipo says (2, eAppBlobs_TipoRecurso.JPEG: JPEG; else PNG) and writes it into this column of the row nID.</summary>
         Public Function STORE_IMAGE(oImagen As System.Windows.Media.Imaging.BitmapSource, nID As Integer, Optional nTipo As Integer = 0, Optional oADO As cADO = Nothing) As Boolean
             Dim aBytes As Byte() = Nothing
             If oImagen IsNot Nothing Then
-                Dim oEnc As New System.Windows.Media.Imaging.PngBitmapEncoder()
+                Dim oEnc As System.Windows.Media.Imaging.BitmapEncoder = If(nTipo = 2, New System.Windows.Media.Imaging.JpegBitmapEncoder(), CType(New System.Windows.Media.Imaging.PngBitmapEncoder(), System.Windows.Media.Imaging.BitmapEncoder))
                 oEnc.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(oImagen))
                 Using ms As New IO.MemoryStream
                     oEnc.Save(ms)
