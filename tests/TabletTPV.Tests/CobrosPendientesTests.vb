@@ -77,8 +77,16 @@ Public Class CobrosPendientesTests
 
     <Fact>
     Public Sub ComprobarCobrosPendientes_TraeLosEfectosDelERPALosVencimientosYAlPendienteDelCliente_YMarcaLosNuevos()
-        ' The buttons of FrmClientes/FrmDocsClientes/FrmArticulos: the client's ID in the ERP.
-        Dim tv = New cCobrosPendientes().ComprobarCobrosPendientes(300)
+        ' The buttons of FrmClientes/FrmDocsClientes/FrmArticulos: the client's ID in the ERP and the list of its local
+        ' collections they have shown (FrmDocsClientes.MostrarCobrosPendientesCliente), refilled.
+        Dim tvPrevios As New VencimientosList
+        With tvPrevios.SQL
+            .SELEC(cSelecs.GetAllCamposSelectVencimientos(tvPrevios.SQL))
+            .WHERE(.ID_Quien.IGUAL(300), .Flags.BIT_INACTIVO(1))
+        End With
+        Assert.True(tvPrevios.Execute)
+        Dim tv = New cCobrosPendientes().ComprobarCobrosPendientes(300, tvPrevios)
+        Assert.Same(tvPrevios, tv)
 
         ' The list for FrmCobrosPendientes: the client's collections that are not the tablet's own, oldest document first.
         Assert.Equal({"22 Albarán 11 Tarjeta", "21 Factura 10 Contado"}, tv.Select(Function(rv) $"{rv.ID_Origen} {rv.Concepto} {rv.V_MetodoPagoNombre}"))
