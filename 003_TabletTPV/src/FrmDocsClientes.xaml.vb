@@ -1644,7 +1644,7 @@ Partial Public Class FrmDocsClientes
             ' removes the client from the Monday list.
             fnoVisitados = Function(rv0) rv0.DiasSemana.TestBit(GetDiaSemanaBitMask(nDia)) AndAlso
                                rv0.evnevioID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
-                               rv0.ID_Origen.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha.IsNotEmpty AndAlso rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.Clientes.ID_Origen).ToArray) AndAlso
+                               rv0.evnevioID.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha.IsNotEmpty AndAlso rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
                                rv0.evnevioID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha.DayOfWeek = nDia).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
         End If
         If lGestionZonas Then
@@ -1653,14 +1653,14 @@ Partial Public Class FrmDocsClientes
                 ' With "all zones" selected, a client is pending unless it already has a document,
                 ' visit or other document dated today.
                 fzona = Function(rv0) rv0.evnevioID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
-                                rv0.ID_Origen.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.Clientes.ID_Origen).ToArray) AndAlso
+                                rv0.evnevioID.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
                                 rv0.evnevioID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha = Date.Today).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
             Else
                 ' With a zone selected, only clients of that zone are listed, and only today's
                 ' records of the same zone remove them.
                 fzona = Function(rv0) rv0.ID_Zona = nID_Zona AndAlso
                                 rv0.evnevioID.NotInList(tvDocs.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
-                                rv0.ID_Origen.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.Clientes.ID_Origen).ToArray) AndAlso
+                                rv0.evnevioID.NotInList(tvVisitas.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray) AndAlso
                                 rv0.evnevioID.NotInList(tvClientesOtrosDocumentos.SelectRows(Function(rv2) rv2.Fecha = Date.Today AndAlso rv2.Clientes.ID_Zona = nID_Zona).Fn.DistinctValues(Function(rv2) rv2.ID_Cliente).ToArray)
             End If
         End If
