@@ -1,6 +1,8 @@
-' The export of the tablet's documents into the ERP's import tables (cExportacion.vb, the VB6 version): the steps
-' that run without the progress window. CargarDocumentos, GuardarDocumentos and the others write to the window
-' (oGauge, a WPF window) and are not run here; the documents are built as CargarDocumentos loads them.
+' The export of the tablet's documents to the ERP: into its import tables Data_Imp/Data_ImpX (cExportacion.vb, the
+' VB6 version) and into its own DocCli/DocCliX/Efectos/DocPro (cExportacionNET.vb, the NET version). The steps that
+' run without the progress window: CargarDocumentos, GuardarDocumentos and the others write to the window (oGauge, a
+' WPF window) and are not run here; the documents are built as CargarDocumentos loads them, and the batch is run as
+' GuardarDocumentos runs it.
 Imports System.Data
 Imports EvnevioDatos
 Imports StructsEvnevio
@@ -20,6 +22,25 @@ Public Class ExportacionTests
             dlDatosOrigen = New cDataList(Nothing) With {.ADOactual = oADO}
         End Sub
         ''' <summary>GuardarDoc queues each document's script under its local ID in dlDatosOrigen.</summary>
+        Public Function Guardar(ParamArray aDocs As DocsRow()) As cDataList
+            For Each rvDoc In aDocs
+                tvDocs.Add(rvDoc)
+                GuardarDoc(rvDoc)
+            Next
+            Return dlDatosOrigen
+        End Function
+        Public Function Comprobar() As Boolean
+            Return ComprobarDocumentos()
+        End Function
+    End Class
+
+    ''' <summary>The NET export on its connection to the company's data database (DB_EMPRESA@E).</summary>
+    Private Class ExportacionNET
+        Inherits cExportacionNET
+        Public Sub New(oADO As cADO)
+            oADOorigen = oADO
+            dlDatosOrigen = New cDataList(Nothing) With {.ADOactual = oADO}
+        End Sub
         Public Function Guardar(ParamArray aDocs As DocsRow()) As cDataList
             For Each rvDoc In aDocs
                 tvDocs.Add(rvDoc)
@@ -83,6 +104,52 @@ Public Class ExportacionTests
 
         ' ComprobarDocumentos: rows and units of each new header match its lines plus payments (4 rows and 7 units for 57).
         Assert.True(oExportacion.Comprobar())
+        Assert.True(oADOorigen.CommitTrans("Exportacion"))
+        oADOorigen.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub GuardarDocNET_CreaElDocumentoDelClienteConSusLineasYCobros_YElDelProveedor_YComprobarLoSincroniza()
+        Dim cEmpDatos = BaseDatos.cDBEmpresaDatos
+        xAppVars.IsVersionNet = True
+        xAppVars.cSERVER_ORIGEN_DB_EMPRESA = BaseDatos.cDBEmpresa
+        xAppVars.cIdentificadorTablet = "TB-07"
+        oConfig.rvConfig.ID_Serie = 4
+        For Each t In {("DocCli", CType(New DocCli_NET_SQL, cDatosSQL)), ("DocCliX", New DocCliX_NET_SQL), ("DocPro", New DocPro_NET_SQL),
+                       ("DocProX", New DocProX_NET_SQL), ("Efectos", New Efectos_NET_SQL), ("PDAs", New PDAs_NET_SQL),
+                       ("PDAs_Sincronizaciones", New PDAs_Sincronizaciones_NET_SQL)}
+            db.CrearTabla(cEmpDatos, t.Item1, t.Item2)
+        Next
+        db.Ejecutar($"INSERT INTO `{cEmpDatos}`.PDAs (evnevioID, Clave) VALUES (3, 'OTRA'), (6, 'TB07'); INSERT INTO `{cEmpDatos}`.DocCli (verialID) VALUES (20)")
+        ' Exportar, NET version: its own connection on DB_EMPRESA@E, in the transaction "Exportacion".
+        Dim oADOorigen As New cADO(False, Nothing)
+        Assert.True(oADOorigen.OpenConexionServer(BaseDatos.cServidor, cEmpDatos, "tpv", "tpv", False, True, False, IsolationLevel.ReadCommitted, Nothing))
+        Assert.True(oADOorigen.BeginTrans("Exportacion", 30, False))
+        Dim oExportacion As New ExportacionNET(oADOorigen)
+
+        ' Order 57 of client 357 (server ID): lines of 2 and 5 units and a payment of 30; delivery note 58 of supplier 90.
+        Dim rv57 = Pedido(57, {2D, 5D}, 30D), rv58 = Pedido(58, {4D}, 0D)
+        rv57.Clientes.Clientes_OrigenNET = New Clientes_NET_Row With {.ClientesX = New ClientesX_NET_Row With {.ID_CuandoPago = 2}}
+        For Each rvDoc In {rv57, rv58}
+            rvDoc.Comentario = "" : rvDoc.FechaEntrega = rvDoc.Fecha : rvDoc.ID_TarifaExcepciones = 0
+            For Each rvDocX In rvDoc.DocsX
+                rvDocX.Descripcion = "Libro" : rvDocX.UdsAuxiliares = 0 : rvDocX.DtoEurosXUd = 0
+            Next
+        Next
+        rv58.ID_Cliente = 0 : rv58.ID_Proveedor = 8 : rv58.Tipo = eDocPro_Tipo.Albaran : rv58.TipoAlbaran = 0 : rv58.NumeroOrigen = "A-1"
+        rv58.Proveedores = New ProveedoresRow With {.ID_Origen = 90, .Proveedores_OrigenNET = New Proveedores_NET_Row With {.ProveedoresX = New ProveedoresX_NET_Row With {.ID_CuandoPago = 0}}}
+        Dim dlScripts = oExportacion.Guardar(rv57, rv58)
+        Assert.True(dlScripts.Execute(False, False, False, True, Nothing, "", ""))
+        rv57.ID_DocDestino = dlScripts.GetInt32("57") : rv58.ID_DocDestino = dlScripts.GetInt32("58")
+        Assert.Equal({21, 1}, {rv57.ID_DocDestino, rv58.ID_DocDestino})
+        Assert.Equal("357 57 4 2", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_Cliente, ' ', Numero, ' ', ID_Serie, ' ', ID_CuandoPago) FROM DocCli WHERE verialID = 21"))
+        Assert.Equal(7, oADOorigen.ReturnSQLInt("SELECT SUM(Uds) FROM DocCliX WHERE ID_Documento = 21"))
+        Assert.Equal($"357 {CInt(eEfectos_Estado.Pagado)} 30", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_Quien, ' ', Estado, ' ', FLOOR(Importe)) FROM Efectos WHERE ID_Origen = 21"))
+        Assert.Equal("90 A-1 4", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(p.ID_Proveedor, ' ', p.NumeroOrigen, ' ', FLOOR(x.Uds)) FROM DocPro p JOIN DocProX x ON x.ID_Documento = p.evnevioID"))
+
+        ' ComprobarDocumentos: each document's lines, units and payments arrived; the tablet's synchronisation is recorded.
+        Assert.True(oExportacion.Comprobar())
+        Assert.Equal($"6 {CInt(ePDAs_Sincronizacion_Tipo.TabletToServidor)}", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_PDA, ' ', Tipo) FROM PDAs_Sincronizaciones"))
         Assert.True(oADOorigen.CommitTrans("Exportacion"))
         oADOorigen.Dispose()
     End Sub
