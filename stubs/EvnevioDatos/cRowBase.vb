@@ -238,10 +238,10 @@ Namespace EvnevioDatos
             Return r
         End Function
 
-        ''' <summary>Converts a database value to the type of a property (DBNull → default, numbers → enums, VB conversions).</summary>
+        ''' <summary>Converts a database value to the type of a property (DBNull → default, a text's is "", numbers → enums, VB conversions).</summary>
         Friend Shared Function ConvertirValor(v As Object, t As Type) As Object
             If v Is Nothing OrElse TypeOf v Is DBNull Then
-                If t Is GetType(String) Then Return Nothing
+                If t Is GetType(String) Then Return ""
                 If t.IsValueType Then Return Activator.CreateInstance(t)
                 Return Nothing
             End If

@@ -65,6 +65,14 @@ Public Class ExportacionTests
         db.CrearTabla(BaseDatos.cDBEmpresa, "Data_ImpX", New Data_ImpX_O_SQL)
     End Sub
 
+    ''' <summary>As Exportar: a connection of its own on the ERP's database cDB, in the transaction "Exportacion".</summary>
+    Private Shared Function Conectar(cDB As String) As cADO
+        Dim oADOorigen As New cADO(False, Nothing)
+        Assert.True(oADOorigen.OpenConexionServer(BaseDatos.cServidor, cDB, "tpv", "tpv", False, True, False, IsolationLevel.ReadCommitted, Nothing))
+        Assert.True(oADOorigen.BeginTrans("Exportacion", 30, False))
+        Return oADOorigen
+    End Function
+
     ''' <summary>A client's order as CargarDocumentos loads it: lines (a text is a comment line) and a payment.</summary>
     Private Shared Function Pedido(nDoc As Integer, aLineas As Object(), nPago As Decimal) As DocsRow
         Dim rvDoc As New DocsRow With {.evnevioID = nDoc, .Numero = nDoc, .Tipo = eDocCli_Tipo.Pedido, .Fecha = #3/1/2024#,
@@ -86,10 +94,7 @@ Public Class ExportacionTests
     Public Sub GuardarDoc_EnviaCadaDocumentoConSusLineasYPagos_YComprobarDocumentosLosCuadra()
         ' A document imported before this export.
         db.Ejecutar($"INSERT INTO `{BaseDatos.cDBEmpresa}`.Data_Imp (evnevioID) VALUES (40); INSERT INTO `{BaseDatos.cDBEmpresa}`.Data_ImpX (ID_Data_Imp, Uds) VALUES (40, 9)")
-        ' Exportar: a connection of its own on the company's database, in the transaction "Exportacion".
-        Dim oADOorigen As New cADO(False, Nothing)
-        Assert.True(oADOorigen.OpenConexionServer(BaseDatos.cServidor, BaseDatos.cDBEmpresa, "tpv", "tpv", False, True, False, IsolationLevel.ReadCommitted, Nothing))
-        Assert.True(oADOorigen.BeginTrans("Exportacion", 30, False))
+        Dim oADOorigen = Conectar(BaseDatos.cDBEmpresa)
         Dim oExportacion As New Exportacion(oADOorigen)
 
         ' Document 57: lines of 2, 0 and 5 units and a payment; document 58: a comment line. All scripts run in one
@@ -108,9 +113,19 @@ Public Class ExportacionTests
         oADOorigen.Dispose()
     End Sub
 
-    <Fact>
-    Public Sub GuardarDocNET_CreaElDocumentoDelClienteConSusLineasYCobros_YElDelProveedor_YComprobarLoSincroniza()
-        Dim cEmpDatos = BaseDatos.cDBEmpresaDatos
+    ''' <summary>The order as the NET version's CargarDocumentos loads it: also the columns of its own and the client's ERP payment term.</summary>
+    Private Shared Function PedidoNET(nDoc As Integer, aLineas As Object(), nPago As Decimal) As DocsRow
+        Dim rvDoc = Pedido(nDoc, aLineas, nPago)
+        rvDoc.Comentario = "" : rvDoc.FechaEntrega = rvDoc.Fecha : rvDoc.ID_TarifaExcepciones = 0
+        rvDoc.Clientes.Clientes_OrigenNET = New Clientes_NET_Row With {.ClientesX = New ClientesX_NET_Row With {.ID_CuandoPago = 0}}
+        For Each rvDocX In rvDoc.DocsX
+            rvDocX.Descripcion = "Libro" : rvDocX.UdsAuxiliares = 0 : rvDocX.DtoEurosXUd = 0
+        Next
+        Return rvDoc
+    End Function
+
+    ''' <summary>The NET version's session and the ERP tables its export writes, in DB_EMPRESA@E.</summary>
+    Private Function VersionNET() As String
         xAppVars.IsVersionNet = True
         xAppVars.cSERVER_ORIGEN_DB_EMPRESA = BaseDatos.cDBEmpresa
         xAppVars.cIdentificadorTablet = "TB-07"
@@ -118,24 +133,22 @@ Public Class ExportacionTests
         For Each t In {("DocCli", CType(New DocCli_NET_SQL, cDatosSQL)), ("DocCliX", New DocCliX_NET_SQL), ("DocPro", New DocPro_NET_SQL),
                        ("DocProX", New DocProX_NET_SQL), ("Efectos", New Efectos_NET_SQL), ("PDAs", New PDAs_NET_SQL),
                        ("PDAs_Sincronizaciones", New PDAs_Sincronizaciones_NET_SQL)}
-            db.CrearTabla(cEmpDatos, t.Item1, t.Item2)
+            db.CrearTabla(BaseDatos.cDBEmpresaDatos, t.Item1, t.Item2)
         Next
+        Return BaseDatos.cDBEmpresaDatos
+    End Function
+
+    <Fact>
+    Public Sub GuardarDocNET_CreaElDocumentoDelClienteConSusLineasYCobros_YElDelProveedor_YComprobarLoSincroniza()
+        Dim cEmpDatos = VersionNET()
         db.Ejecutar($"INSERT INTO `{cEmpDatos}`.PDAs (evnevioID, Clave) VALUES (3, 'OTRA'), (6, 'TB07'); INSERT INTO `{cEmpDatos}`.DocCli (verialID) VALUES (20)")
-        ' Exportar, NET version: its own connection on DB_EMPRESA@E, in the transaction "Exportacion".
-        Dim oADOorigen As New cADO(False, Nothing)
-        Assert.True(oADOorigen.OpenConexionServer(BaseDatos.cServidor, cEmpDatos, "tpv", "tpv", False, True, False, IsolationLevel.ReadCommitted, Nothing))
-        Assert.True(oADOorigen.BeginTrans("Exportacion", 30, False))
+        ' The NET version's connection is on DB_EMPRESA@E.
+        Dim oADOorigen = Conectar(cEmpDatos)
         Dim oExportacion As New ExportacionNET(oADOorigen)
 
         ' Order 57 of client 357 (server ID): lines of 2 and 5 units and a payment of 30; delivery note 58 of supplier 90.
-        Dim rv57 = Pedido(57, {2D, 5D}, 30D), rv58 = Pedido(58, {4D}, 0D)
-        rv57.Clientes.Clientes_OrigenNET = New Clientes_NET_Row With {.ClientesX = New ClientesX_NET_Row With {.ID_CuandoPago = 2}}
-        For Each rvDoc In {rv57, rv58}
-            rvDoc.Comentario = "" : rvDoc.FechaEntrega = rvDoc.Fecha : rvDoc.ID_TarifaExcepciones = 0
-            For Each rvDocX In rvDoc.DocsX
-                rvDocX.Descripcion = "Libro" : rvDocX.UdsAuxiliares = 0 : rvDocX.DtoEurosXUd = 0
-            Next
-        Next
+        Dim rv57 = PedidoNET(57, {2D, 5D}, 30D), rv58 = PedidoNET(58, {4D}, 0D)
+        rv57.Clientes.Clientes_OrigenNET.ClientesX.ID_CuandoPago = 2
         rv58.ID_Cliente = 0 : rv58.ID_Proveedor = 8 : rv58.Tipo = eDocPro_Tipo.Albaran : rv58.TipoAlbaran = 0 : rv58.NumeroOrigen = "A-1"
         rv58.Proveedores = New ProveedoresRow With {.ID_Origen = 90, .Proveedores_OrigenNET = New Proveedores_NET_Row With {.ProveedoresX = New ProveedoresX_NET_Row With {.ID_CuandoPago = 0}}}
         Dim dlScripts = oExportacion.Guardar(rv57, rv58)
@@ -152,6 +165,33 @@ Public Class ExportacionTests
         Assert.Equal($"6 {CInt(ePDAs_Sincronizacion_Tipo.TabletToServidor)}", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_PDA, ' ', Tipo) FROM PDAs_Sincronizaciones"))
         Assert.True(oADOorigen.CommitTrans("Exportacion"))
         oADOorigen.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub GuardarDocumentos_SiFallaUnaSentencia_SalirConErrorDeshaceLoEnviado()
+        ' The ERP's Data_ImpX lacks the lines' barcode column: the batch inserts the header, then its line fails.
+        db.Ejecutar($"ALTER TABLE `{BaseDatos.cDBEmpresa}`.Data_ImpX DROP COLUMN Barras")
+        Dim oADOorigen = Conectar(BaseDatos.cDBEmpresa)
+        Assert.False(New Exportacion(oADOorigen).Guardar(Pedido(57, {2D}, 0D)).Execute(False, False, False, True, Nothing, "", ""))
+        Assert.Equal(1, oADOorigen.ReturnSQLInt("SELECT COUNT(*) FROM Data_Imp"))
+        ' GuardarDocumentos returns False and SalirConError rolls the transaction back: the header goes too.
+        Assert.True(oADOorigen.RollBackTrans("Exportacion", False))
+        Assert.Equal(0, oADOorigen.ReturnSQLInt("SELECT COUNT(*) FROM Data_Imp"))
+        oADOorigen.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ComprobarDocumentosNET_SinConexionConElServidor_NoDaPorBuenaLaExportacion()
+        Dim oADOorigen = Conectar(VersionNET())
+        Dim oExportacion As New ExportacionNET(oADOorigen)
+        Dim rv57 = PedidoNET(57, {2D}, 0D)
+        Dim dlScripts = oExportacion.Guardar(rv57)
+        Assert.True(dlScripts.Execute(False, False, False, True, Nothing, "", ""))
+        rv57.ID_DocDestino = dlScripts.GetInt32("57")
+        ' The connection to the ERP is lost before the check: it cannot confirm the document, so Exportar rolls back.
+        oADOorigen.Dispose()
+        Assert.False(oExportacion.Comprobar())
+        Assert.Equal(0, db.oADO.ReturnSQLInt($"SELECT COUNT(*) FROM `{BaseDatos.cDBEmpresaDatos}`.DocCli"))
     End Sub
 
 End Class
