@@ -25,6 +25,8 @@ Partial Public Class FrmConfig
             .cSERVER_ORIGEN_DB_EMPRESA = Texto(getBDEmpresa.EditValue)
             .cSERVER_ORIGEN_USER = Texto(getUsuarioDB.EditValue)
             .cSERVER_ORIGEN_PASSWORD = Texto(getContraseñaDB.EditValue)
+            ' A server renamed away: the session goes on with the first one, the one the menu's list then shows.
+            If .NombreServidorActual <> .cSERVER_ORIGEN_NAME AndAlso .NombreServidorActual <> .cSERVER_ORIGEN_NAME_2 Then .NombreServidorActual = .cSERVER_ORIGEN_NAME
 
             If .IsVersionNet Then
                 .lGestionarRutas = chkGestionarRutas.IsChecked.GetValueOrDefault
@@ -67,6 +69,8 @@ Partial Public Class FrmConfig
             oApoyo.ShowMessage("No se ha podido guardar la configuración en el fichero " & AppTabletTPV.CurrentConfig.TabletINI, FrmMessage.eTipoMensaje.Error)
             Return False
         End If
+        ' The theme chosen takes effect now: the menu repaints with the ColorTheme resource that SetTheme sets.
+        oApoyo.SetTheme(CType(xAppVars.nTheme, cEnums.eDevThemes))
         Return True
     End Function
 
