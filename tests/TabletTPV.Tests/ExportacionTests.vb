@@ -1,6 +1,8 @@
-' The export of the tablet's documents into the ERP's import tables (cExportacion.vb, the VB6 version): the steps
-' that run without the progress window. CargarDocumentos, GuardarDocumentos and the others write to the window
-' (oGauge, a WPF window) and are not run here; the documents are built as CargarDocumentos loads them.
+' The export of the tablet's documents to the ERP: into its import tables Data_Imp/Data_ImpX (cExportacion.vb, the
+' VB6 version) and into its own DocCli/DocCliX/Efectos/DocPro (cExportacionNET.vb, the NET version). The steps that
+' run without the progress window: CargarDocumentos, GuardarDocumentos and the others write to the window (oGauge, a
+' WPF window) and are not run here; the documents are built as CargarDocumentos loads them, and the batch is run as
+' GuardarDocumentos runs it.
 Imports System.Data
 Imports EvnevioDatos
 Imports StructsEvnevio
@@ -32,6 +34,25 @@ Public Class ExportacionTests
         End Function
     End Class
 
+    ''' <summary>The NET export on its connection to the company's data database (DB_EMPRESA@E).</summary>
+    Private Class ExportacionNET
+        Inherits cExportacionNET
+        Public Sub New(oADO As cADO)
+            oADOorigen = oADO
+            dlDatosOrigen = New cDataList(Nothing) With {.ADOactual = oADO}
+        End Sub
+        Public Function Guardar(ParamArray aDocs As DocsRow()) As cDataList
+            For Each rvDoc In aDocs
+                tvDocs.Add(rvDoc)
+                GuardarDoc(rvDoc)
+            Next
+            Return dlDatosOrigen
+        End Function
+        Public Function Comprobar() As Boolean
+            Return ComprobarDocumentos()
+        End Function
+    End Class
+
     Public Sub New(db As BaseDatos)
         Me.db = db
         xAppVars.IsVersionNet = False
@@ -43,6 +64,14 @@ Public Class ExportacionTests
         db.CrearTabla(BaseDatos.cDBEmpresa, "Data_Imp", New Data_Imp_O_SQL)
         db.CrearTabla(BaseDatos.cDBEmpresa, "Data_ImpX", New Data_ImpX_O_SQL)
     End Sub
+
+    ''' <summary>As Exportar: a connection of its own on the ERP's database cDB, in the transaction "Exportacion".</summary>
+    Private Shared Function Conectar(cDB As String) As cADO
+        Dim oADOorigen As New cADO(False, Nothing)
+        Assert.True(oADOorigen.OpenConexionServer(BaseDatos.cServidor, cDB, "tpv", "tpv", False, True, False, IsolationLevel.ReadCommitted, Nothing))
+        Assert.True(oADOorigen.BeginTrans("Exportacion", 30, False))
+        Return oADOorigen
+    End Function
 
     ''' <summary>A client's order as CargarDocumentos loads it: lines (a text is a comment line) and a payment.</summary>
     Private Shared Function Pedido(nDoc As Integer, aLineas As Object(), nPago As Decimal) As DocsRow
@@ -65,10 +94,7 @@ Public Class ExportacionTests
     Public Sub GuardarDoc_EnviaCadaDocumentoConSusLineasYPagos_YComprobarDocumentosLosCuadra()
         ' A document imported before this export.
         db.Ejecutar($"INSERT INTO `{BaseDatos.cDBEmpresa}`.Data_Imp (evnevioID) VALUES (40); INSERT INTO `{BaseDatos.cDBEmpresa}`.Data_ImpX (ID_Data_Imp, Uds) VALUES (40, 9)")
-        ' Exportar: a connection of its own on the company's database, in the transaction "Exportacion".
-        Dim oADOorigen As New cADO(False, Nothing)
-        Assert.True(oADOorigen.OpenConexionServer(BaseDatos.cServidor, BaseDatos.cDBEmpresa, "tpv", "tpv", False, True, False, IsolationLevel.ReadCommitted, Nothing))
-        Assert.True(oADOorigen.BeginTrans("Exportacion", 30, False))
+        Dim oADOorigen = Conectar(BaseDatos.cDBEmpresa)
         Dim oExportacion As New Exportacion(oADOorigen)
 
         ' Document 57: lines of 2, 0 and 5 units and a payment; document 58: a comment line. All scripts run in one
@@ -85,6 +111,87 @@ Public Class ExportacionTests
         Assert.True(oExportacion.Comprobar())
         Assert.True(oADOorigen.CommitTrans("Exportacion"))
         oADOorigen.Dispose()
+    End Sub
+
+    ''' <summary>The order as the NET version's CargarDocumentos loads it: also the columns of its own and the client's ERP payment term.</summary>
+    Private Shared Function PedidoNET(nDoc As Integer, aLineas As Object(), nPago As Decimal) As DocsRow
+        Dim rvDoc = Pedido(nDoc, aLineas, nPago)
+        rvDoc.Comentario = "" : rvDoc.FechaEntrega = rvDoc.Fecha : rvDoc.ID_TarifaExcepciones = 0
+        rvDoc.Clientes.Clientes_OrigenNET = New Clientes_NET_Row With {.ClientesX = New ClientesX_NET_Row With {.ID_CuandoPago = 0}}
+        For Each rvDocX In rvDoc.DocsX
+            rvDocX.Descripcion = "Libro" : rvDocX.UdsAuxiliares = 0 : rvDocX.DtoEurosXUd = 0
+        Next
+        Return rvDoc
+    End Function
+
+    ''' <summary>The NET version's session and the ERP tables its export writes, in DB_EMPRESA@E.</summary>
+    Private Function VersionNET() As String
+        xAppVars.IsVersionNet = True
+        xAppVars.cSERVER_ORIGEN_DB_EMPRESA = BaseDatos.cDBEmpresa
+        xAppVars.cIdentificadorTablet = "TB-07"
+        oConfig.rvConfig.ID_Serie = 4
+        For Each t In {("DocCli", CType(New DocCli_NET_SQL, cDatosSQL)), ("DocCliX", New DocCliX_NET_SQL), ("DocPro", New DocPro_NET_SQL),
+                       ("DocProX", New DocProX_NET_SQL), ("Efectos", New Efectos_NET_SQL), ("PDAs", New PDAs_NET_SQL),
+                       ("PDAs_Sincronizaciones", New PDAs_Sincronizaciones_NET_SQL)}
+            db.CrearTabla(BaseDatos.cDBEmpresaDatos, t.Item1, t.Item2)
+        Next
+        Return BaseDatos.cDBEmpresaDatos
+    End Function
+
+    <Fact>
+    Public Sub GuardarDocNET_CreaElDocumentoDelClienteConSusLineasYCobros_YElDelProveedor_YComprobarLoSincroniza()
+        Dim cEmpDatos = VersionNET()
+        db.Ejecutar($"INSERT INTO `{cEmpDatos}`.PDAs (evnevioID, Clave) VALUES (3, 'OTRA'), (6, 'TB07'); INSERT INTO `{cEmpDatos}`.DocCli (verialID) VALUES (20)")
+        ' The NET version's connection is on DB_EMPRESA@E.
+        Dim oADOorigen = Conectar(cEmpDatos)
+        Dim oExportacion As New ExportacionNET(oADOorigen)
+
+        ' Order 57 of client 357 (server ID): lines of 2 and 5 units and a payment of 30; delivery note 58 of supplier 90.
+        Dim rv57 = PedidoNET(57, {2D, 5D}, 30D), rv58 = PedidoNET(58, {4D}, 0D)
+        rv57.Clientes.Clientes_OrigenNET.ClientesX.ID_CuandoPago = 2
+        rv58.ID_Cliente = 0 : rv58.ID_Proveedor = 8 : rv58.Tipo = eDocPro_Tipo.Albaran : rv58.TipoAlbaran = 0 : rv58.NumeroOrigen = "A-1"
+        rv58.Proveedores = New ProveedoresRow With {.ID_Origen = 90, .Proveedores_OrigenNET = New Proveedores_NET_Row With {.ProveedoresX = New ProveedoresX_NET_Row With {.ID_CuandoPago = 0}}}
+        Dim dlScripts = oExportacion.Guardar(rv57, rv58)
+        Assert.True(dlScripts.Execute(False, False, False, True, Nothing, "", ""))
+        rv57.ID_DocDestino = dlScripts.GetInt32("57") : rv58.ID_DocDestino = dlScripts.GetInt32("58")
+        Assert.Equal({21, 1}, {rv57.ID_DocDestino, rv58.ID_DocDestino})
+        Assert.Equal("357 57 4 2", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_Cliente, ' ', Numero, ' ', ID_Serie, ' ', ID_CuandoPago) FROM DocCli WHERE verialID = 21"))
+        Assert.Equal(7, oADOorigen.ReturnSQLInt("SELECT SUM(Uds) FROM DocCliX WHERE ID_Documento = 21"))
+        Assert.Equal($"357 {CInt(eEfectos_Estado.Pagado)} 30", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_Quien, ' ', Estado, ' ', FLOOR(Importe)) FROM Efectos WHERE ID_Origen = 21"))
+        Assert.Equal("90 A-1 4", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(p.ID_Proveedor, ' ', p.NumeroOrigen, ' ', FLOOR(x.Uds)) FROM DocPro p JOIN DocProX x ON x.ID_Documento = p.evnevioID"))
+
+        ' ComprobarDocumentos: each document's lines, units and payments arrived; the tablet's synchronisation is recorded.
+        Assert.True(oExportacion.Comprobar())
+        Assert.Equal($"6 {CInt(ePDAs_Sincronizacion_Tipo.TabletToServidor)}", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_PDA, ' ', Tipo) FROM PDAs_Sincronizaciones"))
+        Assert.True(oADOorigen.CommitTrans("Exportacion"))
+        oADOorigen.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub GuardarDocumentos_SiFallaUnaSentencia_SalirConErrorDeshaceLoEnviado()
+        ' The ERP's Data_ImpX lacks the lines' barcode column: the batch inserts the header, then its line fails.
+        db.Ejecutar($"ALTER TABLE `{BaseDatos.cDBEmpresa}`.Data_ImpX DROP COLUMN Barras")
+        Dim oADOorigen = Conectar(BaseDatos.cDBEmpresa)
+        Assert.False(New Exportacion(oADOorigen).Guardar(Pedido(57, {2D}, 0D)).Execute(False, False, False, True, Nothing, "", ""))
+        Assert.Equal(1, oADOorigen.ReturnSQLInt("SELECT COUNT(*) FROM Data_Imp"))
+        ' GuardarDocumentos returns False and SalirConError rolls the transaction back: the header goes too.
+        Assert.True(oADOorigen.RollBackTrans("Exportacion", False))
+        Assert.Equal(0, oADOorigen.ReturnSQLInt("SELECT COUNT(*) FROM Data_Imp"))
+        oADOorigen.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ComprobarDocumentosNET_SinConexionConElServidor_NoDaPorBuenaLaExportacion()
+        Dim oADOorigen = Conectar(VersionNET())
+        Dim oExportacion As New ExportacionNET(oADOorigen)
+        Dim rv57 = PedidoNET(57, {2D}, 0D)
+        Dim dlScripts = oExportacion.Guardar(rv57)
+        Assert.True(dlScripts.Execute(False, False, False, True, Nothing, "", ""))
+        rv57.ID_DocDestino = dlScripts.GetInt32("57")
+        ' The connection to the ERP is lost before the check: it cannot confirm the document, so Exportar rolls back.
+        oADOorigen.Dispose()
+        Assert.False(oExportacion.Comprobar())
+        Assert.Equal(0, db.oADO.ReturnSQLInt($"SELECT COUNT(*) FROM `{BaseDatos.cDBEmpresaDatos}`.DocCli"))
     End Sub
 
 End Class
