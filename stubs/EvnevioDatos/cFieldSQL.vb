@@ -107,7 +107,7 @@ Namespace EvnevioDatos
         End Function
 
         ' The empty value of the project: 0, '', the 1753 date.
-        Private Shared Function EsVacio(v As Object) As Boolean
+        Friend Shared Function EsVacio(v As Object) As Boolean
             If v Is Nothing OrElse TypeOf v Is DBNull Then Return True
             If TypeOf v Is cSentencia Then Return False
             If TypeOf v Is String Then Return CStr(v) = ""

@@ -121,6 +121,8 @@ Namespace EvnevioDatos
 
         Public Overloads Function IGUAL(x As Object) As cSentencia
             If x Is Nothing OrElse TypeOf x Is DBNull Then Return New cSentencia(Me, " IS NULL")
+            ' A column holds its empty value as NULL (SET_VALUE writes it so): NULL equals the empty value.
+            If IsField AndAlso EsConstanteVacia(x) Then Return New cSentencia("(", Me, " IS NULL OR ", Me, " = ", Operando(x), ")")
             Return Comparar(" = ", x)
         End Function
         Public Overloads Shared Function IGUAL(a As Object, b As Object) As cSentencia
@@ -128,7 +130,12 @@ Namespace EvnevioDatos
         End Function
         Public Function DISTINTO(x As Object) As cSentencia
             If x Is Nothing OrElse TypeOf x Is DBNull Then Return New cSentencia(Me, " IS NOT NULL")
+            ' ...and so a NULL column differs from any value but the empty one.
+            If IsField AndAlso TypeOf Operando(x) Is cValorSQL AndAlso Not EsConstanteVacia(x) Then Return New cSentencia("(", Me, " IS NULL OR ", Me, " <> ", Operando(x), ")")
             Return Comparar(" <> ", x)
+        End Function
+        Private Shared Function EsConstanteVacia(x As Object) As Boolean
+            Return TypeOf Operando(x) Is cValorSQL AndAlso cFieldSQL(Of Object).EsVacio(x)
         End Function
         Public Function MAYOR(x As Object) As cSentencia
             Return Comparar(" > ", x)
