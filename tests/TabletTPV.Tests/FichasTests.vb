@@ -47,7 +47,12 @@ Public Class FichasTests
             cSelecs.AddFiltroNETClientes(tvClientes.SQL)
             .SELEC(cSelecs.GetAllCamposSelectClientes(tvClientes.SQL))
             .SELEC(.NombreApellidos, .Provincias.Nombre, .Paises.Nombre, .Grupos_Tarifa.Valor, .MetodosPago.NombreDoc)
-            .ORDER_BY(.NombreApellidos, .evnevioID, .CobrosPendientes.FechaDocOrigen)
+            If xAppVars.IsVersionNet Then
+                If xAppVars.lGestionarZonas Then .ORDER_BY(.OrdenZona)
+                .ORDER_BY(.NombreApellidos, .evnevioID, .CobrosPendientes.FechaDocOrigen)
+            Else
+                .ORDER_BY(.NombreApellidos, .evnevioID)
+            End If
         End With
         Assert.True(tvClientes.Execute())
         Return tvClientes
