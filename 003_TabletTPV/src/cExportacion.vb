@@ -46,7 +46,7 @@ Public Class cExportacion
     ''' 1/1/1753 is the earliest SQL Server datetime. The value stays unchanged when nDiasHistoricos
     ''' is 0 or less.
     ''' </summary>
-    Dim dFechaHistoricos As Date = #1/1/1753#
+    Protected dFechaHistoricos As Date = #1/1/1753#
     Dim nVisitas As Integer
     Protected nClientesNuevosSinDocumentos As Integer
 
@@ -633,7 +633,7 @@ Public Class cExportacion
     ''' Removes exported clients and documents. Without a history cutoff every document, line and
     ''' payment is deleted. With a cutoff, documents from that date on are kept and marked exported.
     ''' </summary>
-    Private Function EliminarDocumentos() As Boolean
+    Protected Overridable Function EliminarDocumentos() As Boolean
         oGauge.InformacionDetallada = "Eliminando documentos exportados"
 
         dlDatos.Clear()

@@ -51,6 +51,17 @@ Public Class ExportacionTests
         Public Function Comprobar() As Boolean
             Return ComprobarDocumentos()
         End Function
+        ''' <summary>As EliminarDocumentos with the history cutoff dFecha: the payments first, then (here) only the documents.</summary>
+        Public Function EliminarPagos(dFecha As Date, cSQLDocsBorrar As String) As Boolean
+            dFechaHistoricos = dFecha
+            dlDatos.Clear()
+            EliminarVencimientos(cSQLDocsBorrar)
+            With New DocsSQL
+                .DELETE(.evnevioID.EN_SQL(cSQLDocsBorrar))
+                dlDatos.AddUpdate(.ReturnMe)
+            End With
+            Return dlDatos.Execute(False, False, False, True, Nothing, "", "")
+        End Function
     End Class
 
     Public Sub New(db As BaseDatos)
@@ -165,6 +176,38 @@ Public Class ExportacionTests
         Assert.Equal($"6 {CInt(ePDAs_Sincronizacion_Tipo.TabletToServidor)}", oADOorigen.ReturnSQLValue(Of String)("SELECT CONCAT(ID_PDA, ' ', Tipo) FROM PDAs_Sincronizaciones"))
         Assert.True(oADOorigen.CommitTrans("Exportacion"))
         oADOorigen.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub EliminarDocumentosNET_ConservaLosPagosDelHistorico_YMarcaExportadosLosCobrosHechosEnElTablet()
+        xAppVars.IsVersionNet = True
+        oAplicacionCols = Nothing
+        db.Ejecutar($"USE `{BaseDatos.cDBTablet}`; DROP TABLE IF EXISTS Docs, Vencimientos")
+        Call New TablasLocales().Crear("Docs", "Vencimientos")
+        ' Document 1 of today and 2 of before the cutoff, each with its payment; the ERP's receivables 21 (collected
+        ' today on the tablet), 22 (not collected) and 20 (collected and exported long ago).
+        Dim cHoy = Date.Today.ToString("yyyy-MM-dd")
+        db.Ejecutar($"INSERT INTO Docs (evnevioID, Fecha, ID_Cliente) VALUES (1, '{cHoy}', 5), (2, '2024-03-01', 5);
+            INSERT INTO Vencimientos (Tipo, ID_Docs, ID_Origen, ID_Quien, Importe, Pagado, Fecha, Flags) VALUES
+                (1, 1, NULL, NULL, 30, NULL, NULL, NULL), (1, 2, NULL, NULL, 40, NULL, NULL, NULL), (1, NULL, 21, 300, 50, 50, '{cHoy} 10:00', 0),
+                (1, NULL, 22, 300, 20, 0, NULL, 0), (1, NULL, 20, 300, 15, 15, '2024-03-01', {CInt(eVencimientos_Flags.Exportado)})")
+
+        ' The cutoff of nDiasHistoricos = 7 (Exportar); the documents before it are deleted.
+        Dim dCorte = Date.Today.AddDays(-6), cSQLDocsBorrar As String
+        With New DocsSQL
+            .SELEC(.evnevioID)
+            .WHERE(.Fecha.MENOR(dCorte))
+            cSQLDocsBorrar = .GetSQL(True, False, False, True)
+        End With
+        Assert.True(New ExportacionNET(Nothing).EliminarPagos(dCorte, cSQLDocsBorrar))
+
+        ' Kept: today's document's payment (the status summary counts it) and the collection of today, marked
+        ' Exportado, which the collections history lists and the purge deletes.
+        Dim tv As New VencimientosList
+        tv.SQL.SELEC(tv.SQL.ID_Docs, tv.SQL.ID_Origen, tv.SQL.Flags)
+        tv.SQL.ORDER_BY(tv.SQL.evnevioID)
+        Assert.True(tv.Execute)
+        Assert.Equal({"1 0 0", "0 21 1"}, tv.Select(Function(rv) $"{rv.ID_Docs} {rv.ID_Origen} {CInt(rv.Flags)}"))
     End Sub
 
     <Fact>
