@@ -9,16 +9,6 @@ Imports Xunit
 Public Class SesionTests
     Private ReadOnly db As BaseDatos
 
-    ''' <summary>The updater's schema changes in reach: a table made with every column and index the catalogue declares.</summary>
-    Private Class Esquema
-        Inherits cUpdatingVB6
-        Public Sub CrearTablas(ParamArray aTablas() As String)
-            For Each cTabla In aTablas
-                Assert.True(AddTabla(cTabla), cTabla)
-            Next
-        End Sub
-    End Class
-
     Public Sub New(db As BaseDatos)
         Me.db = db
         xAppVars.cDB_NAME_TABLET = BaseDatos.cDBTablet
@@ -29,7 +19,7 @@ Public Class SesionTests
         xAppVars.IsVersionNet = lVersionNet
         oAplicacionCols = Nothing
         db.Ejecutar($"USE `{BaseDatos.cDBTablet}`; DROP TABLE IF EXISTS {String.Join(", ", aTablas)}")
-        Call New Esquema().CrearTablas(aTablas)
+        Call New TablasLocales().Crear(aTablas)
     End Sub
 
     <Fact>
