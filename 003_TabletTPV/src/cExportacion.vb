@@ -633,7 +633,7 @@ Public Class cExportacion
     ''' Removes exported clients and documents. Without a history cutoff every document, line and
     ''' payment is deleted. With a cutoff, documents from that date on are kept and marked exported.
     ''' </summary>
-    Protected Overridable Function EliminarDocumentos() As Boolean
+    Private Function EliminarDocumentos() As Boolean
         oGauge.InformacionDetallada = "Eliminando documentos exportados"
 
         dlDatos.Clear()
@@ -693,14 +693,19 @@ Public Class cExportacion
             dlDatos.AddUpdate(.ReturnMe)
         End With
 
+        EliminarVencimientos()
+
+        Return dlDatos.Execute(False, False, False, True, Nothing, "", "")
+    End Function
+
+    ''' <summary>Queued after the documents' deletion: what becomes of the local payments.</summary>
+    Protected Overridable Sub EliminarVencimientos()
         ' Payments are always deleted, whatever the cutoff.
         With New VencimientosSQL()
             .DELETE(.evnevioID.MAYOR(0))
             dlDatos.AddUpdate(.ReturnMe)
         End With
-
-        Return dlDatos.Execute(False, False, False, True, Nothing, "", "")
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Renders one PDF per visit from the .repx template, links it to the server client as a blob,

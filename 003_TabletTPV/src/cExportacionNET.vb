@@ -328,84 +328,30 @@ Public Class cExportacionNET
     End Function
 
     ''' <summary>
-    ''' The local deletion of cExportacion (new clients sent, documents and lines before the
-    ''' history cutoff deleted, those of the history period kept and marked Exportado), but the
-    ''' payments go as EliminarVencimientos says instead of all of them.
+    ''' What becomes of the local payments (Vencimientos) once exported, queued after the documents'
+    ''' deletion. Without a history cutoff all go, as in cExportacion. With one, the history period
+    ''' keeps what the tablet reads afterwards: the payments of its documents, which the status
+    ''' summary counts (today's documents) and the purge of the history deletes with their
+    ''' documents; and the pending collections collected on the tablet (Pagado, Fecha the day of the
+    ''' collection), marked Exportado, which the collections history lists and the purge deletes.
+    ''' The collections not collected go: cCobrosPendientes brings them again from the ERP.
     ''' </summary>
-    Protected Overrides Function EliminarDocumentos() As Boolean
-        oGauge.InformacionDetallada = "Eliminando documentos exportados"
-        dlDatos.Clear()
-
-        If dicNuevosClientes.Count > 0 Then
-            With New ClientesSQL
-                .DELETE(.evnevioID.EN(dicNuevosClientes.Keys.ToList, 1))
-                dlDatos.AddUpdate(.ReturnMe)
-            End With
+    Protected Overrides Sub EliminarVencimientos()
+        If Empty.IsEmpty(dFechaHistoricos) Then
+            MyBase.EliminarVencimientos()
+            Return
         End If
-
-        Dim cSQLDocsBorrar As String = "", cSQLDocsHistorico As String = ""
+        Dim cSQLDocs As String
         With New DocsSQL
             .SELEC(.evnevioID)
-            .WHERE(.O(.Fecha.MENOR(dFechaHistoricos), .ID_Cliente.MENOR(0)))
-            cSQLDocsBorrar = .GetSQL(True, False, False, True)
-            .SELEC(.evnevioID)
-            .WHERE(.Fecha.MAYOR_IGUAL(dFechaHistoricos))
-            cSQLDocsHistorico = .GetSQL(True, False, False, True)
+            cSQLDocs = .GetSQL(True, False, False, True)
         End With
-
-        ' Payments and lines go first: the subqueries select from Docs.
-        EliminarVencimientos(cSQLDocsBorrar)
-        With New DocsXSQL
-            If Empty.IsEmpty(dFechaHistoricos) Then
-                .DELETE(.evnevioID.MAYOR(0))
-            Else
-                .DELETE(.ID_Docs.EN_SQL(cSQLDocsBorrar))
-                dlDatos.AddUpdate(.ReturnMe)
-                If StructsEvnevio.xAppVars.lContenidoHistoricoDocs Then
-                    .UPDATE(.Flags.SET_BITS(eDocsX_Flags.Exportado))
-                    .WHERE(.ID_Docs.EN_SQL(cSQLDocsHistorico))
-                Else
-                    .DELETE(.Flags.BIT_INACTIVO(eDocsX_Flags.Exportado))
-                End If
-            End If
-            dlDatos.AddUpdate(.ReturnMe)
-        End With
-        With New DocsSQL
-            If Empty.IsEmpty(dFechaHistoricos) Then
-                .DELETE(.evnevioID.MAYOR(0))
-            Else
-                .DELETE(.evnevioID.EN_SQL(cSQLDocsBorrar))
-                dlDatos.AddUpdate(.ReturnMe)
-                .UPDATE(.Flags.SET_BITS(eDocs_Flags.Exportado))
-                .WHERE(.evnevioID.EN_SQL(cSQLDocsHistorico))
-            End If
-            dlDatos.AddUpdate(.ReturnMe)
-        End With
-
-        Return dlDatos.Execute(False, False, False, True, Nothing, "", "")
-    End Function
-
-    ''' <summary>
-    ''' Queues what becomes of the local payments (Vencimientos) once exported; cSQLDocsBorrar
-    ''' selects the documents deleted after them. Without a history cutoff all go, as in
-    ''' cExportacion. With one, the history period keeps what the tablet reads afterwards: the
-    ''' payments of its documents, which the status summary counts (today's documents) and the
-    ''' purge of the history deletes with their documents; and the pending collections collected
-    ''' on the tablet (Pagado, Fecha the day of the collection), marked Exportado, which the
-    ''' collections history lists and the purge deletes. The collections not collected go:
-    ''' cCobrosPendientes brings them again from the ERP.
-    ''' </summary>
-    Protected Sub EliminarVencimientos(cSQLDocsBorrar As String)
         With New VencimientosSQL
-            If Empty.IsEmpty(dFechaHistoricos) Then
-                .DELETE(.evnevioID.MAYOR(0))
-            Else
-                .DELETE(.O(.ID_Docs.EN_SQL(cSQLDocsBorrar),
-                           .Y(.ID_Docs.ISEMPTY, .O(.Pagado.IGUAL(0), .Fecha.MENOR(dFechaHistoricos)))))
-                dlDatos.AddUpdate(.ReturnMe)
-                .UPDATE(.Flags.SET_BITS(eVencimientos_Flags.Exportado))
-                .WHERE(.ID_Docs.ISEMPTY)
-            End If
+            .DELETE(.O(.Y(.ID_Docs.ISNOTEMPTY, .ID_Docs.NO_EN_SQL(cSQLDocs)),
+                       .Y(.ID_Docs.ISEMPTY, .O(.Pagado.IGUAL(0), .Fecha.MENOR(dFechaHistoricos)))))
+            dlDatos.AddUpdate(.ReturnMe)
+            .UPDATE(.Flags.SET_BITS(eVencimientos_Flags.Exportado))
+            .WHERE(.ID_Docs.ISEMPTY)
             dlDatos.AddUpdate(.ReturnMe)
         End With
     End Sub

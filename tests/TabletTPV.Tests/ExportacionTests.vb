@@ -51,15 +51,15 @@ Public Class ExportacionTests
         Public Function Comprobar() As Boolean
             Return ComprobarDocumentos()
         End Function
-        ''' <summary>As EliminarDocumentos with the history cutoff dFecha: the payments first, then (here) only the documents.</summary>
+        ''' <summary>As EliminarDocumentos with the history cutoff dFecha: (here) only the documents, then the payments.</summary>
         Public Function EliminarPagos(dFecha As Date, cSQLDocsBorrar As String) As Boolean
             dFechaHistoricos = dFecha
             dlDatos.Clear()
-            EliminarVencimientos(cSQLDocsBorrar)
             With New DocsSQL
                 .DELETE(.evnevioID.EN_SQL(cSQLDocsBorrar))
                 dlDatos.AddUpdate(.ReturnMe)
             End With
+            EliminarVencimientos()
             Return dlDatos.Execute(False, False, False, True, Nothing, "", "")
         End Function
     End Class
