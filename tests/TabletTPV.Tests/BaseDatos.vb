@@ -5,6 +5,7 @@ Imports System.Reflection
 Imports ClasesBase
 Imports EvnevioDatos
 Imports MySqlConnector
+Imports TabletTPV
 Imports Xunit
 
 <CollectionDefinition("BaseDatos")>
@@ -73,5 +74,15 @@ Public Class BaseDatos
             Ejecutar($"DROP DATABASE IF EXISTS `{cDB}`")
         Next
         oCn.Dispose()
+    End Sub
+End Class
+
+''' <summary>The tablet's tables as the program's catalogue declares them for the version (cUpdatingBase.AddTabla), empty.</summary>
+Friend Class TablasLocales
+    Inherits cUpdatingVB6
+    Public Sub Crear(ParamArray aTablas() As String)
+        For Each cTabla In aTablas
+            Assert.True(AddTabla(cTabla), cTabla)
+        Next
     End Sub
 End Class

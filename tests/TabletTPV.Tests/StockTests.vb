@@ -139,13 +139,3 @@ Public Class StockTests
     End Sub
 
 End Class
-
-''' <summary>The tablet's tables as the program's catalogue declares them for the version (cUpdatingBase.AddTabla), empty.</summary>
-Friend Class TablasLocales
-    Inherits cUpdatingVB6
-    Public Sub Crear(ParamArray aTablas() As String)
-        For Each cTabla In aTablas
-            Assert.True(AddTabla(cTabla), cTabla)
-        Next
-    End Sub
-End Class
