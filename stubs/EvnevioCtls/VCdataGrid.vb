@@ -119,9 +119,18 @@ Namespace EvnevioCtls
             End Set
         End Property
 
-        ''' <summary>Shows the rows of oDatos (a list of rows, a view of them or a DataTable); the first row becomes current.</summary>
+        ''' <summary>
+        ''' Shows the rows of oDatos (a list of rows, a view of them or a DataTable); the first row becomes current. A grid
+        ''' declared without columns takes one per field, named by it (a check box for a Boolean field, else a label).
+        ''' </summary>
         Public Sub SetDataSource(oDatos As Object)
             _DataSource = Data.DataSourceBase.Crear(oDatos)
+            If Columns.Count = 0 AndAlso _DataSource IsNot Nothing Then
+                For Each oCampo In _DataSource.Columns
+                    Columns.Add(New VCdataGridHeader With {.Binding = oCampo.Name, .Header = oCampo.Name,
+                                .ControlType = If(oCampo.Type Is GetType(Boolean), VCdataGridHeader.ControlTypes.CheckBox, VCdataGridHeader.ControlTypes.Automatico)})
+                Next
+            End If
             ItemsSource = If(_DataSource Is Nothing, Nothing, If(_DataSource.NativeData_DataTable IsNot Nothing, CType(_DataSource.NativeData_DataTable.DefaultView, IEnumerable), _DataSource.NativeData_List))
             nCurrentRow = -1
             If _DataSource IsNot Nothing AndAlso _DataSource.Count > 0 Then SetCurrentItem(0)
