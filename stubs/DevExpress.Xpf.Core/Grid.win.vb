@@ -51,8 +51,15 @@ Namespace DevExpress.Xpf.Grid
     End Class
 
     Partial Public Class GridControl
-        ''' <summary>Raised for the values of unbound columns (the stand-in's grid draws no cells, so it asks for none).</summary>
+        ''' <summary>Raised for the values of unbound columns where a cell of one is read or written (GetCellValue, SetCellValue; the stand-in draws no cells).</summary>
         Public Event CustomUnboundColumnData As GridColumnDataEventHandler
+
+        ''' <summary>Asks CustomUnboundColumnData for the cell's value (lGetData) or gives it the new one; returns the value.</summary>
+        Private Function CeldaUnbound(oColumna As GridColumn, nListIndex As Integer, lGetData As Boolean, xValor As Object) As Object
+            Dim e As New GridColumnDataEventArgs(oColumna, nListIndex, lGetData, xValor)
+            RaiseEvent CustomUnboundColumnData(Me, e)
+            Return e.Value
+        End Function
     End Class
 End Namespace
 

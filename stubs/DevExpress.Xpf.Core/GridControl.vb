@@ -403,13 +403,19 @@ Namespace DevExpress.Xpf.Grid
                 Dim oGrupo = Filas.Grupo(rowHandle)
                 Return If(oGrupo IsNot Nothing AndAlso oGrupo.Columna Is column, oGrupo.Valor, Nothing)
             End If
+            If column.UnboundType <> DevExpress.Data.UnboundColumnType.Bound Then Return CeldaUnbound(column, GetListIndexByRowHandle(rowHandle), True, Nothing)
             Return GridValores.Leer(GetRow(rowHandle), column.RutaValor)
         End Function
         Public Sub SetCellValue(rowHandle As Integer, fieldName As String, value As Object)
             Dim oCol = BuscarColumna(fieldName)
+            If oCol IsNot Nothing AndAlso oCol.UnboundType <> DevExpress.Data.UnboundColumnType.Bound Then
+                CeldaUnbound(oCol, GetListIndexByRowHandle(rowHandle), False, value)
+                Return
+            End If
             GridValores.Escribir(GetRow(rowHandle), If(oCol Is Nothing, fieldName, oCol.RutaValor), value)
         End Sub
         Public Function GetCellValueByListIndex(listSourceRowIndex As Integer, column As GridColumn) As Object
+            If column.UnboundType <> DevExpress.Data.UnboundColumnType.Bound Then Return CeldaUnbound(column, listSourceRowIndex, True, Nothing)
             Return GridValores.Leer(Lista(listSourceRowIndex), column.RutaValor)
         End Function
         Public Function GetCellDisplayTextByListIndex(listSourceRowIndex As Integer, column As GridColumn) As String
