@@ -42,7 +42,8 @@ Namespace EvnevioCtls
 
         ''' <summary>
         ''' Sends a key press to the focused element: PreviewKeyDown and KeyDown; if nobody handled it, Tab moves
-        ''' the focus (back with Shift) and a letter, digit or space is typed as text (a letter in capitals with Shift).
+        ''' the focus (back with Shift) and a letter, digit, keypad sign or space is typed as text (with Shift, a letter in
+        ''' capitals and a digit of the top row as its symbol on the Spanish layout).
         ''' </summary>
         Public Sub SendKeys(nKey As Key, Optional nModificadores As ModifierKeys = ModifierKeys.None)
             Dim oDestino = TryCast(Keyboard.FocusedElement, UIElement)
@@ -66,16 +67,26 @@ Namespace EvnevioCtls
             If cTexto <> "" Then TextCompositionManager.StartComposition(New TextComposition(InputManager.Current, oDestino, cTexto))
         End Sub
 
-        ''' <summary>The text a key types: a letter (capital with Shift), a digit of the top row or the keypad, or a space.</summary>
+        ''' <summary>The text a key types: a letter (capital with Shift), a digit of the top row (its symbol with Shift: = ! " · $ % &amp; / ( ) over 0 to 9) or the keypad, the keypad's . + - * /, or a space.</summary>
         Private Shared Function TextoDeTecla(nKey As Key, lShift As Boolean) As String
             Select Case nKey
                 Case Key.A To Key.Z
                     Dim c = ChrW(AscW("a"c) + (nKey - Key.A))
                     Return If(lShift, Char.ToUpper(c), c).ToString
                 Case Key.D0 To Key.D9
-                    Return ChrW(AscW("0"c) + (nKey - Key.D0)).ToString
+                    Return If(lShift, "=!""·$%&/()".Chars(nKey - Key.D0), ChrW(AscW("0"c) + (nKey - Key.D0))).ToString
                 Case Key.NumPad0 To Key.NumPad9
                     Return ChrW(AscW("0"c) + (nKey - Key.NumPad0)).ToString
+                Case Key.Decimal
+                    Return "."
+                Case Key.Add
+                    Return "+"
+                Case Key.Subtract
+                    Return "-"
+                Case Key.Multiply
+                    Return "*"
+                Case Key.Divide
+                    Return "/"
                 Case Key.Space
                     Return " "
                 Case Else
