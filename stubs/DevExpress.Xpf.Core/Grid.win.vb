@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress 19.1's grid: unbound columns, the members of columns and views that ClasesBase's selection grid sets (check boxes of a tree, best fit, grouping).
-' A part of its own (win): the grid's files belong to the ControlesDEV stand-in, which is not to be edited now.
+' A part of its own (win), beside the grid in GridControl.vb.
 Imports System.Windows
 
 Namespace DevExpress.Data
@@ -51,8 +51,15 @@ Namespace DevExpress.Xpf.Grid
     End Class
 
     Partial Public Class GridControl
-        ''' <summary>Raised for the values of unbound columns (the stand-in's grid draws no cells, so it asks for none).</summary>
+        ''' <summary>Raised for the values of unbound columns where a cell of one is read or written (GetCellValue, SetCellValue; the stand-in draws no cells).</summary>
         Public Event CustomUnboundColumnData As GridColumnDataEventHandler
+
+        ''' <summary>Asks CustomUnboundColumnData for the cell's value (lGetData) or gives it the new one; returns the value.</summary>
+        Private Function CeldaUnbound(oColumna As GridColumn, nListIndex As Integer, lGetData As Boolean, xValor As Object) As Object
+            Dim e As New GridColumnDataEventArgs(oColumna, nListIndex, lGetData, xValor)
+            RaiseEvent CustomUnboundColumnData(Me, e)
+            Return e.Value
+        End Function
     End Class
 End Namespace
 
