@@ -285,6 +285,7 @@ Public Class FrmDocsProveedores
                             .ID_ComoPago.SET_VALUE(Me.rvDocActual.ID_ComoPago))
 
                     .WHERE(.evnevioID.IGUAL(Me.rvDocActual.evnevioID))
+                    .ExecuteUpdate()
 
                 End With
 
