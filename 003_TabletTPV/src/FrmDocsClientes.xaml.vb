@@ -799,8 +799,9 @@ Partial Public Class FrmDocsClientes
             If rv.EsComentario <= 0 AndAlso rv.Descripcion = "" Then
                 rv.Descripcion = rv.Articulos.Nombre
             End If
-            ' The line's value without tax: the printed document's lines and its V_BaseImponible read it.
-            rv.Total = oApoyo.ValorarLineadoc(False, rv, False)
+            ' The line's value without tax, with the NET version's per-unit discount as in the tax
+            ' bases: the printed document's lines and its V_BaseImponible read it.
+            rv.Total = oApoyo.ValorarLineadoc(False, rv, False, True)
         Next
 
         ' The total shown is recomputed from the lines' tax bases, not read from the stored

@@ -358,10 +358,15 @@ Public Class cApoyo
 
 #Region "Facturación"
 
-    Public Function ValorarLineadoc(ByVal lAplicarIva As Boolean, ByVal rvDocx As DocsXRow, ByVal lDocPro As Boolean) As Decimal
+    Public Function ValorarLineadoc(ByVal lAplicarIva As Boolean, ByVal rvDocx As DocsXRow, ByVal lDocPro As Boolean, Optional ByVal lDtoEurosXUd As Boolean = False) As Decimal
         With rvDocx
+            Dim nDtoEuros As Decimal = 0
+            ' With lDtoEurosXUd, a per-unit euro discount applies only in the NET version and is
+            ' multiplied by the charged units. Example: 5 units, 1 free and 0.50 per unit give
+            ' 2.00 off the line.
+            If lDtoEurosXUd AndAlso xAppVars.IsVersionNet AndAlso .DtoEurosXUd <> 0 Then nDtoEuros = (.Uds - .UdsRegalo) * .DtoEurosXUd
             ' Free units are not charged, so only Uds - UdsRegalo is valued.
-            Return oApoyo.ValorarLineadoc(lAplicarIva, .Precio, .Uds - .UdsRegalo, .DtoLinea, lDocPro:=lDocPro, nPorcentajeIVA:=.PorcentajeIVA, nPorcentajeRE:=.PorcentajeRE)
+            Return oApoyo.ValorarLineadoc(lAplicarIva, .Precio, .Uds - .UdsRegalo, .DtoLinea, lDocPro:=lDocPro, nPorcentajeIVA:=.PorcentajeIVA, nPorcentajeRE:=.PorcentajeRE, nDtoEuros:=nDtoEuros)
         End With
     End Function
 
@@ -411,13 +416,9 @@ Public Class cApoyo
                 oBuscado.PorcentajeRE = rvDocX.PorcentajeRE
             End If
 
-            Dim nDtoEuros As Decimal = 0
-            ' A per-unit euro discount applies only in the NET version and is multiplied by the
-            ' charged units. Example: 5 units, 1 free and 0.50 per unit give 2.00 off the line.
-            If xAppVars.IsVersionNet AndAlso rvDocX.DtoEurosXUd <> 0 Then nDtoEuros = (rvDocX.Uds - rvDocX.UdsRegalo) * rvDocX.DtoEurosXUd
             ' Lines are valued without tax, so BaseImponible is net. Each line is rounded before
             ' it is summed into its group.
-            oBuscado.BaseImponible += ValorarLineadoc(False, rvDocX.Precio, rvDocX.Uds - rvDocX.UdsRegalo, rvDocX.DtoLinea, lDocPro:=lProveedor, nPorcentajeIVA:=rvDocX.PorcentajeIVA, nPorcentajeRE:=rvDocX.PorcentajeRE, nDtoEuros:=nDtoEuros)
+            oBuscado.BaseImponible += ValorarLineadoc(False, rvDocX, lProveedor, True)
         Next
 
         For Each rv In tvReturn

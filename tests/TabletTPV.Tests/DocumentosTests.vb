@@ -1,6 +1,8 @@
 ' The sales documents (issue 9): a line's value, the document's tax bases and totals (cApoyo.ValorarLineadoc,
-' ValorarDoc), the tax of an article (cApoyo.BuscaImpuesto over the local Impuestos/ImpuestosX) and the document
-' counters in Config. The windows that call them (FrmDocsClientes, FrmArticulos, cDlgArticulo) cannot run here (WPF).
+' ValorarDoc) and the lines of the printed document (Factura.repx), the tax of an article (cApoyo.BuscaImpuesto over
+' the local Impuestos/ImpuestosX) and the document counters in Config. The windows that call them (FrmDocsClientes,
+' FrmArticulos, cDlgArticulo) cannot run here (WPF).
+Imports System.IO
 Imports StructsEvnevio
 Imports TabletTPV
 Imports TabletTPV.cEnums
@@ -37,8 +39,8 @@ Public Class DocumentosTests
 
     Private Shared Function Linea(nPrecio As Decimal, nUds As Decimal, nUdsRegalo As Decimal, nDto As Decimal, nIVA As Decimal, nRE As Decimal,
                                   Optional nDtoEurosXUd As Decimal = 0) As DocsXRow
-        Return New DocsXRow With {.Precio = nPrecio, .Uds = nUds, .UdsRegalo = nUdsRegalo, .DtoLinea = nDto,
-                                  .PorcentajeIVA = nIVA, .PorcentajeRE = nRE, .DtoEurosXUd = nDtoEurosXUd}
+        Return New DocsXConTotalRow With {.Precio = nPrecio, .Uds = nUds, .UdsRegalo = nUdsRegalo, .DtoLinea = nDto,
+                                          .PorcentajeIVA = nIVA, .PorcentajeRE = nRE, .DtoEurosXUd = nDtoEurosXUd}
     End Function
 
     <Fact>
@@ -80,6 +82,25 @@ Public Class DocumentosTests
         Dim tvBases = oApoyo.ValorarDoc(New List(Of DocsXRow) From {Linea(7, 5, 1, 0, 21, 0, 0.5D)}, False)
 
         Assert.Equal(CDec(nBase), tvBases.Single.BaseImponible)
+    End Sub
+
+    <Fact>
+    Public Sub Factura_LasLineasImpresasEnLaVersionNETSumanLasBases_ConElDescuentoPorUnidad()
+        xAppVars.IsVersionNet = True
+        ' 4 charged units at 7 less 0.50 each: 26; 2 at 12.50 less 10% and less 0.25 each: 22.
+        Dim tvDocsX As New List(Of DocsXRow) From {Linea(7, 5, 1, 0, 21, 0, 0.5D), Linea(12.5D, 2, 0, 10, 10, 0, 0.25D)}
+        ' FrmDocsClientes.CargarVencimientosDesglose values the loaded lines; the report iterates Docs.DocX.
+        For Each rv As DocsXConTotalRow In tvDocsX
+            rv.Total = oApoyo.ValorarLineadoc(False, rv, False, True)
+        Next
+        ' The line amount, the last binding of the layout's detail band, read from each line.
+        Dim xDetalle = XDocument.Load(Path.Combine(AppContext.BaseDirectory, "Factura.repx")).Descendants("Control").
+            Single(Function(x) x.@Type.StartsWith("DevExpress.XtraReports.UI.DetailBand"))
+        Dim cCampo = xDetalle.Descendants("Binding").Last.@DataMember.Substring("Docs.DocX.".Length)
+        Dim aImpresos = tvDocsX.Select(Function(rv) CDec(rv.GetType.GetProperty(cCampo).GetValue(rv))).ToArray
+
+        Assert.Equal({26D, 22D}, aImpresos)
+        Assert.Equal(oApoyo.ValorarDoc(tvDocsX, False).Sum(Function(rv) rv.BaseImponible), aImpresos.Sum)
     End Sub
 
     ''' <summary>The VB6 version's tax table, a row per group and date with the rates of each regime.</summary>
