@@ -330,6 +330,12 @@ Public Class FrmClientes
             oApoyo.ShowMessage("Debe especificar el NIF del cliente", FrmMessage.eTipoMensaje.Error)
             Exit Sub
         Else
+            ' getNIF.Text is passed ByRef. VB copies the normalized NIF back into the text
+            ' box, and that value is the one checked for duplicates and saved below.
+            If ValidarNIF(getNIF.Text) = False Then
+                oApoyo.ShowMessage("El NIF introducido no es un NIF español válido. Si se trata de un NIF extranjero correcto introduzcalo entre parantesis para omitir la validación.", FrmMessage.eTipoMensaje.Error)
+                Exit Sub
+            End If
             ' The NIF must be unique. When editing, the customer's own row is excluded so it does
             ' not collide with itself.
             With New ClientesSQL
@@ -347,13 +353,6 @@ Public Class FrmClientes
                     Exit Sub
                 ElseIf nID_Cliente > 0 Then
                     oApoyo.ShowMessage("Ya existe un cliente con ese NIF. Contacte con Sistemas Ejemplo para más información.", FrmMessage.eTipoMensaje.Error)
-                    Exit Sub
-                End If
-
-                ' getNIF.Text is passed ByRef. VB copies the normalized NIF back into the text
-                ' box, and that value is the one saved below.
-                If ValidarNIF(getNIF.Text) = False Then
-                    oApoyo.ShowMessage("El NIF introducido no es un NIF español válido. Si se trata de un NIF extranjero correcto introduzcalo entre parantesis para omitir la validación.", FrmMessage.eTipoMensaje.Error)
                     Exit Sub
                 End If
             End With
