@@ -693,19 +693,20 @@ Public Class cExportacion
             dlDatos.AddUpdate(.ReturnMe)
         End With
 
-        EliminarVencimientos()
+        If Not EliminarVencimientos() Then Return False
 
         Return dlDatos.Execute(False, False, False, True, Nothing, "", "")
     End Function
 
-    ''' <summary>Queued after the documents' deletion: what becomes of the local payments.</summary>
-    Protected Overridable Sub EliminarVencimientos()
+    ''' <summary>Queued after the documents' deletion: what becomes of the local payments. False on a failure.</summary>
+    Protected Overridable Function EliminarVencimientos() As Boolean
         ' Payments are always deleted, whatever the cutoff.
         With New VencimientosSQL()
             .DELETE(.evnevioID.MAYOR(0))
             dlDatos.AddUpdate(.ReturnMe)
         End With
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Renders one PDF per visit from the .repx template, links it to the server client as a blob,

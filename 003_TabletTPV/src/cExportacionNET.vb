@@ -8,7 +8,8 @@ Imports EvnevioCtls
 ''' transactions, gauge, local deletion, visit reports, summary); this class writes what the VB6
 ''' version sends to Data_Imp straight into the ERP's own tables: new clients into Clientes and
 ''' ClientesX, client documents into DocCli, DocCliX and Efectos (the payments taken), supplier
-''' documents into DocPro and DocProX, and the synchronisation into PDAs_Sincronizaciones.
+''' documents into DocPro and DocProX, the synchronisation into PDAs_Sincronizaciones, and the
+''' collections taken on the tablet into the Efectos of DB_EMPRESA@X.
 ''' </summary>
 Public Class cExportacionNET
     Inherits cExportacion
@@ -204,24 +205,7 @@ Public Class cExportacionNET
                 End With
             Next
             For Each rvVencimiento As VencimientosRow In rvDoc.Vencimientos
-                With New Efectos_NET_SQL
-                    .cTabla = "Efectos"
-                    .INSERT(.ID_Origen.SET_VALUE(oID_Doc, False),
-                            .TipoQuien.SET_VALUE(eEfectos_TipoQuien.Clientes, False),
-                            .ID_Quien.SET_VALUE(nID_Cliente, False),
-                            .TipoOperacion.SET_VALUE(eEfectos_TipoOperacion.Vencimiento, False),
-                            .Estado.SET_VALUE(eEfectos_Estado.Pagado, False),
-                            .Opciones.SET_VALUE(eEfectos_Opciones.ExportadoTablet, False),
-                            .Importe.SET_VALUE(rvVencimiento.Importe, False),
-                            .ID_ComoPago.SET_VALUE(rvVencimiento.ID_ComoPago, False),
-                            .Fecha.SET_VALUE(rvDoc.Fecha, False),
-                            .FechaPagado.SET_VALUE(rvDoc.Fecha, False),
-                            .FechaAlta.SET_VALUE(Date.Now, False),
-                            .ID_Usuario.SET_VALUE(rvCfg.ID_Usuario, False),
-                            .ID_Puesto.SET_VALUE(rvCfg.ID_Puesto, False),
-                            .ID_Delegacion.SET_VALUE(rvCfg.ID_Delegacion, False))
-                    dlDatosOrigen.AddUpdate(.ReturnMe)
-                End With
+                GuardarPago(New Efectos_NET_SQL With {.cTabla = "Efectos"}, oID_Doc, nID_Cliente, rvVencimiento.Importe, rvVencimiento.ID_ComoPago, rvDoc.Fecha)
             Next
         End If
 
@@ -248,6 +232,31 @@ Public Class cExportacionNET
                     .PorcentajeIVA.SET_VALUE(rvDocX.PorcentajeIVA, False),
                     .PorcentajeRE.SET_VALUE(rvDocX.PorcentajeRE, False))
             dlDatosOrigen.AddUpdate(CType(oLineas, cDatosSQL))
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Queues into oPago's table a payment taken on the tablet: a paid Efectos row of the client
+    ''' nID_Cliente (server ID) whose origin is the document oID_Origen, paid on dFecha.
+    ''' </summary>
+    Private Sub GuardarPago(oPago As Efectos_NET_SQL, oID_Origen As Object, nID_Cliente As Integer, impPago As Decimal, nID_ComoPago As Integer, dFecha As Date)
+        Dim rvCfg As ConfigRow = VarsGloblales.oConfig.rvConfig
+        With oPago
+            .INSERT(.ID_Origen.SET_VALUE(oID_Origen, False),
+                    .TipoQuien.SET_VALUE(eEfectos_TipoQuien.Clientes, False),
+                    .ID_Quien.SET_VALUE(nID_Cliente, False),
+                    .TipoOperacion.SET_VALUE(eEfectos_TipoOperacion.Vencimiento, False),
+                    .Estado.SET_VALUE(eEfectos_Estado.Pagado, False),
+                    .Opciones.SET_VALUE(eEfectos_Opciones.ExportadoTablet, False),
+                    .Importe.SET_VALUE(impPago, False),
+                    .ID_ComoPago.SET_VALUE(nID_ComoPago, False),
+                    .Fecha.SET_VALUE(dFecha, False),
+                    .FechaPagado.SET_VALUE(dFecha, False),
+                    .FechaAlta.SET_VALUE(Date.Now, False),
+                    .ID_Usuario.SET_VALUE(rvCfg.ID_Usuario, False),
+                    .ID_Puesto.SET_VALUE(rvCfg.ID_Puesto, False),
+                    .ID_Delegacion.SET_VALUE(rvCfg.ID_Delegacion, False))
+            dlDatosOrigen.AddUpdate(.ReturnMe)
         End With
     End Sub
 
@@ -329,17 +338,36 @@ Public Class cExportacionNET
 
     ''' <summary>
     ''' What becomes of the local payments (Vencimientos) once exported, queued after the documents'
-    ''' deletion. Without a history cutoff all go, as in cExportacion. With one, the history period
+    ''' deletion. First the collections collected on the tablet (no document, Pagado) and not yet
+    ''' exported go to the ERP, each as a document's payment goes, a paid Efectos row, here in the
+    ''' sales-area database (DB_EMPRESA@X) with ID_Existente the receivable it settles, which
+    ''' cCobrosPendientes then no longer offers. Without a history cutoff all go, as in
+    ''' cExportacion. With one, the history period
     ''' keeps what the tablet reads afterwards: the payments of its documents, which the status
     ''' summary counts (today's documents) and the purge of the history deletes with their
     ''' documents; and the pending collections collected on the tablet (Pagado, Fecha the day of the
     ''' collection), marked Exportado, which the collections history lists and the purge deletes.
     ''' The collections not collected go: cCobrosPendientes brings them again from the ERP.
     ''' </summary>
-    Protected Overrides Sub EliminarVencimientos()
+    Protected Overrides Function EliminarVencimientos() As Boolean
+        Dim tvCobros As New VencimientosList
+        With tvCobros.SQL
+            .SELEC(.ID_Origen, .ID_DocOrigen, .ID_Quien, .Pagado, .ID_ComoPago, .Fecha)
+            .WHERE(.ID_Docs.ISEMPTY, .Pagado.ISNOTEMPTY, .Flags.BIT_INACTIVO(eVencimientos_Flags.Exportado))
+        End With
+        If Not tvCobros.Execute Then Return False
+        dlDatosOrigen.Clear()
+        For Each rvCobro As VencimientosRow In tvCobros
+            With New Efectos_NET_SQL
+                .cTabla = StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA & "@X.dbo.Efectos"
+                .INSERT(.ID_Existente.SET_VALUE(rvCobro.ID_Origen, False))
+                GuardarPago(.ReturnMe, rvCobro.ID_DocOrigen, rvCobro.ID_Quien, rvCobro.Pagado, rvCobro.ID_ComoPago, rvCobro.Fecha)
+            End With
+        Next
+        If Not dlDatosOrigen.Execute(False, False, False, True, Nothing, "", "") Then Return False
+
         If Empty.IsEmpty(dFechaHistoricos) Then
-            MyBase.EliminarVencimientos()
-            Return
+            Return MyBase.EliminarVencimientos()
         End If
         Dim cSQLDocs As String
         With New DocsSQL
@@ -354,6 +382,7 @@ Public Class cExportacionNET
             .WHERE(.ID_Docs.ISEMPTY)
             dlDatos.AddUpdate(.ReturnMe)
         End With
-    End Sub
+        Return True
+    End Function
 
 End Class

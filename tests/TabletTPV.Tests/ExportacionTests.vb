@@ -51,7 +51,7 @@ Public Class ExportacionTests
         Public Function Comprobar() As Boolean
             Return ComprobarDocumentos()
         End Function
-        ''' <summary>As EliminarDocumentos with the history cutoff dFecha: (here) only the documents, then the payments.</summary>
+        ''' <summary>As EliminarDocumentos with the history cutoff dFecha: (here) only the documents, then the payments (the collections to the ERP first).</summary>
         Public Function EliminarPagos(dFecha As Date, cSQLDocsBorrar As String) As Boolean
             dFechaHistoricos = dFecha
             dlDatos.Clear()
@@ -59,7 +59,7 @@ Public Class ExportacionTests
                 .DELETE(.evnevioID.EN_SQL(cSQLDocsBorrar))
                 dlDatos.AddUpdate(.ReturnMe)
             End With
-            EliminarVencimientos()
+            If Not EliminarVencimientos() Then Return False
             Return dlDatos.Execute(False, False, False, True, Nothing, "", "")
         End Function
     End Class
@@ -179,35 +179,70 @@ Public Class ExportacionTests
     End Sub
 
     <Fact>
-    Public Sub EliminarDocumentosNET_ConservaLosPagosDelHistorico_YMarcaExportadosLosCobrosHechosEnElTablet()
-        xAppVars.IsVersionNet = True
+    Public Sub EliminarDocumentosNET_EnviaAlERPLosCobrosHechosEnElTablet_YConservaLosPagosDelHistoricoYLosCobrosMarcadosExportados()
+        ' The NET session; the ERP's receivables of client 300 that the tablet collects (method 1), as in
+        ' CobrosPendientesTests: 20 (invoice 10, 15), 21 (invoice 10, 50) and 22 (delivery note 11, 20).
+        Dim cERP = VersionNET()
+        xAppVars.cSERVER_ORIGEN_DB_GRUPO = BaseDatos.cDBGrupo
+        xAppVars.NombreServidorActual = BaseDatos.cServidor
+        xAppVars.cSERVER_ORIGEN_USER = "tpv" : xAppVars.cSERVER_ORIGEN_PASSWORD = "tpv"
+        xAppVars.lNoCobrosTiempoReal = False
+        oConfig.rvConfig.ID_Empresa = 1
         oAplicacionCols = Nothing
-        db.Ejecutar($"USE `{BaseDatos.cDBTablet}`; DROP TABLE IF EXISTS Docs, Vencimientos")
-        Call New TablasLocales().Crear("Docs", "Vencimientos")
-        ' Document 1 of today and 2 of before the cutoff, each with its payment; the ERP's receivables 21 (collected
-        ' today on the tablet), 22 (not collected) and 20 (collected and exported long ago).
-        Dim cHoy = Date.Today.ToString("yyyy-MM-dd")
-        db.Ejecutar($"INSERT INTO Docs (evnevioID, Fecha, ID_Cliente) VALUES (1, '{cHoy}', 5), (2, '2024-03-01', 5);
-            INSERT INTO Vencimientos (Tipo, ID_Docs, ID_Origen, ID_Quien, Importe, Pagado, Fecha, Flags) VALUES
-                (1, 1, NULL, NULL, 30, NULL, NULL, NULL), (1, 2, NULL, NULL, 40, NULL, NULL, NULL), (1, NULL, 21, 300, 50, 50, '{cHoy} 10:00', 0),
-                (1, NULL, 22, 300, 20, 0, NULL, 0), (1, NULL, 20, 300, 15, 15, '2024-03-01', {CInt(eVencimientos_Flags.Exportado)})")
+        db.Ejecutar($"USE `{BaseDatos.cDBTablet}`; DROP TABLE IF EXISTS Docs, Vencimientos, Clientes, MetodosPago")
+        Call New TablasLocales().Crear("Docs", "Vencimientos", "Clientes", "MetodosPago")
+        db.CrearTabla(cERP, "MetodosPago", New MetodosPago_NET_SQL)
+        db.CrearTabla(BaseDatos.cDBEmpresaVentas, "Efectos", New Efectos_NET_SQL)
+        Dim cVto = $"{CInt(eEfectos_TipoQuien.Clientes)}, {CInt(eEfectos_TipoOperacion.Vencimiento)}, 1, 0, 0, 300"
+        db.Ejecutar($"INSERT INTO `{cERP}`.MetodosPago (evnevioID, Opciones, ID_Empresa) VALUES (1, {CInt(eMetodosOpciones.CobrosPendientesPDA)}, 0);
+            INSERT INTO `{cERP}`.DocCli (verialID, Tipo, FechaOrigen, ID_Facturado) VALUES (10, {CInt(eDocCli_Tipo.Factura)}, '2024-03-01', 0), (11, {CInt(eDocCli_Tipo.Albaran)}, '2024-02-01', 0);
+            INSERT INTO `{cERP}`.Efectos (evnevioID, TipoQuien, TipoOperacion, Estado, ID_Padre, ID_Remesa, ID_Quien, ID_Origen, ID_ComoPago, Importe, Concepto) VALUES
+                (20, {cVto}, 10, 1, 15, 'Factura 10'), (21, {cVto}, 10, 1, 50, 'Factura 10 bis'), (22, {cVto}, 11, 1, 20, 'Albarán 11');
+            INSERT INTO MetodosPago (evnevioID, Activo, NombreDoc, Como) VALUES (1, 0, 'Contado', 1)")
 
-        ' The cutoff of nDiasHistoricos = 7 (Exportar); the documents before it are deleted.
+        ' Brought in for the client, then collected as FrmCobrosPendientes saves them: 20 in full long ago (not exported
+        ' since), 30 of 21 today by card (7).
+        Dim tvCobros = New cCobrosPendientes().ComprobarCobrosPendientes(300), dHoy = Date.Today.AddHours(10)
+        For Each c In {(20, 1, 15D, #3/1/2024 10:00#), (21, 7, 30D, dHoy)}
+            With New VencimientosSQL
+                .UPDATE(.ID_ComoPago.SET_VALUE(c.Item2, False), .Pagado.SET_VALUE(c.Item3, False), .Fecha.SET_VALUE(c.Item4, False))
+                .WHERE(.evnevioID.IGUAL(tvCobros.Single(Function(rv) rv.ID_Origen = c.Item1).evnevioID))
+                Assert.True(.ExecuteUpdate)
+            End With
+        Next
+        ' Document 1 of today and 2 of before the cutoff, each with its payment; collection 19 exported long ago.
+        db.Ejecutar($"INSERT INTO Docs (evnevioID, Fecha, ID_Cliente) VALUES (1, '{Date.Today:yyyy-MM-dd}', 5), (2, '2024-03-01', 5);
+            INSERT INTO Vencimientos (Tipo, ID_Docs, ID_Origen, ID_Quien, Importe, Pagado, Fecha, Flags) VALUES
+                (1, 1, NULL, NULL, 30, NULL, NULL, NULL), (1, 2, NULL, NULL, 40, NULL, NULL, NULL),
+                (1, NULL, 19, 300, 15, 15, '2024-03-01', {CInt(eVencimientos_Flags.Exportado)})")
+
+        ' The cutoff of nDiasHistoricos = 7 (Exportar), the documents before it deleted, in the export's transaction on
+        ' DB_EMPRESA@E.
         Dim dCorte = Date.Today.AddDays(-6), cSQLDocsBorrar As String
         With New DocsSQL
             .SELEC(.evnevioID)
             .WHERE(.Fecha.MENOR(dCorte))
             cSQLDocsBorrar = .GetSQL(True, False, False, True)
         End With
-        Assert.True(New ExportacionNET(Nothing).EliminarPagos(dCorte, cSQLDocsBorrar))
+        Dim oADOorigen = Conectar(cERP)
+        Assert.True(New ExportacionNET(oADOorigen).EliminarPagos(dCorte, cSQLDocsBorrar))
+        Assert.True(oADOorigen.CommitTrans("Exportacion"))
+        oADOorigen.Dispose()
 
-        ' Kept: today's document's payment (the status summary counts it) and the collection of today, marked
-        ' Exportado, which the collections history lists and the purge deletes.
+        ' The ERP's sales-area database holds the collections not yet exported, paid Efectos of the client naming the
+        ' receivable each settles, with the amount, method and date collected.
+        Dim dt = db.oADO.ReturnDataTable($"SELECT ID_Existente, ID_Quien, Importe, ID_ComoPago, Estado, FechaPagado FROM [{BaseDatos.cDBEmpresaVentas}].dbo.Efectos ORDER BY ID_Existente")
+        Assert.Equal({$"20 300 15 1 {CInt(eEfectos_Estado.Pagado)} 2024-03-01 10:00", $"21 300 30 7 {CInt(eEfectos_Estado.Pagado)} {dHoy:yyyy-MM-dd HH:mm}"},
+                     dt.Rows.Cast(Of DataRow).Select(Function(r) $"{r(0)} {r(1)} {r(2):0} {r(3)} {r(4)} {CDate(r(5)):yyyy-MM-dd HH:mm}"))
+        ' Kept: today's collection, marked Exportado, which the collections history lists and the purge deletes, and
+        ' today's document's payment (the status summary counts it).
         Dim tv As New VencimientosList
         tv.SQL.SELEC(tv.SQL.ID_Docs, tv.SQL.ID_Origen, tv.SQL.Flags)
         tv.SQL.ORDER_BY(tv.SQL.evnevioID)
         Assert.True(tv.Execute)
-        Assert.Equal({"1 0 0", "0 21 1"}, tv.Select(Function(rv) $"{rv.ID_Docs} {rv.ID_Origen} {CInt(rv.Flags)}"))
+        Assert.Equal({"0 21 1", "1 0 0"}, tv.Select(Function(rv) $"{rv.ID_Docs} {rv.ID_Origen} {CInt(rv.Flags)}"))
+        ' The next refresh no longer offers 20, whose local row went with the old history; 21 is the exported collection.
+        Assert.Equal({22, 21}, New cCobrosPendientes().ComprobarCobrosPendientes(300).Select(Function(rv) rv.ID_Origen))
     End Sub
 
     <Fact>
