@@ -237,12 +237,14 @@ Public Class cExportacionNET
 
     ''' <summary>
     ''' Queues into oPago's table a payment taken on the tablet: a paid Efectos row of the client
-    ''' nID_Cliente (server ID) whose origin is the document oID_Origen, paid on dFecha.
+    ''' nID_Cliente (server ID) whose origin is the document oID_Origen, paid on dFecha; with
+    ''' oID_Existente, the receivable that it settles.
     ''' </summary>
-    Private Sub GuardarPago(oPago As Efectos_NET_SQL, oID_Origen As Object, nID_Cliente As Integer, impPago As Decimal, nID_ComoPago As Integer, dFecha As Date)
+    Private Sub GuardarPago(oPago As Efectos_NET_SQL, oID_Origen As Object, nID_Cliente As Integer, impPago As Decimal, nID_ComoPago As Integer, dFecha As Date, Optional oID_Existente As Object = Nothing)
         Dim rvCfg As ConfigRow = VarsGloblales.oConfig.rvConfig
         With oPago
-            .INSERT(.ID_Origen.SET_VALUE(oID_Origen, False),
+            .INSERT(If(oID_Existente Is Nothing, Nothing, .ID_Existente.SET_VALUE(oID_Existente, False)),
+                    .ID_Origen.SET_VALUE(oID_Origen, False),
                     .TipoQuien.SET_VALUE(eEfectos_TipoQuien.Clientes, False),
                     .ID_Quien.SET_VALUE(nID_Cliente, False),
                     .TipoOperacion.SET_VALUE(eEfectos_TipoOperacion.Vencimiento, False),
@@ -358,11 +360,8 @@ Public Class cExportacionNET
         If Not tvCobros.Execute Then Return False
         dlDatosOrigen.Clear()
         For Each rvCobro As VencimientosRow In tvCobros
-            With New Efectos_NET_SQL
-                .cTabla = StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA & "@X.dbo.Efectos"
-                .INSERT(.ID_Existente.SET_VALUE(rvCobro.ID_Origen, False))
-                GuardarPago(.ReturnMe, rvCobro.ID_DocOrigen, rvCobro.ID_Quien, rvCobro.Pagado, rvCobro.ID_ComoPago, rvCobro.Fecha)
-            End With
+            GuardarPago(New Efectos_NET_SQL With {.cTabla = StructsEvnevio.xAppVars.cSERVER_ORIGEN_DB_EMPRESA & "@X.dbo.Efectos"},
+                        rvCobro.ID_DocOrigen, rvCobro.ID_Quien, rvCobro.Pagado, rvCobro.ID_ComoPago, rvCobro.Fecha, rvCobro.ID_Origen)
         Next
         If Not dlDatosOrigen.Execute(False, False, False, True, Nothing, "", "") Then Return False
 
