@@ -1,5 +1,5 @@
 ' ClasesBase's rules that run without WPF: the compression of AppBlobs (images, files and texts of J16/J17) and of
-' the report designs that the models form and the designer store (J8/J9).
+' the report designs that the models form and the designer store (J8/J9), and their load into the report form.
 Imports System.IO
 Imports System.Text
 Imports ClasesBase
@@ -64,6 +64,28 @@ Public Class ModelosInformeCompresionTests
         Assert.Equal(aLayout, oLeido.ToArray)
         ' Designs stored before compression (plain XML) are read as they are.
         Assert.Equal(aLayout, cReportFormBase.Descomprimir(New MemoryStream(aLayout)).ToArray)
+    End Sub
+End Class
+
+Public Class ModelosInformeCargaTests
+    ''' <summary>
+    ''' The report form loads a stored model (LoadModelo with the design's bytes, as the models form does) into a new
+    ''' cXtraReport and makes the printed copy (ReportAux, whose variable watermark the form reports) from it; with no
+    ''' design it starts an empty cXtraReport.
+    ''' </summary>
+    <Fact>
+    Public Sub UnModeloGuardadoSeCargaConSuCopia_YSinDisenoQuedaUnoVacio()
+        ' Stored as the designer saves it (cDesignDocumentManagerService.Save): the report's layout, compressed.
+        Dim aDiseno As Byte()
+        Using oModelo As New cXtraReport With {.WatermarkVariable = True}, oLayout As New MemoryStream
+            oModelo.SaveLayout(oLayout)
+            aDiseno = cReportFormBase.Comprimir(oLayout).ToArray
+        End Using
+        Dim oForm As New cReportFormBase
+        oForm.LoadModelo(aDiseno)
+        Assert.True(oForm.WatermarkVariable)
+        oForm.LoadModelo()
+        Assert.False(oForm.WatermarkVariable)
     End Sub
 End Class
 
