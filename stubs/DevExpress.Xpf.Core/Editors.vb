@@ -39,8 +39,6 @@ Namespace DevExpress.Xpf.Editors
 
         Public Shared ReadOnly EditValueProperty As DependencyProperty = DependencyProperty.Register("EditValue", GetType(Object), GetType(BaseEdit),
             New FrameworkPropertyMetadata(Nothing, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, Sub(d, e) CType(d, BaseEdit).OnEditValueChanged(e.OldValue, e.NewValue)))
-        Public Shared ReadOnly IsReadOnlyProperty As DependencyProperty = DependencyProperty.Register("IsReadOnly", GetType(Boolean), GetType(BaseEdit), New PropertyMetadata(False))
-        Public Shared ReadOnly NullTextProperty As DependencyProperty = DependencyProperty.Register("NullText", GetType(String), GetType(BaseEdit), New PropertyMetadata(""))
         Public Shared ReadOnly EditValueChangedEvent As RoutedEvent = EventManager.RegisterRoutedEvent("EditValueChanged", RoutingStrategy.Bubble, GetType(EditValueChangedEventHandler), GetType(BaseEdit))
 
         Public Custom Event EditValueChanged As EditValueChangedEventHandler
@@ -68,23 +66,9 @@ Namespace DevExpress.Xpf.Editors
         End Property
 
         Public Property IsReadOnly As Boolean
-            Get
-                Return CBool(GetValue(IsReadOnlyProperty))
-            End Get
-            Set(value As Boolean)
-                SetValue(IsReadOnlyProperty, value)
-            End Set
-        End Property
 
         ''' <summary>The text shown while the value is empty.</summary>
-        Public Property NullText As String
-            Get
-                Return CStr(GetValue(NullTextProperty))
-            End Get
-            Set(value As String)
-                SetValue(NullTextProperty, value)
-            End Set
-        End Property
+        Public Property NullText As String = ""
 
         Public Property AllowNullInput As Boolean = True
         ''' <summary>Validate is raised as the text is typed, not only as the value is posted.</summary>

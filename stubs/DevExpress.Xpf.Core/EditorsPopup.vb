@@ -112,12 +112,7 @@ Namespace DevExpress.Xpf.Editors
         ''' <summary>The items of ItemsSource, in order.</summary>
         Protected ReadOnly Property Items As IList
             Get
-                Dim oFuente = ItemsSource
-                If TypeOf oFuente Is System.Data.DataTable Then oFuente = DirectCast(oFuente, System.Data.DataTable).DefaultView
-                If TypeOf oFuente Is System.ComponentModel.IListSource Then oFuente = DirectCast(oFuente, System.ComponentModel.IListSource).GetList
-                If TypeOf oFuente Is IList Then Return DirectCast(oFuente, IList)
-                If TypeOf oFuente Is IEnumerable Then Return System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast(Of Object)(DirectCast(oFuente, IEnumerable)))
-                Return New List(Of Object)
+                Return DevExpress.Xpf.Grid.DataControlBase.ListaDe(ItemsSource)
             End Get
         End Property
 

@@ -102,7 +102,7 @@ Namespace DevExpress.Xpf.Grid
         End Sub
 
         ''' <summary>The source as a list: an IList as it is, a DataTable through its default view, any other sequence copied.</summary>
-        Private Shared Function ListaDe(oFuente As Object) As IList
+        Friend Shared Function ListaDe(oFuente As Object) As IList
             If oFuente Is Nothing Then Return New List(Of Object)
             If TypeOf oFuente Is IListSource Then Return DirectCast(oFuente, IListSource).GetList
             If TypeOf oFuente Is IList Then Return DirectCast(oFuente, IList)
@@ -365,7 +365,7 @@ Namespace DevExpress.Xpf.Grid
         End Property
 
         Private Function BuscarColumna(cCampo As String) As GridColumn
-            Return If(Columns.FirstOrDefault(Function(c) c.FieldName = cCampo), Columns.FirstOrDefault(Function(c) c.Name = cCampo))
+            Return If(Columns.GetColumnByFieldName(cCampo), Columns.GetColumnByName(cCampo))
         End Function
 
         Public Sub ClearSorting()

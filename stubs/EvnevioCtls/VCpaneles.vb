@@ -12,30 +12,11 @@ Namespace EvnevioCtls
     Public Class VCgridPanel
         Inherits Grid
 
-        Public Shared ReadOnly OrientationProperty As DependencyProperty = DependencyProperty.Register("Orientation", GetType(System.Windows.Controls.Orientation), GetType(VCgridPanel),
-            New FrameworkPropertyMetadata(System.Windows.Controls.Orientation.Vertical))
-        Public Shared ReadOnly FirstRowAllowTrackFocusLessProperty As DependencyProperty = DependencyProperty.Register("FirstRowAllowTrackFocusLess", GetType(Boolean), GetType(VCgridPanel),
-            New FrameworkPropertyMetadata(False))
-
         ''' <summary>The direction the panel lines its items up in.</summary>
-        Public Property Orientation As System.Windows.Controls.Orientation
-            Get
-                Return CType(GetValue(OrientationProperty), System.Windows.Controls.Orientation)
-            End Get
-            Set(value As System.Windows.Controls.Orientation)
-                SetValue(OrientationProperty, value)
-            End Set
-        End Property
+        Public Property Orientation As System.Windows.Controls.Orientation = System.Windows.Controls.Orientation.Vertical
 
         ''' <summary>The items of the first row may be clicked without taking the focus.</summary>
         Public Property FirstRowAllowTrackFocusLess As Boolean
-            Get
-                Return CBool(GetValue(FirstRowAllowTrackFocusLessProperty))
-            End Get
-            Set(value As Boolean)
-                SetValue(FirstRowAllowTrackFocusLessProperty, value)
-            End Set
-        End Property
 
         ''' <summary>Rows may differ in height (else every row takes the tallest's).</summary>
         Public Property AllowUnevenRows As Boolean = True

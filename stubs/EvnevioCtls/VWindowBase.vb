@@ -72,19 +72,9 @@ Namespace EvnevioCtls
             End RaiseEvent
         End Event
 
+        Public Property SizeMode As eSizeModes = eSizeModes.Manual
+
         ''' <summary>Scale of the window's content (1 = 100%); callers size and place the window with it.</summary>
-        Public Shared ReadOnly SizeModeProperty As DependencyProperty = DependencyProperty.Register("SizeMode", GetType(eSizeModes), GetType(VWindowBase),
-            New FrameworkPropertyMetadata(eSizeModes.Manual))
-
-        Public Property SizeMode As eSizeModes
-            Get
-                Return CType(GetValue(SizeModeProperty), eSizeModes)
-            End Get
-            Set(value As eSizeModes)
-                SetValue(SizeModeProperty, value)
-            End Set
-        End Property
-
         Public Property WindowZoom As Double = 1.0
         ''' <summary>Scale of the window's frame (title bar and side panels).</summary>
         Public Property FrameZoom As Double = 1.0

@@ -65,7 +65,7 @@ Namespace EvnevioDatos
         Private ReadOnly cBaseDatos As String
 
         ''' <summary>cBaseDatos: the connection's current database, where the batch starts.</summary>
-        Public Sub New(lEnTransaccion As Boolean, Optional cBaseDatos As String = "")
+        Public Sub New(lEnTransaccion As Boolean, cBaseDatos As String)
             Me.lEnTransaccion = lEnTransaccion
             Me.cBaseDatos = cBaseDatos
         End Sub
@@ -344,7 +344,7 @@ Namespace EvnevioDatos
                     ' ALTER DATABASE ... SET SINGLE_USER / TRUSTWORTHY, ALTER AUTHORIZATION: nothing to do on MariaDB
                     If lst.Count > 1 AndAlso lst(1).Es("DATABASE", "AUTHORIZATION") Then Return ""
                 Case "USE"
-                    If lst.Count > 1 Then BaseDatosUse = If(lst(1).Partes IsNot Nothing, lst(1).Partes(lst(1).Partes.Count - 1), lst(1).Texto)
+                    If lst.Count > 1 Then BaseDatosUse = UltimaParte(lst(1))
                 Case "TRUNCATE"
                     ' TRUNCATE commits an open transaction on MariaDB; inside one, DELETE keeps it whole
                     If lEnTransaccion AndAlso lst.Count > 2 AndAlso lst(1).Es("TABLE") Then
