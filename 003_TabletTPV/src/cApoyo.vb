@@ -34,8 +34,6 @@ Public Class cApoyo
         Dim cCrear As String = ""
         Dim cIndices As String = ""
 
-        Dim nAnchoDatos, nDecimalesDatos As Integer
-
         Dim oDatos As New ColumnsStructureGestionTPVTablet
         For n As Integer = 0 To oDatos.Campos.Count - 1
             With oDatos.Campos(n)
@@ -57,16 +55,9 @@ Public Class cApoyo
                 ' This column is not added here, but it is still eligible for an index below.
                 If .Column.ToUpper <> "EVNEVIOID" Then
                     'Resolución de cuestiones por SQL
-                    nAnchoDatos = .Length
-                    nDecimalesDatos = 0
-                    If .Type = SqlDbType.Decimal Then
-                        ' Every decimal column is created as 14,6 whatever Length says.
-                        nAnchoDatos = 14
-                        nDecimalesDatos = 6
-                    End If
-                    cCrear += oDB.CreateColumnStr(cTbl, .Column, .Type, nAnchoDatos, nDecimalesDatos, .Sparse) & " ; "
+                    cCrear += cUpdatingBase.ColumnaStr(oDB, oDatos.Campos(n)) & " ; "
                 End If
-                If .Index Then cIndices += oDB.CreateIndexStr(cTbl, .Column, .Sparse, True) & " ; "
+                cIndices += cUpdatingBase.IndiceStr(oDB, oDatos.Campos(n))
             End With
         Next
         EvnevioCtls.Aplicacion.DoEvents(System.Windows.Threading.DispatcherPriority.Background)

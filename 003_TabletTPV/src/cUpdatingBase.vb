@@ -179,8 +179,8 @@ Public MustInherit Class cUpdatingBase
         Return DatabaseAccess.nLastError = cError.SCP_NoError
     End Function
 
-    ''' <summary>The column as the database is created with it (cApoyo.CrearBaseDatos): every decimal is 14,6.</summary>
-    Private Shared Function ColumnaStr(oDB As cDataBase, oCampo As ColumnStructureRow) As String
+    ''' <summary>The column as the database is created with it (cApoyo.CrearBaseDatos): every decimal is 14,6 whatever Length says.</summary>
+    Friend Shared Function ColumnaStr(oDB As cDataBase, oCampo As ColumnStructureRow) As String
         Dim nAncho, nDecimales As Integer
         MedidasColumna(oCampo, nAncho, nDecimales)
         Return oDB.CreateColumnStr(oCampo.Tabla, oCampo.Column, oCampo.Type, nAncho, nDecimales, oCampo.Sparse)
@@ -191,7 +191,8 @@ Public MustInherit Class cUpdatingBase
         nDecimales = If(oCampo.Type = SqlDbType.Decimal, 6, 0)
     End Sub
 
-    Private Shared Function IndiceStr(oDB As cDataBase, oCampo As ColumnStructureRow) As String
+    ''' <summary>The column's index, when the catalogue declares one.</summary>
+    Friend Shared Function IndiceStr(oDB As cDataBase, oCampo As ColumnStructureRow) As String
         Return If(oCampo.Index, oDB.CreateIndexStr(oCampo.Tabla, oCampo.Column, oCampo.Sparse, True) & " ; ", "")
     End Function
 
