@@ -775,8 +775,6 @@ Public Class cImportacion
 							' in the same transaction.
 							Dim nID_Articulo As Integer = oArticulos.SelectRow(Function(r) r.ID_Origen = oAB3.ID_Origen).evnevioID
 							Dim nID_Blob As Integer
-							Dim oStream As System.IO.MemoryStream
-							Dim myBitmapFrame As System.Windows.Media.Imaging.BitmapFrame
 
 							If oDicBlobs IsNot Nothing AndAlso oDicBlobs.ContainsKey(oAB3.evnevioID) Then
 								' ***** SI EXISTE EL BLOB, GUARDAR SÓLO EL RECURSO *****
@@ -817,21 +815,7 @@ Public Class cImportacion
 
 							End If
 
-							oStream = New System.IO.MemoryStream(CType(oAB3.Recurso, Byte()))
-							myBitmapFrame = System.Windows.Media.Imaging.BitmapFrame.Create(oStream)
-
-							' Images larger than 300 px on either side are scaled by their longer
-							' side. Example: 1200×800 is resized by width to 300, 640×900 by
-							' height to 300. Smaller images are stored unchanged.
-							If myBitmapFrame.PixelWidth > 300 OrElse myBitmapFrame.PixelHeight > 300 Then
-								If myBitmapFrame.PixelWidth > myBitmapFrame.PixelHeight Then
-									oBlob.Recurso.STORE_IMAGE(ClasesBase.cGestionImagenes.ChangeImageSize(myBitmapFrame, 300, 0), nID_Blob)
-								Else
-									oBlob.Recurso.STORE_IMAGE(ClasesBase.cGestionImagenes.ChangeImageSize(myBitmapFrame, 0, 300), nID_Blob)
-								End If
-							Else
-								oBlob.Recurso.STORE_IMAGE(myBitmapFrame, nID_Blob)
-							End If
+							GuardarImagenReducida(oBlob, nID_Blob, CType(oAB3.Recurso, Byte()))
 
 						End If
 
@@ -847,6 +831,28 @@ Public Class cImportacion
 
 		End If
 
+	End Sub
+
+	''' <summary>Stores the image of the blob nID_Blob.</summary>
+	Protected Shared Sub GuardarImagenReducida(oBlob As AppBlobsSQL, nID_Blob As Integer, aImagen As Byte())
+		Dim oStream As System.IO.MemoryStream
+		Dim myBitmapFrame As System.Windows.Media.Imaging.BitmapFrame
+
+		oStream = New System.IO.MemoryStream(aImagen)
+		myBitmapFrame = System.Windows.Media.Imaging.BitmapFrame.Create(oStream)
+
+		' Images larger than 300 px on either side are scaled by their longer
+		' side. Example: 1200×800 is resized by width to 300, 640×900 by
+		' height to 300. Smaller images are stored unchanged.
+		If myBitmapFrame.PixelWidth > 300 OrElse myBitmapFrame.PixelHeight > 300 Then
+			If myBitmapFrame.PixelWidth > myBitmapFrame.PixelHeight Then
+				oBlob.Recurso.STORE_IMAGE(ClasesBase.cGestionImagenes.ChangeImageSize(myBitmapFrame, 300, 0), nID_Blob)
+			Else
+				oBlob.Recurso.STORE_IMAGE(ClasesBase.cGestionImagenes.ChangeImageSize(myBitmapFrame, 0, 300), nID_Blob)
+			End If
+		Else
+			oBlob.Recurso.STORE_IMAGE(myBitmapFrame, nID_Blob)
+		End If
 	End Sub
 
 	Private Function GetSQLImagenes(ByVal lSoloIds As Boolean,

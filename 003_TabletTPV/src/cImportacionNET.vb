@@ -438,14 +438,7 @@ Public Class cImportacionNET
 			oBlob.Recurso.STORE_BYTES(aImagen, nID_Blob)
 			Exit Sub
 		End If
-		Dim oFrame = System.Windows.Media.Imaging.BitmapFrame.Create(New System.IO.MemoryStream(aImagen))
-		If oFrame.PixelWidth <= 300 AndAlso oFrame.PixelHeight <= 300 Then
-			oBlob.Recurso.STORE_IMAGE(oFrame, nID_Blob)
-		ElseIf oFrame.PixelWidth > oFrame.PixelHeight Then
-			oBlob.Recurso.STORE_IMAGE(ClasesBase.cGestionImagenes.ChangeImageSize(oFrame, 300, 0), nID_Blob)
-		Else
-			oBlob.Recurso.STORE_IMAGE(ClasesBase.cGestionImagenes.ChangeImageSize(oFrame, 0, 300), nID_Blob)
-		End If
+		GuardarImagenReducida(oBlob, nID_Blob, aImagen)
 	End Sub
 
 	Protected Overrides Function ImportarClientes() As Boolean
