@@ -5,6 +5,7 @@ Imports System.Reflection
 Imports ClasesBase
 Imports EvnevioDatos
 Imports MySqlConnector
+Imports StructsEvnevio
 Imports TabletTPV
 Imports Xunit
 
@@ -68,6 +69,14 @@ Public Class BaseDatos
         Ejecutar($"DROP TABLE IF EXISTS `{cDB}`.`{cTabla}`; CREATE TABLE `{cDB}`.`{cTabla}` ({String.Join(", ", lst)})")
     End Sub
 
+    ''' <summary>The tablet's tables as the catalogue of the version declares them (as cApoyo.CrearBaseDatos creates them), empty.</summary>
+    Public Sub TablasDelPrograma(lVersionNet As Boolean, ParamArray aTablas() As String)
+        xAppVars.IsVersionNet = lVersionNet
+        oAplicacionCols = Nothing
+        Ejecutar($"USE `{cDBTablet}`; DROP TABLE IF EXISTS {String.Join(", ", aTablas)}")
+        Call New TablasLocales().Crear(aTablas)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         oADO.Dispose()
         For Each cDB In {cDBTablet, cDBEmpresa, cDBEmpresaDatos, cDBEmpresaVentas, cDBGrupo}
@@ -77,7 +86,7 @@ Public Class BaseDatos
     End Sub
 End Class
 
-''' <summary>The tablet's tables as the program's catalogue declares them for the version (cUpdatingBase.AddTabla), empty.</summary>
+''' <summary>The tablet's tables as the program's catalogue declares them for the version (cUpdatingBase.AddTabla); a table already there stays.</summary>
 Friend Class TablasLocales
     Inherits cUpdatingVB6
     Public Sub Crear(ParamArray aTablas() As String)

@@ -32,9 +32,7 @@ Public Class CobrosPendientesTests
         oAppGlobal = New cAppGlobal
         oApoyo = New cApoyo
         oConfig.rvConfig.ID_Empresa = 1
-        oAplicacionCols = Nothing
-        db.Ejecutar($"USE `{cTab}`; DROP TABLE IF EXISTS Vencimientos, Clientes, MetodosPago")
-        Call New TablasLocales().Crear("Vencimientos", "Clientes", "MetodosPago")
+        db.TablasDelPrograma(True, "Vencimientos", "Clientes", "MetodosPago")
         db.CrearTabla(cDBVentas, "Efectos", New Efectos_NET_SQL)
         db.CrearTabla(cERP, "Efectos", New Efectos_NET_SQL)
         db.CrearTabla(cERP, "DocCli", New DocCli_NET_SQL)

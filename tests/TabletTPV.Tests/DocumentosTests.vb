@@ -1,7 +1,7 @@
 ' The sales documents (issue 9): a line's value, the document's tax bases and totals (cApoyo.ValorarLineadoc,
 ' ValorarDoc) and the lines of the printed document (Factura.repx), the tax of an article (cApoyo.BuscaImpuesto over
-' the local Impuestos/ImpuestosX) and the document counters in Config. The windows that call them (FrmDocsClientes,
-' FrmArticulos, cDlgArticulo) cannot run here (WPF).
+' the local Impuestos/ImpuestosX); the document counters in Config are in ConfiguracionTests. The windows that call them
+' (FrmDocsClientes, FrmArticulos, cDlgArticulo) cannot run here (WPF).
 Imports System.IO
 Imports StructsEvnevio
 Imports TabletTPV
@@ -168,22 +168,5 @@ Public Class DocumentosTests
         Assert.Equal((7D, 0D), (nIVA, nRE))
         Assert.True(oApo.BuscaImpuesto(7, dFecha, eRegFiscal.IVA, nIVA, nRE))
         Assert.Equal((0D, 0D), (nIVA, nRE))
-    End Sub
-
-    <Fact>
-    Public Sub NumerosDeDocumento_LosContadoresDeLaVersionNETSeGuardanYSeReleenEnConfig()
-        db.CrearTabla(cDB, "Config", New ConfigSQL)
-        ' As FrmDocsClientes.btnGuardar after an order numbered 57 in 2025.
-        Dim oCfg As New cConfig
-        With oCfg.rvConfig
-            .NumFacturaSiguiente = 12 : .NumAlbaranSiguiente = 30 : .NumPedidoSiguiente = 58 : .YearNumber = 2025
-        End With
-        oCfg.Save(True)
-
-        oCfg = New cConfig
-        oCfg.Releer(True)
-        With oCfg.rvConfig
-            Assert.Equal((12, 30, 58, 2025), (.NumFacturaSiguiente, .NumAlbaranSiguiente, .NumPedidoSiguiente, .YearNumber))
-        End With
     End Sub
 End Class

@@ -188,9 +188,7 @@ Public Class ExportacionTests
         xAppVars.cSERVER_ORIGEN_USER = "tpv" : xAppVars.cSERVER_ORIGEN_PASSWORD = "tpv"
         xAppVars.lNoCobrosTiempoReal = False
         oConfig.rvConfig.ID_Empresa = 1
-        oAplicacionCols = Nothing
-        db.Ejecutar($"USE `{BaseDatos.cDBTablet}`; DROP TABLE IF EXISTS Docs, Vencimientos, Clientes, MetodosPago")
-        Call New TablasLocales().Crear("Docs", "Vencimientos", "Clientes", "MetodosPago")
+        db.TablasDelPrograma(True, "Docs", "Vencimientos", "Clientes", "MetodosPago")
         db.CrearTabla(cERP, "MetodosPago", New MetodosPago_NET_SQL)
         db.CrearTabla(BaseDatos.cDBEmpresaVentas, "Efectos", New Efectos_NET_SQL)
         Dim cVto = $"{CInt(eEfectos_TipoQuien.Clientes)}, {CInt(eEfectos_TipoOperacion.Vencimiento)}, 1, 0, 0, 300"

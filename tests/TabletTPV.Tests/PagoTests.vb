@@ -31,19 +31,10 @@ Public Class PagoTests
         db.Ejecutar($"DROP DATABASE IF EXISTS `{cDB}`")
     End Sub
 
-    ''' <summary>The local tables as cApoyo.CrearBaseDatos makes them from ColumnsStructureGestionTPVTablet (the VB6 version).</summary>
+    ''' <summary>The local tables as cApoyo.CrearBaseDatos makes them from ColumnsStructureGestionTPVTablet (the VB6 version), in this database.</summary>
     Private Sub CrearTablas(ParamArray aTablas As String())
-        Dim oDB As New cDataBase(db.oADO, cDB)
-        Dim tvCampos = New ColumnsStructureGestionTPVTablet().Campos
-        For Each cTabla In aTablas
-            Dim cCrear = oDB.CreateTableStr(cTabla, True) & " ; "
-            For Each rv In tvCampos.Where(Function(c) c.Tabla = cTabla AndAlso c.Column.ToUpper <> "EVNEVIOID")
-                Dim lDecimal = rv.Type = SqlDbType.Decimal
-                cCrear &= oDB.CreateColumnStr(cTabla, rv.Column, rv.Type, If(lDecimal, 14, rv.Length), If(lDecimal, 6, 0), rv.Sparse) & " ; "
-            Next
-            db.oADO.ExecuteCommand(cCrear, False, False)
-            Assert.Equal("", db.oADO.cLastMsgError)
-        Next
+        oAplicacionCols = Nothing
+        Call New TablasLocales().Crear(aTablas)
     End Sub
 
     <Fact>

@@ -14,17 +14,9 @@ Public Class SesionTests
         xAppVars.cDB_NAME_TABLET = BaseDatos.cDBTablet
     End Sub
 
-    ''' <summary>The tables as the catalogue of the version declares them (as cApoyo.CrearBaseDatos creates them), empty.</summary>
-    Private Sub TablasDelPrograma(lVersionNet As Boolean, ParamArray aTablas() As String)
-        xAppVars.IsVersionNet = lVersionNet
-        oAplicacionCols = Nothing
-        db.Ejecutar($"USE `{BaseDatos.cDBTablet}`; DROP TABLE IF EXISTS {String.Join(", ", aTablas)}")
-        Call New TablasLocales().Crear(aTablas)
-    End Sub
-
     <Fact>
     Public Sub Releer_SinFilaDaElID0DeLaBaseVacia_YLaFilaGuardadaLaLeeConSuSubserieVB6()
-        TablasDelPrograma(False, "Config")
+        db.TablasDelPrograma(False, "Config")
         Dim oCfg As New cConfig
         oCfg.Releer(False)
         ' InitSesionEmpresa: no configuration row is an empty database (DBVacia).
@@ -46,7 +38,7 @@ Public Class SesionTests
 
     <Fact>
     Public Sub CArticulos_CargaLosArticulosConSusImagenesFamiliaCategoriaYCodigos_YLasTarifasDeLosClientesDeLaEmpresaNET()
-        TablasDelPrograma(True, "Config", "Articulos", "AppBlobs", "Grupos", "Familias", "Arboles", "ArtEANAlternativos", "Clientes")
+        db.TablasDelPrograma(True, "Config", "Articulos", "AppBlobs", "Grupos", "Familias", "Arboles", "ArtEANAlternativos", "Clientes")
         ' As the import leaves them: images keyed by the local article (ID_Origen = Articulos.evnevioID).
         db.Ejecutar($"USE `{BaseDatos.cDBTablet}`;
             INSERT INTO Config (ID_Empresa) VALUES (2);

@@ -26,11 +26,8 @@ Public Class StockTests
     ''' (warehouse 2, sales area 1, the public IP given), the articles loaded in memory as the session does.
     ''' </summary>
     Private Sub Tablet(lVersionNet As Boolean)
-        xAppVars.IsVersionNet = lVersionNet
-        oAplicacionCols = Nothing
-        db.Ejecutar($"USE `{cTab}`; DROP TABLE IF EXISTS Config, Articulos, Familias, ArtStocks, AppBlobs, Grupos, Arboles, ArtEANAlternativos, Clientes")
-        Call New TablasLocales().Crear("Config", "Articulos", "Familias", "AppBlobs", "Grupos", "Arboles", "ArtEANAlternativos", "Clientes")
-        If lVersionNet Then Call New TablasLocales().Crear("ArtStocks")
+        db.TablasDelPrograma(lVersionNet, "Config", "Articulos", "Familias", "AppBlobs", "Grupos", "Arboles", "ArtEANAlternativos", "Clientes")
+        If lVersionNet Then db.TablasDelPrograma(True, "ArtStocks")
         db.Ejecutar($"USE `{cTab}`;
             INSERT INTO Familias (evnevioID, Nombre, GestionLotes, GestionCaducidad) VALUES (5, 'Lotes', 1, 0), (6, 'Sin lotes', 0, 0);
             INSERT INTO Articulos (evnevioID, ID_Origen, Nombre, ID_Familia, StockAlmacen, StockTotal) VALUES (1, 100, 'Yogur', 5, 99, 99), (2, 200, 'Pan', 6, 99, 99), (3, 300, 'Sal', 6, 99, 99)")
