@@ -28,10 +28,12 @@ Class CustomGroupRowTemplateSelector
         Dim data As GroupRowData = DirectCast(item, GroupRowData)
 
         ' Reading the values of a deleted DataRow throws, so these rows get the empty template
-        ' before anything else is read.
-        If (DirectCast((data.Row), System.Data.DataRowView)).Row.RowState = DataRowState.Detached Then
+        ' before anything else is read. Rows that are not DataRowViews have no row state and go on
+        ' to the level check.
+        Dim oRowView As System.Data.DataRowView = TryCast(data.Row, System.Data.DataRowView)
+        If oRowView IsNot Nothing AndAlso oRowView.Row.RowState = DataRowState.Detached Then
             Return oEmptyTemplate
-        ElseIf (DirectCast((data.Row), System.Data.DataRowView)).Row.RowState = DataRowState.Deleted Then
+        ElseIf oRowView IsNot Nothing AndAlso oRowView.Row.RowState = DataRowState.Deleted Then
             Return oEmptyTemplate
         End If
 
