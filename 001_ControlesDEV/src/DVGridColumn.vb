@@ -31,6 +31,8 @@ Public Class DVGridColumn
     End Sub
 
     Public Sub New(cNombre As String, Optional oCabecera As String = "", Optional nWidth As Double = 50)
+        MyBase.Resources.MergedDictionaries.Add(oRecursos)
+        ColumnHeaderContentStyle = MyBase.Resources("DVGridColumnHeaderBaseStyle")
         Init()
         ' ColumnKey is set before Binding, which marks the key as custom so the Binding setter
         ' does not overwrite it.
@@ -45,6 +47,8 @@ Public Class DVGridColumn
     End Sub
 
     Public Sub New(oCampo As ITyped)
+        MyBase.Resources.MergedDictionaries.Add(oRecursos)
+        ColumnHeaderContentStyle = MyBase.Resources("DVGridColumnHeaderBaseStyle")
         Init()
         ' Same order as above: the alias is set first and stays the key after Binding is assigned.
         ColumnKey = oCampo.GetAlias
@@ -134,11 +138,11 @@ Public Class DVGridColumn
 
     Public Property AnchoFijo As Boolean
         Get
-            ' This returns AllowResizing as it is, so True allows resizing.
-            Return AllowResizing
+            ' This returns AllowResizing inverted, so True prevents resizing.
+            Return Not AllowResizing
         End Get
         Set(value As Boolean)
-            AllowResizing = value
+            AllowResizing = Not value
         End Set
     End Property
 
@@ -383,7 +387,7 @@ Public Class DVGridColumn
                 SetValue(EstiloProperty, value)
             End If
             If value IsNot Nothing Then
-                CellStyle = Estilo
+                CellStyle = value
             Else
                 CellStyle = EstiloPorDefecto
             End If
