@@ -108,7 +108,7 @@ Public Class DVRichEdit
                 If codePoint <= 255 Then
                     txtFormateado.Append("\'" + codePoint.ToString("x2"))
                 Else
-                    Dim n As Short = CType((If(codePoint > Short.MaxValue, (codePoint Xor UInt16.MaxValue) + 1, codePoint)), Short)
+                    Dim n As Short = CType((If(codePoint > Short.MaxValue, -CLng((codePoint Xor UInt16.MaxValue) + 1), CLng(codePoint))), Short)
                     txtFormateado.Append("\u" + n.ToString() + "?")
                 End If
             Else
