@@ -14,6 +14,7 @@ Partial Public Class PdfViewerWindow
 
     Public Overloads Function Run(oParentWindow As EvnevioCtls.VWindowBase,
                                   cRutaFichero As String) As Boolean
+        Owner = oParentWindow
         WindowZoom = 1.0
         FrameZoom = 1.0
         pdfView.DocumentSource = cRutaFichero
