@@ -113,7 +113,7 @@ Public Class ReminderWindow
             End If
 
             ' Also scans entries appended earlier in this batch, so a later notification with
-            ' the same key replaces an earlier one. Only the first match is recorded.
+            ' the same key replaces an earlier one. Only the first match not yet recorded is recorded.
             For posicion_iterar = 0 To tListaEliminar.Count - 1
                 If tListaEliminar(posicion_iterar).ActualAppointment.Type.InList({AppointmentType.Normal, AppointmentType.Pattern}) OrElse tListaEliminar(posicion_iterar).ActualAppointment.RecurrencePattern Is Nothing Then
                     nID_Categoria_Insertar = CInt(tListaEliminar(posicion_iterar).ActualAppointment.Id)
@@ -122,7 +122,7 @@ Public Class ReminderWindow
                 End If
 
                 'Chequeo de ID's A ELIMINAR (llegados por la actualización)
-                If nID_Categoria_Insertar = nID_Objetivo Then
+                If nID_Categoria_Insertar = nID_Objetivo AndAlso Not tListaListaEliminar.Contains(posicion_iterar) Then
                     tListaListaEliminar.Add(posicion_iterar)
                     Exit For
                 End If
@@ -269,8 +269,8 @@ Public Class ReminderWindow
             nHeight = 500
             ' With a right edge of 1920, a bottom of 1080 and a zoom of 1, the large window
             ' goes to X = 560 and Y = 290.
-            nPosX = (oLimites.Right - nWidth * WindowZoom) / 2
-            nPosY = (oLimites.Bottom - nHeight * WindowZoom) / 2
+            nPosX = (oLimites.Left + oLimites.Right - nWidth * WindowZoom) / 2
+            nPosY = (oLimites.Top + oLimites.Bottom - nHeight * WindowZoom) / 2
         End If
 
         Me.Internals.SetWindowPos(nPosX, nPosY, nWidth, nHeight)
