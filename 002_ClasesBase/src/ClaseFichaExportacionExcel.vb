@@ -147,13 +147,14 @@ Implements IClaseFicha
 	End Sub
 
 	Private Sub AddSeleccion(rvOrigen As CamposExportacionExcelRow, Optional nID As Integer = 0, Optional cCabecera As String = "")
+		Dim nOrden As Integer = tvSeleccionados.Fn.Max(Function(rv) rv.Orden, 0, Nothing) + 1
 		With tvSeleccionados.AddNew
 			.Campo = rvOrigen.Campo
 			.evnevioID = nID
 			.Cabecera = cCabecera
 			rvOrigen.Seleccionada = True
 			' Appends at the end. Existing orders 1,2,3 give 4.
-			.Orden = tvSeleccionados.Fn.Max(Function(rv) rv.Orden, 0, Nothing) + 1
+			.Orden = nOrden
 		End With
 	End Sub
 	Private Sub RemoveSeleccion(nRowDestino As Integer)
