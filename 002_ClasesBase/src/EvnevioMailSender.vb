@@ -224,8 +224,8 @@ Public Class EvnevioMailSender
 
 		' On success, cDetailsOfSendError is still Nothing, so the outbox entry is recorded
 		' without error text.
-		If msg IsNot Nothing AndAlso lMsgSaved Then
-			AddBandejaSalida(ClaveProceso, cDetailsOfSendError)
+		If msg IsNot Nothing Then
+			If lMsgSaved Then AddBandejaSalida(ClaveProceso, cDetailsOfSendError)
 
 			For Each oAtch In msg.Attachments
 				oAtch?.Dispose()
