@@ -776,9 +776,9 @@ Partial Public Class MultiSelectGridPopup
                 Me.aIDsRet.Add(iID)
             Next
         End If
-        ' OnAceptar receives lstIDsSeleccionados and the grid's data source, not aIDsRet.
+        ' OnAceptar receives aIDsRet and the grid's data source.
         If Me.OnAceptar IsNot Nothing Then
-            Me.OnAceptar.Invoke(Me.lstIDsSeleccionados, Me.grdDatos.DataSource)
+            Me.OnAceptar.Invoke(Me.aIDsRet, Me.grdDatos.DataSource)
         End If
         Me.lAceptar = True
         ' Disarm close-on-deactivate before Close, so the deactivation caused by closing does not
