@@ -73,6 +73,7 @@ Namespace ReportForm
     ''' </summary>
     Protected Overrides Sub OnBeforePrint(ByVal e As PrintEventArgs)
         lPrinting = True
+        MyBase.OnBeforePrint(e)
     End Sub
 
     Protected Overrides Sub OnAfterPrint(ByVal e As EventArgs)
