@@ -34,6 +34,7 @@ Public Class XREvnevioCodigo
     ''' </summary>
     Dim oSymbology As DevExpress.XtraPrinting.BarCode.BarCodeGeneratorBase
     Dim oXrSuplement As XRBarCode
+    Dim oText As String
 
     ''' <summary>
     ''' Must agree with the DefaultValue on Tipo, or serialization treats the default as a change.
@@ -126,6 +127,7 @@ Public Class XREvnevioCodigo
     ''' </summary>
     Protected Overrides Sub OnBeforePrint(ByVal e As System.Drawing.Printing.PrintEventArgs)
         oSymbology = MyBase.Symbology
+        oText = Text
         Select Case Tipo
             Case eGestionBarras.NoHacerNada
                 ' Even with NoHacerNada, the printed symbology is Code 39, not the one set in the
@@ -173,10 +175,11 @@ Public Class XREvnevioCodigo
     End Sub
 
     ''' <summary>
-    ''' Restores the pre-print symbology.
+    ''' Restores the pre-print symbology and text.
     ''' </summary>
     Protected Overrides Sub OnAfterPrint(ByVal e As EventArgs)
         MyBase.Symbology = oSymbology
+        Text = oText
         If oXrSuplement IsNot Nothing Then
             Me.Band.Controls.Remove(oXrSuplement)
             oXrSuplement = Nothing
