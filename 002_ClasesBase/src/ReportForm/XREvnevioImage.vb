@@ -69,6 +69,8 @@ Public Class XREvnevioImage
 
     Protected Overrides Sub OnBeforePrint(e As PrintEventArgs)
 
+        MyBase.OnBeforePrint(e)
+
         ' Any failure, such as a wrong data source type or a missing ImageSource binding, clears
         ' the image instead of stopping the report.
         Try
@@ -94,7 +96,7 @@ Public Class XREvnevioImage
 
             ' Paths under the report's own member start at the current row, with the prefix and
             ' its dot cut. With member "Pedidos", "Pedidos.Fotos.Imagen" becomes "Fotos.Imagen".
-            If bdg.DataMember.StartsWith(Report.DataMember) Then
+            If Not String.IsNullOrEmpty(Report.DataMember) AndAlso bdg.DataMember.StartsWith(Report.DataMember & ".") Then
 
                 Rows = Report.GetCurrentRow()
                 Fields = bdg.DataMember.Substring(Report.DataMember.Length + 1).Split(".")
@@ -121,13 +123,11 @@ Public Class XREvnevioImage
 
             Dim Row As cRowBase = listado(Indice)
 
+            ' The bitmap reads MStream for as long as it lives, so the stream is left open.
             Dim MStream As New IO.MemoryStream(CType(Row.GetItem(ElName), Byte()))
             Dim myFile As New Drawing.Bitmap(MStream)
 
             ImageSource = New ImageSource(myFile)
-
-
-            MStream.Dispose()
 
 
         Catch
