@@ -415,10 +415,10 @@ Public Class XREvnevioLabel
             Dim sW As Single = Me.SizeF.Width
             ' HastaMinimo stops at FontSizeMinimo, while SinLimite can go down to 0.
             Dim nMinimo As Single = If(nAjustar = eReducirFuente.SinLimite, 0, FontSizeMinimo)
-            ' Each pass shrinks the font by 0.02 points and stops when the text fits or the size
-            ' is within 0.01 of the minimum. With no limit, a 10 pt font can take up to 500
+            ' Each pass shrinks the font by 0.02 points and stops when the text fits or another
+            ' pass would not stay above the minimum. With no limit, a 10 pt font can take up to 500
             ' passes, each creating a font and a Graphics.
-            Do While MeasureTextWidthPixels(lblBrick.Text, lblBrick.Font) > sW AndAlso Math.Abs(lblBrick.Font.Size - nMinimo) > 0.01
+            Do While MeasureTextWidthPixels(lblBrick.Text, lblBrick.Font) > sW AndAlso lblBrick.Font.Size - 0.02! > nMinimo
                 lblBrick.Font = New Font(lblBrick.Font.FontFamily, lblBrick.Font.Size - 0.02!, lblBrick.Font.Style)
             Loop
         End If
@@ -453,9 +453,11 @@ Public Class XREvnevioLabel
         ' lPrinting is true only between BeforePrint and AfterPrint. Text and PutStateToBrick use
         ' it to tell printing apart from design time.
         lPrinting = True
+        MyBase.OnBeforePrint(e)
     End Sub
     Protected Overrides Sub OnAfterPrint(e As EventArgs)
         lPrinting = False
+        MyBase.OnAfterPrint(e)
     End Sub
 
     Protected Overrides ReadOnly Property DefaultHeight As Integer
