@@ -49,7 +49,7 @@ Public Class XREvnevioLabelMascara
             If RutTexto.IsNullOrEmpty(value) Then Return
             _Mascara = value
             ' These special masks are handled directly in Text and have no MaskInfo. The check
-            ' here ignores case, but "NH" is compared case-sensitively in Text.
+            ' here ignores case, as the one in Text does.
             If value.ToUpper.InList({"NH", "D(MONTHNAME)", "N(TOTEXTMONEY)", "N(TOTEXTMASCULINO)", "N(TOTEXTFEMENINO)"}) Then oMaskInfo = Nothing Else oMaskInfo = New MaskInfo(_Mascara, "")
             ' Only date masks give an Excel format. Every other mask clears it.
             If oMaskInfo IsNot Nothing AndAlso oMaskInfo.IsDate Then XlsxFormatString = "dd/MM/yyyy" Else XlsxFormatString = Nothing
@@ -123,7 +123,7 @@ Public Class XREvnevioLabelMascara
             End If
             Try
                 If Mascara IsNot Nothing Then
-                    If Mascara = "NH" Then
+                    If Mascara.ToUpper = "NH" Then
                         Dim nTiempo As Integer
                         If Not Integer.TryParse(MyBase.Text, nTiempo) Then
                             Return MyBase.Text
@@ -288,6 +288,7 @@ Public Class XREvnevioLabelMascara
     Private lPrinting As Boolean, lExportExcel As Boolean 'Set true on before print, false on after print
 
     Protected Overrides Sub OnBeforePrint(e As PrintEventArgs)
+        MyBase.OnBeforePrint(e)
         lPrinting = True
         ' Either report type can request the formatted Excel mode.
         If (TypeOf Report Is cXtraReport AndAlso DirectCast(Report, cXtraReport).ModoImprimir = cReportFormBase.eModoImprimir.Excel_ConFormato) OrElse (TypeOf Report Is cXtraSchedulerReport AndAlso DirectCast(Report, cXtraSchedulerReport).ModoImprimir = cReportFormBase.eModoImprimir.Excel_ConFormato) Then
@@ -331,9 +332,12 @@ Public Class XREvnevioLabelMascara
             Dim MaxWidth As Single = SizeF.Width
             Dim MinFont As Single = If(nAjustar = eReducirFuente.SinLimite, 0F, FontSizeMinimo)
             ' Shrinks by 0.02 pt per step until the text fits inside the padding or the size is
-            ' within 0.01 of the minimum. SinLimite uses 0 as the minimum.
-            While MeasureTextWidthPixels(lblBrick.Text, lblBrick.Font) > MaxWidth - lblBrick.Padding.Left - lblBrick.Padding.Right AndAlso Math.Abs(lblBrick.Font.Size - MinFont) > 0.01
+            ' no more than 0.01 above the minimum. SinLimite uses 0 as the minimum.
+            Dim fOriginal As Font = lblBrick.Font
+            While MeasureTextWidthPixels(lblBrick.Text, lblBrick.Font) > MaxWidth - lblBrick.Padding.Left - lblBrick.Padding.Right AndAlso lblBrick.Font.Size - MinFont > 0.01 AndAlso lblBrick.Font.Size > 0.02F
+                Dim fAnterior As Font = lblBrick.Font
                 lblBrick.Font = New Font(lblBrick.Font.FontFamily, lblBrick.Font.Size - 0.02F, lblBrick.Font.Style)
+                If fAnterior IsNot fOriginal Then fAnterior.Dispose()
             End While
         End If
         ' Red is applied only when the printed text parses as a negative Decimal in the current
@@ -377,6 +381,7 @@ Public Class XREvnevioLabelMascara
     End Function
 
     Protected Overrides Sub OnAfterPrint(e As EventArgs)
+        MyBase.OnAfterPrint(e)
         lPrinting = False
     End Sub
 
@@ -420,7 +425,7 @@ Public Class XREvnevioLabelMascara
                 End If
             End If
         Else
-            e.Text = If(oMaskInfo.ParsedOK, oMaskInfo.Format(e.Value, Nothing, False), If(e.Text Is Nothing, "", e.Text))
+            e.Text = If(oMaskInfo IsNot Nothing AndAlso oMaskInfo.ParsedOK, oMaskInfo.Format(e.Value, Nothing, False), If(e.Text Is Nothing, "", e.Text))
         End If
     End Sub
 
