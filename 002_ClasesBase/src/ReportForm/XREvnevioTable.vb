@@ -25,7 +25,7 @@ Public Class XREvnevioTable
         SinLimite
     End Enum
 
-    Private _Columnas As Integer
+    Private _Columnas As Integer = 7
     Private _cDataMember As String
     Private _MostrarNumeroColumna As Boolean
     Private _TextoFijo As Boolean
@@ -156,6 +156,7 @@ Public Class XREvnevioTable
     ''' Resizing the table recomputes the widths of the free cells.
     ''' </summary>
     Protected Overrides Sub OnSizeChanged(ByVal e As DevExpress.XtraReports.UI.ChangeEventArgs)
+        MyBase.OnSizeChanged(e)
         ActualizarLayout()
     End Sub
 
