@@ -99,7 +99,7 @@ Namespace ReportForm
                     End If
                 End If
             Else
-                e.Text = If(oMaskInfo.ParsedOK, oMaskInfo.Format(e.Value, Nothing, False), If(e.Text Is Nothing, "", e.Text))
+                e.Text = If(oMaskInfo IsNot Nothing AndAlso oMaskInfo.ParsedOK, oMaskInfo.Format(e.Value, Nothing, False), If(e.Text Is Nothing, "", e.Text))
             End If
         End Sub
 
@@ -149,9 +149,14 @@ Namespace ReportForm
             Dim nPuntoLimite As Single = If(nAjustar = XREvnevioTable.eReducirFuente.SinLimite, 0, FontSizeMinimo)
             ' Shrinks in steps of 0.02 pt until the text fits or the size is within 0.01 pt of the
             ' floor. A 10 pt font with an 8 pt floor takes at most about 100 steps.
-            Do While MeasureTextWidthPixels(lblBrick.Text, lblBrick.Font) > nAncho AndAlso lblBrick.Font.Size - nPuntoLimite > 0.01
-                lblBrick.Font = New System.Drawing.Font(lblBrick.Font.FontFamily, lblBrick.Font.Size - 0.02F, lblBrick.Font.Style)
+            Dim fuenteOriginal As Font = lblBrick.Font
+            Dim fuenteNueva As Font = fuenteOriginal
+            Do While MeasureTextWidthPixels(lblBrick.Text, fuenteNueva) > nAncho AndAlso fuenteNueva.Size - nPuntoLimite > 0.01
+                Dim fuenteAnterior As Font = fuenteNueva
+                fuenteNueva = New System.Drawing.Font(fuenteAnterior.FontFamily, fuenteAnterior.Size - 0.02F, fuenteAnterior.Style)
+                If fuenteAnterior IsNot fuenteOriginal Then fuenteAnterior.Dispose()
             Loop
+            If fuenteNueva IsNot fuenteOriginal Then lblBrick.Font = fuenteNueva
         End Sub
         Public Function MeasureTextWidthPixels(ByVal text As String, ByVal font As Font) As Single
             ' Measures against the screen device context, because a brick has no Graphics of its
