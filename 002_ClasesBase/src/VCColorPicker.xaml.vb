@@ -21,7 +21,7 @@ Public Class VCColorPicker
         Get
             ' With no brush the colour reads as white, RGB(255, 255, 255) = 16777215.
             If PART_Color.Background Is Nothing Then Return RGB(255, 255, 255)
-            Return PART_Color.Background.Color.ToInt32RGB(False)
+            Return DirectCast(PART_Color.Background, SolidColorBrush).Color.ToInt32RGB(False)
         End Get
         Set(ByVal value As Integer)
             PART_Color.Background = New SolidColorBrush(value.ToColorRGB(False))
