@@ -17,6 +17,7 @@ Partial Public Class VCDocumentos
     Private tvFicherosOriginal As RutasFicheros.RutasFicherosList
 
     Private nEstado As eEstado
+    Private lEstadoIniciado As Boolean
     Private oTabItemFicheros As VCtabItem
     Private nTipo As Integer
     Private nModo As RutasFicheros.eRutasFicheros_Modo
@@ -150,11 +151,12 @@ Partial Public Class VCDocumentos
             Return nEstado
         End Get
         Set(value As eEstado)
-            ' Assigning the current state does nothing, so setting Nuevo twice does not clear the
-            ' list again.
-            If value = nEstado Then Exit Property
+            ' Once a state has been applied, assigning it again does nothing, so setting Nuevo twice
+            ' does not clear the list again.
+            If lEstadoIniciado AndAlso value = nEstado Then Exit Property
 
             nEstado = value
+            lEstadoIniciado = True
 
             Select Case nEstado
 
