@@ -377,7 +377,7 @@ Public Class VCImagenesFicha
 				Call RutTexto.OK_Message("Ha arrastrado demasiados ficheros: no pueden añadirse más de 10 imágenes en una sola operación.", "Añadir imágenes a partir de ficheros")
 				e.Handled = True
 			ElseIf files.Length > 5 Then
-				If RutTexto.YN_Message("Ha seleccionado más de ficheros; no se recomienda importar tantas imágenes.<BR>Teniendo esto en cuenta, ¿desea continuar?", "Añadir imágenes a partir de ficheros", VC_Mensaje.eBotones.ContinuarCancelar) Then
+				If Not RutTexto.YN_Message("Ha seleccionado más de ficheros; no se recomienda importar tantas imágenes.<BR>Teniendo esto en cuenta, ¿desea continuar?", "Añadir imágenes a partir de ficheros", VC_Mensaje.eBotones.ContinuarCancelar) Then
 					e.Handled = True
 				End If
 			End If
@@ -792,7 +792,7 @@ Public Class VCImagenesFicha
 			objJpegEnc.Frames.Add(Windows.Media.Imaging.BitmapFrame.Create(oBitmap))
 			objJpegEnc.Save(objMemStr)
 			.Size = objMemStr.Length
-			.RecursoBytes = objMemStr.GetBuffer
+			.RecursoBytes = objMemStr.ToArray
 			objMemStr.Dispose()
 		End With
 	End Sub
@@ -910,6 +910,9 @@ Public Class VCImagenesFicha
 					objBmp.Frames.Add(Windows.Media.Imaging.BitmapFrame.Create(ChangeImageSize(objBitMapImage, xVars.nAnchoMax)))
 					objBmp.Save(objMemStream)
 				Case AppBlobs.eAppBlobs_TipoRecurso.GIF
+					Dim objGif = New Windows.Media.Imaging.GifBitmapEncoder
+					objGif.Frames.Add(Windows.Media.Imaging.BitmapFrame.Create(ChangeImageSize(objBitMapImage, xVars.nAnchoMax)))
+					objGif.Save(objMemStream)
 				Case AppBlobs.eAppBlobs_TipoRecurso.WMP
 					Dim objWmp = New Windows.Media.Imaging.WmpBitmapEncoder
 					objWmp.Frames.Add(Windows.Media.Imaging.BitmapFrame.Create(ChangeImageSize(objBitMapImage, xVars.nAnchoMax)))
@@ -967,6 +970,7 @@ Public Class VCImagenesFicha
 			End If
 			Dim aBytes As Byte()
 			Dim aSQL = New AppBlobs.AppBlobsSQL
+			If xVars.cDB <> "" Then aSQL.cTabla = xVars.cDB & ".." & aSQL.cTabla.RightChar(".")
 			aSQL.SELEC(aSQL.Recurso)
 			aSQL.WHERE(aSQL.evnevioID.IGUAL(nID_AppBlobsSQL))
 
@@ -985,8 +989,10 @@ Public Class VCImagenesFicha
 
 			Dim objMemStr2 = New IO.MemoryStream
 			objBitmap.Save(objMemStr2, System.Drawing.Imaging.ImageFormat.Jpeg)
+			objGraph.Dispose()
 			objBitmap.Dispose()
-			DatabaseAccess.SaveBlob("AppBlobs", "RecursoPeq", "evnevioID=" & nID_AppBlobsSQL, objMemStr2.ToArray)
+			objORG.Dispose()
+			DatabaseAccess.SaveBlob((If(xVars.cDB <> "", xVars.cDB & "..", "") & "AppBlobs"), "RecursoPeq", "evnevioID=" & nID_AppBlobsSQL, objMemStr2.ToArray)
 
 			objMemStr2.Dispose()
 			objMemStr.Dispose()
@@ -1136,7 +1142,9 @@ Public Class VCImagenesFicha
 
 						Dim objMemStr2 = New IO.MemoryStream
 						objBitmap.Save(objMemStr2, System.Drawing.Imaging.ImageFormat.Jpeg)
+						objGraph.Dispose()
 						objBitmap.Dispose()
+						objORG.Dispose()
 						DatabaseAccess.SaveBlob((If(xVars.cDB <> "", xVars.cDB & "..", "") & "AppBlobs"), "RecursoPeq", "evnevioID=" & nID_AppBlobsSQL, objMemStr2.ToArray)
 
 						objMemStr2.Dispose()
