@@ -37,6 +37,7 @@ Public Class VCKeyboard
     Private lTecladoNumerico As Boolean
     Private lTecladoAuxiliar As Boolean
     Private lTecladoAlfabetico As Boolean
+    Private lManejadoresAsignados As Boolean
 
     Public Sub New()
         ' This call is required by the designer.
@@ -248,7 +249,8 @@ Public Class VCKeyboard
             Case "ESPACIO" : Tecla(Key.Space)
             ' Symbols sent as Shift plus a digit key take their meaning from the active Windows
             ' keyboard layout, not from the caption on the key.
-            Case "EXCL" : Tecla(Key.D1, ModifierKeys.Shift)
+            Case "EXCL" : If nMayusculas = eMayusculas.No Then Tecla(Key.D1, ModifierKeys.Shift) Else Texto("¡")
+                If nMayusculas = eMayusculas.Una Then CambiarEstadoMayusculas(eMayusculas.No)
             Case "COMILLAS" : Tecla(Key.D2, ModifierKeys.Shift)
             Case "PUNTOMULTIPLICAR" : Texto("·")
             Case "EURO" : If nMayusculas = eMayusculas.No Then Texto("€") Else Texto("$")
@@ -297,8 +299,8 @@ Public Class VCKeyboard
             Case "ABA" : Tecla(Key.Down)
             Case "DER" : Tecla(Key.Right)
             Case "IZQ" : Tecla(Key.Left)
-            Case "INICIO" : Tecla(Key.PageUp)
-            Case "FIN" : Tecla(Key.PageDown)
+            Case "INICIO" : Tecla(Key.Home)
+            Case "FIN" : Tecla(Key.End)
             Case "AVPAG" : Tecla(Key.PageDown)
             Case "REPAG" : Tecla(Key.PageUp)
             Case "INSERT" : Tecla(Key.Insert)
@@ -408,6 +410,8 @@ Public Class VCKeyboard
     ''' pressed.
     ''' </summary>
     Private Sub keyboard_Loaded(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Me.Loaded
+        If lManejadoresAsignados Then Return
+        lManejadoresAsignados = True
         PART_0.AddHandler(ButtonBase.ClickEvent, New RoutedEventHandler(AddressOf btn_Click))
         PART_1.AddHandler(ButtonBase.ClickEvent, New RoutedEventHandler(AddressOf btn_Click))
         PART_2.AddHandler(ButtonBase.ClickEvent, New RoutedEventHandler(AddressOf btn_Click))
