@@ -515,7 +515,7 @@ Public MustInherit Class ValidationHandler
                                     ElseIf Not DirectCast(oGet, VCget).VC_base.DataGrid.DataSource.NativeData_List Is Nothing Then
                                         ' In list mode the bound property decides what is stored.
                                         ' If it currently holds a cRowBase, the found row
-                                        ' (rvBuscada) goes under SecondaryBindingKey. Otherwise
+                                        ' (rvBuscada) goes under Binding. Otherwise
                                         ' the control's Valor goes under Binding.
                                         Dim rvRow As cRowBase = .DataSource.NativeData_List(.CurrentRow)
                                         If Not oColumn Is Nothing Then
@@ -524,7 +524,7 @@ Public MustInherit Class ValidationHandler
                                             End If
                                             Dim tipoCampo As Type = rvRow.GetItem(BindingToKey(oColumn.Binding)).GetType
                                             If tipoCampo.IsSubclassOf(GetType(cRowBase)) Then
-                                                rvRow.SetItem(BindingToKey(oColumn.SecondaryBindingKey), Me.rvBuscada)
+                                                rvRow.SetItem(BindingToKey(oColumn.Binding), Me.rvBuscada)
                                             Else
                                                 rvRow.SetItem(BindingToKey(oColumn.Binding), DirectCast(oGet, VCget).Valor)
                                             End If
