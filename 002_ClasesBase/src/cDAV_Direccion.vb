@@ -100,7 +100,7 @@ Public Class cDAV_Direccion
       '# # # # # # # # # # # # #
       '   Construyo, si es posible, la cadena que define la dirección:
       '
-      If cDireccion.IsEmpty Then cDireccion = cLocalidadAux
+      If cDireccion.IsEmpty Then cDireccion = If(cLocalidadAux, "")
 
       ' At this point the auxiliary locality has already replaced an empty street. The street is
       ' uppercased and stripped of ordinal marks, commas and door or premises words. Replace works
