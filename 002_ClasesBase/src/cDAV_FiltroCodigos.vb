@@ -113,7 +113,7 @@ Public Class cDAV_FiltroCodigos
             End If
 
             ' Realizar las tareas que se ejecutan tras realizar la validacion.
-            PostValidacion(oTxt, lForzar, eValidar, 0)
+            If Not PostValidacion(oTxt, lForzar, eValidar, 0) Then Return False
 
             Return True
       End Select
