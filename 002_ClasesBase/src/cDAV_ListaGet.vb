@@ -116,6 +116,7 @@ Public Class cDAV_ListaGet
                         End If
                         oLista.AddCodigoValorLista(oRow.Code, CStr(oRow.Value), "", True, False)
                     Next
+                    DataSource = oLista
                     .InitFromList(oGet, oLista, True, cValueColumnName, CodeFieldName, True)
                 Else
                     ' Column names are matched case-insensitively. When several names match, the
@@ -195,7 +196,7 @@ Public Class cDAV_ListaGet
                     If lRet AndAlso oGridBase IsNot Nothing AndAlso oGet.ColumnKey IsNot Nothing Then
                         Dim cBindingPath As String = oGridBase.Columns(oGet.ColumnKey).BindingKey
 
-                        If oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow).GetType() Is GetType(String) Then
+                        If TypeOf oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) Is String Then
                             oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) = xFiltros.tvLista(nRowIndex).ValorLista
                         Else
                             oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) = xFiltros.tvLista(nRowIndex).CodigoLista
@@ -210,10 +211,10 @@ Public Class cDAV_ListaGet
                     If lRet AndAlso oGridBase IsNot Nothing AndAlso oGet.ColumnKey IsNot Nothing Then
                         Dim cBindingPath As String = oGridBase.Columns(oGet.ColumnKey).BindingKey
 
-                        If oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow).GetType() Is GetType(String) Then
-                            oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) = CStr(oGet.DatosLista(cValueColumnName, nRowIndex))
+                        If TypeOf oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) Is String Then
+                            oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) = DirectCast(DataSource, CodigoValorList)(nRowIndex).ValorLista
                         Else
-                            oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) = oGet.DatosLista(CodeFieldName, nRowIndex)
+                            oGridBase.DataSource(cBindingPath, oGridBase.CurrentRow) = DirectCast(DataSource, CodigoValorList)(nRowIndex).CodigoLista
                         End If
                     End If
                 Else
