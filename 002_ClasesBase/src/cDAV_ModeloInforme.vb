@@ -57,7 +57,7 @@ Public Class cDAV_ModeloInforme
   Public Overrides Sub Validate(ByVal sender As Object, ByVal e As ValidarEventArgs)
     ' Text that has not changed is accepted without a new search.
     If Not HaCambiado(e) Then Exit Sub
-    e.Cancel = Not Validar(e.VCgetValidado, False)
+    e.Cancel = Not Validar(e.VCgetValidado, False, e)
   End Sub
   Private Function Validar(oGet As VCget, lForzar As Boolean, Optional eValidar As ValidarEventArgs = Nothing, Optional eClick As VCget.ClickEventArgs = Nothing) As Boolean
     LlenakvVars(oGet, xFiltros, eValidar, eClick)
