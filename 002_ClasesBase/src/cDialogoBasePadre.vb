@@ -509,6 +509,7 @@ Public MustInherit Class cDialogoBasePadre
             Else
                 Dim r1 = tvControlesClone.AddNew
                 r1.ControlObject = oFrmBaseChild
+                r1.Mascara = ""
             End If
 
         Next
