@@ -82,14 +82,19 @@ Partial Public Class cDlgcalendario
 	End Sub
 
 	''' <summary>
-	''' Needs at least one selected date. Desde and Hasta are the first and last entries of
+	''' With no selected date, Desde and Hasta take the focused date. Otherwise Desde and Hasta are the first and last entries of
 	''' SelectedDates in the order the navigator keeps them.
 	''' </summary>
 	Private Sub Aceptar()
 		With oFrmDlg.dnaCalendario
 			xVars.dFecha = .FocusedDate
-			xVars.dFechaDesde = .SelectedDates(0)
-			xVars.dFechaHasta = .SelectedDates(oFrmDlg.dnaCalendario.SelectedDates.Count - 1)
+			If .SelectedDates.Count = 0 Then
+				xVars.dFechaDesde = .FocusedDate
+				xVars.dFechaHasta = .FocusedDate
+			Else
+				xVars.dFechaDesde = .SelectedDates(0)
+				xVars.dFechaHasta = .SelectedDates(oFrmDlg.dnaCalendario.SelectedDates.Count - 1)
+			End If
 		End With
 		xVars.lOk = True
 		oFrmDlg.Close()
