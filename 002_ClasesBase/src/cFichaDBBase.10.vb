@@ -266,10 +266,11 @@ Partial Public Class cFichaDBBase
         For Each oBinding In tvBindings
             ' Skips bindings already used as the partner row of an Id-zone VCget.
             If LstSpecificBindings.Contains(oBinding) Then Continue For
+            If oBinding.ControlObject Is Nothing Then Continue For
 
             Select Case True
                 ' GetType comparisons are exact, so subclasses of these types are skipped too.
-                ' Every binding must have ControlObject set, since GetType is called on it.
+                ' Bindings without a ControlObject have already been skipped above.
                 Case oBinding.ControlObject.GetType IsNot GetType(FrameworkElement) AndAlso oBinding.ControlObject.GetType IsNot GetType(VCchk) AndAlso oBinding.ControlObject.GetType IsNot GetType(VCget) AndAlso oBinding.ControlObject.GetType IsNot GetType(VCtxt) AndAlso
                 Not oBinding.ControlObject.GetType Is GetType(VCgroup)
                     Continue For
