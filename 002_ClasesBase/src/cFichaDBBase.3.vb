@@ -521,8 +521,8 @@ Partial Public Class cFichaDBBase
         End If
 
         If cCustomExpresion IsNot Nothing Then
-            ' The custom value is appended to the SQL without quotes.
-            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE " & cCustomExpresion & "=" & CType(oControl, VCget).Valor
+            ' The custom value is appended to the SQL as a SQL literal.
+            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE " & cCustomExpresion & "=" & RutObject.ToSQL(CType(oControl, VCget).Valor)
             If cCustomVacio IsNot Nothing Then cSQL &= " AND (" & cCustomExpresion & ")<>" & cCustomVacio
         ElseIf oBinding.Expresion.ToUpper.Contains(".ID_") Then
             ' ISNULL(...,0) makes NULL equal to 0. With lPermitirVacios, 0 and NULL never
