@@ -98,7 +98,7 @@ Partial Public Class cFichaDBBase
 						If .LastValor Is Nothing Then
 							cValorActual = "0"
 						Else
-							cValorActual = CStr(CDec(.LastValor))
+							cValorActual = CDec(.LastValor).ToString(System.Globalization.CultureInfo.InvariantCulture)
 						End If
 
 						cCampoActual = .Campo.Sentencia.ISNULL(0).GetSQL
@@ -265,7 +265,7 @@ Partial Public Class cFichaDBBase
 						If rBind.DAV IsNot Nothing Then
 							rBind.DAV.ConfigureCtl(ctl)
 						End If
-					ElseIf TypeOf ctl Is VCbuttonPanel Then
+					ElseIf TypeOf ctl Is VCbuttonPanel AndAlso rBind.DAV IsNot Nothing Then
 						AddHandler DirectCast(ctl, VCbuttonPanel).Changed, AddressOf rBind.DAV.Changed
 					End If
 				End If
@@ -291,7 +291,10 @@ Partial Public Class cFichaDBBase
 										' Zonas is a flag set; a GET with the DAV zone but no DAV
 										' in its binding is marked.
 										If CInt(.Zonas) And VCget.eZonas.DAV Then
-											If Aplicacion.IsDebug Then
+											If Aplicacion.IsDebug AndAlso .PARTS IsNot Nothing AndAlso
+											  .PARTS.Text IsNot Nothing AndAlso
+											  .PARTS.Text.PARTS IsNot Nothing AndAlso
+											  .PARTS.Text.PARTS.Border IsNot Nothing Then
 												.PARTS.Text.PARTS.Border.Effect = ltBlackBorder
 												.PARTS.Text.BorderBrush = Brushes.Green ''El control text Part
 												ctl.ToolTip = "Falta el 'DAV' en el 'binding'"
@@ -687,6 +690,7 @@ Partial Public Class cFichaDBBase
 							.ReglaVisibilidad = DevExpress.XtraRichEdit.RichEditRulerVisibility.Hidden
 
 							If rBind.Mascara.ToUpper = "HTML" Then
+								.HtmlText = ""
 								If vDatoUser Is Nothing Then
 									If vDato IsNot Nothing Then
 										.HtmlText = vDato
@@ -695,6 +699,7 @@ Partial Public Class cFichaDBBase
 									.HtmlText = vDatoUser
 								End If
 							Else
+								.RtfText = ""
 								If vDatoUser Is Nothing Then
 									If vDato IsNot Nothing Then
 										.RtfText = vDato
