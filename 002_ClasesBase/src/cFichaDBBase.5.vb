@@ -260,10 +260,11 @@ Partial Public Class cFichaDBBase
                 Select Case No
                     Case SqlDbType.VarChar, SqlDbType.NVarChar
                         ' For a new record, empty values are skipped so the column keeps its
-                        ' default. For an edit they are always written, so a field can be cleared.
+                        ' default, except pieces of a text-flag column, which keep their positions.
+                        ' For an edit they are always written, so a field can be cleared.
                         ' Dates, times and numbers follow the same rule, with 0 counting as empty
                         ' for numbers.
-                        If nEstadoFicha = eEstadoFicha.EditRecord Or xCtlValor.ToString <> "" Then
+                        If nEstadoFicha = eEstadoFicha.EditRecord Or xCtlValor.ToString <> "" Or rvBinding.MascaraBits > 0 Then
                             If rvBinding.MascaraBits > 0 Then
                                 AddFieldBitsTxt(slFieldsBitsTxt, cCampo, xCtlValor, CStr(rvBinding.ValorOriginal))
                             Else
