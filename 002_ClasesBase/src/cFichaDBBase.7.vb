@@ -147,6 +147,8 @@ Partial Public Class cFichaDBBase
                         PublicGlobalInstances.DatabaseAccess.xLock(cADO.eLocks_Type.eLocks_Type_Ficha, False, cTableFromSQL, nID, xVars.cSubTipoLocks)
                         RaiseEvent QuitarBloqueos()
 
+                        IsDeleteRecord = False
+                        Me.lCanCloseFicha = True
                         Exit Sub
                     End Try
 
@@ -332,7 +334,10 @@ Partial Public Class cFichaDBBase
         If Not oOpciones.IsReadOnly AndAlso (Not SoloLectura OrElse lAllowEditWhenReadOnly) AndAlso Not lNoEditar Then
             Dim cQ As String
 
-            If Not PublicGlobalInstances.DatabaseAccess.xLock(cADO.eLocks_Type.eLocks_Type_Ficha, True, cTableFromSQL, nLastID, xVars.cSubTipoLocks) Then Exit Sub
+            If Not PublicGlobalInstances.DatabaseAccess.xLock(cADO.eLocks_Type.eLocks_Type_Ficha, True, cTableFromSQL, nLastID, xVars.cSubTipoLocks) Then
+                oDVEdit.Dispose()
+                Exit Sub
+            End If
 
             cQ = "SELECT " & cCampoComentario & " FROM " & cTableFromSQL & " WHERE EvnevioID=" & nLastID
 
