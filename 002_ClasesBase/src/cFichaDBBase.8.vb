@@ -78,6 +78,7 @@ Partial Public Class cFichaDBBase
             ' Every later exit path releases it again, so Cancelar finds no lock to free for a new
             ' record.
             If Not DatabaseAccess.xLock(cADO.eLocks_Type.TypeTableAndSub, True, cTableFromSQL, , xVars.cSubTipoLocks) Then
+                lCanCloseFicha = True
                 Return False
             End If
             ' Only a lock taken in this call is released by the early rollback paths. Edits never
