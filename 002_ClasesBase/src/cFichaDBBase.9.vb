@@ -561,8 +561,8 @@ Partial Public Class cFichaDBBase
             End If
             If dic0.Values(i).cIndex <> "" Then
                 Dim lista(1) As DataColumn
-                lista(0) = dsFichas.Tables(i + 1).Columns.Item(dic0.Values(i).cIndex)
-                dsFichas.Tables(i + 1).PrimaryKey = lista
+                lista(0) = dsFichas.Tables(nFilaDefault).Columns.Item(dic0.Values(i).cIndex)
+                dsFichas.Tables(nFilaDefault).PrimaryKey = lista
             End If
         Next
 
