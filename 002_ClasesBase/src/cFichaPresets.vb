@@ -712,6 +712,9 @@ Public Class cFichaPresets
           Else
             .TipoFiltroBusqueda = rvDato.TipoFiltroBusqueda
             .TipoFecha = rvDato.TipoFecha
+            .EsRango = rvDato.EsRango
+            .TipoFiltroHasta = rvDato.TipoFiltroHasta
+            .ValorHasta = rvDato.ValorHasta
             .chkDato = 1
             If .TipoFiltroBusqueda = cReportFormBase.cTiposFiltros.NoUsar AndAlso
               Not .TipoFiltroHasta.InList(cReportFormBase.cTiposFiltros.NoUsar, cReportFormBase.cTiposFiltros.Ninguno) Then
