@@ -229,7 +229,7 @@ Public Class cGestionImagenes
 
         ' The update and the delete are joined into one batch and sent together, the update first.
         ' The delete takes every row of this origin whose TipoRecurso is in GetListTiposImagen.
-        oAB.SELEC(oAB.Orden)
+        oAB.SELEC(oAB.Orden.MAX)
         oAB.WHERE(oAB.ID_Origen.IGUAL(nID_Origen), oAB.TipoOrigen.IGUAL(nTipoOrigen), oAB.TipoRecurso.EN(GetListTiposImagen, 1))
         Dim cSelOrden = oAB.GetSQL(False, False, False, True)
         oAB.UPDATE(oAB.Orden.SET_VALUE(oAB.Orden.MENOS(1)))
@@ -284,7 +284,7 @@ Public Class cGestionImagenes
             oAppBlobs.DELETE(oAppBlobs.evnevioID.IGUAL(nEvnevioID))
             If oFichaDB IsNot Nothing Then
                 If oFichaDB.xVars.lActualizarFechas Then
-                    cSentencia = "UPDATE " & oFichaDB.cTableFromSQL & " SET FechaModificacion=" & DateTime.Now.ToSQLString(True) &
+                    cSentencia &= " UPDATE " & oFichaDB.cTableFromSQL & " SET FechaModificacion=" & DateTime.Now.ToSQLString(True) &
                     " WHERE evnevioID=" & oFichaDB.ID
                 End If
             End If
@@ -419,7 +419,7 @@ Public Class cGestionImagenes
                             encoder2.Frames.Add(BitmapFrame.Create(ChangeImageSize(newImage, nSizeW, nSizeH)))
                             encoder2.Save(oMemStr)
                     End Select
-                    aBytesReg = oMemStr.GetBuffer
+                    aBytesReg = oMemStr.ToArray()
                     oMemStr.Dispose()
                     Return aBytesReg
                 End If
@@ -481,6 +481,9 @@ Public Class cGestionImagenes
                 qualityEncoder.Frames.Add(BitmapFrame.Create(oIm))
                 qualityEncoder.Save(memory)
             Case "GIF"
+                Dim qualityEncoder As New GifBitmapEncoder()
+                qualityEncoder.Frames.Add(BitmapFrame.Create(oIm))
+                qualityEncoder.Save(memory)
             Case "WDP", "HDP", "JXR"
                 Dim qualityEncoder As New WmpBitmapEncoder
                 qualityEncoder.Frames.Add(BitmapFrame.Create(oIm))
@@ -491,7 +494,7 @@ Public Class cGestionImagenes
                 qualityEncoder.Save(memory)
         End Select
         Dim aBytes() As Byte
-        aBytes = memory.GetBuffer()
+        aBytes = memory.ToArray()
         memory.Dispose()
         System.GC.Collect()
         Return aBytes
