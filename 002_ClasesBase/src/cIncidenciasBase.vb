@@ -223,15 +223,16 @@ Public MustInherit Class cIncidenciasBase
 
     ''' <summary>
     ''' Ignored before BeginAdd. A field counts as changed when registered with AddCampoFijo, when
-    ''' either value is Nothing (both Nothing included), or when RutObject.Comparar returns
-    ''' non-zero.
+    ''' exactly one value is Nothing, or when RutObject.Comparar returns non-zero.
     ''' </summary>
     Public Sub AddCampo(cCampo As String, xValorOld As Object, xValorNew As Object, Optional cTablaSecundaria As String = "")
         Dim lCambio As Boolean
         If Not lBeginAdd Then Exit Sub
         If aCamposObligatorios IsNot Nothing Then lCambio = aCamposObligatorios.Contains(cCampo.ToUpper)
         If Not lCambio Then
-            If xValorOld Is Nothing Or xValorNew Is Nothing Then
+            If xValorOld Is Nothing AndAlso xValorNew Is Nothing Then
+                lCambio = False
+            ElseIf xValorOld Is Nothing Or xValorNew Is Nothing Then
                 lCambio = True
             Else
                 lCambio = RutObject.Comparar(xValorOld, xValorNew) <> 0 'Antes hacía .Equals
