@@ -765,9 +765,9 @@ Public Class cProcesosBotonesBase
 
 			End If
 
-			' dicBotonesFicha must not be Nothing, and each Clave may be added only once; Add
+			' When dicBotonesFicha is given, each Clave may be added only once; Add
 			' throws on a repeated key.
-			dicBotonesFicha.Add(nClave, oBoton)
+			If dicBotonesFicha IsNot Nothing Then dicBotonesFicha.Add(nClave, oBoton)
 
 		End With
 
