@@ -427,6 +427,8 @@ Public MustInherit Class cReportBase
     Private Sub RemoveHandlersReport()
         If Not lAddHandlers Then Exit Sub
 
+        RemoveHandler oReportForm.AddSQLSelect, AddressOf oReportForm_AddSQLSelect
+
         RemoveHandler oReportForm.AddSQLWhere, AddressOf oReportForm_AddSQLWhere
         RemoveHandler oReportForm.ShowForm, AddressOf oReportForm_ShowForm
         RemoveHandler oReportForm.ChangeModeloInforme_ListaBusqueda, AddressOf oReportForm_ChangeModeloInforme_ListaBusqueda
@@ -448,6 +450,7 @@ Public MustInherit Class cReportBase
         RemoveHandler oReportForm.ChangeOptionsPresets, AddressOf oReportForm_ChangeOptionsPresets
         RemoveHandler oReportForm.SeleccionarImpresoras, AddressOf oReportForm_SeleccionarImpresoras
         RemoveHandler oReportForm.SeleccionarModelo, AddressOf oReportForm_SeleccionarModelo
+        RemoveHandler oReportForm.SetDatosActuales, AddressOf oReportForm_SetDatosActuales
     End Sub
 
     Private Sub oFrmBase_LoadRuntimeContent(sender As Object, e As Windows.RoutedEventArgs)
@@ -1099,11 +1102,12 @@ Public MustInherit Class cReportBase
     End Sub
 
     ''' <summary>
-    ''' Removes the print handlers from ReportAux once printing has ended.
+    ''' Removes the print handlers from the printed report once printing has ended.
     ''' </summary>
     Private Sub report_EndPrint(ByVal sender As Object, ByVal e As System.EventArgs)
-        RemovePrintHandlers(Me.ReportForm.ReportAux)
-        RemoveHandler Me.ReportForm.ReportAux.PrintingSystem.EndPrint, AddressOf report_EndPrint
+        Dim oRptPrint As DevExpress.XtraReports.UI.XtraReport = If(Me.ReportForm.NoClonarModelo, Me.ReportForm.Report, Me.ReportForm.ReportAux)
+        RemovePrintHandlers(oRptPrint)
+        RemoveHandler oRptPrint.PrintingSystem.EndPrint, AddressOf report_EndPrint
     End Sub
 
     Private Sub report_BeforePagePaint(ByVal sender As Object, ByVal e As DevExpress.XtraPrinting.PrintProgressEventArgs)
@@ -1395,6 +1399,11 @@ Public MustInherit Class cReportBase
                     eVarsImprimir.cMsgError = cMsg
                     If EvnevioCtls.Aplicacion.IsInteractive Then EvnevioDatos.RutTexto.OK_Message(eVarsImprimir.cMsgError, "Error", EvnevioCtls.VC_Mensaje.eBotones.Aceptar, EvnevioCtls.VC_Mensaje.eIconos.Critico, 0)
                 End If
+                If Not lInformeCreado AndAlso (nModoSilencioso = eModoSilenciosoRpt.No OrElse lMostrarFormularioModoSilencioso) Then
+                    oFrmBase.IsEnabled = True : If oReportForm.CtlFocus IsNot Nothing Then oReportForm.CtlFocus.Focus()
+                End If
+                RaiseEvent PrintFinished(Me)
+                nEstadoImpresion = eEstadosImpresion.Finalizado
                 Return False
             End If
 
@@ -1481,7 +1490,7 @@ Public MustInherit Class cReportBase
                     Case cReportFormBase.eModoImprimir.Excel_ConFormato
                         Try
                             oReport.ExportToXlsx(xOpcionesExportacion.cNombreArchivo)
-                            If xOpcionesExportacion.lShowExport Then If EvnevioDatos.RutTexto.YN_Message("Exportación finalizada<BR>¿Desea abrir el archivo?", "Confirmación", EvnevioCtls.VC_Mensaje.eBotones.SiNo, EvnevioCtls.VC_Mensaje.eIconos.Pregunta, 0) Then System.Diagnostics.Process.Start(xOpcionesExportacion.cNombreArchivo)
+                            If xOpcionesExportacion.lShowExport Then If EvnevioDatos.RutTexto.YN_Message("Exportación finalizada<BR>¿Desea abrir el archivo?", "Confirmación", EvnevioCtls.VC_Mensaje.eBotones.SiNo, EvnevioCtls.VC_Mensaje.eIconos.Pregunta, 0) Then System.Diagnostics.Process.Start(New ProcessStartInfo(xOpcionesExportacion.cNombreArchivo) With {.UseShellExecute = True})
                         Catch ex As Exception
                             eVarsImprimir.lError = True
                             eVarsImprimir.cMsgError = "Error al exportar: " & ex.Message
@@ -1500,7 +1509,7 @@ Public MustInherit Class cReportBase
                     Case cReportFormBase.eModoImprimir.CSV
                         Try
                             oReport.ExportToCsv(xOpcionesExportacion.cNombreArchivo)
-                            If xOpcionesExportacion.lShowExport Then If EvnevioDatos.RutTexto.YN_Message("Exportación finalizada<BR>¿Desea abrir el archivo?", "Confirmación", EvnevioCtls.VC_Mensaje.eBotones.SiNo, EvnevioCtls.VC_Mensaje.eIconos.Pregunta, 0) Then System.Diagnostics.Process.Start(xOpcionesExportacion.cNombreArchivo)
+                            If xOpcionesExportacion.lShowExport Then If EvnevioDatos.RutTexto.YN_Message("Exportación finalizada<BR>¿Desea abrir el archivo?", "Confirmación", EvnevioCtls.VC_Mensaje.eBotones.SiNo, EvnevioCtls.VC_Mensaje.eIconos.Pregunta, 0) Then System.Diagnostics.Process.Start(New ProcessStartInfo(xOpcionesExportacion.cNombreArchivo) With {.UseShellExecute = True})
                         Catch ex As Exception
                             eVarsImprimir.lError = True
                             eVarsImprimir.cMsgError = "Error al exportar: " & ex.Message
@@ -1515,7 +1524,7 @@ Public MustInherit Class cReportBase
                             ' With oMailAttach set, the PDF is only attached to that message and
                             ' nothing is sent from here.
                             If xVarsRpt.oMailAttach IsNot Nothing Then
-                                Dim cFile As String = EvnevioCtls.Aplicacion.GetTempFileName("Documento_" & System.DateTime.Now.ToString("yyyyMMddHHMMSS"), "pdf")
+                                Dim cFile As String = EvnevioCtls.Aplicacion.GetTempFileName("Documento_" & System.DateTime.Now.ToString("yyyyMMddHHmmss"), "pdf")
 
                                 oReport.ExportToPdf(cFile)
                                 oReportForm.FirmarPDF(cFile)
@@ -1524,6 +1533,7 @@ Public MustInherit Class cReportBase
                                 ' message is sent. Adding it to lstMemAttach lets the caller
                                 ' dispose it afterwards.
                                 Dim oMemFile As New IO.MemoryStream(IO.File.ReadAllBytes(cFile))
+                                IO.File.Delete(cFile)
                                 oMemFile.Seek(0, IO.SeekOrigin.Begin)
                                 If xVarsRpt.lstMemAttach IsNot Nothing Then xVarsRpt.lstMemAttach.Add(oMemFile)
                                 Dim oAttachment As New System.Net.Mail.Attachment(oMemFile, xOpcionesExportacion.cNombreArchivo & cPDF, "application/pdf")
@@ -1599,7 +1609,9 @@ Public MustInherit Class cReportBase
                                         oReportForm.AddBandejaSalida(oSender, cMsgError)
                                     End If
                                 Else
-                                    EvnevioDatos.RutTexto.OK_Message("Se ha detectado el siguiente problema al enviar el informe por correo electrónico:<BR>" & cError, "No pudo enviarse el informe", EvnevioCtls.VC_Mensaje.eBotones.Aceptar, EvnevioCtls.VC_Mensaje.eIconos.Critico, 0)
+                                    eVarsImprimir.lError = True
+                                    eVarsImprimir.cMsgError = "Se ha detectado el siguiente problema al enviar el informe por correo electrónico:<BR>" & cError
+                                    If EvnevioCtls.Aplicacion.IsInteractive Then EvnevioDatos.RutTexto.OK_Message(eVarsImprimir.cMsgError, "No pudo enviarse el informe", EvnevioCtls.VC_Mensaje.eBotones.Aceptar, EvnevioCtls.VC_Mensaje.eIconos.Critico, 0)
                                 End If
                             End If
 
