@@ -92,7 +92,13 @@ Partial Public Class cReportFormBase
 						End If
 					End If
 				Catch ex As Exception
-					Stop
+					If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
+					lCancel = True
+					cMsgCancel = "Excepción producida al preparar la consulta " & .NombreTabla & ": " & ex.GetType.Name & "<BR>" & ex.Message
+					If oClaseReport.ModoSilencioso = cReportBase.eModoSilenciosoRpt.No OrElse Not xVarsRpt.lNoMostrarMensajesModoSilencioso Then
+						OK_Message(cMsgCancel, "Error", VC_Mensaje.eBotones.Aceptar, VC_Mensaje.eIconos.Error)
+					End If
+					Return Nothing
 				End Try
 			End With
 		Next
@@ -275,10 +281,10 @@ Partial Public Class cReportFormBase
 								.Ancho = nLongTexto * If(.DobleAncho, 2, 1)
 
 								Dim cLineaTexto As String = cTexto
-								If cLineaTexto.Length > nLongTexto Then
+								If cLineaTexto.Length > nLongTexto OrElse cLineaTexto.Contains(vbCr) Then
 									' A line break inside the first nLongTexto characters ends
 									' this printed line at the break.
-									Dim nPosCR As Integer = cLineaTexto.Left(nLongTexto).IndexOf(vbCr)
+									Dim nPosCR As Integer = cLineaTexto.Left(Math.Min(nLongTexto, cLineaTexto.Length)).IndexOf(vbCr)
 									If nPosCR > -1 Then
 										nLongTexto = nPosCR
 									End If
@@ -419,6 +425,7 @@ Partial Public Class cReportFormBase
 			' For a UNC queue name, everything before the last backslash is used as the print
 			' server name.
 			If OpcionesImpresion.Impresora.StartsWith("\\") Then
+				oPrintServer.Dispose()
 				oPrintServer = New System.Printing.PrintServer(OpcionesImpresion.Impresora.Substring(0, OpcionesImpresion.Impresora.LastIndexOf("\")))
 			End If
 			Dim oPrintQueue As System.Printing.PrintQueue = oPrintServer.GetPrintQueue(OpcionesImpresion.Impresora)
@@ -427,8 +434,14 @@ Partial Public Class cReportFormBase
 			Dim output As Stream = oJobInfo.JobStream
 			' The text is sent in code page 850.
 			Dim bytesToWrite As Byte() = System.Text.Encoding.GetEncoding(850).GetBytes(cImpresora)
-			output.Write(bytesToWrite, 0, bytesToWrite.Length)
-			output.Close()
+			Try
+				output.Write(bytesToWrite, 0, bytesToWrite.Length)
+			Finally
+				output.Close()
+				oJobInfo.Dispose()
+				oPrintQueue.Dispose()
+				oPrintServer.Dispose()
+			End Try
 		End With
 
 	End Sub
