@@ -329,7 +329,7 @@ Partial Public Class cReportFormBase
                     Return False
                 End If
 
-                If (nPeriodo And (eChkFechaPeriodo.Mensual Or eChkFechaPeriodo.Anual)) > 0 AndAlso Not getFecha.IsEmpty AndAlso Not getFechaHasta.IsEmpty AndAlso
+                If (nPeriodo And eChkFechaPeriodo.Mensual) > 0 AndAlso Not getFecha.IsEmpty AndAlso Not getFechaHasta.IsEmpty AndAlso
                    DateDiffDays(getFecha.GetDate, getFechaHasta.GetDate) > 31 Then
 
                     SetFocusWithErrorMsg("El rango de fechas no puede ser superior a 31 días", getFecha)
