@@ -550,7 +550,7 @@ Partial Public Class cReportFormBase
                         Case SqlDbType.Decimal
                             cMascara = "N(10,6)"
                         Case Else
-                            Stop
+                            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     End Select
                 End With
                 ' After the first matching column nothing else is searched. With no match in
