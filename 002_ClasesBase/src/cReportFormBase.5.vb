@@ -455,6 +455,8 @@ Partial Public Class cReportFormBase
 
 		JoinsAndFields(True)
 
+		If oCampoID_Buscado Is Nothing Then Exit Sub
+
 		cSubquery = tvDatos.SQLBase.GetSQL(False, False, False, True)
 
 		JoinsAndFields(False)
