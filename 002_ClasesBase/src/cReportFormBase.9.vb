@@ -448,10 +448,11 @@ Partial Public Class cReportFormBase
 
                     cField = RutTexto.LeftChar(cFieldL, " ", False)
                     If bYear Then
-                        ' Sorts on the first four characters of the value's text. Values that are
-                        ' Nothing or shorter than four characters fail. If that happens while
-                        ' sorting, the Catch below returns False.
-                        oExpressions.Add(Function(r) CallByName(r, cField, CallType.Get).ToString.Substring(0, 4))
+                        ' Sorts on the year of a date value, or otherwise on the first four characters
+                        ' of the value's text. Values that are Nothing, or non-date values shorter
+                        ' than four characters, fail. If that happens while sorting, the Catch below
+                        ' returns False.
+                        oExpressions.Add(Function(r) GetClaveYear(CallByName(r, cField, CallType.Get)))
                     Else
                         oExpressions.Add(Function(r) CallByName(r, cField, CallType.Get))
                     End If
@@ -488,7 +489,7 @@ Partial Public Class cReportFormBase
                             cFieldL = RutTexto.LeftChar(cFieldL, " ", False)
                             cField = cFieldL
                             If bYear Then
-                                oExpressions.Add(Function(r) CallByName(r, cField, CallType.Get).ToString.Substring(0, 4))
+                                oExpressions.Add(Function(r) GetClaveYear(CallByName(r, cField, CallType.Get)))
                             Else
                                 oExpressions.Add(Function(r) CallByName(r, cField, CallType.Get))
                             End If
@@ -516,6 +517,11 @@ Partial Public Class cReportFormBase
             Return False
         End Try
 
+    End Function
+
+    Private Shared Function GetClaveYear(oValor As Object) As Object
+        If TypeOf oValor Is Date Then Return CDate(oValor).Year.ToString("0000")
+        Return oValor.ToString.Substring(0, 4)
     End Function
 
     ''' <summary>
