@@ -127,17 +127,17 @@ Public Class cStr2Filter
 
         Select Case nModo
             Case eWhere.EmpiezaPor
-                lResul = CType(oValorComparacion, String).StartsWith(cFltValor)
+                lResul = Convert.ToString(oValorComparacion).StartsWith(cFltValor)
             Case eWhere.NoEmpiezaPor
-                lResul = Not CType(oValorComparacion, String).StartsWith(cFltValor)
+                lResul = Not Convert.ToString(oValorComparacion).StartsWith(cFltValor)
             Case eWhere.AcabaEn
-                lResul = CType(oValorComparacion, String).EndsWith(cFltValor)
+                lResul = Convert.ToString(oValorComparacion).EndsWith(cFltValor)
             Case eWhere.NoAcabaEn
-                lResul = Not CType(oValorComparacion, String).EndsWith(cFltValor)
+                lResul = Not Convert.ToString(oValorComparacion).EndsWith(cFltValor)
             Case eWhere.Contiene
-                lResul = CType(oValorComparacion, String).Contains(cFltValor)
+                lResul = Convert.ToString(oValorComparacion).Contains(cFltValor)
             Case eWhere.NoContiene
-                lResul = Not CType(oValorComparacion, String).Contains(cFltValor)
+                lResul = Not Convert.ToString(oValorComparacion).Contains(cFltValor)
             Case eWhere.Menor To eWhere.Distinto
                 ' The index nModo - Menor + 1 relies on enum order: Menor gives 1 "<",
                 ' IgualSoloFecha gives 4 "=" and Distinto gives 7 "<>". Reordering the enum
@@ -246,12 +246,12 @@ Public Class cStr2Filter
             Case eWhere.Lista
                 '-- Comparación sin apóstrofes, solo puede usar el = , ejemplo: 1234,4321,34
                 lResul = False
-                ' With apostrophes, the pieces are compared as trimmed text with the quotes kept.
+                ' With apostrophes, the pieces are compared as trimmed text with the quotes removed.
                 ' Otherwise each piece goes through CInt, which throws on a non-numeric or empty
                 ' piece, such as one left by a trailing comma.
                 If cFltValor.Contains("'") Then
                     For Each s As String In cFltValor.Split(","c)
-                        If s.Trim = CType(oValorComparacion, String) Then
+                        If s.Trim.Trim("'"c) = CType(oValorComparacion, String) Then
                             lResul = True
                             Exit For
                         End If
