@@ -110,6 +110,7 @@ Public Class cStr2Where
                 End If
                 cFiltro = cFiltro.Replace("*", "%")  ' (% es valor desconocido, tipo * en MS-DOS)
                 If lExpresionRowFilter Then
+                    cFiltro = cFiltro.Replace(Convert.ToChar(19), "[").Replace(Convert.ToChar(20), "]")
                     Dim SB As System.Text.StringBuilder = New System.Text.StringBuilder(CInt(cFiltro.Length * 1.1))
                     For I As Integer = 0 To cFiltro.Length - 1
                         Dim ch As Char = CChar(cFiltro.Substring(I, 1))
@@ -146,7 +147,6 @@ Public Class cStr2Where
                     cFiltro = cFiltro.Replace(Convert.ToChar(18), "|*")
                     cFiltro = cFiltro.Replace(Convert.ToChar(19), "|[")
                     cFiltro = cFiltro.Replace(Convert.ToChar(20), "|]")
-                    cFiltro = cFiltro.Replace(Convert.ToChar(124), "||")
                     If cFiltro.Contains("|") Then cOpenerLike = "|"
                 End If
                 cFiltro = cFiltro.Replace("^", "_") 'Para Codigos de banco, No le ponemos sustituto, así además de buscar por un solo campo, buscamos con espacios si se hubiera metido en el campo  (= ## ## ## ## ##)
@@ -928,7 +928,7 @@ FiltroDetectadoSalir:
                 ElseIf TypeOf xValorControl Is Date Then
                     If nModoWhere = eWhere.IgualSoloFecha Then
                         If lFinPeriodo Then
-                            Return CDate(xValor) <= CDate(xValorControl) AndAlso CDate(xValorFinPeriodo) >= CDate(xValorControl)
+                            Return CDate(xValor) <= CDate(xValorControl).Date.AddHours(23).AddMinutes(59).AddSeconds(59) AndAlso CDate(xValorFinPeriodo) >= CDate(xValorControl).Date
                         Else
                             Return CDate(xValor) >= CDate(xValorControl).Date AndAlso
                                         CDate(xValor) <= CDate(xValorControl).Date.AddHours(23).AddMinutes(59).AddSeconds(59)
@@ -1029,7 +1029,7 @@ FiltroDetectadoSalir:
                 Else
                     If cPalabra.Contains("'") Then
                         For Each codigo As String In cPalabra.Split(","c) ' Datasplit no trabaja bien
-                            If CStr(xValor) = codigo.Trim Then Return True
+                            If CStr(xValor) = codigo.Trim.Trim("'"c) Then Return True
                         Next
                     Else
                         For Each codigo As String In cPalabra.Split(","c) ' Datasplit no trabaja bien
@@ -1068,9 +1068,9 @@ FiltroDetectadoSalir:
                 Return False
             Case Else
                 Debug.Print("Str2Where: Modo no soportado")
-                Stop
+                If Aplicacion.IsDebug Then Stop
         End Select
-        Stop ' Esto no debería ocurrir nunca
+        If Aplicacion.IsDebug Then Stop ' Esto no debería ocurrir nunca
         Return True
     End Function
 
@@ -1151,12 +1151,14 @@ FiltroDetectadoSalir:
                 If cPalabra <> "" Then
                     If cPalabra.StartsWith("!") Then 'Si la palabra es negada
                         cPalabra = cPalabra.Substring(1)
+                        cPalabra = "*" & cPalabra & "*"
                         If lOR Then
                             If Not cValor.ToUpper Like cPalabra.ToUpper Then Return True
                         Else
                             If cValor.ToUpper Like cPalabra.ToUpper Then Return False
                         End If
                     Else
+                        cPalabra = "*" & cPalabra & "*"
                         If lOR Then
                             If cValor.ToUpper Like cPalabra.ToUpper Then Return True
                         Else
@@ -1250,7 +1252,7 @@ FiltroDetectadoSalir:
             WhereCheckBox = " AND IsNull(" & cCampo & ",0) = " & nValor
         Else
             WhereCheckBox = If(lOr, If(lPrimer, " AND ((", " OR ("), " AND (") _
-                            & "IsNull(" & cCampo & ",0) & " & nBit & ") > 0"
+                            & "IsNull(" & cCampo & ",0) & " & nBit & ")" & If(nValor = 1, " > 0", " = 0")
         End If
         If WhereCheckBox.StartsWith(" AND ") And lQuitarAND Then WhereCheckBox = WhereCheckBox.Substring(5)
     End Function
@@ -1384,7 +1386,7 @@ FiltroDetectadoSalir:
                 cWhereHasta = cStr2Where.WhereStr(cCampo, oFltHasta.Valor, "", nModoControlHasta, False)
             End If
         End If
-        If lQuitarAND Then
+        If lQuitarAND AndAlso (cWhereDesde & cWhereHasta) <> "" Then
             Return (cWhereDesde & cWhereHasta).Substring(5)
         Else
             Return cWhereDesde & cWhereHasta
