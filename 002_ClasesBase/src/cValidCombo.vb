@@ -385,6 +385,7 @@ Public Class cValidCombo
 							' When returning rows, the LISTA_IDs tag is left as it was. The
 							' matched rows go to tvDatosSeleccionados and to the handler instead
 							' of to the control's text.
+							tvDatosSeleccionados = New DatosList(Of cRowBase)
 							If Not ModoListaReturnRows Then
 								oControlGet.Tags("LISTA_IDs") = cFiltro
 							End If
@@ -425,7 +426,7 @@ Public Class cValidCombo
 						Return False
 					End If
 				End With
-			ElseIf lUsarID AndAlso Not lForzarLista AndAlso oControlGet.Codigo > 0 AndAlso oControlGet.GetStr <> "" Then
+			ElseIf lUsarID AndAlso Not lForzarLista AndAlso oControlGet IsNot Nothing AndAlso oControlGet.Codigo > 0 AndAlso oControlGet.GetStr <> "" Then
 				Dim rvFound = tvDatos.SelectRow(Function(rv) (CInt(rv.GetItem(cFieldID)) = oControlGet.Codigo) AndAlso (CStr(rv.GetItem(cFieldGet)) = oControlGet.GetStr), Nothing, Nothing)
 
 				If rvFound IsNot Nothing Then
@@ -613,11 +614,11 @@ Public Class cValidCombo
 
 			xVars.nSelectRow = nSelectRow
 			' The index returned by the popup points into VistaGrid, which may be filtered or
-			' sorted, so the row is read from the view first. When the counts differ it is mapped
+			' sorted, so the row is read from the view first. When the positions differ it is mapped
 			' back to its position in tvDatos before callers see it.
 			If tvDatos.VistaGrid.Count > 0 Then
 				rvFound = CType(tvDatos.VistaGrid(nSelectRow), cRowBase)
-				If tvDatos.Count <> tvDatos.VistaGrid.Count Then
+				If tvDatos.IndexOf(rvFound) <> nSelectRow Then
 					'Si se ha filtrado (o tan sólo se haya ordenado) nSelectRow no tendrá nada que ver con el original sin selección de grid, tendremos que buscar el índice directo.
 					nSelectRow = tvDatos.IndexOf(rvFound)
 					xVars.nSelectRow = nSelectRow
