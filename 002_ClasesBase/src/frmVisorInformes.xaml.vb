@@ -83,7 +83,10 @@ Partial Public Class ReportViewerWindow
         '20181004-PREPARAMOS EL REPORT CON EL ORDEN DE IMPRESION ASOCIADO (SI LO TUVIERA)
         '20200525-NO FORZAMOS MOSTRAR IMAGENES PARA LA IMPRESION / PREPARACION
         oReport = xVars.oReportBase.PrepararReportParaMostrar(False, 0, "")
-        If oReport Is Nothing Then Me.Close()
+        If oReport Is Nothing Then
+            Me.Close()
+            Return False
+        End If
 
         lIsWaiting = True
         ' The check runs at idle priority and re-queues itself while the document is still
