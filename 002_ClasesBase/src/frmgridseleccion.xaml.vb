@@ -133,7 +133,7 @@ Partial Public Class GridSelectionDialog
         Else
             ' A parent that is neither a window nor an IEvnevioCtls control leaves the dialog
             ' without an owner.
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             oVentanaPadre = Nothing
         End If
 
@@ -150,7 +150,9 @@ Partial Public Class GridSelectionDialog
             If e.Value Then
                 ' Ticking a box adds the row object itself to lstSelectRows, which is what the
                 ' caller reads back.
-                Me.lstSelectRows.Add(tvContenido.VistaDev.Item(e.ListSourceRowIndex))
+                If Not Me.lstSelectRows.Contains(tvContenido.VistaDev.Item(e.ListSourceRowIndex)) Then
+                    Me.lstSelectRows.Add(tvContenido.VistaDev.Item(e.ListSourceRowIndex))
+                End If
             Else
 
                 Me.lstSelectRows.Remove(tvContenido.VistaDev.Item(e.ListSourceRowIndex))
@@ -246,10 +248,6 @@ Partial Public Class GridSelectionDialog
                 .Vista = DVGrid.eTipoVista.Arbol ' TreeList
 
                 .Height = 600
-                ' Expanding every node is done only for small trees of 20 records or fewer.
-                If (tvContenido.Count <= 20) Then
-                    .VistaArbol.ExpandAllNodes()
-                End If
 
                 If xVars.lModoLista Then
                     .VistaArbol.CheckBoxFieldName = "Seleccionada"
@@ -311,6 +309,11 @@ Partial Public Class GridSelectionDialog
 
             .ItemsSource = tvContenido.VistaDev
             .RefreshData()
+
+            ' Expanding every node is done only for small trees of 20 records or fewer.
+            If xVars.lModoArbol AndAlso tvContenido.Count <= 20 Then
+                .VistaArbol.ExpandAllNodes()
+            End If
 
             Dim oWaitMsg As VC_MsgNoWait = Nothing
 
