@@ -108,6 +108,7 @@ Public Class cReportResumenEstado
 		Dim sRepx As String = StructsEvnevio.xAppVars.cResumenEstado & ".repx"
 		' If the layout file is missing, only a message is shown, after all the queries have
 		' already run.
+		Try
 		If IO.File.Exists(sRepx) Then
 			' Debug builds open the designer so the layout can be edited against live data.
 			If IsDebug Then
@@ -115,10 +116,12 @@ Public Class cReportResumenEstado
 			Else
 				oReport.LanzarVisor(oDS, sRepx, 1)
 			End If
-			oReport.Dispose()
 		Else
             VarsGloblales.oApoyo.ShowMessage("No se ha encontrado el modelo para el documento", FrmMessage.eTipoMensaje.Error)
 		End If
+		Finally
+			oReport.Dispose()
+		End Try
 
 	End Sub
 
