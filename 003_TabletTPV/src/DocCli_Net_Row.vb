@@ -2326,6 +2326,8 @@ Public Class DocCli_NET_Row
                 FechaOrigen = xValue
             Case 16
                 FechaValidez = xValue
+            Case 17
+                Estado = CType(xValue, cEnums.eDocCli_Estado)
             Case 18
                 FlagEstadoBloqueado = xValue
             Case 19
@@ -2499,8 +2501,7 @@ Public Class DocCli_NET_Row
                 ' throws InvalidCastException.
                 Clientes = xValue
             ' Any number without a Case here reports lSet False and changes nothing. That includes
-            ' numbers of properties this class does have, such as 17 (Estado) and 108
-            ' (GruposSeries).
+            ' numbers of properties this class does have, such as 108 (GruposSeries).
             Case Else
                 lSet = False
                 Return
