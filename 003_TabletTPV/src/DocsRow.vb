@@ -347,7 +347,7 @@ Public Class DocsRow
             If Me._ID_UsuarioOrigen <> value Then
                 Me._ID_UsuarioOrigen = value
 
-                Me.OnPropertyChanged("ID_Usuario")
+                Me.OnPropertyChanged("ID_UsuarioOrigen")
             End If
         End Set
     End Property
