@@ -1444,6 +1444,7 @@ Partial Public Class FrmDocsClientes
             Else
                 oApoyo.ShowMessage("No se ha encontrado el modelo " & If(xAppVars.lModeloPersonalizado, "personalizado", "") &
                                    " para el documento", FrmMessage.eTipoMensaje.Error)
+                oRep.Dispose()
             End If
 
             IsEnabled = True
