@@ -192,6 +192,7 @@ Partial Public Class FrmHistoricoCobros
                 cData.Execute(True, False, False, True)
 
                 Dim oRs As New cReport()
+                Try
 
                 Dim cCfg As New ConfigList
                 cCfg.AddAllColumns()
@@ -233,10 +234,12 @@ Partial Public Class FrmHistoricoCobros
                         oRs.LanzarDialogoImpresion(DataSrcFicha, sRpt, 1)
                     End If
 
-                    oRs.Dispose()
                 Else
                     oApoyo.ShowMessage("No se ha encontrado el modelo para el documento", FrmMessage.eTipoMensaje.Error)
                 End If
+                Finally
+                    oRs.Dispose()
+                End Try
                 .IsEnabled = True
             End With
         Else
