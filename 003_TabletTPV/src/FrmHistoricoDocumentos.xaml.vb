@@ -438,6 +438,7 @@ Public Class FrmHistoricoDocumentos
             oDL.Execute(True, False, False, True, Nothing, "", "")
 
             Dim [oR] As New cReport
+            Try
             Dim tvConfig As New ConfigList
             tvConfig.AddAllColumns()
             tvConfig.Add(oConfig.rvConfig.Clone)
@@ -472,13 +473,15 @@ Public Class FrmHistoricoDocumentos
                     [oR].LanzarDialogoImpresion(tds, cFileName, 1)
                 End If
 
-                [oR].Dispose()
             Else
                 oApoyo.ShowMessage("No se ha encontrado el modelo para el documento",
                                    FrmMessage.eTipoMensaje.Error)
             End If
 
-            Me.IsEnabled = True
+            Finally
+                [oR].Dispose()
+                Me.IsEnabled = True
+            End Try
 
         Else
             oApoyo.ShowMessage("No hay datos seleccionados",
@@ -508,12 +511,13 @@ Public Class FrmHistoricoDocumentos
                                  "keyContenido__ID_Articulo",
                                  "keyContenido__Articulos__Barras")
 
-        ' IsRowVisible filters the handles, so the report takes exactly the rows left visible by
-        ' grouping and filtering.
-        For n As Integer = 0 To grdHistoricoDocumentos.VisibleRowCount
-            If grdHistoricoDocumentos.IsRowVisible(n) Then
+        ' Visible indexes are mapped to row handles and group rows are skipped, so the report takes
+        ' exactly the rows left visible by grouping and filtering.
+        For n As Integer = 0 To grdHistoricoDocumentos.VisibleRowCount - 1
+            Dim nHandle As Integer = grdHistoricoDocumentos.GetRowHandleByVisibleIndex(n)
+            If Not grdHistoricoDocumentos.IsGroupRowHandle(nHandle) Then
 
-                Dim rvDoc As FrmDocsClientes.DocsFacturaRow = grdHistoricoDocumentos.GetRow(n)
+                Dim rvDoc As FrmDocsClientes.DocsFacturaRow = grdHistoricoDocumentos.GetRow(nHandle)
 
                 With htReturn.AddNew
                     If xVars.lClientes Then

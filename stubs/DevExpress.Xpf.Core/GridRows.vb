@@ -66,6 +66,9 @@ Namespace DevExpress.Xpf.Grid
         Public Function GetRowVisibleIndexByHandle(rowHandle As Integer) As Integer
             Return Filas.Visibles.IndexOf(rowHandle)
         End Function
+        Public Function IsGroupRowHandle(rowHandle As Integer) As Boolean
+            Return Filas.Grupo(rowHandle) IsNot Nothing
+        End Function
         Public Function GetChildRowCount(rowHandle As Integer) As Integer
             Dim oGrupo = Filas.Grupo(rowHandle)
             Return If(oGrupo Is Nothing, 0, oGrupo.Hijos.Count)
