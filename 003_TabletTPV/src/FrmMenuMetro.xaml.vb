@@ -62,6 +62,7 @@ Partial Public Class FrmMenuMetro
 
     Private Sub FrmMenuMetro_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
         If Aplicacion.IsDebug OrElse Aplicacion.IsInEvnevioHQ Then
+            oTimerDebugInfo.Stop()
             RemoveHandler oTimerDebugInfo.Tick, AddressOf UpdateDebugInfo
         End If
     End Sub
