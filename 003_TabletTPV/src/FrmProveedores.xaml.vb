@@ -339,7 +339,7 @@ Public Class FrmProveedores
   ''' <summary>
   ''' This runs on every editor change, including when AsignarValores fills the editors.
   ''' </summary>
-  Private Sub fltClientes_EditValueChanged(sender As Object, e As DevExpress.Xpf.Editors.EditValueChangedEventArgs) Handles getCPostal.EditValueChanged, fltProveedores.EditValueChanged, getApellidos.EditValueChanged, getDireccion.EditValueChanged, getNombre.EditValueChanged, getMovil.EditValueChanged, getPais.EditValueChanged, getProvincia.EditValueChanged, getEvnevioID.EditValueChanged, getTelefono.EditValueChanged
+  Private Sub fltClientes_EditValueChanged(sender As Object, e As DevExpress.Xpf.Editors.EditValueChangedEventArgs) Handles getCPostal.EditValueChanged, fltProveedores.EditValueChanged, getApellidos.EditValueChanged, getDireccion.EditValueChanged, getNombre.EditValueChanged, getMovil.EditValueChanged, getPais.EditValueChanged, getProvincia.EditValueChanged, getEvnevioID.EditValueChanged, getTelefono.EditValueChanged, getNIF.EditValueChanged
     ChangeFilters()
   End Sub
   Private Sub ChangeFilters()
