@@ -21,7 +21,7 @@ Public Class WidthCardConverter
             Dim nAncho As Double = CDbl(value) - (10 + If(StructsEvnevio.xAppVars.nTheme = 0, 28, 17))
             ' Mode 2 takes the gallery column setting when it is positive; otherwise as many whole
             ' cards as fit.
-            Dim nColumnas As Integer = If(CInt(aPartes(0)) = 2 AndAlso StructsEvnevio.xAppVars.nColGaleriaImagenes > 0, StructsEvnevio.xAppVars.nColGaleriaImagenes, CInt(Math.Floor(nAncho / nAnchoTarjeta)))
+            Dim nColumnas As Integer = If(CInt(aPartes(0)) = 2 AndAlso StructsEvnevio.xAppVars.nColGaleriaImagenes > 0, StructsEvnevio.xAppVars.nColGaleriaImagenes, Math.Max(1, CInt(Math.Floor(nAncho / nAnchoTarjeta))))
             ' Example: width 1000 with theme 0 leaves 962; card 200 gives 4 columns; floor(962/4)
             ' - 3 = 237; a third part of "50" gives 118.5.
             Return (Math.Floor(nAncho / nColumnas) - 3) * If(aPartes.Count() = 3, CInt(aPartes(2)) / 100, 1)
