@@ -404,7 +404,10 @@ Public Class cFichaDB : Inherits cFichaDBBase
                         ' kept and the box pre-ticked. Its answer replaces this one.
                         If (.ValorRadioButtons = 0) And lCausaObligatoria Then
                             RutTexto.OK_Message("Debe especificar una causa de borrado", "Información", EvnevioCtls.VC_Mensaje.eBotones.Aceptar, EvnevioCtls.VC_Mensaje.eIconos.Advertencia)
-                            MensajeBorrar = MensajeBorrar(txtDescripcion.GetStr, "", True)
+                            Dim cDescripcionNueva As String = txtDescripcion.GetStr
+                            MensajeBorrar = MensajeBorrar(cDescripcionNueva, cCausa, True)
+                            If MensajeBorrar Then cDescripcion = cDescripcionNueva
+                            Return MensajeBorrar
                         End If
                         ' Radio values are 1-based and 0 means none, hence the -1. For example,
                         ' value 3 picks tvCausas(2).
