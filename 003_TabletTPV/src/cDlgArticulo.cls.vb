@@ -700,15 +700,18 @@ Private Sub gets_EditValueChanged(sender As Object, e As EditValueChangedEventAr
 						End If
 
 						Dim nDto As Decimal = (100 - CDec(.getDto.EditValue)) / 100
+						Dim nDivisor As Decimal = (CDec(.getUds.EditValue) - CDec(.getUdsRegalo.EditValue)) * nDto
 						' Net price = (total + per-unit discount amount) / (charged units × (1 −
 						' line discount / 100)). For example, a total of 100 with no per-unit
 						' discount, 8 charged units and a 10% discount gives 100 / 7.2 = 13.89 at
 						' two decimals.
-						Dim nPrecioVenta As Decimal = Redondear((nImporteFinal + CalcularDtoEuros()) / ((CDec(.getUds.EditValue) - CDec(.getUdsRegalo.EditValue)) * nDto), xVars.rvArticulo.Familias.DecPrecioVentas)
-						.getPrecio.EditValue = nPrecioVenta
-						.getPrecioIVA.EditValue = Redondear(nPrecioVenta * (1 + ((xVars.nIVA + xVars.nRE) / 100)), xAppVars.nDecimalesPrecioIVA)
-						.sayImporteLineaSI.EditValue = nImporteFinal
-						.sayImporteLinea.EditValue = RutPrecios.AplicarIVA(nImporteFinal, xVars.nIVA, xVars.nRE)
+						If nDivisor <> 0 Then
+							Dim nPrecioVenta As Decimal = Redondear((nImporteFinal + CalcularDtoEuros()) / nDivisor, xVars.rvArticulo.Familias.DecPrecioVentas)
+							.getPrecio.EditValue = nPrecioVenta
+							.getPrecioIVA.EditValue = Redondear(nPrecioVenta * (1 + ((xVars.nIVA + xVars.nRE) / 100)), xAppVars.nDecimalesPrecioIVA)
+							.sayImporteLineaSI.EditValue = nImporteFinal
+							.sayImporteLinea.EditValue = RutPrecios.AplicarIVA(nImporteFinal, xVars.nIVA, xVars.nRE)
+						End If
 					End If
 				End With
 		End Select
