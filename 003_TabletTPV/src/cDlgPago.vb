@@ -35,6 +35,7 @@ Public Class cDlgPago
     Private nImporteVencimientos As Decimal
     Private oVWFrmPadre As VWindowBase = Nothing
     Private oFrmAbriendo As FrmAbriendo
+    Private oAbriendoCreado As New System.Threading.ManualResetEventSlim(False)
 
     Public ReadOnly Property Formulario As EvnevioCtls.VWindowBase Implements ClasesBase.IClaseDialog.Formulario
         Get
@@ -73,6 +74,7 @@ Public Class cDlgPago
 
     Private Sub MostrarAbriendo()
         oFrmAbriendo = New FrmAbriendo
+        oAbriendoCreado.Set()
         oFrmAbriendo.ShowDialog()
     End Sub
 
@@ -82,6 +84,7 @@ Public Class cDlgPago
     Private lCerradoAbriendo As Boolean = False
     Private Sub CerrarAbriendo()
         If Not lCerradoAbriendo Then
+            oAbriendoCreado.Wait()
             ' The window belongs to the other thread, so it has to be closed through its own
             ' Dispatcher.
             oFrmAbriendo.Dispatcher.BeginInvoke(Sub()
