@@ -80,9 +80,11 @@ Public Class cDlgSeleccionarStock
 
     Private oFrmAbriendo As FrmAbriendo
     Private lCerradoAbriendo As Boolean = False
+    Private ReadOnly oAbriendoCreado As New System.Threading.ManualResetEvent(False)
     Private Sub MostrarAbriendo()
 
         oFrmAbriendo = New FrmAbriendo
+        oAbriendoCreado.Set()
         oFrmAbriendo.ShowDialog()
 
     End Sub
@@ -90,6 +92,7 @@ Public Class cDlgSeleccionarStock
     Private Sub CerrarAbriendo()
 
         If Not lCerradoAbriendo Then
+            oAbriendoCreado.WaitOne()
             ' The window belongs to the other thread, so it has to be closed through its own
             ' dispatcher.
             oFrmAbriendo.Dispatcher.BeginInvoke(Sub()
@@ -305,6 +308,11 @@ Public Class cDlgSeleccionarStock
 
         ' Eliminamos el stock que queda a 0, ya que no puede ser utilizado
         tvStock.DeleteRows(Function(rv) Not rv.Seleccionada AndAlso rv.Stock <= 0, False)
+
+        lstSeleccionados.Clear()
+        For Each rv In tvStock
+            If rv.Seleccionada Then lstSeleccionados.Add(tvStock.IndexOf(rv))
+        Next
 
         oFrmDlg.grdStock.ItemsSource = tvStock.VistaDEV
 
