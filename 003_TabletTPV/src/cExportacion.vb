@@ -148,6 +148,9 @@ Public Class cExportacion
                 oGauge.Valor = 5
                 If Not EliminarDocumentos() Then Return SalirConError("Error al eliminar documentos")
             Else
+                oGauge.Valor = 2
+                If Not ExportarClientes() Then Return SalirConError("Error al exportar clientes")
+
                 dlDatos.Clear()
                 Dim cSQLDocs As String = ""
 
@@ -169,6 +172,13 @@ Public Class cExportacion
                     .DELETE(.evnevioID.EN_SQL(cSQLDocs))
                     dlDatos.AddUpdate(.ReturnMe)
                 End With
+
+                If dicNuevosClientes.Count > 0 Then
+                    With New ClientesSQL
+                        .DELETE(.evnevioID.EN(dicNuevosClientes.Keys.ToList, 1))
+                        dlDatos.AddUpdate(.ReturnMe)
+                    End With
+                End If
 
                 dlDatos.Execute(True, False, False, True, Nothing, "", "")
             End If
@@ -300,9 +310,9 @@ Public Class cExportacion
         If Not dlDatosOrigen.Execute(False, False, False, True, Nothing, "", "") Then Return False
 
         For Each rv As ClientesRow In clList
-            ' Only clients with pending documents are recorded. These are the ones deleted locally
-            ' and counted as new clients in the summary.
-            If lstClientesConDocs.Count = 0 OrElse Not lstClientesConDocs.Contains(rv.evnevioID) Then Continue For
+            ' Only clients with pending documents or visits are recorded. These are the ones deleted
+            ' locally and counted as new clients in the summary.
+            If Not lstClientesConDocs.Contains(rv.evnevioID) AndAlso Not lstClientesConVisitas.Contains(rv.evnevioID) Then Continue For
 
             dicNuevosClientes.Add(rv.evnevioID, dlDatosOrigen.GetInt32(rv.evnevioID.ToString))
         Next
@@ -796,7 +806,7 @@ Public Class cExportacion
             Dim dsMovs As New ClasesBase.cReportDataSource
             dsMovs.Add(oRpt.GetObjetoDatosDinamico(tpReporte, dicRelaciones))
 
-            cRutaCliente = $"{cRutaCliente}\{rvLv.Clientes.NombreApellidos}_{rvLv.evnevioID}.pdf"
+            cRutaCliente = $"{cRutaCliente}\{String.Join("_", If(rvLv.Clientes.NombreApellidos, "").Split(System.IO.Path.GetInvalidFileNameChars()))}_{rvLv.evnevioID}.pdf"
 
             ' The PDF is written to disk and is not part of the database transaction, so a later
             ' rollback leaves the file in place.
