@@ -605,8 +605,7 @@ Public Class cImportacion
 			oDL.AddUpdate(oArtEANOp.ReturnMe)
 		Next
 
-		oDL.Execute()
-		Return False
+		Return oDL.Execute()
 
 	End Function
 
