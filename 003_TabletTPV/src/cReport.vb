@@ -58,6 +58,8 @@ Public Class cReport
 		' The copy count is kept in a field because the StartPrint handler reads it when printing
 		' begins.
 		Me.nCopias = nCopias
+		RemoveHandler oXtraReport.PrintingSystem.StartPrint, AddressOf report_StartPrint
+		RemoveHandler oXtraReport.PrintingSystem.EndPrint, AddressOf report_EndPrint
 		AddHandler oXtraReport.PrintingSystem.StartPrint, AddressOf report_StartPrint
 		AddHandler oXtraReport.PrintingSystem.EndPrint, AddressOf report_EndPrint
 
@@ -77,6 +79,8 @@ Public Class cReport
 		oXtraReport.PrintingSystem.Document.AutoFitToPagesWidth = 1
 
 		Me.nCopias = nCopias
+		RemoveHandler oXtraReport.PrintingSystem.StartPrint, AddressOf report_StartPrint
+		RemoveHandler oXtraReport.PrintingSystem.EndPrint, AddressOf report_EndPrint
 		AddHandler oXtraReport.PrintingSystem.StartPrint, AddressOf report_StartPrint
 		AddHandler oXtraReport.PrintingSystem.EndPrint, AddressOf report_EndPrint
 
