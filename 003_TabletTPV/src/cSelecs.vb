@@ -12,7 +12,7 @@ Public Class cSelecs
     Public Shared Function GetAllCamposSelectArticulos(oArticulos As ArticulosSQL) As cAlias()
         Dim oAlias As New List(Of cAlias)
         With oArticulos
-            oAlias.AddRange({ .evnevioID, .Activo, .FechaAlta, .FechaModificacion, .Opciones, .Barras, .Nombre, .NombreCorto, .TipoFicha, .ID_Familia, .ID_GrupoImpuesto, .ID_Categoria1, .ID_CriterioTarifa, .Aux1, .Aux2, .Aux3, .Aux4, .Aux5, .Aux6, .Coste, .Precio, .Edicion, .FechaEdicion, .Paginas, .Volumenes, .NumeroVolumen, .ID_Coleccion, .NumeroVolumen, .DatosMedio, .ID_Origen, .ID_ProveedorOrigen, .ID_FabricanteOrigen, .Descripcion, .FechaStock, .StockAlmacen, .StockTotal})
+            oAlias.AddRange({ .evnevioID, .Activo, .FechaAlta, .FechaModificacion, .Opciones, .Barras, .Nombre, .NombreCorto, .TipoFicha, .ID_Familia, .ID_GrupoImpuesto, .ID_Categoria1, .ID_CriterioTarifa, .Aux1, .Aux2, .Aux3, .Aux4, .Aux5, .Aux6, .Coste, .Precio, .Edicion, .FechaEdicion, .Paginas, .Volumenes, .NumeroVolumen, .ID_Coleccion, .DatosMedio, .ID_Origen, .ID_ProveedorOrigen, .ID_FabricanteOrigen, .Descripcion, .FechaStock, .StockAlmacen, .StockTotal})
             If xAppVars.IsVersionNet Then
                 oAlias.Add(.ID_CuentaEspecial)
                 oAlias.Add(.ID_ArticuloEnvase)
@@ -105,7 +105,6 @@ Public Class cSelecs
             If xAppVars.IsVersionNet Then
                 oAlias.Add(.DiasSemana)
                 oAlias.Add(.Opciones)
-                oAlias.Add(.ID_Tarifa)
                 oAlias.Add(.ID_Agente1)
                 oAlias.Add(.ID_Agente2)
                 oAlias.Add(.ID_Agente3)
