@@ -80,7 +80,8 @@ Partial Public Class FrmCategorias
 
         ' Only an active window turns a click into a choice, so a stray mouse-up does not pick and
         ' close.
-        If IsActive Then
+        Dim hitInfo = view.CalcHitInfo(TryCast(e.OriginalSource, DependencyObject))
+        If IsActive AndAlso hitInfo.InRow AndAlso hitInfo.HitTest <> TreeListViewHitTest.ExpandButton Then
             xVars.rvCategoria = trvCategorias.CurrentItem
             xVars.lOk = True
             Close()

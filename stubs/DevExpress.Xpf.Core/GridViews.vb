@@ -197,5 +197,17 @@ Namespace DevExpress.Xpf.Grid
         Public Sub New(oFila As RowData, oColumna As ColumnBase)
             MyBase.New(oFila, oColumna)
         End Sub
+        ''' <summary>The part of the view hit. The stand-in draws no glyphs, so an element in a row is the row itself.</summary>
+        Public ReadOnly Property HitTest As TreeListViewHitTest
+            Get
+                Return If(InRow, TreeListViewHitTest.Row, TreeListViewHitTest.None)
+            End Get
+        End Property
     End Class
+
+    Public Enum TreeListViewHitTest
+        None
+        Row
+        ExpandButton
+    End Enum
 End Namespace
