@@ -346,7 +346,7 @@ Public Class FrmDocsProveedores
 
             ' Read the ID before RefreshData. Its CurrentItem = Nothing raises CurrentItemChanged,
             ' which sets rvDocActual to Nothing.
-            Dim nIDDoc = Me.rvDocActual.evnevioID
+            Dim nIDDoc = If(Me.rvDocActual Is Nothing, 0, Me.rvDocActual.evnevioID)
 
             Me.tvDocs.EndUpdate()
 
@@ -667,7 +667,7 @@ Public Class FrmDocsProveedores
     End Sub
 
 
-    Private Sub textEdit_GotFocus(sender As Object, e As RoutedEventArgs) Handles getProveedor.GotFocus, getFecha.GotFocus, getNumero.PreviewMouseDown
+    Private Sub textEdit_GotFocus(sender As Object, e As RoutedEventArgs) Handles getProveedor.GotFocus, getFecha.GotFocus, getNumero.GotFocus
 
         ' SelectAll is deferred through the dispatcher so that it runs after the current input
         ' event is handled.
