@@ -722,8 +722,16 @@ Public Class FrmUltimasVentas
                 btnSoloUltimaVenta.IsChecked = True
 
                 ' SortReal reorders the list itself, not only the view, which the row filter
-                ' depends on.
+                ' depends on. Selected indices are mapped to the new positions of their rows.
+                Dim lstFilasSeleccionadas As New List(Of UltimasVentasRow)
+                For Each nSel In lstSeleccionados
+                    lstFilasSeleccionadas.Add(tvUltimasVentas(nSel))
+                Next
                 tvUltimasVentas.SortReal(Function(rv) rv.Articulos_Local.Nombre, , Function(rv) rv.Fecha, DevExpress.Data.ColumnSortOrder.Descending)
+                lstSeleccionados.Clear()
+                For Each rvSel In lstFilasSeleccionadas
+                    lstSeleccionados.Add(tvUltimasVentas.IndexOf(rvSel))
+                Next
 
         End Select
 
