@@ -1578,7 +1578,7 @@ Public MustInherit Class cReportBase
                                     oSender.Destinatarios.Add(If(lDestinoEvnevio, "programacion@correo.example", xOpcionesExportacion.cEmailDestino))
                                 End If
 
-                                Dim cFile As String = EvnevioCtls.Aplicacion.GetTempFileName("Documento_" & System.DateTime.Now.ToString("yyyyMMddHHMMss"), "pdf")
+                                Dim cFile As String = EvnevioCtls.Aplicacion.GetTempFileName("Documento_" & System.DateTime.Now.ToString("yyyyMMddHHmmss"), "pdf")
                                 oReport.ExportToPdf(cFile)
 
                                 oReportForm.FirmarPDF(cFile)
