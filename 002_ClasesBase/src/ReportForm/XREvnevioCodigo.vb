@@ -128,6 +128,9 @@ Public Class XREvnevioCodigo
     Protected Overrides Sub OnBeforePrint(ByVal e As System.Drawing.Printing.PrintEventArgs)
         oSymbology = MyBase.Symbology
         oText = Text
+        MyBase.OnBeforePrint(e)
+        ' A control whose printing a handler cancelled keeps its symbology and text.
+        If e.Cancel Then Exit Sub
         Select Case Tipo
             Case eGestionBarras.NoHacerNada
                 ' Even with NoHacerNada, the printed symbology is Code 39, not the one set in the

@@ -32,6 +32,8 @@ Public Class XREvnevioRichText
     ''' </summary>
     Protected Overrides Sub OnBeforePrint(e As Drawing.Printing.PrintEventArgs)
 
+        MyBase.OnBeforePrint(e)
+
         ' Rtf is replaced with the resized text, so later prints start from it. Reapplying the
         ' same size gives the same result.
         If Empty.IsNotEmpty(Rtf) AndAlso TextoTam > 0 Then
