@@ -151,7 +151,7 @@ Namespace ReportForm
             ' floor. A 10 pt font with an 8 pt floor takes at most about 100 steps.
             Dim fuenteOriginal As Font = lblBrick.Font
             Dim fuenteNueva As Font = fuenteOriginal
-            Do While MeasureTextWidthPixels(lblBrick.Text, fuenteNueva) > nAncho AndAlso fuenteNueva.Size - nPuntoLimite > 0.01
+            Do While MeasureTextWidthPixels(lblBrick.Text, fuenteNueva) > nAncho AndAlso fuenteNueva.Size - nPuntoLimite > 0.01 AndAlso fuenteNueva.Size > 0.02F
                 Dim fuenteAnterior As Font = fuenteNueva
                 fuenteNueva = New System.Drawing.Font(fuenteAnterior.FontFamily, fuenteAnterior.Size - 0.02F, fuenteAnterior.Style)
                 If fuenteAnterior IsNot fuenteOriginal Then fuenteAnterior.Dispose()
