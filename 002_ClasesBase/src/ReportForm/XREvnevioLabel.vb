@@ -300,7 +300,7 @@ Public Class XREvnevioLabel
                     ' The "+ 1" skips the dot, so with the report on "Fact", "Fact.Lineas.Importe"
                     ' gives the path {"Lineas", "Importe"}. Any other binding is walked from the
                     ' first item of the data source.
-                    If cDataMember.StartsWith(Me.Report.DataMember) AndAlso "" <> Me.Report.DataMember Then
+                    If cDataMember.StartsWith(Me.Report.DataMember & ".") AndAlso "" <> Me.Report.DataMember Then
                         lSaleDeFilaActual = True
                         oRuta = cDataMember.Substring(Me.Report.DataMember.Length + 1).Split("."c)
                     Else
