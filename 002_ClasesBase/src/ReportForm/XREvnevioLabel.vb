@@ -418,8 +418,11 @@ Public Class XREvnevioLabel
             ' Each pass shrinks the font by 0.02 points and stops when the text fits or another
             ' pass would not stay above the minimum. With no limit, a 10 pt font can take up to 500
             ' passes, each creating a font and a Graphics.
+            Dim fOriginal As Font = lblBrick.Font
             Do While MeasureTextWidthPixels(lblBrick.Text, lblBrick.Font) > sW AndAlso lblBrick.Font.Size - 0.02! > nMinimo
+                Dim fAnterior As Font = lblBrick.Font
                 lblBrick.Font = New Font(lblBrick.Font.FontFamily, lblBrick.Font.Size - 0.02!, lblBrick.Font.Style)
+                If fAnterior IsNot fOriginal Then fAnterior.Dispose()
             Loop
         End If
         ' Red is applied only when the shown text parses as a Decimal in the current culture.
