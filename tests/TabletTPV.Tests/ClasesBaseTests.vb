@@ -166,3 +166,63 @@ Public Class TextosCamposInformeTests
         Assert.True(vSin.lOrdenable AndAlso vSin.lVisibleEnBusqueda)
     End Sub
 End Class
+
+Public Class OrdenYDisenoInformeTests
+    Public Class FilaFecha
+        Inherits EvnevioDatos.cRowBase
+        Public Property Fecha As Date
+    End Class
+
+    ''' <summary>
+    ''' A process order "Campo YEAR" sorts the report's rows by the year of the date, also where dates are written
+    ''' day first.
+    ''' </summary>
+    <Fact>
+    Public Sub ElOrdenPorAnoDeUnProcesoOrdenaPorElAnoDeLaFecha()
+        Dim oCultura = Globalization.CultureInfo.CurrentCulture
+        Dim oDiaPrimero = DirectCast(Globalization.CultureInfo.InvariantCulture.Clone, Globalization.CultureInfo)
+        oDiaPrimero.DateTimeFormat.ShortDatePattern = "dd/MM/yyyy"
+        Globalization.CultureInfo.CurrentCulture = oDiaPrimero
+        Try
+            Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim t = GetType(cReportFormBase)
+            Dim oForm As New cReportFormBase With {.nTipoProcesoRpt = 1}
+            t.GetField("tvPropiedadesOrden", Flags).SetValue(oForm, New PropiedadesOrdenList)
+            t.GetField("dicFieldsOrdenForzado", Flags).SetValue(oForm, New Dictionary(Of EvnevioDatos.cAlias, Boolean))
+            t.GetField("cOrdenProceso", Flags).SetValue(oForm, "Fecha YEAR ASC")
+            Dim tv As New EvnevioDatos.DatosList(Of FilaFecha)
+            For Each d In {#1/10/2023#, #3/15/2020#, #12/20/2021#}
+                tv.Add(New FilaFecha With {.Fecha = d})
+            Next
+            Assert.True(CBool(t.GetMethod("SortDatos", Flags).Invoke(oForm, {tv})))
+            Assert.Equal({2020, 2021, 2023}, tv.Select(Function(r) r.Fecha.Year))
+        Finally
+            Globalization.CultureInfo.CurrentCulture = oCultura
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A table left at its 7 columns (the default, which the saved design leaves out) comes back with 7, so the next
+    ''' layout pass, such as a resize, keeps its cells.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaTablaDeSieteColumnasLasConservaAlCargarSuDiseno()
+        Dim aDiseno As Byte()
+        Using oModelo As New cXtraReport, oLayout As New MemoryStream
+            Dim oBanda As New DevExpress.XtraReports.UI.DetailBand
+            oModelo.Bands.Add(oBanda)
+            Dim oTabla As New ReportForm.XREvnevioTable
+            oTabla.Rows.Add(New DevExpress.XtraReports.UI.XRTableRow)
+            oBanda.Controls.Add(oTabla)
+            oTabla.Columnas = 7
+            oModelo.SaveLayout(oLayout)
+            aDiseno = oLayout.ToArray
+        End Using
+        Using oCargado As New cXtraReport
+            oCargado.LoadLayout(New MemoryStream(aDiseno))
+            Dim oTabla = oCargado.AllControls(Of ReportForm.XREvnevioTable).Single
+            oTabla.WidthF += 50
+            Assert.Equal(7, oTabla.Rows(0).Cells.Count)
+        End Using
+    End Sub
+End Class
