@@ -226,3 +226,47 @@ Public Class OrdenYDisenoInformeTests
         End Using
     End Sub
 End Class
+
+Public Class IncidenciasCamposTests
+    Private Enum eProcesoPrueba
+        Clientes = 1
+    End Enum
+
+    ''' <summary>The incidents of a test process, each field numbered by its place in a fixed list.</summary>
+    Private Class cIncidenciasPrueba
+        Inherits cIncidenciasBase
+
+        Public ReadOnly Property CamposAnotados As List(Of Integer)
+            Get
+                Return tvCampos.Select(Function(r) r.Campo).ToList
+            End Get
+        End Property
+        Protected Overrides Function GetProcesoByTabla(Optional cTablaForzada As String = "", Optional lHideError As Boolean = False) As [Enum]
+            Return eProcesoPrueba.Clientes
+        End Function
+        Protected Overrides Function GetIDCampoByName(cCampo As String, Optional cTablaSecundaria As String = "") As Integer
+            Return Array.IndexOf({"Nombre", "Telefono", "Email", "Notas"}, cCampo) + 1
+        End Function
+        Public Overrides Function GetNombreCampo(nProceso As [Enum], nCampo As Integer, Optional lHideError As Boolean = False) As String
+            Return ""
+        End Function
+        Public Overrides Function GetNombreTabla(nProceso As [Enum], Optional lHideError As Boolean = False) As String
+            Return ""
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A record's edit logs only the fields whose value changed: a field empty before and after (both Nothing, as
+    ''' RutDB.RowObj gives a NULL column) is no change, so no detail row is left without a value for GetSQLGuardar.
+    ''' </summary>
+    <Fact>
+    Public Sub UnCampoVacioAntesYDespuesNoSeAnota()
+        Dim oInc As New cIncidenciasPrueba
+        oInc.BeginAdd(eProcesoPrueba.Clientes, 0, cIncidenciasBase.eIncidencias_Tipo.Modificacion, 1, 1)
+        oInc.AddCampo("Nombre", "Ana", "Ana")
+        oInc.AddCampo("Telefono", Nothing, Nothing)
+        oInc.AddCampo("Email", Nothing, "ana@example.com")
+        oInc.AddCampo("Notas", "Cliente", "Cliente VIP")
+        Assert.Equal({3, 4}, oInc.CamposAnotados)
+    End Sub
+End Class
