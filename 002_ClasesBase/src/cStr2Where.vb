@@ -615,7 +615,7 @@ FiltroDetectadoSalir:
                     If cFiltro.Contains("'") Then
                         Dim lista As New List(Of String)
                         For Each str As String In cFiltro.Split(","c) ' Datasplit no trabaja bien
-                            lista.Add(str.Trim)
+                            lista.Add(str.Trim.Trim("'"c))
                         Next
                         oWhere = oExpresion.EN(lista, 1)
                     Else    'Se soluciona el problema del in cuando hay más de 2100 elementos. --- Daba un error
