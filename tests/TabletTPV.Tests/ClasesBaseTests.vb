@@ -270,3 +270,15 @@ Public Class IncidenciasCamposTests
         Assert.Equal({3, 4}, oInc.CamposAnotados)
     End Sub
 End Class
+
+Public Class FiltrosStr2WhereTests
+    ''' <summary>
+    ''' The SQL text of a checkbox filter on a bit: a ticked box asks for the bit on, an unticked one for the bit off,
+    ''' as the expression form does (BIT_ACTIVO, BIT_INACTIVO).
+    ''' </summary>
+    <Fact>
+    Public Sub UnaCasillaSinMarcarPideElBitApagado()
+        Assert.Equal(" AND (IsNull(Flags,0) & 4) > 0", cStr2Where.WhereCheckBox("Flags", 1, 4))
+        Assert.Equal(" AND (IsNull(Flags,0) & 4) = 0", cStr2Where.WhereCheckBox("Flags", 0, 4))
+    End Sub
+End Class
