@@ -34,4 +34,14 @@ Public Class FilasTests
         Assert.Equal(42, Assert.Single(oClis).evnevioID)
     End Sub
 
+    <Fact>
+    Public Sub DocCliNET_SetValue_GuardaElEstadoPorSuPropID()
+        ' A row load hands each column over by its PropID (Estado is 17); 3 is the stored flags Impreso and Enviado.
+        Dim rvDoc As New DocCli_NET_Row
+        Dim lSet As Boolean
+        rvDoc.SetValue(DocCli_NET_Row.Props.Estado, 3, lSet)
+        Assert.True(lSet)
+        Assert.Equal(cEnums.eDocCli_Estado.Impreso Or cEnums.eDocCli_Estado.Enviado, rvDoc.Estado)
+    End Sub
+
 End Class
