@@ -51,9 +51,9 @@ Public Class cExportacionNET
 
     ''' <summary>
     ''' Sends the clients created on the tablet that have pending documents or visits: a Clientes
-    ''' row and its ClientesX row for the tablet's company. As in the VB6 version, the server IDs of
-    ''' those with documents go into dicNuevosClientes (their documents point at them and they are
-    ''' deleted locally afterwards); the others are only counted.
+    ''' row and its ClientesX row for the tablet's company. As in the VB6 version, their server IDs
+    ''' go into dicNuevosClientes (their documents and visits point at them and they are deleted
+    ''' locally afterwards); the clients with neither are only counted.
     ''' </summary>
     Protected Overrides Function ExportarClientes() As Boolean
         oGauge.InformacionDetallada = "Cargando clientes a exportar"
@@ -82,7 +82,6 @@ Public Class cExportacionNET
             .WHERE(.ID_Origen.IGUAL(0))
             dlDatos.AddSelectObject("Nuevos", .ReturnMe)
         End With
-        dlDatos.AddSelectList("ConDocumentos", cSQLConDocumentos)
         If Not dlDatos.Execute(True, False, False, True, Nothing, "", "") Then Return False
 
         nClientesNuevosSinDocumentos = dlDatos.GetInt32("Nuevos") - clList.Count
@@ -132,9 +131,8 @@ Public Class cExportacionNET
         Next
         If Not dlDatosOrigen.Execute(False, False, False, True, Nothing, "", "") Then Return False
 
-        Dim lstConDocumentos As IList(Of Integer) = dlDatos.GetLstInt32("ConDocumentos")
         For Each rv As ClientesRow In clList
-            If lstConDocumentos.Contains(rv.evnevioID) Then dicNuevosClientes.Add(rv.evnevioID, dlDatosOrigen.GetInt32(rv.evnevioID.ToString))
+            dicNuevosClientes.Add(rv.evnevioID, dlDatosOrigen.GetInt32(rv.evnevioID.ToString))
         Next
         Return True
     End Function
