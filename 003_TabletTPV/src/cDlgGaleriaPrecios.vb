@@ -26,6 +26,7 @@ Public Class cDlgGaleriaPrecios
 
     Private oFrmAbriendo As FrmAbriendo
     Private lCerradoAbriendo As Boolean = False
+    Private ReadOnly oAbriendoCreado As New System.Threading.ManualResetEvent(False)
 
 
     Private Function CanExecute() As Boolean Implements IClaseDialog.CanExecute
@@ -50,6 +51,7 @@ Public Class cDlgGaleriaPrecios
 
     Private Sub MostrarAbriendo()
         oFrmAbriendo = New FrmAbriendo
+        oAbriendoCreado.Set()
         ' ShowDialog blocks that extra thread until the window is closed through its dispatcher.
         oFrmAbriendo.ShowDialog()
     End Sub
@@ -60,6 +62,7 @@ Public Class cDlgGaleriaPrecios
     ''' </summary>
     Private Sub CerrarAbriendo()
         If Not lCerradoAbriendo Then
+            oAbriendoCreado.WaitOne()
             oFrmAbriendo.Dispatcher.BeginInvoke(New Action(Sub()
                                                                     oFrmAbriendo.Close()
                                                                     oFrmAbriendo = Nothing
