@@ -15,6 +15,9 @@ Public Class ImportacionTests
         Public Sub TablasEnteras()
             ImportarTablasEnteras()
         End Sub
+        Public Function CodigosAlternativos() As Boolean
+            Return ImportarArtEANAlternativos()
+        End Function
     End Class
 
     Public Sub New(db As BaseDatos)
@@ -57,6 +60,30 @@ Public Class ImportacionTests
         oImportacion.TablasEnteras()
         Assert.True(db.oADO.CommitTrans("Importacion"))
         Assert.Equal({"3 IMPUESTOS General", "8 TARIFAS PVP", "12 COLECCIONES Libros"}, GruposLocales())
+    End Sub
+
+    <Fact>
+    Public Sub ImportarArtEANAlternativos_TraeLosCodigosDeProveedor_YDaPorBuenaLaImportacion()
+        Dim cEmp = BaseDatos.cDBEmpresa, cTab = BaseDatos.cDBTablet
+        db.CrearTabla(cEmp, "Articulos", New Articulos_O_SQL)
+        db.CrearTabla(cEmp, "Familias", New Familias_O_SQL)
+        db.CrearTabla(cEmp, "ArtProveedor", New ArtProveedor_O_SQL)
+        db.CrearTabla(cTab, "ArtEANAlternativos", New ArtEANAlternativosSQL)
+        ' Article 1 goes to tablet 7; supplier 4 sells it under its own code.
+        xAppVars.nID_Tablet = 7
+        oConfig.rvConfig.Flags_Importacion = cEnums.eFlags_Importacion.ArticulosAlternativosProv
+        db.Ejecutar($"INSERT INTO `{cEmp}`.Familias (verialID, GestionSerie) VALUES (2, 0);
+            INSERT INTO `{cEmp}`.Articulos (verialID, Activo, tipocompuesto, TipoFicha, Lista_PDAs, ID_Familia) VALUES (1, 0, 0, 1, ',7,', 2);
+            INSERT INTO `{cEmp}`.ArtProveedor (ID_Articulo, ID_Proveedor, BarrasProveedor) VALUES (1, 4, 'P-100')")
+
+        ' The batch (truncate and inserts) runs, and the step says so.
+        Assert.True(New Importacion().CodigosAlternativos())
+        Dim tv As New ArtEANAlternativosList
+        With tv.SQL
+            .SELEC(.ID_ArticuloOrigen, .ID_ProveedorOrigen, .CodigoProveedor)
+        End With
+        Assert.True(tv.Execute)
+        Assert.Equal({"1 4 P-100"}, tv.Select(Function(rv) $"{rv.ID_ArticuloOrigen} {rv.ID_ProveedorOrigen} {rv.CodigoProveedor}"))
     End Sub
 
     Private Shared Function GruposLocales() As String()
