@@ -530,7 +530,7 @@ Partial Public Class cFichaDBBase
             cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & CType(oControl, VCget).Codigo
             If lPermitirVacios Then cSQL &= " AND ISNULL(" & cCampo & ",0)<>0"
         ElseIf CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cFloat Then
-            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & oControl.GetDec
+            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & oControl.GetDec.ToString(System.Globalization.CultureInfo.InvariantCulture)
             If lPermitirVacios Then cSQL &= " AND ISNULL(" & cCampo & ",0)<>0"
         ElseIf CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cDate Then
             ' NULL dates are compared as the empty date, so with lPermitirVacios both NULL and
