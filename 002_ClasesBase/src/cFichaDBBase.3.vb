@@ -521,8 +521,8 @@ Partial Public Class cFichaDBBase
         End If
 
         If cCustomExpresion IsNot Nothing Then
-            ' The custom value is appended to the SQL without quotes.
-            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE " & cCustomExpresion & "=" & CType(oControl, VCget).Valor
+            ' The custom value is appended to the SQL as a SQL literal.
+            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE " & cCustomExpresion & "=" & RutObject.ToSQL(CType(oControl, VCget).Valor)
             If cCustomVacio IsNot Nothing Then cSQL &= " AND (" & cCustomExpresion & ")<>" & cCustomVacio
         ElseIf oBinding.Expresion.ToUpper.Contains(".ID_") Then
             ' ISNULL(...,0) makes NULL equal to 0. With lPermitirVacios, 0 and NULL never
@@ -530,7 +530,7 @@ Partial Public Class cFichaDBBase
             cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & CType(oControl, VCget).Codigo
             If lPermitirVacios Then cSQL &= " AND ISNULL(" & cCampo & ",0)<>0"
         ElseIf CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cFloat Then
-            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & oControl.GetDec
+            cSQL = "SELECT COUNT(*) AS Repeticiones FROM " & cTableFromSQL & " WHERE ISNULL(" & cCampo & ",0)=" & oControl.GetDec.ToString(System.Globalization.CultureInfo.InvariantCulture)
             If lPermitirVacios Then cSQL &= " AND ISNULL(" & cCampo & ",0)<>0"
         ElseIf CType(oControl, IEvnevioValorCtls).MaskInfo.TipoDato = MaskInfo.eTipoDato.cDate Then
             ' NULL dates are compared as the empty date, so with lPermitirVacios both NULL and

@@ -166,3 +166,119 @@ Public Class TextosCamposInformeTests
         Assert.True(vSin.lOrdenable AndAlso vSin.lVisibleEnBusqueda)
     End Sub
 End Class
+
+Public Class OrdenYDisenoInformeTests
+    Public Class FilaFecha
+        Inherits EvnevioDatos.cRowBase
+        Public Property Fecha As Date
+    End Class
+
+    ''' <summary>
+    ''' A process order "Campo YEAR" sorts the report's rows by the year of the date, also where dates are written
+    ''' day first.
+    ''' </summary>
+    <Fact>
+    Public Sub ElOrdenPorAnoDeUnProcesoOrdenaPorElAnoDeLaFecha()
+        Dim oCultura = Globalization.CultureInfo.CurrentCulture
+        Dim oDiaPrimero = DirectCast(Globalization.CultureInfo.InvariantCulture.Clone, Globalization.CultureInfo)
+        oDiaPrimero.DateTimeFormat.ShortDatePattern = "dd/MM/yyyy"
+        Globalization.CultureInfo.CurrentCulture = oDiaPrimero
+        Try
+            Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim t = GetType(cReportFormBase)
+            Dim oForm As New cReportFormBase With {.nTipoProcesoRpt = 1}
+            t.GetField("tvPropiedadesOrden", Flags).SetValue(oForm, New PropiedadesOrdenList)
+            t.GetField("dicFieldsOrdenForzado", Flags).SetValue(oForm, New Dictionary(Of EvnevioDatos.cAlias, Boolean))
+            t.GetField("cOrdenProceso", Flags).SetValue(oForm, "Fecha YEAR ASC")
+            Dim tv As New EvnevioDatos.DatosList(Of FilaFecha)
+            For Each d In {#1/10/2023#, #3/15/2020#, #12/20/2021#}
+                tv.Add(New FilaFecha With {.Fecha = d})
+            Next
+            Assert.True(CBool(t.GetMethod("SortDatos", Flags).Invoke(oForm, {tv})))
+            Assert.Equal({2020, 2021, 2023}, tv.Select(Function(r) r.Fecha.Year))
+        Finally
+            Globalization.CultureInfo.CurrentCulture = oCultura
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A table left at its 7 columns (the default, which the saved design leaves out) comes back with 7, so the next
+    ''' layout pass, such as a resize, keeps its cells.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaTablaDeSieteColumnasLasConservaAlCargarSuDiseno()
+        Dim aDiseno As Byte()
+        Using oModelo As New cXtraReport, oLayout As New MemoryStream
+            Dim oBanda As New DevExpress.XtraReports.UI.DetailBand
+            oModelo.Bands.Add(oBanda)
+            Dim oTabla As New ReportForm.XREvnevioTable
+            oTabla.Rows.Add(New DevExpress.XtraReports.UI.XRTableRow)
+            oBanda.Controls.Add(oTabla)
+            oTabla.Columnas = 7
+            oModelo.SaveLayout(oLayout)
+            aDiseno = oLayout.ToArray
+        End Using
+        Using oCargado As New cXtraReport
+            oCargado.LoadLayout(New MemoryStream(aDiseno))
+            Dim oTabla = oCargado.AllControls(Of ReportForm.XREvnevioTable).Single
+            oTabla.WidthF += 50
+            Assert.Equal(7, oTabla.Rows(0).Cells.Count)
+        End Using
+    End Sub
+End Class
+
+Public Class IncidenciasCamposTests
+    Private Enum eProcesoPrueba
+        Clientes = 1
+    End Enum
+
+    ''' <summary>The incidents of a test process, each field numbered by its place in a fixed list.</summary>
+    Private Class cIncidenciasPrueba
+        Inherits cIncidenciasBase
+
+        Public ReadOnly Property CamposAnotados As List(Of Integer)
+            Get
+                Return tvCampos.Select(Function(r) r.Campo).ToList
+            End Get
+        End Property
+        Protected Overrides Function GetProcesoByTabla(Optional cTablaForzada As String = "", Optional lHideError As Boolean = False) As [Enum]
+            Return eProcesoPrueba.Clientes
+        End Function
+        Protected Overrides Function GetIDCampoByName(cCampo As String, Optional cTablaSecundaria As String = "") As Integer
+            Return Array.IndexOf({"Nombre", "Telefono", "Email", "Notas"}, cCampo) + 1
+        End Function
+        Public Overrides Function GetNombreCampo(nProceso As [Enum], nCampo As Integer, Optional lHideError As Boolean = False) As String
+            Return ""
+        End Function
+        Public Overrides Function GetNombreTabla(nProceso As [Enum], Optional lHideError As Boolean = False) As String
+            Return ""
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A record's edit logs only the fields whose value changed: a field empty before and after (both Nothing, as
+    ''' RutDB.RowObj gives a NULL column) is no change, so no detail row is left without a value for GetSQLGuardar.
+    ''' </summary>
+    <Fact>
+    Public Sub UnCampoVacioAntesYDespuesNoSeAnota()
+        Dim oInc As New cIncidenciasPrueba
+        oInc.BeginAdd(eProcesoPrueba.Clientes, 0, cIncidenciasBase.eIncidencias_Tipo.Modificacion, 1, 1)
+        oInc.AddCampo("Nombre", "Ana", "Ana")
+        oInc.AddCampo("Telefono", Nothing, Nothing)
+        oInc.AddCampo("Email", Nothing, "ana@example.com")
+        oInc.AddCampo("Notas", "Cliente", "Cliente VIP")
+        Assert.Equal({3, 4}, oInc.CamposAnotados)
+    End Sub
+End Class
+
+Public Class FiltrosStr2WhereTests
+    ''' <summary>
+    ''' The SQL text of a checkbox filter on a bit: a ticked box asks for the bit on, an unticked one for the bit off,
+    ''' as the expression form does (BIT_ACTIVO, BIT_INACTIVO).
+    ''' </summary>
+    <Fact>
+    Public Sub UnaCasillaSinMarcarPideElBitApagado()
+        Assert.Equal(" AND (IsNull(Flags,0) & 4) > 0", cStr2Where.WhereCheckBox("Flags", 1, 4))
+        Assert.Equal(" AND (IsNull(Flags,0) & 4) = 0", cStr2Where.WhereCheckBox("Flags", 0, 4))
+    End Sub
+End Class
