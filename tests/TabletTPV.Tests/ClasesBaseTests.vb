@@ -1,5 +1,5 @@
-' ClasesBase's rules that run without WPF: the compression of AppBlobs (images, files and texts of J16/J17) and of
-' the report designs that the models form and the designer store (J8/J9), and their load into the report form.
+' ClasesBase's rules that run without WPF: the compression of AppBlobs and of
+' the report designs that the models form and the designer store, and their load into the report form.
 Imports System.IO
 Imports System.Text
 Imports ClasesBase

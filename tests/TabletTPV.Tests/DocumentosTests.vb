@@ -1,4 +1,4 @@
-' The sales documents (issue 9): a line's value, the document's tax bases and totals (cApoyo.ValorarLineadoc,
+' The sales documents: a line's value, the document's tax bases and totals (cApoyo.ValorarLineadoc,
 ' ValorarDoc) and the lines of the printed document (Factura.repx), the tax of an article (cApoyo.BuscaImpuesto over
 ' the local Impuestos/ImpuestosX); the document counters in Config are in ConfiguracionTests. The windows that call them
 ' (FrmDocsClientes, FrmArticulos, cDlgArticulo) cannot run here (WPF).

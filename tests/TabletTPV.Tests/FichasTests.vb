@@ -1,4 +1,4 @@
-' The record screens (issue 11): clients (FrmClientes), suppliers (FrmProveedores), client visits (FrmVisitasClientes), the
+' The record screens: clients (FrmClientes), suppliers (FrmProveedores), client visits (FrmVisitasClientes), the
 ' document history of clients and suppliers (FrmHistoricoDocumentos), the collections history (FrmHistoricoCobros) and a
 ' client's last sales (FrmUltimasVentas). The windows (and the lists nested in them) cannot be created without WPF: each
 ' test sends the statements the window builds through the program's query, list and row classes, on MariaDB, and checks

@@ -1,4 +1,4 @@
-' Stand-in for EvnevioDatos' CodigoValorList.ToDataSource (added by the ficha part): the pairs as the data of a look-up list.
+' Stand-in for EvnevioDatos' CodigoValorList.ToDataSource: the pairs as the data of a look-up list.
 Namespace EvnevioDatos
     Partial Public Class CodigoValorList
         ''' <summary>The pairs as the data a VCget's list shows (DatosLista): the rows themselves, so later changes show too.</summary>

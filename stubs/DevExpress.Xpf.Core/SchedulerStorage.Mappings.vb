@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress 19.1's scheduler storage (DevExpress.XtraScheduler), the part scheduler reports use: resources, labels, statuses, all the mappings, work time.
-' (Partial parts added by the reporting helper beside SchedulerStorage.vb, which holds the appointments and their reminders.)
+' (Partial parts beside SchedulerStorage.vb, which holds the appointments and their reminders.)
 Imports System.Collections.ObjectModel
 
 Namespace DevExpress.XtraScheduler

@@ -1,4 +1,4 @@
-' Stand-in for DevExpress 19.1's check-box settings of a grid column (win's part: frmgridseleccion sets them).
+' Stand-in for DevExpress 19.1's check-box settings of a grid column (frmgridseleccion sets them).
 Imports System.Windows.Controls
 
 Namespace DevExpress.Xpf.Editors.Settings

@@ -1,5 +1,5 @@
 ' Stand-in for EvnevioCtls' Hora: its conversion to a TimeSpan, which the report labels (sums of times) and scheduler reports (work hours) use.
-' (Partial part beside Hora.vb, added by the reporting helper because Hora.vb belongs to another part of the work.)
+' (Partial part beside Hora.vb.)
 Namespace EvnevioCtls
     Partial Public Class Hora
         ''' <summary>The time as a TimeSpan from midnight (or the duration).</summary>

@@ -1,4 +1,4 @@
-' Stand-in for EvnevioCtls' ExtensionMethods: Max beside core's Min, the flag helpers SetBits/ClearBits and VisibleIf (win's part: ClasesBase's windows call them).
+' Stand-in for EvnevioCtls' ExtensionMethods: Max beside core's Min, the flag helpers SetBits/ClearBits and VisibleIf (ClasesBase's windows call them).
 Imports System.Runtime.CompilerServices
 Imports System.Windows
 

@@ -1,4 +1,4 @@
-' Stand-in for DevExpress 19.1's RichEditControl: its scroll bars (win's part: cPopupComentario sets them).
+' Stand-in for DevExpress 19.1's RichEditControl: its scroll bars (cPopupComentario sets them).
 Imports System.Windows
 
 Namespace DevExpress.Xpf.RichEdit

@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress 19.1's DevExpress.Xpf.Core.Native: LayoutHelper's search by type, which the report viewer uses.
-' (Partial part beside CoreNative.vb, added by the reporting helper.)
+' (Partial part beside CoreNative.vb.)
 Imports System.Windows
 
 Namespace DevExpress.Xpf.Core.Native

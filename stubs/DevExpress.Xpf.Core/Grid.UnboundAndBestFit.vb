@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress 19.1's grid: unbound columns, the members of columns and views that ClasesBase's selection grid sets (check boxes of a tree, best fit, grouping).
-' A part of its own (win), beside the grid in GridControl.vb.
+' A part of its own, beside the grid in GridControl.vb.
 Imports System.Windows
 
 Namespace DevExpress.Data

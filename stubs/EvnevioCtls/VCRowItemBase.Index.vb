@@ -1,4 +1,4 @@
-' Part of EvnevioCtls' VCRowItemBase written by the val part: the row's index, which ValidationHandler reads through VC_base.DataRowItemContainer.Index and the grid part had not yet given.
+' Part of the stand-in for EvnevioCtls' VCRowItemBase: the row's index, which ValidationHandler reads through VC_base.DataRowItemContainer.Index.
 Imports System.Windows.Controls
 
 Namespace EvnevioCtls.Internal

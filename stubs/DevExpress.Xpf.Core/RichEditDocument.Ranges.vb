@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress 19.1's rich edit document (DevExpress.XtraRichEdit.API.Native): ranges and character updates, which the rich-text report control uses.
-' (Partial parts beside RichEditDocument.vb and RichEdit.vb, added by the reporting helper.)
+' (Partial parts beside RichEditDocument.vb and RichEdit.vb.)
 Namespace DevExpress.XtraRichEdit.API.Native
     ''' <summary>A stretch of the document's text (the document formats its text as a whole, so only the whole is handed out).</summary>
     Public Class DocumentRange
