@@ -750,7 +750,7 @@ Partial Public Class VCDocumentos
 
                         If fila.Recurso IsNot Nothing Then
 
-                            Dim cWhere As String = "TipoOrigen=" & 36 & " AND ID_Origen=" & fila.evnevioID
+                            Dim cWhere As String = "TipoOrigen=" & AppBlobs.eAppBlobs_TipoOrigen.RutasFicheros & " AND ID_Origen=" & fila.evnevioID
                             DatabaseAccess.SaveBlob(xTablas.AppBlobs, "Recurso", cWhere, CType(fila.Recurso, Byte()), True)
                             ' Error al guardar los datos del fichero
                             If DatabaseAccess.nLastError <> 0 Then
@@ -822,7 +822,7 @@ Partial Public Class VCDocumentos
                             ' The date change is queued, while the content is written immediately.
                             sbPostUpdate.AppendLine(.GetSQL())
 
-                            Dim cWhere As String = "TipoOrigen=" & 36 & " AND ID_Origen=" & fila.evnevioID
+                            Dim cWhere As String = "TipoOrigen=" & AppBlobs.eAppBlobs_TipoOrigen.RutasFicheros & " AND ID_Origen=" & fila.evnevioID
                             DatabaseAccess.SaveBlob(xTablas.AppBlobs, "Recurso", cWhere, CType(fila.Recurso, Byte()))
                             ' Error al guardar los datos del fichero
                             If DatabaseAccess.nLastError <> 0 Then

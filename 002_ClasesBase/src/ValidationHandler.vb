@@ -660,7 +660,7 @@ Public MustInherit Class ValidationHandler
         If PermitirInactivosEnValidate Then
             ' With inactive records allowed, the SQL keeps rows whose Activo value has bit 2
             ' clear, using a bitwise AND. NULL counts as 0 and passes, 1 passes, and 2 or 3 fail.
-            cCampoActivo = "(IsNull(" & cAlias & "Activo,0) & " & 2 & ")=0"
+            cCampoActivo = "(IsNull(" & cAlias & "Activo,0) & " & cFichaDBBase.eDBStatus.Borrado & ")=0"
         Else
             If oFichaDB Is Nothing Then
                 cCampoActivo = "IsNull(" & cAlias & "Activo,0) = 0"

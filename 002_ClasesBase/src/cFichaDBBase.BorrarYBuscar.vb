@@ -297,7 +297,7 @@ Partial Public Class cFichaDBBase
 
     End Function
 
-    Public Sub Comentario(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.RichTextEditorWindow.eTextFormat = 1, Optional ByVal oOpciones As ControlesDEV.RichTextEditorWindow.Options = Nothing, Optional ByVal lAllowEditWhenReadOnly As Boolean = False)
+    Public Sub Comentario(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.RichTextEditorWindow.eTextFormat = ControlesDEV.RichTextEditorWindow.eTextFormat.RTF, Optional ByVal oOpciones As ControlesDEV.RichTextEditorWindow.Options = Nothing, Optional ByVal lAllowEditWhenReadOnly As Boolean = False)
         Dim cQComentario As String = ""
         Dim oPrivateDS As DataSet = Nothing
         Dim lSoloLectura As Boolean
@@ -432,7 +432,7 @@ Partial Public Class cFichaDBBase
 
     End Sub
 
-    Private Sub MostrarComentarioEnPopup(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.RichTextEditorWindow.eTextFormat = 1, Optional ByVal cTitulo As String = Nothing)
+    Private Sub MostrarComentarioEnPopup(Optional ByVal cCampoComentario As String = "Comentario", Optional ByVal nFormato As ControlesDEV.RichTextEditorWindow.eTextFormat = ControlesDEV.RichTextEditorWindow.eTextFormat.RTF, Optional ByVal cTitulo As String = Nothing)
         Dim lAbortado As Boolean
         Dim lNoEditar As Boolean
         Dim oPopup As cPopupComentario

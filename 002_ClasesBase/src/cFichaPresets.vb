@@ -328,27 +328,27 @@ Public Class cFichaPresets
       ' Filter values are saved by delete and reinsert. On edit, all Tipo 1 rows of the record are
       ' removed, then one row is inserted per ticked line (chkDato not 0). Unticked lines leave no
       ' row.
-      cSQLUpdate.AppendLine("DELETE FROM " & xTablas.InformesCFGX & " WHERE Tipo=" & 1 & " AND ID_Origen=" & FichaDB.ID & " ; ")
+      cSQLUpdate.AppendLine("DELETE FROM " & xTablas.InformesCFGX & " WHERE Tipo=" & cReportFormBase.eInformesCFGX_Tipo.PreSetsCampos & " AND ID_Origen=" & FichaDB.ID & " ; ")
     End If
     For Each rvLista In tvPreSets
       If rvLista.chkDato = 0 Then Continue For
       ' Rows point at the record through @ID_Evnevio rather than FichaDB.ID, so the same script
       ' serves new records, which have no ID yet.
       cSQLUpdate.AppendLine("INSERT INTO " & xTablas.InformesCFGX & " (Tipo, ID_Origen, Control, TipoFiltroBusqueda, TipoFecha, Valor, EsRango, TipoFiltroHasta, ValorHasta) " &
-                            "VALUES (" & 1 & ", @ID_Evnevio, " & rvLista.Control.ToSQLString & ", " & rutObject.ToSQL(rvLista.TipoFiltroBusqueda) & ", " & rvLista.TipoFecha.ToSQLString & "," & rvLista.Valor.ToSQLString & "," & rvLista.EsRango.ToSQLString & "," & rutObject.ToSQL(rvLista.TipoFiltroHasta) & "," & rvLista.ValorHasta.ToSQLString & ") ; ")
+                            "VALUES (" & cReportFormBase.eInformesCFGX_Tipo.PreSetsCampos & ", @ID_Evnevio, " & rvLista.Control.ToSQLString & ", " & rutObject.ToSQL(rvLista.TipoFiltroBusqueda) & ", " & rvLista.TipoFecha.ToSQLString & "," & rvLista.Valor.ToSQLString & "," & rvLista.EsRango.ToSQLString & "," & rutObject.ToSQL(rvLista.TipoFiltroHasta) & "," & rvLista.ValorHasta.ToSQLString & ") ; ")
     Next
     FichaDB.AddSQLUpdate(cSQLUpdate.ToString)
 
     cSQLUpdate.Clear()
     If FichaDB.IsEditRecord Then
-      cSQLUpdate.AppendLine("DELETE FROM " & xTablas.InformesCFGX & " WHERE Tipo=" & 2 & " AND ID_Origen=" & FichaDB.ID & " ; ")
+      cSQLUpdate.AppendLine("DELETE FROM " & xTablas.InformesCFGX & " WHERE Tipo=" & cReportFormBase.eInformesCFGX_Tipo.Dispositivos & " AND ID_Origen=" & FichaDB.ID & " ; ")
     End If
 
     ' The general device is stored as a Tipo 2 row without ID_Puesto. When loading, a Tipo 2 row
     ' that matches no workstation row is shown in getDispositivo.
     If oFrmFicha.getDispositivo.Codigo > 0 Then
       cSQLUpdate.AppendLine("INSERT INTO " & xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Dispositivo) " &
-                            "VALUES (" & 2 & ", @ID_Evnevio, " & oFrmFicha.getDispositivo.Codigo & ") ; ")
+                            "VALUES (" & cReportFormBase.eInformesCFGX_Tipo.Dispositivos & ", @ID_Evnevio, " & oFrmFicha.getDispositivo.Codigo & ") ; ")
     End If
     If xTablas.Dispositivos <> "" Then
       For Each rvLista In tvDispositivos
@@ -356,7 +356,7 @@ Public Class cFichaPresets
         ' A ticked workstation with no device chosen leaves no row.
         If rvLista.ID_Dispositivo > 0 Then
           cSQLUpdate.AppendLine("INSERT INTO " & xTablas.InformesCFGX & " (Tipo, ID_Origen, ID_Puesto, ID_Dispositivo) " &
-                                "VALUES (" & 2 & ", @ID_Evnevio, " & rvLista.ID_Puesto & ", " & rvLista.ID_Dispositivo & ") ; ")
+                                "VALUES (" & cReportFormBase.eInformesCFGX_Tipo.Dispositivos & ", @ID_Evnevio, " & rvLista.ID_Puesto & ", " & rvLista.ID_Dispositivo & ") ; ")
         End If
       Next
     End If

@@ -48,9 +48,9 @@ Partial Public Class cReportFormBase
 			' order (Tipo 3) that holds the last-used bit (1) drops by 1, and 1 becomes NULL; the
 			' user's mark (2) stays. Then 1 is ORed into the chosen ones, so NULL becomes 1 and 2
 			' becomes 3. Swapping the steps would clear the new mark.
-			Dim cSQL As String = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & 1 & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & 1 & " END) WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo IN(" & 2 & "," & 3 & ") AND (ISNULL(Defecto,0) & " & 1 & ")<>0 ; " & vbCrLf
-			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 2 & " AND Nombre=" & rptControl.getModelo.GetStr.Comillas & " ; " & vbCrLf
-			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & 1 & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & 3 & " AND Nombre=" & rptControl.getOrden.GetStr.Comillas & " ; " & vbCrLf
+			Dim cSQL As String = "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = (CASE WHEN ISNULL(Defecto,0) - " & eInformesCfg_Defecto.UltimoUsado & "<=0 THEN NULL ELSE ISNULL(Defecto,0) - " & eInformesCfg_Defecto.UltimoUsado & " END) WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo IN(" & eInformesCFG_Tipo.Modelo & "," & eInformesCFG_Tipo.Orden & ") AND (ISNULL(Defecto,0) & " & eInformesCfg_Defecto.UltimoUsado & ")<>0 ; " & vbCrLf
+			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & eInformesCfg_Defecto.UltimoUsado & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & eInformesCFG_Tipo.Modelo & " AND Nombre=" & rptControl.getModelo.GetStr.Comillas & " ; " & vbCrLf
+			cSQL &= "UPDATE " & EvnevioAppBase.xTablas.InformesCFG & " SET Defecto = ISNULL(Defecto,0) | " & eInformesCfg_Defecto.UltimoUsado & " WHERE TipoInforme=" & nTipoInforme & " AND Proceso=" & nTipoProcesoRpt & " AND Tipo=" & eInformesCFG_Tipo.Orden & " AND Nombre=" & rptControl.getOrden.GetStr.Comillas & " ; " & vbCrLf
 
 			' Without a connection the update runs in the same batch as the selects; otherwise it
 			' runs at once.

@@ -39,7 +39,7 @@ Public Class CobrosPendientesTests
         db.CrearTabla(cERP, "MetodosPago", New MetodosPago_NET_SQL)
 
         Dim nPDA = CInt(eMetodosOpciones.CobrosPendientesPDA)
-        Dim cVto = $"{CInt(eEfectos_TipoQuien.Clientes)}, {CInt(eEfectos_TipoOperacion.Vencimiento)}, 1, 0, 0"
+        Dim cVto = $"{CInt(eEfectos_TipoQuien.Clientes)}, {CInt(eEfectos_TipoOperacion.Vencimiento)}, {CInt(eEfectos_Estado.Pendiente)}, 0, 0"
         ' Client 300 owes: invoice 10 (50, method 1, which goes to the tablet), delivery note 11 (20); delivery
         ' note 12 is invoiced already; invoice 13 (70) is paid by method 2, which stays in the ERP: it only counts in
         ' the client's pending amount; receivable 25 was taken by a sales area; 26 is another client's.

@@ -191,7 +191,7 @@ Public Class ExportacionTests
         db.TablasDelPrograma(True, "Docs", "Vencimientos", "Clientes", "MetodosPago")
         db.CrearTabla(cERP, "MetodosPago", New MetodosPago_NET_SQL)
         db.CrearTabla(BaseDatos.cDBEmpresaVentas, "Efectos", New Efectos_NET_SQL)
-        Dim cVto = $"{CInt(eEfectos_TipoQuien.Clientes)}, {CInt(eEfectos_TipoOperacion.Vencimiento)}, 1, 0, 0, 300"
+        Dim cVto = $"{CInt(eEfectos_TipoQuien.Clientes)}, {CInt(eEfectos_TipoOperacion.Vencimiento)}, {CInt(eEfectos_Estado.Pendiente)}, 0, 0, 300"
         db.Ejecutar($"INSERT INTO `{cERP}`.MetodosPago (evnevioID, Opciones, ID_Empresa) VALUES (1, {CInt(eMetodosOpciones.CobrosPendientesPDA)}, 0);
             INSERT INTO `{cERP}`.DocCli (verialID, Tipo, FechaOrigen, ID_Facturado) VALUES (10, {CInt(eDocCli_Tipo.Factura)}, '2024-03-01', 0), (11, {CInt(eDocCli_Tipo.Albaran)}, '2024-02-01', 0);
             INSERT INTO `{cERP}`.Efectos (evnevioID, TipoQuien, TipoOperacion, Estado, ID_Padre, ID_Remesa, ID_Quien, ID_Origen, ID_ComoPago, Importe, Concepto) VALUES

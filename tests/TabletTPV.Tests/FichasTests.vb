@@ -172,8 +172,8 @@ Public Class FichasTests
     <Fact>
     Public Sub Visitas_LaVisitaGuardadaSeListaConSuCliente_SinLasDeRuta_YElInformeTieneEmpresaYLogo()
         Sesion(True, $"INSERT INTO Clientes (evnevioID, Nombre, Apellidos, ID_Empresa) VALUES (5, 'Ana', 'Ruiz', 2);
-            INSERT INTO Nombres (Nombre, TipoFicha) VALUES ('Mi empresa', {CInt(eNombres_TipoFicha.NuestraEmpresa)}), ('Un cliente', 1);
-            INSERT INTO AppBlobs (TipoOrigen, TipoRecurso, ID_Origen) VALUES ({CInt(eAppBlobs_TipoOrigen_O.LogoEmpresa)}, 2, 1), ({CInt(eAppBlobs_TipoOrigen_O.Articulos)}, 2, 1)")
+            INSERT INTO Nombres (Nombre, TipoFicha) VALUES ('Mi empresa', {CInt(eNombres_TipoFicha.NuestraEmpresa)}), ('Un cliente', {CInt(eNombres_TipoFicha.Clientes)});
+            INSERT INTO AppBlobs (TipoOrigen, TipoRecurso, ID_Origen) VALUES ({CInt(eAppBlobs_TipoOrigen_O.LogoEmpresa)}, {CInt(eAppBlobs_TipoRecurso.JPEG)}, 1), ({CInt(eAppBlobs_TipoOrigen_O.Articulos)}, {CInt(eAppBlobs_TipoRecurso.JPEG)}, 1)")
         Dim tvVisitas As New VisitasList
         ' btnGuardar, a new visit.
         With tvVisitas.SQL
@@ -211,7 +211,7 @@ Public Class FichasTests
         oData.AddSelect(tvLogo)
         Assert.True(oData.Execute())
         Assert.Equal("Mi empresa", tvEmpresa.Single.Nombre)
-        Assert.Equal(CInt(eAppBlobs_TipoOrigen_O.LogoEmpresa), CInt(tvLogo.Single.TipoOrigen))
+        Assert.Equal(CInt(eAppBlobs_TipoOrigen_O.LogoEmpresa), tvLogo.Single.TipoOrigen)
     End Sub
 
     <Theory>
