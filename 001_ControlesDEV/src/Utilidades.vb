@@ -114,8 +114,7 @@ Module Utilidades
         ' For a TextEdit or ButtonEdit inside a Panel, focus moves to the panel's first child and
         ' the method returns there, before the enable lines below.
         If TypeOf oControl Is TextEdit OrElse TypeOf oControl Is ButtonEdit Then
-            Dim editor As Control = CType(oControl, Control)
-            Dim contenedor As System.Windows.Controls.Panel = TryCast(editor.Parent, System.Windows.Controls.Panel)
+            Dim contenedor As System.Windows.Controls.Panel = TryCast(oControl.Parent, System.Windows.Controls.Panel)
             If contenedor IsNot Nothing Then
                 For Each col As UIElement In contenedor.Children
                     col.Focus()

@@ -307,7 +307,7 @@ Public MustInherit Class cReportBase
         If Not lYaEstabaCargado Then
             If lMostrarWaitMsg Then oWaitMsg = EvnevioDatos.RutTexto.WaitMsg(cTextoWaitMsg, "Espere...", False, False, -1, -1)
 
-            With DirectCast(oRptHija, IClaseReportForm)
+            With oRptHija
                 .InitVars()
 
                 If xVarsRpt.oGetDAV IsNot Nothing Then
@@ -464,7 +464,7 @@ Public MustInherit Class cReportBase
         ' without regard to case, and non-public instance members are included.
         If lInstanciarCtlsForm Or lCrearInstancias Then oFrmBase.SetControlsToClassFields(oRptHija, False, Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
 
-        With DirectCast(oRptHija, IClaseReportForm)
+        With oRptHija
             .CreateHandlers()
             ' Queued filters are applied after the child's handlers exist and before
             ' ReConfigureControls.
@@ -519,7 +519,7 @@ Public MustInherit Class cReportBase
     End Sub
 
     Private Sub ReadySinForm(Optional ByRef eVarsImprimir As sVarsImprimir = Nothing)
-        With DirectCast(oRptHija, IClaseReportForm)
+        With oRptHija
             Me.ReportForm.ConfigRptForm()
             If nModoSilencioso Then
                 If Not lMostrarFormularioModoSilencioso Then
