@@ -22,7 +22,7 @@ Namespace EvnevioDatos
         Sub AddAllColumns()
         Sub ClearStructure()
         Overloads Sub Clear(lLimpiarEstructura As Boolean)
-        Function SelectRow(oCondicion As Func(Of Object, Boolean), Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As cRowBase
+        Function SelectRow(oCondicion As Func(Of Object, Boolean), Optional oX1 As Object = Nothing, Optional oClaveMayor As Object = Nothing) As cRowBase
         Function SelectRows(oCondicion As Func(Of cRowBase, Boolean), Optional lX1 As Boolean = False, Optional lX2 As Boolean = False, Optional lX3 As Boolean = False, Optional oOrden As Func(Of cRowBase, Object) = Nothing) As DatosList(Of cRowBase)
         Function Clone(Optional lCopiarFilas As Boolean = False) As IDatosList
         ReadOnly Property VistaDEV As IList
@@ -267,11 +267,11 @@ Namespace EvnevioDatos
         End Sub
 
         ''' <summary>
-        ''' The first row that meets the condition; given a key (oX2, a function of the row), the one of greatest key
+        ''' The first row that meets the condition; given a key (oClaveMayor, a function of the row), the one of greatest key
         ''' (cApoyo.BuscaImpuestoVB6: the rate of latest FechaInicial in force).
         ''' </summary>
-        Public Function SelectRow(oCondicion As Func(Of T, Boolean), Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As T
-            Dim oClave = TryCast(oX2, [Delegate])
+        Public Function SelectRow(oCondicion As Func(Of T, Boolean), Optional oX1 As Object = Nothing, Optional oClaveMayor As Object = Nothing) As T
+            Dim oClave = TryCast(oClaveMayor, [Delegate])
             If oClave IsNot Nothing Then
                 Return Me.Where(oCondicion).OrderByDescending(Function(r) CType(oClave.DynamicInvoke(r), IComparable)).FirstOrDefault
             End If
@@ -282,11 +282,11 @@ Namespace EvnevioDatos
         End Function
 
         ''' <summary>The same with a condition built as another delegate type (a Predicate(Of T)): it is called with each row and answers True or False.</summary>
-        Public Function SelectRow(oCondicion As [Delegate], Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As T
-            Return SelectRow(Function(r As T) CBool(oCondicion.DynamicInvoke(r)), oX1, oX2)
+        Public Function SelectRow(oCondicion As [Delegate], Optional oX1 As Object = Nothing, Optional oClaveMayor As Object = Nothing) As T
+            Return SelectRow(Function(r As T) CBool(oCondicion.DynamicInvoke(r)), oX1, oClaveMayor)
         End Function
 
-        Private Function SelectRowI(oCondicion As Func(Of Object, Boolean), Optional oX1 As Object = Nothing, Optional oX2 As Object = Nothing) As cRowBase Implements IDatosList.SelectRow
+        Private Function SelectRowI(oCondicion As Func(Of Object, Boolean), Optional oX1 As Object = Nothing, Optional oClaveMayor As Object = Nothing) As cRowBase Implements IDatosList.SelectRow
             Return SelectRow(Function(r) oCondicion(r))
         End Function
 

@@ -188,9 +188,9 @@ Namespace EvnevioDatos
             End SyncLock
         End Function
 
-        Private Sub EnlazarCampo(oX As cAliasSQL, cNombre As String)
-            Dim m = oX.GetType.GetMethod("Enlazar", BindingFlags.Instance Or BindingFlags.NonPublic)
-            m.Invoke(oX, New Object() {Me, cNombre})
+        Private Sub EnlazarCampo(oCampo As cAliasSQL, cNombre As String)
+            Dim m = oCampo.GetType.GetMethod("Enlazar", BindingFlags.Instance Or BindingFlags.NonPublic)
+            m.Invoke(oCampo, New Object() {Me, cNombre})
         End Sub
 
         Friend Shared Sub AnotarSinEnlazar()
@@ -660,8 +660,8 @@ Namespace EvnevioDatos
             Return lst
         End Function
 
-        Private Shared Sub RecorrerJoins(oX As cDatosSQL, oIncluidas As HashSet(Of cDatosSQL), lst As List(Of cDatosSQL))
-            For Each h In oX.lstHijos
+        Private Shared Sub RecorrerJoins(oTabla As cDatosSQL, oIncluidas As HashSet(Of cDatosSQL), lst As List(Of cDatosSQL))
+            For Each h In oTabla.lstHijos
                 If oIncluidas.Contains(h) Then
                     lst.Add(h)
                     RecorrerJoins(h, oIncluidas, lst)
