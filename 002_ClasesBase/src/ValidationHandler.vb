@@ -373,7 +373,7 @@ Public MustInherit Class ValidationHandler
         ''' <summary>
         ''' cMsg goes through String.Format, so literal braces must be doubled. For example,
         ''' Cancel("Code {0} not valid", "12") gives "Code 12 not valid". Setting the message also
-        ''' shows a balloon at 443.
+        ''' shows a balloon in PostValidacion.
         ''' </summary>
         Public Sub Cancel(cMsg As String, ParamArray aParams() As String)
             lCancelValidate = True

@@ -350,7 +350,7 @@ Public Class FrmHistoricoDocumentos
         End If
 
         ' Sales or purchase is decided per row from ID_Cliente, not from xVars.lClientes. The
-        ' query at 284 loads only one kind, so both always agree.
+        ' query in Run loads only one kind, so both always agree.
         Dim lClientes As Boolean = CInt(e.GetListSourceFieldValue("ID_Cliente")) > 0
 
         Select Case e.Column.Name.ToUpper
@@ -401,7 +401,7 @@ Public Class FrmHistoricoDocumentos
 
         If tvReport.Count > 0 Then
 
-            ' The window stays disabled while the report runs and is re-enabled at 511 on both
+            ' The window stays disabled while the report runs and is re-enabled in the Finally on both
             ' branches.
             Me.IsEnabled = False
 
@@ -536,7 +536,7 @@ Public Class FrmHistoricoDocumentos
                     .MetodoPago = rvDoc.MetodosPago.NombreDoc
                     .Total = rvDoc.Total
 
-                    ' Lines are ordered by evnevioID, the same order the detail grid uses at 363.
+                    ' Lines are ordered by evnevioID, the same order the detail grid uses.
                     .Contenido.AddRange(rvDoc.DocX.OrderBy(Function(rv) rv.evnevioID), False)
                 End With
 
