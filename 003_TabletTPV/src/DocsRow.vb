@@ -339,7 +339,7 @@ Public Class DocsRow
             If l_ID_UsuarioOrigen Then
                 Return Me._ID_UsuarioOrigen
             Else
-                Throw Me.NoInicializado("ID_Usuario")
+                Throw Me.NoInicializado("ID_UsuarioOrigen")
             End If
         End Get
         Set(ByVal value As Integer)
