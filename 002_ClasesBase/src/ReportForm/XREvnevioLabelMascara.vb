@@ -38,7 +38,7 @@ Public Class XREvnevioLabelMascara
 #Region "Properties"
 
     Private _Mascara As String
-    <SRCategory(CType(157, ReportStringId)), Bindable(True), BrowsableAttribute(True), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(""), XtraSerializableProperty>
+    <SRCategory(ReportStringId.CatAppearance), Bindable(True), BrowsableAttribute(True), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(""), XtraSerializableProperty>
     Public Property Mascara As String
         Get
             Return _Mascara
@@ -56,17 +56,17 @@ Public Class XREvnevioLabelMascara
         End Set
     End Property
 
-    <SRCategory(CType(157, ReportStringId)), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Mostrar valor por defecto"), DefaultValue(False), XtraSerializableProperty>
+    <SRCategory(ReportStringId.CatAppearance), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Mostrar valor por defecto"), DefaultValue(False), XtraSerializableProperty>
     Public Property MostrarSiVacio As Boolean
 
-    <SRCategory(CType(157, ReportStringId)), Bindable(True), BrowsableAttribute(False), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Ocultar etiqueta"), DefaultValue(False), XtraSerializableProperty>
+    <SRCategory(ReportStringId.CatAppearance), Bindable(True), BrowsableAttribute(False), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Ocultar etiqueta"), DefaultValue(False), XtraSerializableProperty>
     Public Property Ocultar As Boolean
 
-    <SRCategory(CType(157, ReportStringId)), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Negativos en rojo"), DefaultValue(False), XtraSerializableProperty>
+    <SRCategory(ReportStringId.CatAppearance), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Negativos en rojo"), DefaultValue(False), XtraSerializableProperty>
     Public Property RojoSiNegativo As Boolean
 
     Private _Indice As Integer
-    <SRCategory(CType(158, ReportStringId)), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Índice"), DefaultValue(-1), XtraSerializableProperty>
+    <SRCategory(ReportStringId.CatData), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Índice"), DefaultValue(-1), XtraSerializableProperty>
     Public Property Indice As Integer
         Get
             Return _Indice
@@ -76,9 +76,9 @@ Public Class XREvnevioLabelMascara
         End Set
     End Property
 
-    <SRCategory(CType(157, ReportStringId)), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Ajustar la fuente al tamaño"), DefaultValue(0), XtraSerializableProperty>
+    <SRCategory(ReportStringId.CatAppearance), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Ajustar la fuente al tamaño"), DefaultValue(0), XtraSerializableProperty>
     Public Property AjustarFuente As eReducirFuente
-    <SRCategory(CType(157, ReportStringId)), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Minimo tamaño de la fuente"), DefaultValue(7.0F), XtraSerializableProperty>
+    <SRCategory(ReportStringId.CatAppearance), Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Minimo tamaño de la fuente"), DefaultValue(7.0F), XtraSerializableProperty>
     Public Property FontSizeMinimo As Single
 
     <Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Formato"), CategoryAttribute("Format"), DefaultValue(0)>
@@ -101,7 +101,7 @@ Public Class XREvnevioLabelMascara
     End Function
 
     Private _ProcesarBindingVacio As String
-    <SRCategory(CType(160, ReportStringId)), Bindable(False), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Procesar binding vacío"), DefaultValue("")>
+    <SRCategory(ReportStringId.CatBehavior), Bindable(False), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), DisplayName("Procesar binding vacío"), DefaultValue("")>
     Public Property ProcesarBindingVacio As String
         Get
             Return _ProcesarBindingVacio
@@ -260,7 +260,7 @@ Public Class XREvnevioLabelMascara
         End If
     End Function
 
-    <Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), SRCategory(CType(157, ReportStringId))>
+    <Bindable(True), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), SRCategory(ReportStringId.CatAppearance)>
     Public Overrides Property ForeColor As System.Drawing.Color
         Get
             Return MyBase.ForeColor
@@ -270,7 +270,7 @@ Public Class XREvnevioLabelMascara
         End Set
     End Property
 
-    <Bindable(False), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), SRCategory(CType(157, ReportStringId)), DefaultValue(False)>
+    <Bindable(False), BrowsableAttribute(True), EditorBrowsableAttribute(EditorBrowsableState.Always), SRCategory(ReportStringId.CatAppearance), DefaultValue(False)>
     Public Overrides Property WordWrap As Boolean
         Get
             Return MyBase.WordWrap

@@ -40,7 +40,7 @@ Public Class XREvnevioTable
     ''' <summary>
     ''' Setting 0 removes every cell from every row.
     ''' </summary>
-    <SRCategory(CType(156, ReportStringId))>
+    <SRCategory(ReportStringId.CatLayout)>
     <DefaultValue(7), XtraSerializableProperty>
     Public Property Columnas() As Integer
         Get
@@ -52,7 +52,7 @@ Public Class XREvnevioTable
         End Set
     End Property
 
-    <SRCategory(CType(158, ReportStringId))>
+    <SRCategory(ReportStringId.CatData)>
     <DefaultValue(""), Bindable(True), XtraSerializableProperty>
     Public Property DataMember() As String
         Get
@@ -64,7 +64,7 @@ Public Class XREvnevioTable
         End Set
     End Property
 
-    <SRCategory(CType(157, ReportStringId))>
+    <SRCategory(ReportStringId.CatAppearance)>
     <DefaultValue(False), DisplayName("Ver numero columna"), XtraSerializableProperty()>
     Public Property MostrarNumeroColumna() As Boolean
         Get
@@ -76,7 +76,7 @@ Public Class XREvnevioTable
         End Set
     End Property
 
-    <SRCategory(CType(157, ReportStringId))>
+    <SRCategory(ReportStringId.CatAppearance)>
     <DefaultValue(False), DisplayName("Texto fijo"), XtraSerializableProperty()>
     Public Property TextoFijo() As Boolean
         Get
@@ -88,7 +88,7 @@ Public Class XREvnevioTable
         End Set
     End Property
 
-    <SRCategory(CType(157, ReportStringId))>
+    <SRCategory(ReportStringId.CatAppearance)>
     <DisplayName("Fondo pares"), XtraSerializableProperty()>
     Public Property FondoPares() As Color
         Get
@@ -103,7 +103,7 @@ Public Class XREvnevioTable
     ' Format and mask properties
 
     <BrowsableAttribute(True), EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Always), BindableAttribute(True)>
-    <SRCategory(CType(157, ReportStringId))>
+    <SRCategory(ReportStringId.CatAppearance)>
     <DefaultValue(""), XtraSerializableProperty()>
     Public Property Mascara As String
         Get
@@ -118,7 +118,7 @@ Public Class XREvnevioTable
     End Property
 
     <BrowsableAttribute(True), EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Always), BindableAttribute(False)>
-    <SRCategory(CType(158, ReportStringId))>
+    <SRCategory(ReportStringId.CatData)>
     <DefaultValue(DevExpress.XtraReports.UI.SummaryFunc.Sum), XtraSerializableProperty()>
     Public Property SummaryFunc() As DevExpress.XtraReports.UI.SummaryFunc
         Get
@@ -131,7 +131,7 @@ Public Class XREvnevioTable
     End Property
 
     <BrowsableAttribute(True), EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Always), BindableAttribute(False)>
-    <SRCategory(CType(158, ReportStringId))>
+    <SRCategory(ReportStringId.CatData)>
     <DefaultValue(DevExpress.XtraReports.UI.SummaryRunning.None), XtraSerializableProperty()>
     Public Property SummaryRunning() As DevExpress.XtraReports.UI.SummaryRunning
         Get
@@ -149,7 +149,7 @@ Public Class XREvnevioTable
     ''' </summary>
     <BrowsableAttribute(True), EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Always)>
     <DisplayName("Mostrar valor por defecto"), BindableAttribute(True)>
-    <SRCategory(CType(157, ReportStringId)), XtraSerializableProperty()>
+    <SRCategory(ReportStringId.CatAppearance), XtraSerializableProperty()>
     <DefaultValue(False)> Public Property MostrarSiVacio As Boolean
 
     ''' <summary>
@@ -162,7 +162,7 @@ Public Class XREvnevioTable
 
     <BrowsableAttribute(True), EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Always)>
     <DisplayName("Ajustar la fuente al tamaño"), BindableAttribute(True)>
-    <SRCategory(CType(157, ReportStringId)), XtraSerializableProperty()>
+    <SRCategory(ReportStringId.CatAppearance), XtraSerializableProperty()>
     <DefaultValue(eReducirFuente.Auto)> Public Property AjustarFuente As eReducirFuente
         Get
             Return _AjustarFuente
@@ -175,7 +175,7 @@ Public Class XREvnevioTable
 
     <BrowsableAttribute(True), EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Always)>
     <DisplayName("Minimo tamaño de la fuente"), BindableAttribute(True)>
-    <SRCategory(CType(157, ReportStringId)), XtraSerializableProperty()>
+    <SRCategory(ReportStringId.CatAppearance), XtraSerializableProperty()>
     <DefaultValue(7.0F)> Public Property FontSizeMinimo As Single
         Get
             Return _FontSizeMinimo
