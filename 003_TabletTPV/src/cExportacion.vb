@@ -133,12 +133,12 @@ Public Class cExportacion
             oGauge.Valor = 1
             If Not CargarDocumentos() Then Return SalirConError("Error al cargar documentos")
 
-            If tvDocs.Count > 0 Then
-                oGauge.Valor = 2
-                ' Clients must be sent before documents. GuardarDoc looks up every document whose
-                ' client has no ID_Origen in dicNuevosClientes, and a missing key would throw.
-                If Not ExportarClientes() Then Return SalirConError("Error al exportar clientes")
+            oGauge.Valor = 2
+            ' Clients must be sent before documents. GuardarDoc looks up every document whose
+            ' client has no ID_Origen in dicNuevosClientes, and a missing key would throw.
+            If Not ExportarClientes() Then Return SalirConError("Error al exportar clientes")
 
+            If tvDocs.Count > 0 Then
                 oGauge.Valor = 3
                 If Not GuardarDocumentos() Then Return SalirConError("Error al guardar documentos")
 
@@ -148,9 +148,6 @@ Public Class cExportacion
                 oGauge.Valor = 5
                 If Not EliminarDocumentos() Then Return SalirConError("Error al eliminar documentos")
             Else
-                oGauge.Valor = 2
-                If Not ExportarClientes() Then Return SalirConError("Error al exportar clientes")
-
                 dlDatos.Clear()
                 Dim cSQLDocs As String = ""
 
@@ -173,12 +170,7 @@ Public Class cExportacion
                     dlDatos.AddUpdate(.ReturnMe)
                 End With
 
-                If dicNuevosClientes.Count > 0 Then
-                    With New ClientesSQL
-                        .DELETE(.evnevioID.EN(dicNuevosClientes.Keys.ToList, 1))
-                        dlDatos.AddUpdate(.ReturnMe)
-                    End With
-                End If
+                BorrarClientesNuevos()
 
                 dlDatos.Execute(True, False, False, True, Nothing, "", "")
             End If
@@ -639,6 +631,16 @@ Public Class cExportacion
         Return True
     End Function
 
+    ''' <summary>Adds to dlDatos the local deletion of the clients sent to the server as new (dicNuevosClientes).</summary>
+    Private Sub BorrarClientesNuevos()
+        If dicNuevosClientes.Count > 0 Then
+            With New ClientesSQL
+                .DELETE(.evnevioID.EN(dicNuevosClientes.Keys.ToList, 1))
+                dlDatos.AddUpdate(.ReturnMe)
+            End With
+        End If
+    End Sub
+
     ''' <summary>
     ''' Removes exported clients and documents. Without a history cutoff every document, line and
     ''' payment is deleted. With a cutoff, documents from that date on are kept and marked exported.
@@ -648,12 +650,7 @@ Public Class cExportacion
 
         dlDatos.Clear()
 
-        If dicNuevosClientes.Count > 0 Then
-            With New ClientesSQL
-                .DELETE(.evnevioID.EN(dicNuevosClientes.Keys.ToList, 1))
-                dlDatos.AddUpdate(.ReturnMe)
-            End With
-        End If
+        BorrarClientesNuevos()
 
         Dim cSQLDocsNoHistoricoBorrar As String = ""
         Dim cSQLDocsHistoricoModificar As String = ""
