@@ -1,5 +1,6 @@
 ' ClasesBase's rules that run without WPF: the compression of AppBlobs and of
-' the report designs that the models form and the designer store, and their load into the report form.
+' the report designs that the models form and the designer store, and their load into the report form; a report's
+' order by year and its tables' columns; the fields an incident logs; the SQL of a checkbox filter.
 Imports System.IO
 Imports System.Text
 Imports ClasesBase
