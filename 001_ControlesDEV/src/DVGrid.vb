@@ -449,11 +449,11 @@ Partial Public Class DVGrid
                 End If
             Case CollectionChangeAction.Remove
                 If TypeOf cRow Is DataRowView Then
-                    If CType(CType(cRow, DataRowView).Row(CampoSeleccionar), Integer) <> 1 Then
+                    If CType(CType(cRow, DataRowView).Row(CampoSeleccionar), Integer) = 1 Then
                         SelectItem(e.ControllerRow)
                     End If
                 Else
-                    If CType(CType(cRow, cRowBase).GetItem(CampoSeleccionar), Integer) <> 1 Then
+                    If CType(CType(cRow, cRowBase).GetItem(CampoSeleccionar), Integer) = 1 Then
                         SelectItem(e.ControllerRow)
                     End If
                 End If
