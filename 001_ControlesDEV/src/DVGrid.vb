@@ -147,10 +147,11 @@ Partial Public Class DVGrid
                     View = VistaTabla
                 Case eTipoVista.Arbol
                     ' The tree view needs both key fields. Without them the table view is
-                    ' installed instead, while _Vista still records Arbol. The assert fires only
-                    ' in debug builds.
+                    ' installed instead and _Vista records Tabla, so a later Arbol, once the
+                    ' fields are set, installs the tree. The assert fires only in debug builds.
                     If VistaArbol.ParentFieldName = "" OrElse VistaArbol.KeyFieldName = "" Then
                         Debug.Assert(False, "Debe especificarse el valor de los campos de ID y de ID_Padre antes de utilizar la vista de arbol")
+                        _Vista = eTipoVista.Tabla
                         View = VistaTabla
                     Else
                         View = VistaArbol
