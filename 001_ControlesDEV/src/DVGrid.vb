@@ -216,7 +216,7 @@ Partial Public Class DVGrid
         End If
         ' Only the group-row text box named GroupTexto is handled; any other TextBox losing focus
         ' is ignored.
-        If oText.Parent IsNot Nothing AndAlso CType(oText, VCtxtCore).ParentVCtxt.Name = "GroupTexto" Then
+        If oText.Parent IsNot Nothing AndAlso TryCast(oText, VCtxtCore)?.ParentVCtxt?.Name = "GroupTexto" Then
             Dim oVal As GridGroupValueData = oText.DataContext
             Dim nGroupRow As Integer = oVal.RowData.RowHandle.Value
             Dim nNumChildRows As Integer = Me.GetChildRowCount(nGroupRow)
