@@ -110,9 +110,12 @@ Module Utilidades
         End If
 
 
+        ' Enabled first, like the grid, because a disabled WPF element cannot take focus.
+        oControl.IsEnabled = True
+        oControl.IsHitTestVisible = True
         oControl.Focus()
         ' For a TextEdit or ButtonEdit inside a Panel, focus moves to the panel's first child and
-        ' the method returns there, before the enable lines below.
+        ' the method returns there.
         If TypeOf oControl Is TextEdit OrElse TypeOf oControl Is ButtonEdit Then
             Dim contenedor As System.Windows.Controls.Panel = TryCast(oControl.Parent, System.Windows.Controls.Panel)
             If contenedor IsNot Nothing Then
@@ -124,8 +127,6 @@ Module Utilidades
         End If
 
 
-        oControl.IsEnabled = True
-        oControl.IsHitTestVisible = True
     End Sub
     ''' <summary>
     ''' Int floors the value, so "12" stays "12", "-3.5" becomes "-4" and "007" becomes "7". Only
