@@ -147,10 +147,11 @@ Partial Public Class DVGrid
                     View = VistaTabla
                 Case eTipoVista.Arbol
                     ' The tree view needs both key fields. Without them the table view is
-                    ' installed instead, while _Vista still records Arbol. The assert fires only
-                    ' in debug builds.
+                    ' installed instead and _Vista records Tabla, so a later Arbol, once the
+                    ' fields are set, installs the tree. The assert fires only in debug builds.
                     If VistaArbol.ParentFieldName = "" OrElse VistaArbol.KeyFieldName = "" Then
                         Debug.Assert(False, "Debe especificarse el valor de los campos de ID y de ID_Padre antes de utilizar la vista de arbol")
+                        _Vista = eTipoVista.Tabla
                         View = VistaTabla
                     Else
                         View = VistaArbol
@@ -215,7 +216,7 @@ Partial Public Class DVGrid
         End If
         ' Only the group-row text box named GroupTexto is handled; any other TextBox losing focus
         ' is ignored.
-        If oText.Parent IsNot Nothing AndAlso CType(oText, VCtxtCore).ParentVCtxt.Name = "GroupTexto" Then
+        If oText.Parent IsNot Nothing AndAlso TryCast(oText, VCtxtCore)?.ParentVCtxt?.Name = "GroupTexto" Then
             Dim oVal As GridGroupValueData = oText.DataContext
             Dim nGroupRow As Integer = oVal.RowData.RowHandle.Value
             Dim nNumChildRows As Integer = Me.GetChildRowCount(nGroupRow)
@@ -449,11 +450,11 @@ Partial Public Class DVGrid
                 End If
             Case CollectionChangeAction.Remove
                 If TypeOf cRow Is DataRowView Then
-                    If CType(CType(cRow, DataRowView).Row(CampoSeleccionar), Integer) <> 1 Then
+                    If CType(CType(cRow, DataRowView).Row(CampoSeleccionar), Integer) = 1 Then
                         SelectItem(e.ControllerRow)
                     End If
                 Else
-                    If CType(CType(cRow, cRowBase).GetItem(CampoSeleccionar), Integer) <> 1 Then
+                    If CType(CType(cRow, cRowBase).GetItem(CampoSeleccionar), Integer) = 1 Then
                         SelectItem(e.ControllerRow)
                     End If
                 End If
