@@ -726,7 +726,7 @@ Public MustInherit Class cReportBase
         If oFrmPadre IsNot Nothing AndAlso nModoSilencioso Then oFrmPadre.IsEnabled = True
     End Sub
 
-    Public Sub AddFiltroRango(cControl As String, xValorDesde As Object, xValorHasta As Object, Optional nTipoFiltroDesde As EvnevioCtls.VCflt.eTipoFiltro = EvnevioCtls.VCflt.eTipoFiltro.MayorIgual, Optional nTipoFiltroHasta As EvnevioCtls.VCflt.eTipoFiltro = EvnevioCtls.VCflt.eTipoFiltro.MayorIgual)
+    Public Sub AddFiltroRango(cControl As String, xValorDesde As Object, xValorHasta As Object, Optional nTipoFiltroDesde As EvnevioCtls.VCflt.eTipoFiltro = EvnevioCtls.VCflt.eTipoFiltro.MayorIgual, Optional nTipoFiltroHasta As EvnevioCtls.VCflt.eTipoFiltro = EvnevioCtls.VCflt.eTipoFiltro.MenorIgual)
         ' The range start goes into Valor and the end into ValorHasta, with no code.
         AddFiltro(cControl, xValorDesde, Nothing, EvnevioCtls.VCflt.eTipoFiltro.Rango, xValorHasta, nTipoFiltroDesde, nTipoFiltroHasta)
     End Sub
