@@ -105,17 +105,19 @@ Public Class cStr2Filter
                 ElseIf nModo = eWhere.None Then
                     nModo = If(lNegar, eWhere.NoEmpiezaPor, eWhere.EmpiezaPor)
                 End If
-                ' These replacements run after the mode is chosen, so they change the text that
-                ' StartsWith, EndsWith and Contains test below.
-                cFltValor = cFltValor.Replace("*", "%")
-                cFltValor = cFltValor.Replace(Convert.ToChar(15).ToString, "|%")
-                cFltValor = cFltValor.Replace(Convert.ToChar(16).ToString, "|_")
-                cFltValor = cFltValor.Replace(Convert.ToChar(17).ToString, "|'")
-                cFltValor = cFltValor.Replace(Convert.ToChar(18).ToString, "|*")
+                ' These replacements run after the mode is chosen and turn the text into the Like
+                ' pattern the text modes test below: "*" stays any run of characters, "^" becomes
+                ' any one character, and Like's own [ ? # and the escaped % _ ' * match themselves.
+                If nModo >= eWhere.EmpiezaPor AndAlso nModo <= eWhere.NoContiene Then
+                    cFltValor = cFltValor.Replace("[", "[[]").Replace("?", "[?]").Replace("#", "[#]").Replace("^", "?")
+                    cFltValor = cFltValor.Replace(Convert.ToChar(15).ToString, "%")
+                    cFltValor = cFltValor.Replace(Convert.ToChar(16).ToString, "_")
+                    cFltValor = cFltValor.Replace(Convert.ToChar(17).ToString, "'")
+                    cFltValor = cFltValor.Replace(Convert.ToChar(18).ToString, "[*]")
+                End If
                 If cFltValor.Contains("|") Then
                     cSep = "|"
                 End If
-                cFltValor = cFltValor.Replace("^", "_")
             ElseIf RutTexto.EsNumero(xFltValor.ToString) Then
                 '-- Si xFilterValue es una fecha o numérico
                 If nModo = eWhere.None Then
@@ -127,17 +129,17 @@ Public Class cStr2Filter
 
         Select Case nModo
             Case eWhere.EmpiezaPor
-                lResul = Convert.ToString(oValorComparacion).StartsWith(cFltValor)
+                lResul = Convert.ToString(oValorComparacion) Like cFltValor & "*"
             Case eWhere.NoEmpiezaPor
-                lResul = Not Convert.ToString(oValorComparacion).StartsWith(cFltValor)
+                lResul = Not Convert.ToString(oValorComparacion) Like cFltValor & "*"
             Case eWhere.AcabaEn
-                lResul = Convert.ToString(oValorComparacion).EndsWith(cFltValor)
+                lResul = Convert.ToString(oValorComparacion) Like "*" & cFltValor
             Case eWhere.NoAcabaEn
-                lResul = Not Convert.ToString(oValorComparacion).EndsWith(cFltValor)
+                lResul = Not Convert.ToString(oValorComparacion) Like "*" & cFltValor
             Case eWhere.Contiene
-                lResul = Convert.ToString(oValorComparacion).Contains(cFltValor)
+                lResul = Convert.ToString(oValorComparacion) Like "*" & cFltValor & "*"
             Case eWhere.NoContiene
-                lResul = Not Convert.ToString(oValorComparacion).Contains(cFltValor)
+                lResul = Not Convert.ToString(oValorComparacion) Like "*" & cFltValor & "*"
             Case eWhere.Menor To eWhere.Distinto
                 ' The index nModo - Menor + 1 relies on enum order: Menor gives 1 "<",
                 ' IgualSoloFecha gives 4 "=" and Distinto gives 7 "<>". Reordering the enum
