@@ -570,7 +570,7 @@ Partial Public Class cDlgDefaults
 
 		With oFrmDlg
 			If .optIndividuales.AltValue = 1 Then
-				.grdOpciones.EditMode = EvnevioCtls.VCdataGridBase.eEditModes.SingleClick
+				.grdOpciones.EditMode = EvnevioCtls.VCdataGridBase.eEditModes.NoEdit
 
 				For Each rPuesto In tvPuestosCFG
 					' Every check is cleared so all rows fall back to the global choice before
@@ -579,7 +579,7 @@ Partial Public Class cDlgDefaults
 				Next
 				ActualizarPuestosDesmarcados()
 			Else
-				.grdOpciones.EditMode = EvnevioCtls.VCdataGridBase.eEditModes.NoEdit
+				.grdOpciones.EditMode = EvnevioCtls.VCdataGridBase.eEditModes.SingleClick
 			End If
 		End With
 	End Sub
