@@ -73,7 +73,7 @@ Public Class cPopupComentario
         ' There is no Case Else, so any other format leaves the editor empty.
         Select Case Me.Format
             Case ControlesDEV.RichTextEditorWindow.eTextFormat.TextoPlano
-                oRichEdit.RtfText = TextContent
+                oRichEdit.Text = TextContent
             Case ControlesDEV.RichTextEditorWindow.eTextFormat.Rtf
                 oRichEdit.RtfText = TextContent
             Case ControlesDEV.RichTextEditorWindow.eTextFormat.Html
