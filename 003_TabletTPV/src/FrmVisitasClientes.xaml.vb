@@ -254,6 +254,7 @@ Public Class FrmVisitasClientes
                 oApoyo.ShowTeclado()
                 Me.lgModificando.Visibility = Visibility.Visible
                 Me.lgViendo.Visibility = Visibility.Collapsed
+                grdVisitas.IsEnabled = False
                 getCliente.IsReadOnly = False
                 getContacto.IsReadOnly = False
                 getFecha.IsReadOnly = False
