@@ -236,6 +236,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
 
         ' Format is one entry per article, separated by commas, each "ID|Originales:Quedan".
         ' Example: "12|10:4," gives article 12 with 10 original deposit units and 4 left.
+        ' Counts use the invariant culture ("2.5"), since a comma separates the entries.
         Dim cInfo As String = Me.rvCliente.InfoUdsDepositarias()
         If Empty.IsNotEmpty(cInfo) Then
 
@@ -260,8 +261,8 @@ Public Class FrmArticulos : Inherits ThemedWindow
                         .ID_Articulo() = cArt.Left(nPos)
                         cArt = cArt.Substring(nPos + 1)
                         nPos = cArt.IndexOf(":")
-                        .UdsDepOriginales() = cArt.Left(nPos)
-                        .UdsDepQuedan() = cArt.Substring(nPos + 1)
+                        .UdsDepOriginales() = Decimal.Parse(cArt.Left(nPos), System.Globalization.CultureInfo.InvariantCulture)
+                        .UdsDepQuedan() = Decimal.Parse(cArt.Substring(nPos + 1), System.Globalization.CultureInfo.InvariantCulture)
                     End With
 
                 End If
@@ -996,7 +997,7 @@ Public Class FrmArticulos : Inherits ThemedWindow
                 ' entry, which the parser skips because it has no "|".
                 Dim cInfoActualizada As String = ""
                 For Each rvUdsDep As InfoUdsDepositariasRow In tvInfoUdsDepositarias
-                    cInfoActualizada &= rvUdsDep.ID_Articulo & "|" & rvUdsDep.UdsDepOriginales & ":" & rvUdsDep.UdsDepQuedan & ","
+                    cInfoActualizada &= rvUdsDep.ID_Articulo & "|" & rvUdsDep.UdsDepOriginales.ToString(System.Globalization.CultureInfo.InvariantCulture) & ":" & rvUdsDep.UdsDepQuedan.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
                 Next
 
                 Dim rvSQL As New ClientesSQL
