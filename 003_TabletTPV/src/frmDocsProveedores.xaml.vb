@@ -280,7 +280,7 @@ Public Class FrmDocsProveedores
                     .UPDATE(.Tipo.SET_VALUE(Me.xVars.nTipoDoc),
                             .Fecha.SET_VALUE(Me.getFecha.DateTime),
                             .ID_Proveedor.SET_VALUE(Me.rvProveedorActual.evnevioID),
-                            .ID_TarifaOrigen.SET_VALUE(Me.rvDocActual.evnevioID),
+                            .ID_TarifaOrigen.SET_VALUE(Me.rvDocActual.ID_TarifaOrigen),
                             .NumeroOrigen.SET_VALUE(Me.getNumero.Text),
                             .ID_ComoPago.SET_VALUE(Me.rvDocActual.ID_ComoPago))
 
@@ -309,7 +309,7 @@ Public Class FrmDocsProveedores
                     .INSERT(.Tipo.SET_VALUE(Me.xVars.nTipoDoc),
                             .Fecha.SET_VALUE(Me.getFecha.DateTime),
                             .ID_Proveedor.SET_VALUE(Me.rvProveedorActual.evnevioID),
-                            .ID_TarifaOrigen.SET_VALUE(Me.rvDocActual.evnevioID),
+                            .ID_TarifaOrigen.SET_VALUE(Me.rvDocActual.ID_TarifaOrigen),
                             .NumeroOrigen.SET_VALUE(Me.getNumero.Text),
                             .ID_ComoPago.SET_VALUE(Me.rvDocActual.ID_ComoPago))
 
