@@ -32,7 +32,7 @@ Public Class FrmGaleria
     Public xVars As New sVars
 
     Dim tvArticulos As New ArticulosTarifasList
-    Dim tvCodAlternativos As ArtEANAlternativosList
+    Dim tvCodAlternativos As New ArtEANAlternativosList
     Dim rvCategoria As ArbolesRow
     Dim rvArticuloSeleccionado As ArticulosTarifasRow
     Dim oFiltroEanAlternativos As Predicate(Of ArticulosTarifasRow)
@@ -259,7 +259,7 @@ Public Class FrmGaleria
     Private Sub searchControl_KeyUp(sender As Object, e As EditValueChangedEventArgs) Handles fltBarras.EditValueChanged, fltArticulo.EditValueChanged, fltAuxArticulo.EditValueChanged
 
         ' A leading "+" switches the code box to a supplier-code search over tvCodAlternativos,
-        ' which is only loaded in GetDatos when the import flag test passes.
+        ' which is only loaded in GetDatos when the import flag test passes (else it is empty).
         If RutTexto.IsNullOrEmpty(fltBarras.Text) = False AndAlso fltBarras.Text.StartsWith("+") Then
 
             'Busqueda de referencias alternativas
