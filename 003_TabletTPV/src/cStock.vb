@@ -207,7 +207,8 @@ Public Class cStock
                 tDataList.Clear()
             End If
         Next
-        lOk = tDataList.Execute
+        ' After a failure the list is empty; running it would turn the failure into success.
+        If lOk Then lOk = tDataList.Execute
         If Not lOk Then oApoyo.ShowMessage("Se ha producido un error actualizando el stock de los artículos locales.<BR><BR>" + DatabaseAccess.cLastMsgError, FrmMessage.eTipoMensaje.Error)
 
         If lOk Then

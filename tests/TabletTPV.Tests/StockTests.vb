@@ -119,6 +119,23 @@ Public Class StockTests
     End Sub
 
     <Fact>
+    Public Sub ActualizarStock_NET_SiFallanLosLotesLocales_NoDaElStockPorGuardado()
+        Tablet(True)
+        db.CrearTabla(BaseDatos.cDBEmpresaDatos, "ArtStocks", New ArtStocks_NET_SQL)
+        db.CrearTabla(BaseDatos.cDBEmpresaVentas, "DocCliX", New DocCliX_NET_SQL)
+        db.Ejecutar($"INSERT INTO `{BaseDatos.cDBEmpresaDatos}`.ArtStocks (ID_Articulo, ID_Almacen, Lote, Stock) VALUES (100, 2, 'L1', 10);
+            DROP TABLE `{cTab}`.ArtStocks")
+
+        ' The lot rows cannot be rebuilt, so no article is written: the error message comes, a window that cannot
+        ' open here (no WPF), and the call ends there.
+        Dim ex = Record.Exception(Function() New cStock(True).ActualizarStock())
+        Assert.Contains("cApoyo.ShowMessage", ex?.StackTrace)
+
+        Assert.Equal({"100 99/99 False", "200 99/99 False", "300 99/99 False"}, StocksLocales())
+        Assert.Equal(99D, oArticulos.GetRowArticulo(100).StockAlmacen)
+    End Sub
+
+    <Fact>
     Public Sub SinConexion_NoEstaConectado_YNoCambiaNada()
         Tablet(False)
         ' No connection to the server: the linked server cannot be added.
