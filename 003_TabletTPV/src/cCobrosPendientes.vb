@@ -56,12 +56,13 @@ Public Class cCobrosPendientes
         ' Nothing changes locally unless the remote query of receivables succeeds. Otherwise the
         ' method returns False with client balances untouched.
         If oEfectos.Execute(oADO:=oADORemoto) Then
-            ' Every client with a positive id has its pending amount cleared, even when only one
-            ' client is refreshed. Amounts are filled back in below only when lDeudasTotales is
-            ' set.
-            With New ClientesSQL 'Actualizamos los valores del pendiente de todos los clientes a CERO
+            ' The clients refreshed (every client with a positive id, or only the one given) have
+            ' their pending amount cleared. Amounts are filled back in below only when
+            ' lDeudasTotales is set.
+            With New ClientesSQL 'Actualizamos los valores del pendiente de todos los clientes (o solo del indicado) a CERO
                 .UPDATE(.ImportePendiente.SET_NULL)
                 .WHERE(.evnevioID.MAYOR(0))
+                If nID_Cliente > 0 Then .WHERE(.ID_Origen.IGUAL(nID_Cliente))
                 oDL.AddUpdate(.ReturnMe)
             End With
 

@@ -90,8 +90,8 @@ Public Class CobrosPendientesTests
         Assert.Equal({"22 Albarán 11 Tarjeta", "21 Factura 10 Contado"}, tv.Select(Function(rv) $"{rv.ID_Origen} {rv.Concepto} {rv.V_MetodoPagoNombre}"))
         ' 20 is no longer pending in the ERP; 22 takes the ERP's amount and keeps its local payment method.
         Assert.Equal({"0 8 8 1 Cobrado en el tablet", "21 50 0 1 Factura 10", "22 20 0 7 Albarán 11"}, VencimientosLocales())
-        ' The debt the tablet does not collect (method 2) is the client's pending amount; the others' is cleared.
-        Assert.Equal("70 -", ImportesPendientes())
+        ' The debt the tablet does not collect (method 2) is the client's pending amount; the other client's stays.
+        Assert.Equal("70 88", ImportesPendientes())
         ' Only the new receivable is marked in the ERP.
         Assert.Equal({CInt(eEfectos_Opciones.NoFacturarComisiones), 0},
                      {21, 22}.Select(Function(n) db.oADO.ReturnSQLInt($"SELECT Opciones FROM [{cERP}].dbo.Efectos WHERE evnevioID = {n}")))
