@@ -616,8 +616,9 @@ Partial Public Class FrmDocsClientes
                             Dim tvInfoUdsDepositarias As New FrmArticulos.InfoUdsDepositariasList
                             tvInfoUdsDepositarias.AddAllColumns()
                             ' InfoUdsDepositarias holds comma-separated entries of the form
-                            ' "article|original:remaining", e.g. "12|5:3,40|2:2,". The trailing
-                            ' comma gives an empty last element, which has no "|" and is skipped.
+                            ' "article|original:remaining", e.g. "12|5:3,40|2.5:2,", with counts in the
+                            ' invariant culture. The trailing comma gives an empty last element, which
+                            ' has no "|" and is skipped.
                             Dim aUds1 = cInfoUds.Split(","c)
                             For Each cUds1 In aUds1
                                 Dim nPos2 = cUds1.IndexOf("|")
@@ -626,8 +627,8 @@ Partial Public Class FrmDocsClientes
                                     rvInfo.ID_Articulo = CInt(cUds1.Left(nPos2))
                                     cUds1 = cUds1.Substring(nPos2 + 1)
                                     nPos2 = cUds1.IndexOf(":")
-                                    rvInfo.UdsDepOriginales = CDec(cUds1.Left(nPos2))
-                                    rvInfo.UdsDepQuedan = CDec(cUds1.Substring(nPos2 + 1))
+                                    rvInfo.UdsDepOriginales = Decimal.Parse(cUds1.Left(nPos2), System.Globalization.CultureInfo.InvariantCulture)
+                                    rvInfo.UdsDepQuedan = Decimal.Parse(cUds1.Substring(nPos2 + 1), System.Globalization.CultureInfo.InvariantCulture)
                                 End If
                             Next
 
@@ -646,7 +647,7 @@ Partial Public Class FrmDocsClientes
                             ' value.
                             Dim sInfoUds = ""
                             For Each rvInfo In tvInfoUdsDepositarias
-                                sInfoUds &= rvInfo.ID_Articulo & "|" & rvInfo.UdsDepOriginales & ":" & rvInfo.UdsDepQuedan & ","
+                                sInfoUds &= rvInfo.ID_Articulo & "|" & rvInfo.UdsDepOriginales.ToString(System.Globalization.CultureInfo.InvariantCulture) & ":" & rvInfo.UdsDepQuedan.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
                             Next
                             Dim cSQL = New ClientesSQL
                             cSQL.UPDATE(cSQL.InfoUdsDepositarias.SET_VALUE(sInfoUds, False))
